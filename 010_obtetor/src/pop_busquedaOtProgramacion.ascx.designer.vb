@@ -1,0 +1,146 @@
+Partial Public Class controles_ort_pop_busquedaOtProgramacion
+
+    '''<summary>
+    '''Control lbl_tercero.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents lbl_tercero As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''Control bus_tercero.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents bus_tercero As Global.samm_controles.controles_busquedaAvanzada
+
+    '''<summary>
+    '''Control lbl_sucursal.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents lbl_sucursal As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''Control bus_sucursal.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents bus_sucursal As Global.samm_controles.controles_busquedaAvanzada
+
+    '''<summary>
+    '''Control lbl_equipo.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents lbl_equipo As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''Control bus_equipo.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents bus_equipo As Global.samm_controles.controles_busquedaAvanzada
+
+    '''<summary>
+    '''Control lbl_zona.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents lbl_zona As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''Control bus_zona.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents bus_zona As Global.samm_controles.controles_busquedaAvanzada
+
+    '''<summary>
+    '''Control lbl_estado.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents lbl_estado As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''Control bus_estado.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents bus_estado As Global.samm_controles.controles_busquedaAvanzada
+
+    '''<summary>
+    '''Control lbl_fecha_fh.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents lbl_fecha_fh As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''Control lbl_fecha_fh_busDesde.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents lbl_fecha_fh_busDesde As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''Control lbl_fecha_fh_busA.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents lbl_fecha_fh_busA As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''Control fec_fecha_fh.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents fec_fecha_fh As Global.samm_controles.controles_general_fechaAvanzada
+
+    '''<summary>
+    '''Control fec_fecha_fh_bus.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents fec_fecha_fh_bus As Global.samm_controles.controles_general_fechaAvanzada
+
+    '''<summary>
+    '''Control btiAceptar.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents btiAceptar As Global.controles.BotonImagen
+End Class

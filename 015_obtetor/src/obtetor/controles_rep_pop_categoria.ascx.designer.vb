@@ -1,0 +1,85 @@
+Option Strict On
+Option Explicit On
+
+Namespace obtetor
+Partial Public Class controles_rep_pop_categoria
+
+    '''<summary>
+    '''lbl_reporteCategoria control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lbl_reporteCategoria As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''txt_reportecategoria control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txt_reportecategoria As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
+    '''lbl_categoria control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lbl_categoria As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''bus_categoria control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents bus_categoria As Global.samm_controles.controles_busquedaAvanzada
+
+    '''<summary>
+    '''lbl_mensaje control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents lbl_mensaje As Global.System.Web.UI.WebControls.Label
+
+    '''<summary>
+    '''bti_guardar control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents bti_guardar As Global.controles.BotonImagen
+
+    '''<summary>
+    '''Profile property.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated property.
+    '''</remarks>
+    Protected ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile
+        Get
+            Return CType(Me.Context.Profile, Global.System.Web.Profile.DefaultProfile)
+        End Get
+    End Property
+
+    '''<summary>
+    '''ApplicationInstance property.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated property.
+    '''</remarks>
+    Protected ReadOnly Property ApplicationInstance() As Global.System.Web.HttpApplication
+        Get
+            Return Me.Context.ApplicationInstance
+        End Get
+    End Property
+End Class
+End Namespace

@@ -1,0 +1,50 @@
+Option Strict On
+Option Explicit On
+
+
+Partial Public Class controles_alq_pop_buscarequipos
+
+    '''<summary>
+    '''Control bus_Equipos.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents bus_Equipos As Global.samm_controles.controles_general_busquedaAvanzadaMultiple
+
+    '''<summary>
+    '''Control btn_busqEquipos.
+    '''</summary>
+    '''<remarks>
+    '''Campo generado automáticamente.
+    '''Para modificarlo, mueva la declaración del campo del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected WithEvents btn_busqEquipos As Global.controles.BotonImagen
+
+    '''<summary>
+    '''Propiedad Profile.
+    '''</summary>
+    '''<remarks>
+    '''Propiedad generada automáticamente.
+    '''Para modificarla, mueva la declaración de la propiedad del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected Shadows ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile
+        Get
+            Return CType(Me.Context.Profile, Global.System.Web.Profile.DefaultProfile)
+        End Get
+    End Property
+
+    '''<summary>
+    '''Propiedad ApplicationInstance.
+    '''</summary>
+    '''<remarks>
+    '''Propiedad generada automáticamente.
+    '''Para modificarla, mueva la declaración de la propiedad del archivo del diseñador al archivo de código subyacente.
+    '''</remarks>
+    Protected Shadows ReadOnly Property ApplicationInstance() As Global.System.Web.HttpApplication
+        Get
+            Return CType(Me.Context.ApplicationInstance, Global.System.Web.HttpApplication)
+        End Get
+    End Property
+End Class

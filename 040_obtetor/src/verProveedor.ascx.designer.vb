@@ -1,0 +1,38 @@
+Option Strict On
+Option Explicit On
+
+Partial Public Class controles_cat_cat_verProveedor
+
+    '''<summary>
+    '''grd_proveedores control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents grd_proveedores As Global.System.Web.UI.WebControls.GridView
+
+    '''<summary>
+    '''Control Profile.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated property.
+    '''</remarks>
+    Protected ReadOnly Property Profile() As Global.System.Web.Profile.DefaultProfile
+        Get
+            Return CType(Me.Context.Profile, Global.System.Web.Profile.DefaultProfile)
+        End Get
+    End Property
+
+    '''<summary>
+    '''Control ApplicationInstance.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated property.
+    '''</remarks>
+    Protected ReadOnly Property ApplicationInstance() As Global.System.Web.HttpApplication
+        Get
+            Return Me.Context.ApplicationInstance
+        End Get
+    End Property
+End Class
