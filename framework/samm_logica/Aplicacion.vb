@@ -1,0 +1,67 @@
+Imports capadatos
+Imports capadatos.samm_datos
+
+<Assembly: System.Reflection.AssemblyVersion("7.1.0.0")>
+
+Namespace samcore
+
+    ''' <summary>Textos de los archivos de recursos (Resources.res_*).</summary>
+    Public Class Aplicacion
+        Public Shared Function f_str_textoRecurso(ByVal p_str_archivo As String, ByVal p_str_clave As String) As String
+            Try
+                Dim l_obj_rm As New System.Resources.ResourceManager("Resources." & p_str_archivo, GetType(Aplicacion).Assembly)
+                Return If(l_obj_rm.GetString(p_str_clave, Globalization.CultureInfo.CurrentUICulture), p_str_clave)
+            Catch ex As System.Resources.MissingManifestResourceException
+                Return p_str_clave
+            End Try
+        End Function
+    End Class
+
+End Namespace
+
+Namespace samm_logica
+
+    ''' <summary>Parámetros, empresas y datos generales de la instalación.</summary>
+    Public Class Aplicacion
+        Inherits samcore.Aplicacion
+
+        Public Shared Function f_str_version() As String
+            Return GetType(Aplicacion).Assembly.GetName.Version.ToString(3)
+        End Function
+
+        ''' <summary>Valor de gen_config para la clave y el módulo (de la empresa, si se da); "" si no está.</summary>
+        Public Shared Function f_str_parametroGeneral(ByVal p_str_clave As String, ByVal p_str_modulo As String, ByVal p_str_eid As String) As String
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select valor from gen_config where config = @p0 and modulo = @p1 and active = 1 and (@p2 = '' or eid = @p2) order by id", p_str_clave, p_str_modulo, If(p_str_eid, ""))
+            If l_dtt.Rows.Count = 0 OrElse IsDBNull(l_dtt.Rows(0)(0)) Then Return ""
+            Return CStr(l_dtt.Rows(0)(0))
+        End Function
+
+        Public Shared Function f_str_EmpresaPorDefecto() As String
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select codigo from gen_empresa where active = 1 order by id")
+            Return If(l_dtt.Rows.Count = 0, "", CStr(l_dtt.Rows(0)(0)))
+        End Function
+
+        ''' <summary>Una empresa es hoja cuando ninguna otra la tiene como padre.</summary>
+        Public Shared Function f_bol_esEmpresaHoja(ByVal p_str_eid As String) As Boolean
+            Return Idae.f_dtt_consultar("select h.id from gen_empresa h join gen_empresa p on h.id_padre = p.id where p.codigo = @p0 and h.active = 1", p_str_eid).Rows.Count = 0
+        End Function
+
+        Public Shared Function f_bol_instalacionMultiempresa() As Boolean
+            Return f_dtt_listadoEmpresas("").Count > 1
+        End Function
+
+        Public Shared Function f_dtt_listadoEmpresas(ByVal p_str_filtro As String) As DataView
+            Return gen_empresa.f_dttgen_empresas(p_str_filtro, "id", "codigo, empresa", "").DefaultView
+        End Function
+
+        Public Shared Function f_str_sitioWeb() As String
+            Dim l_obj_req As HttpRequest = HttpContext.Current.Request
+            Return l_obj_req.Url.GetLeftPart(UriPartial.Authority) & l_obj_req.ApplicationPath.TrimEnd("/"c)
+        End Function
+
+        Public Shared Function f_str_correoSoporte() As String
+            Return f_str_parametroGeneral("correoSoporte", "otros", "")
+        End Function
+    End Class
+
+End Namespace

@@ -1,0 +1,53 @@
+Imports System.Net.Mail
+
+Namespace samm_logica
+
+    ''' <summary>Contenido de un correo: destinatarios, copias ocultas y el mensaje base (opcional).</summary>
+    Public Class CorreoModel
+        Public m_strV_destinatarios As New List(Of String)
+        Public m_strV_bcc As New List(Of String)
+        Public m_msg_mail As MailMessage
+    End Class
+
+End Namespace
+
+Namespace samm_logica.samm_notificacion
+
+    ''' <summary>Envío de correo con System.Net.Mail; la entrega la define system.net/mailSettings del web.config.</summary>
+    Public Class Correo
+        Private ReadOnly m_str_sitioWeb As String
+        Private ReadOnly m_str_eid As String
+
+        Public Sub New(ByVal p_str_sitioWeb As String, ByVal p_str_eid As String)
+            m_str_sitioWeb = p_str_sitioWeb
+            m_str_eid = p_str_eid
+        End Sub
+
+        ''' <summary>Llena la plantilla con los parámetros ({0}, {1} …) y envía; devuelve "" o el error.</summary>
+        Public Function f_str_enviarEMail(ByVal p_obj_contenido As CorreoModel, ByVal p_str_plantilla As String, ByVal p_strV_parametros() As String, ByVal p_int_idUsuario As Integer) As String
+            Try
+                Dim l_msg As MailMessage = If(p_obj_contenido.m_msg_mail, New MailMessage)
+                If l_msg.From Is Nothing Then
+                    Dim l_str_remitente As String = Aplicacion.f_str_parametroGeneral(enu_config.Correo.ToString, "otros", m_str_eid)
+                    If l_str_remitente <> "" Then l_msg.From = New MailAddress(l_str_remitente)
+                End If
+                For Each l_str As String In p_obj_contenido.m_strV_destinatarios
+                    If Not l_msg.To.Any(Function(a) a.Address = l_str) Then l_msg.To.Add(l_str)
+                Next
+                For Each l_str As String In p_obj_contenido.m_strV_bcc
+                    If l_str <> "" AndAlso Not l_msg.Bcc.Any(Function(a) a.Address = l_str) Then l_msg.Bcc.Add(l_str)
+                Next
+                If String.IsNullOrEmpty(l_msg.Subject) Then l_msg.Subject = Aplicacion.f_str_textoRecurso("res_etiquetas", "tituloPagina")
+                l_msg.IsBodyHtml = True
+                l_msg.Body = String.Format(p_str_plantilla.Replace("{sitioWeb}", m_str_sitioWeb), If(p_strV_parametros, New String() {}))
+                Using l_obj_smtp As New SmtpClient
+                    l_obj_smtp.Send(l_msg)
+                End Using
+                Return ""
+            Catch ex As Exception
+                Return ex.Message
+            End Try
+        End Function
+    End Class
+
+End Namespace
