@@ -1,4 +1,4 @@
-Partial Class mob_ini_login
+Partial Public Class mob_ini_login
     Inherits System.Web.UI.MobileControls.MobilePage
     Private t_obj_usuario As samcore.IUsuario
     Private t_obj_seguridad As New samm_logica.Seguridad

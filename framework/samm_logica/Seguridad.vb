@@ -1,6 +1,21 @@
 Namespace samm_logica
 
     Public Class Seguridad
+        Private m_dtt_permisos As New DataTable
+
+        ''' <summary>Carga las funcionalidades y acciones que tiene el perfil.</summary>
+        Public Sub s_setPermisos(ByVal p_str_perfil As String)
+            m_dtt_permisos = capadatos.Idae.f_dtt_consultar("select gui_funcionalidad_nombreControl as nombreControl, acciones from view_seg_perfil_funcionalidad where id_perfil = @p0 and active = 1", p_str_perfil)
+        End Sub
+
+        ''' <summary>El perfil cargado puede hacer la acción en la funcionalidad (nombre del control o de la página).</summary>
+        Public Function f_bln_tienePermiso(ByVal p_str_funcionalidad As String, ByVal p_str_accion As String) As Boolean
+            For Each l_row As DataRow In m_dtt_permisos.Rows
+                If String.Equals(If(IsDBNull(l_row("nombreControl")), "", CStr(l_row("nombreControl"))), p_str_funcionalidad, StringComparison.OrdinalIgnoreCase) AndAlso
+                   CStr(l_row("acciones")).Split(","c).Any(Function(a) a.Trim.Equals(p_str_accion, StringComparison.OrdinalIgnoreCase)) Then Return True
+            Next
+            Return False
+        End Function
 
         ''' <summary>Escapa comillas y barras para que el texto no cambie la instrucción SQL en que se pega.</summary>
         Public Shared Function f_str_AsegurarSQL(ByVal p_str_texto As String, ByVal p_bln_esClave As Boolean, ByVal p_enu_tipo As enu_tipoConsulta) As String

@@ -1,0 +1,11 @@
+<%@ Page Language="VB" AutoEventWireup="false" Inherits="samm_web.forms_publica_checkSession" %>
+<html>
+<head>
+    <title>SAMM</title>
+</head>
+<body>
+    <form id="form1" runat="server">
+        <asp:ScriptManager runat="server" />
+    </form>
+</body>
+</html>

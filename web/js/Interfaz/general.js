@@ -1,0 +1,83 @@
+/* Funciones de interfaz generales del sitio SAMM (las que llama el código del servidor). */
+
+/* Muestra el bocadillo (div #bocadillo del control bocadillo.ascx) junto al puntero con el texto dado. */
+function s_mostrarBocadillo(e, texto) {
+    var bocadillo = document.getElementById('bocadillo');
+    if (!bocadillo) { return; }
+    e = e || window.event;
+    var x = 0, y = 0;
+    var scrollX = window.pageXOffset || document.documentElement.scrollLeft || 0;
+    var scrollY = window.pageYOffset || document.documentElement.scrollTop || 0;
+    if (e && (e.clientX || e.clientY)) {
+        x = e.clientX + scrollX;
+        y = e.clientY + scrollY;
+    } else if (e && (e.target || e.srcElement)) {
+        /* Sin puntero (p. ej. onfocus): junto al elemento. */
+        var r = (e.target || e.srcElement).getBoundingClientRect();
+        x = r.left + scrollX;
+        y = r.bottom + scrollY;
+    }
+    bocadillo.innerHTML = texto;
+    bocadillo.style.left = (x + 10) + 'px';
+    bocadillo.style.top = (y + 10) + 'px';
+    bocadillo.style.display = 'block';
+}
+
+/* Oculta el bocadillo. */
+function ocultar_bocadillo() {
+    var bocadillo = document.getElementById('bocadillo');
+    if (bocadillo) { bocadillo.style.display = 'none'; }
+}
+
+/* Llama un servicio REST con XMLHttpRequest. Si es síncrono devuelve el texto de la respuesta. */
+function consumirWSRest(url, metodo, datos, asincronico) {
+    var xhr = new XMLHttpRequest();
+    var asincrono = (asincronico === undefined) ? true : !!asincronico;
+    metodo = metodo || 'GET';
+    try {
+        xhr.open(metodo, url, asincrono);
+        if (datos) { xhr.setRequestHeader('Content-Type', 'application/json; charset=utf-8'); }
+        xhr.send(datos ? datos : null);
+    } catch (ex) {
+        return '';
+    }
+    return asincrono ? xhr : xhr.responseText;
+}
+
+/* Validación previa al envío del formulario de ingreso (cifrado del ingreso: solo con archivo de clave). */
+function validateForm(formId) {
+    return true;
+}
+
+function f_str_leerCookie(nombre) {
+    var partes = document.cookie ? document.cookie.split(';') : [];
+    for (var i = 0; i < partes.length; i++) {
+        var par = partes[i].replace(/^\s+/, '');
+        if (par.indexOf(nombre + '=') === 0) { return decodeURIComponent(par.substring(nombre.length + 1)); }
+    }
+    return '';
+}
+
+/* Muestra el aviso de cookies (#cookies) mientras no se haya aceptado (cookie samm_cookies). */
+function checkUtilizarCookies() {
+    var aviso = document.getElementById('cookies');
+    if (!aviso) { return; }
+    if (f_str_leerCookie('samm_cookies') === '1') {
+        aviso.style.display = 'none';
+        return;
+    }
+    if (!document.getElementById('btn_aceptarCookies')) {
+        var boton = document.createElement('input');
+        boton.type = 'button';
+        boton.id = 'btn_aceptarCookies';
+        boton.value = 'Aceptar';
+        boton.onclick = function () {
+            var vence = new Date();
+            vence.setFullYear(vence.getFullYear() + 1);
+            document.cookie = 'samm_cookies=1; expires=' + vence.toUTCString() + '; path=/';
+            aviso.style.display = 'none';
+        };
+        aviso.appendChild(boton);
+    }
+    aviso.style.display = 'block';
+}
