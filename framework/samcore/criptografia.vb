@@ -62,7 +62,9 @@ Namespace samcore
             End Using
         End Function
 
+        ''' <summary>Descifra lo que cifró f_str_encriptar con la misma clave; sin clave (sin licencia) no hay descifrado y devuelve "".</summary>
         Public Function f_str_decriptar(ByVal p_str_texto As String, ByVal p_str_clave As String) As String Implements ICriptografia.f_str_decriptar
+            If String.IsNullOrEmpty(p_str_clave) Then Return ""
             Try
                 Dim l_byteV_todo() As Byte = f_byteV_hex(p_str_texto)
                 Using l_obj_aes As Aes = Aes.Create()

@@ -41,6 +41,13 @@ Namespace samm_logica.samm_notificacion
                 l_msg.IsBodyHtml = True
                 l_msg.Body = String.Format(p_str_plantilla.Replace("{sitioWeb}", m_str_sitioWeb), If(p_strV_parametros, New String() {}))
                 Using l_obj_smtp As New SmtpClient
+                    ' Mono no toma la entrega a carpeta de mailSettings: se aplica aquí desde la misma sección.
+                    Dim l_obj_cfg As Net.Configuration.SmtpSection = TryCast(ConfigurationManager.GetSection("system.net/mailSettings/smtp"), Net.Configuration.SmtpSection)
+                    If l_obj_cfg IsNot Nothing AndAlso l_obj_cfg.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory Then
+                        l_obj_smtp.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory
+                        l_obj_smtp.PickupDirectoryLocation = l_obj_cfg.SpecifiedPickupDirectory.PickupDirectoryLocation
+                    End If
+                    If l_msg.From Is Nothing AndAlso l_obj_cfg IsNot Nothing Then l_msg.From = New MailAddress(l_obj_cfg.From)
                     l_obj_smtp.Send(l_msg)
                 End Using
                 Return ""
