@@ -368,8 +368,14 @@ Public Class Navegador
 
     ' ------------------------------------------------------------------ peticiones
 
-    Public Function f_get(p_str_url As String) As Respuesta
+    ' GET; p_dic_encabezados agrega encabezados a la petición (p. ej. los que pone un portal delante).
+    Public Function f_get(p_str_url As String, Optional p_dic_encabezados As Dictionary(Of String, String) = Nothing) As Respuesta
         Using l_obj_pet As New HttpRequestMessage(HttpMethod.Get, f_str_url(p_str_url))
+            If p_dic_encabezados IsNot Nothing Then
+                For Each l_par In p_dic_encabezados
+                    l_obj_pet.Headers.TryAddWithoutValidation(l_par.Key, l_par.Value)
+                Next
+            End If
             Return f_obj_enviar(l_obj_pet)
         End Using
     End Function

@@ -1,0 +1,63 @@
+' Lo que comparten las pruebas: el texto del rechazo de la licencia, el hash de las claves, usuarios
+' propios de una prueba, la entrada de solo-prueba y lo que se mira de la sesión y del registro.
+
+Imports System.Security.Cryptography
+
+Public Module Pruebas
+
+    ' Lo que responde siempre el sustituto del servidor de licencias.
+    Public Const STR_LICENCIA_RECHAZADA As String = "Licencia rechazada: este servidor no tiene una licencia válida para la instalación."
+
+    ' Usuario de la semilla.
+    Public Const STR_ADMIN As String = "admin"
+    Public Const STR_ADMIN_CLAVE As String = "Samm2026"
+
+    ' El hash de claves del sitio: Base64(SHA-256(UTF-8)).
+    Public Function f_str_hash(p_str_clave As String) As String
+        Return Convert.ToBase64String(SHA256.HashData(Encoding.UTF8.GetBytes(p_str_clave)))
+    End Function
+
+    ' Inserta un usuario propio de la prueba (perfil 1, empresa 01) y devuelve su nombre de usuario.
+    Public Function f_str_crear_usuario(p_str_clave As String, p_str_email As String) As String
+        Dim l_str_usuario = "prueba_" & Guid.NewGuid().ToString("N").Substring(0, 10)
+        f_int_ejecutar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, cambiarClave, eid, uid, id_usuario_creo, fecha_creo, active) " &
+                       "values (@usuario, @clave, @nombre, @email, 1, 0, '01', uuid(), 1, now(), 1)",
+                       "@usuario", l_str_usuario, "@clave", f_str_hash(p_str_clave), "@nombre", "Usuario " & l_str_usuario, "@email", p_str_email)
+        Return l_str_usuario
+    End Function
+
+    ' Campos de un formulario por el final de su id: ("txtUsuario", "admin", ...) -> {name renderizado: valor}.
+    Public Function f_dic_campos(p_str_html As String, ParamArray p_str_pares As String()) As Dictionary(Of String, String)
+        Dim l_dic As New Dictionary(Of String, String)
+        For i = 0 To p_str_pares.Length - 1 Step 2
+            l_dic(Navegador.f_str_nombre_o_id(p_str_html, p_str_pares(i))) = p_str_pares(i + 1)
+        Next
+        Return l_dic
+    End Function
+
+    ' Entra por la página de solo-prueba (sesión de un usuario de la semilla) y sigue a p_str_url.
+    Public Function f_obj_entrar(p_obj_nav As Navegador, p_str_url As String, Optional p_int_usuario As Integer = 1) As Respuesta
+        Return p_obj_nav.f_get_siguiendo("/pruebas/entrar.aspx?u=" & p_int_usuario & "&url=" & Uri.EscapeDataString(p_str_url))
+    End Function
+
+    Public Function f_int_sesiones() As Integer
+        Return CInt(f_obj_escalar("select count(*) from seg_sesion"))
+    End Function
+
+    ' Un ingreso rechazado no deja ticket ni abre sesión en la base.
+    Public Sub s_sin_sesion(p_obj_nav As Navegador, p_int_sesiones_antes As Integer)
+        Assert.Null(p_obj_nav.f_str_cookie(".ASPXAUTH"))
+        Assert.Equal(p_int_sesiones_antes, f_int_sesiones())
+    End Sub
+
+    ' Registro de hoy de las llamadas fallidas al servidor de licencias ("" si no existe).
+    Public Function f_str_registro_ws() As String
+        Dim l_str = Path.Combine(a_str_sitio, "plantillas", "logs", "ws" & DateTime.Now.ToString("yyyyMMdd") & ".txt")
+        Return If(File.Exists(l_str), File.ReadAllText(l_str), "")
+    End Function
+
+    Public Function f_int_contar(p_str_texto As String, p_str_buscado As String) As Integer
+        Return Regex.Matches(p_str_texto, Regex.Escape(p_str_buscado)).Count
+    End Function
+
+End Module
