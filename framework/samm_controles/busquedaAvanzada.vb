@@ -249,7 +249,7 @@ Namespace samm_controles
         ''' <summary>Id de cliente de la lista (o el que se le asigne).</summary>
         Public Property a_str_clientID As String
             Get
-                Return If(f_str("clientID") = "", drpListado.ClientID, f_str("clientID"))
+                Return If(f_str("clientID") = "", a_lst_listado.ClientID, f_str("clientID"))
             End Get
             Set(ByVal value As String)
                 ViewState("clientID") = value
@@ -301,30 +301,42 @@ Namespace samm_controles
             End Set
         End Property
 
+        ''' <summary>La lista del control: la desplegable, o la de casillas en la búsqueda múltiple.</summary>
+        Protected Overridable ReadOnly Property a_lst_listado As ListControl
+            Get
+                Return drpListado
+            End Get
+        End Property
+
         Public Property CssClass As String
             Get
-                Return drpListado.CssClass
+                Return a_lst_listado.CssClass
             End Get
             Set(ByVal value As String)
-                drpListado.CssClass = value
+                a_lst_listado.CssClass = value
             End Set
         End Property
 
         ''' <summary>Ayuda del campo, que muestra el globo al pasar sobre la lista.</summary>
         Public Property textoBocadillo As String
             Get
-                Return drpListado.ToolTip
+                Return a_lst_listado.ToolTip
             End Get
             Set(ByVal value As String)
-                drpListado.ToolTip = value
+                a_lst_listado.ToolTip = value
             End Set
         End Property
 
+        ''' <summary>Filtro de la consulta: a_str_filtros y a_str_filtroTemporal.</summary>
+        Protected Function f_str_filtro() As String
+            Return String.Join(" and ", {a_str_filtros, a_str_filtroTemporal}.Where(Function(f) Not String.IsNullOrWhiteSpace(f)).Select(Function(f) "(" & f & ")"))
+        End Function
+
         ''' <summary>Llena la lista con los registros de la tabla que cumplen los filtros y el texto buscado.</summary>
-        Public Sub s_enlazar()
+        Public Overridable Sub s_enlazar()
             If a_str_tabla = "" Then Return
             Dim l_int_valor As Integer = ValorSeleccionado
-            Dim l_str_filtro As String = String.Join(" and ", {a_str_filtros, a_str_filtroTemporal}.Where(Function(f) Not String.IsNullOrWhiteSpace(f)).Select(Function(f) "(" & f & ")"))
+            Dim l_str_filtro As String = f_str_filtro()
             Try
                 Dim l_dtt As DataTable = consultaBusqueda.f_dtt_buscar(a_str_tabla, a_str_campo, l_str_filtro, txt_busqueda.Text.Trim)
                 drpListado.Items.Clear()
@@ -359,12 +371,12 @@ Namespace samm_controles
         End Sub
 
         ''' <summary>Quita la selección, el texto buscado y el filtro temporal.</summary>
-        Public Sub s_limpiar()
+        Public Overridable Sub s_limpiar()
             txt_busqueda.Text = ""
             a_str_filtroTemporal = ""
             a_str_texto = ""
             ViewState("valor") = -1
-            drpListado.ClearSelection()
+            a_lst_listado.ClearSelection()
         End Sub
 
         ''' <summary>Corre la búsqueda con el texto escrito, como el botón.</summary>
@@ -381,16 +393,23 @@ Namespace samm_controles
             RaiseEvent seleccionar(Me, e)
         End Sub
 
+        Protected Sub s_avisar(ByVal e As EventArgs)
+            RaiseEvent seleccionar(Me, e)
+        End Sub
+
         Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
             MyBase.OnPreRender(e)
-            drpListado.AutoPostBack = a_bol_postBack
-            drpListado.Enabled = Not a_bol_deshabilitar
+            Dim l_lst As ListControl = a_lst_listado
+            l_lst.AutoPostBack = a_bol_postBack
+            l_lst.Enabled = Not a_bol_deshabilitar
             txt_busqueda.Enabled = Not a_bol_deshabilitar
             bti_busqueda.Enabled = Not a_bol_deshabilitar
-            rfv_listado.Enabled = a_bln_obligatorio
-            rfv_listado.ValidationGroup = a_str_grupoValidacion
-            If a_str_onClientDropChange <> "" Then drpListado.Attributes("onchange") = a_str_onClientDropChange & If(a_bol_postBack, ";" & Page.ClientScript.GetPostBackEventReference(drpListado, ""), "")
-            If textoBocadillo <> "" Then drpListado.Attributes("onmouseover") = "s_mostrarBocadillo(event, '" & HttpUtility.JavaScriptStringEncode(textoBocadillo) & "')"
+            If rfv_listado IsNot Nothing Then
+                rfv_listado.Enabled = a_bln_obligatorio
+                rfv_listado.ValidationGroup = a_str_grupoValidacion
+            End If
+            If a_str_onClientDropChange <> "" Then l_lst.Attributes("onchange") = a_str_onClientDropChange & If(a_bol_postBack, ";" & Page.ClientScript.GetPostBackEventReference(l_lst, ""), "")
+            If textoBocadillo <> "" Then l_lst.Attributes("onmouseover") = "s_mostrarBocadillo(event, '" & HttpUtility.JavaScriptStringEncode(textoBocadillo) & "')"
         End Sub
     End Class
 
@@ -400,116 +419,32 @@ Namespace samm_controles
     End Class
 
     ''' <summary>
-    ''' Búsqueda de varios registros: la lista de casillas da los ids elegidos como lista separada por comas
-    ''' (ValorSeleccionado) y sus textos; al cambiar se avisa con seleccionar.
+    ''' Búsqueda de varios registros (busquedaAvanzadaMultiple.ascx): la misma búsqueda avanzada con una
+    ''' lista de casillas; ValorSeleccionado es la lista de ids elegidos separados por comas ("" sin
+    ''' selección) y cambiarla avisa con seleccionar.
     ''' </summary>
     Public Class controles_general_busquedaAvanzadaMultiple
-        Inherits UserControl
+        Inherits busquedaAvanzada
 
-        Protected WithEvents txt_busqueda As TextBox
-        Protected WithEvents bti_busqueda As controles.BotonImagen
         Protected WithEvents cbl_listado As CheckBoxList
-        Protected WithEvents lbl_mensaje As Label
 
-        Public Event seleccionar(ByVal sender As Object, ByVal e As EventArgs)
-
-        Private Function f_str(ByVal p_str_clave As String) As String
-            Return CStr(If(ViewState(p_str_clave), ""))
-        End Function
-
-        Public Property a_str_tabla As String
+        Protected Overrides ReadOnly Property a_lst_listado As ListControl
             Get
-                Return f_str("tabla")
+                Return cbl_listado
             End Get
-            Set(ByVal value As String)
-                ViewState("tabla") = value
-            End Set
         End Property
 
-        Public Property a_str_campo As String
-            Get
-                Return f_str("campo")
-            End Get
-            Set(ByVal value As String)
-                ViewState("campo") = value
-            End Set
-        End Property
-
-        Public Property a_str_filtros As String
-            Get
-                Return f_str("filtros")
-            End Get
-            Set(ByVal value As String)
-                ViewState("filtros") = value
-            End Set
-        End Property
-
-        Public Property a_str_filtroTemporal As String
-            Get
-                Return f_str("filtroTemporal")
-            End Get
-            Set(ByVal value As String)
-                ViewState("filtroTemporal") = value
-            End Set
-        End Property
-
-        Public Property a_str_parametros As String
-            Get
-                Return f_str("parametros")
-            End Get
-            Set(ByVal value As String)
-                ViewState("parametros") = value
-            End Set
-        End Property
-
-        Public Property a_bln_obligatorio As Boolean
-            Get
-                Return CBool(If(ViewState("obligatorio"), False))
-            End Get
-            Set(ByVal value As Boolean)
-                ViewState("obligatorio") = value
-            End Set
-        End Property
-
-        Public Property a_bol_postBack As Boolean
-            Get
-                Return CBool(If(ViewState("postBack"), True))
-            End Get
-            Set(ByVal value As Boolean)
-                ViewState("postBack") = value
-            End Set
-        End Property
-
-        Public Property a_bol_deshabilitar As Boolean
-            Get
-                Return CBool(If(ViewState("deshabilitar"), False))
-            End Get
-            Set(ByVal value As Boolean)
-                ViewState("deshabilitar") = value
-            End Set
-        End Property
-
-        Public Property CssClass As String
-            Get
-                Return cbl_listado.CssClass
-            End Get
-            Set(ByVal value As String)
-                cbl_listado.CssClass = value
-            End Set
-        End Property
-
-        ''' <summary>Ids elegidos separados por comas ("" sin selección).</summary>
-        Public Property ValorSeleccionado As String
+        Public Shadows Property ValorSeleccionado As String
             Get
                 Return String.Join(",", cbl_listado.Items.Cast(Of ListItem).Where(Function(i) i.Selected).Select(Function(i) i.Value))
             End Get
             Set(ByVal value As String)
-                ViewState("valor") = If(value, "")
+                ViewState("valores") = If(value, "")
                 s_marcar(If(value, ""))
             End Set
         End Property
 
-        Public ReadOnly Property TextoSeleccionado As String
+        Public Shadows ReadOnly Property TextoSeleccionado As String
             Get
                 Return String.Join(", ", cbl_listado.Items.Cast(Of ListItem).Where(Function(i) i.Selected).Select(Function(i) i.Text))
             End Get
@@ -521,13 +456,12 @@ Namespace samm_controles
             End Get
         End Property
 
-        Public Sub s_enlazar()
+        Public Overrides Sub s_enlazar()
             If a_str_tabla = "" Then Return
             Dim l_str_valor As String = ValorSeleccionado
-            If l_str_valor = "" Then l_str_valor = f_str("valor")
-            Dim l_str_filtro As String = String.Join(" and ", {a_str_filtros, a_str_filtroTemporal}.Where(Function(f) Not String.IsNullOrWhiteSpace(f)).Select(Function(f) "(" & f & ")"))
+            If l_str_valor = "" Then l_str_valor = CStr(If(ViewState("valores"), ""))
             Try
-                Dim l_dtt As DataTable = consultaBusqueda.f_dtt_buscar(a_str_tabla, a_str_campo, l_str_filtro, txt_busqueda.Text.Trim)
+                Dim l_dtt As DataTable = consultaBusqueda.f_dtt_buscar(a_str_tabla, a_str_campo, f_str_filtro(), txt_busqueda.Text.Trim)
                 cbl_listado.Items.Clear()
                 For Each l_row As DataRow In l_dtt.Rows
                     cbl_listado.Items.Add(New ListItem(Convert.ToString(l_row("texto")), Convert.ToString(l_row("id"))))
@@ -546,10 +480,10 @@ Namespace samm_controles
             Next
         End Sub
 
-        Public Sub s_limpiar()
+        Public Overrides Sub s_limpiar()
             txt_busqueda.Text = ""
             a_str_filtroTemporal = ""
-            ViewState("valor") = ""
+            ViewState("valores") = ""
             cbl_listado.ClearSelection()
         End Sub
 
@@ -558,20 +492,9 @@ Namespace samm_controles
             txt_busqueda.Enabled = False
         End Sub
 
-        Private Sub bti_busqueda_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles bti_busqueda.Click
-            s_enlazar()
-        End Sub
-
         Private Sub cbl_listado_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cbl_listado.SelectedIndexChanged
-            ViewState("valor") = ValorSeleccionado
-            RaiseEvent seleccionar(Me, e)
-        End Sub
-
-        Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
-            MyBase.OnPreRender(e)
-            cbl_listado.AutoPostBack = a_bol_postBack
-            cbl_listado.Enabled = Not a_bol_deshabilitar
-            If a_bol_deshabilitar Then s_deshabilitar_bti_busqueda()
+            ViewState("valores") = ValorSeleccionado
+            s_avisar(e)
         End Sub
     End Class
 
