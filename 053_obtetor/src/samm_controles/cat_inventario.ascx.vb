@@ -5,7 +5,7 @@ Imports web = samm_web.web
 Imports logica = samm_logica.Aplicacion
 Imports enumerados = samm_logica
 Imports System.Web.UI
-Imports controles = controles
+Imports controles
 Imports etiquetas = Resources.res_etiquetas
 Imports Resources
 Imports samm_web
