@@ -138,10 +138,14 @@ Namespace samm_controles
             End Set
         End Property
 
-        Public ReadOnly Property TextoSeleccionado As String
+        ''' <summary>Texto del registro elegido (asignarlo lo deja como texto del elegido cuando no está en la lista).</summary>
+        Public Property TextoSeleccionado As String
             Get
-                Return If(drpListado Is Nothing OrElse drpListado.SelectedIndex <= 0, "", drpListado.SelectedItem.Text)
+                Return If(drpListado Is Nothing OrElse drpListado.SelectedIndex <= 0, a_str_texto, drpListado.SelectedItem.Text)
             End Get
+            Set(ByVal value As String)
+                a_str_texto = value
+            End Set
         End Property
 
         Public Property a_bln_obligatorio As Boolean
@@ -444,10 +448,14 @@ Namespace samm_controles
             End Set
         End Property
 
-        Public Shadows ReadOnly Property TextoSeleccionado As String
+        Public Shadows Property TextoSeleccionado As String
             Get
-                Return String.Join(", ", cbl_listado.Items.Cast(Of ListItem).Where(Function(i) i.Selected).Select(Function(i) i.Text))
+                Dim l_str As String = String.Join(", ", cbl_listado.Items.Cast(Of ListItem).Where(Function(i) i.Selected).Select(Function(i) i.Text))
+                Return If(l_str = "", a_str_texto, l_str)
             End Get
+            Set(ByVal value As String)
+                a_str_texto = value
+            End Set
         End Property
 
         Public ReadOnly Property a_str_textoSeleccionado As String

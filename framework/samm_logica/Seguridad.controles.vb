@@ -12,6 +12,11 @@ Namespace samm_logica
         Public Function f_dtt_permisosBarraHerramientas(ByVal p_str_perfil As String, ByVal p_int_idComandos As Integer) As DataTable
             Return capadatos.Idae.f_dtt_consultar("select p.id_funcionalidad, f.nombreComando from seg_perfil_funcionalidad p join gui_funcionalidad f on f.id = p.id_funcionalidad where p.id_perfil = @p0 and p.active = 1 and f.id_funcionalidad = @p1 and f.active = 1", p_str_perfil, p_int_idComandos)
         End Function
+
+        ''' <summary>El perfil tiene el botón p_str_accion (nombreComando) en la barra de la página p_str_tabla.</summary>
+        Public Function f_bol_tienePermisoEnBarraHerramientas(ByVal p_str_perfil As String, ByVal p_str_tabla As String, ByVal p_str_accion As String) As Boolean
+            Return capadatos.Idae.f_dtt_consultar("select b.id from gui_funcionalidad c join gui_funcionalidad b on b.id_funcionalidad = c.id and b.active = 1 join seg_perfil_funcionalidad p on p.id_funcionalidad = b.id and p.id_perfil = @p0 and p.active = 1 where c.id_tipoFuncionalidad = @p1 and c.nombreControl = @p2 and b.nombreComando = @p3 and c.active = 1", p_str_perfil, CInt(enu_tipoFuncionalidad.Comando), p_str_tabla, p_str_accion).Rows.Count > 0
+        End Function
     End Class
 
 End Namespace

@@ -53,6 +53,17 @@ Namespace Microsoft.Reporting.WebForms
         End Function
     End Class
 
+    ''' <summary>Parámetro del informe (nombre y valores).</summary>
+    Public Class ReportParameter
+        Public Property Name As String
+        Public Property Values As New List(Of String)
+
+        Public Sub New(ByVal p_str_nombre As String, ByVal ParamArray p_strV_valores As String())
+            Name = p_str_nombre
+            Values.AddRange(p_strV_valores)
+        End Sub
+    End Class
+
     Public Class ReportDataSourceCollection
         Inherits ObjectModel.Collection(Of ReportDataSource)
     End Class
@@ -84,6 +95,18 @@ Namespace Microsoft.Reporting.WebForms
         End Sub
 
         Public Sub AddTrustedCodeModuleInCurrentAppDomain(ByVal p_str_ensamblado As String)
+        End Sub
+
+        Public ReadOnly Property Parametros As New Dictionary(Of String, ReportParameter)(StringComparer.OrdinalIgnoreCase)
+
+        Public Sub SetParameters(ByVal p_lst As IEnumerable(Of ReportParameter))
+            For Each l_par As ReportParameter In p_lst
+                Parametros(l_par.Name) = l_par
+            Next
+        End Sub
+
+        Public Sub SetParameters(ByVal p_par As ReportParameter)
+            Parametros(p_par.Name) = p_par
         End Sub
 
         Public Sub Refresh()
@@ -139,7 +162,8 @@ Namespace Microsoft.Reporting.WebForms
                 Next
                 l_sb.Append("</table>")
             Next
-            Return "<div class=""rpt_informe""><h2 class=""rpt_titulo"">" & HttpUtility.HtmlEncode(l_str_titulo) & "</h2>" & l_sb.ToString & "</div>"
+            Dim l_str_param As String = String.Join("", Parametros.Values.Select(Function(p) "<div class=""rpt_parametro"">" & HttpUtility.HtmlEncode(p.Name & ": " & String.Join(", ", p.Values)) & "</div>"))
+            Return "<div class=""rpt_informe""><h2 class=""rpt_titulo"">" & HttpUtility.HtmlEncode(l_str_titulo) & "</h2>" & l_str_param & l_sb.ToString & "</div>"
         End Function
 
         ''' <summary>
