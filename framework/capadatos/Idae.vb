@@ -16,6 +16,61 @@ Namespace capadatos.samm_datos
         End Function
     End Class
 
+    ''' <summary>El acceso a la base como lo nombran las páginas (samm_datos.Idae), con los literales de fecha que pegan en su SQL.</summary>
+    Public Class Idae
+        Inherits capadatos.Idae
+
+        ''' <summary>Fecha como literal SQL ('aaaa-mm-dd').</summary>
+        Public Shared Function f_str_fechaBD(ByVal p_dat_fecha As Date) As String
+            Return "'" & p_dat_fecha.ToString("yyyy-MM-dd", Globalization.CultureInfo.InvariantCulture) & "'"
+        End Function
+
+        ''' <summary>Fecha y hora como literal SQL ('aaaa-mm-dd hh:mm:ss').</summary>
+        Public Shared Function f_str_fechaBD_hora(ByVal p_dat_fecha As Date) As String
+            Return "'" & p_dat_fecha.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"
+        End Function
+
+        ''' <summary>Las claves (k) guardadas en _idae, una por fila.</summary>
+        Public Shared Function f_strV_getKeys() As String(,)
+            Dim l_dtt As DataTable = f_dtt_consultar("select k from _idae order by k")
+            Dim l_strV(l_dtt.Rows.Count - 1, 0) As String
+            For l_int_i As Integer = 0 To l_dtt.Rows.Count - 1
+                l_strV(l_int_i, 0) = CStr(l_dtt.Rows(l_int_i)(0))
+            Next
+            Return l_strV
+        End Function
+    End Class
+
+    ''' <summary>El mismo acceso con el nombre que usan algunas páginas.</summary>
+    Public Class Quavavan
+        Inherits Idae
+
+        Public Shared Shadows Function f_str_fechaBD(ByVal p_dat_fecha As Date) As String
+            Return Idae.f_str_fechaBD(p_dat_fecha)
+        End Function
+    End Class
+
+    Public Class tablas
+        ''' <summary>Corre una consulta (o "exec procedimiento ...") armada por la página y devuelve sus filas.</summary>
+        Public Shared Function f_dtt_ejecutarcomando(ByVal p_str_sql As String) As DataTable
+            Return Idae.f_dtt_consultar(p_str_sql)
+        End Function
+
+        ''' <summary>Las tablas de la base (columna tabla): True sólo tablas, False sólo vistas, UseDefault todas.</summary>
+        Public Shared Function f_dtt_tablas(ByVal p_tri_tablas As TriState) As DataTable
+            Return Idae.f_dtt_consultar("select table_name as tabla from information_schema.tables where table_schema = database() and (@p0 = 0 or (@p0 = 1) = (table_type = 'BASE TABLE')) order by table_name", If(p_tri_tablas = TriState.UseDefault, 0, If(p_tri_tablas = TriState.True, 1, 2)))
+        End Function
+    End Class
+
+    Public Class columnas
+        ''' <summary>Columnas con que se busca un registro de cada tabla (tabla, columna): las de índices únicos y la que lleva el nombre de la tabla (ter_tercero.tercero).</summary>
+        Public Shared Function f_dtt_columnasClave() As DataTable
+            Return Idae.f_dtt_consultar("select table_name as tabla, column_name as columna from information_schema.statistics where table_schema = database() and non_unique = 0 and index_name <> 'PRIMARY' " &
+                "union select c.table_name, c.column_name from information_schema.columns c join information_schema.tables t on t.table_schema = c.table_schema and t.table_name = c.table_name " &
+                "where c.table_schema = database() and t.table_type = 'BASE TABLE' and c.column_name = substring(c.table_name, locate('_', c.table_name) + 1)")
+        End Function
+    End Class
+
 End Namespace
 
 Namespace capadatos

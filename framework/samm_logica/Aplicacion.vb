@@ -1,4 +1,3 @@
-Imports capadatos
 Imports capadatos.samm_datos
 
 <Assembly: System.Reflection.AssemblyVersion("7.1.0.0")>

@@ -1,0 +1,192 @@
+Imports System.Data.Common
+
+' Tablas del módulo contratos (cnt_): cada clase declara sus columnas; la base tabla hace la carga, el guardado y la lectura de su vista.
+Namespace capadatos.samm_datos
+
+    <Serializable()>
+    Public Class cnt_contrato
+        Inherits tabla
+        Public Sub New(ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
+        Public Property a_int_id_tipoContrato As Integer
+            Get
+                Return f_int("id_tipoContrato")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_tipoContrato", value)
+            End Set
+        End Property
+        Public Property a_int_id_tipoServicio As Integer
+            Get
+                Return f_int("id_tipoServicio")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_tipoServicio", value)
+            End Set
+        End Property
+        Public Shared Function f_dttcnt_contratos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+            Return f_dtt_leer("cnt_contrato", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+    End Class
+
+    <Serializable()>
+    Public Class cnt_contratoDetalleVisita
+        Inherits tabla
+        Public Sub New(ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
+        Public Property a_int_id_contrato As Integer
+            Get
+                Return f_int("id_contrato")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_contrato", value)
+            End Set
+        End Property
+        Public Shared Function f_dttcnt_contratoDetalleVisitas(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+            Return f_dtt_leer("cnt_contratoDetalleVisita", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+    End Class
+
+    <Serializable()>
+    Public Class cnt_contratoEquipo
+        Inherits tabla
+        Public Sub New(ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
+        Public Property a_int_id_contrato As Integer
+            Get
+                Return f_int("id_contrato")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_contrato", value)
+            End Set
+        End Property
+        Public Property a_int_id_equipo As Integer
+            Get
+                Return f_int("id_equipo")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_equipo", value)
+            End Set
+        End Property
+        Public Shared Function f_dttcnt_contratoEquipos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+            Return f_dtt_leer("cnt_contratoEquipo", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+    End Class
+
+    <Serializable()>
+    Public Class cnt_corrimientoVisitaFija
+        Inherits tabla
+        Public Sub New(ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
+        Public Property a_dat_fechaOriginal_ff As Date
+            Get
+                Return f_dat("fechaOriginal_ff")
+            End Get
+            Set(ByVal value As Date)
+                s_valor("fechaOriginal_ff", value)
+            End Set
+        End Property
+        Public Property a_int_id_visitaFija As Integer
+            Get
+                Return f_int("id_visitaFija")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_visitaFija", value)
+            End Set
+        End Property
+        Public Shared Function f_dttcnt_corrimientoVisitaFijas(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+            Return f_dtt_leer("cnt_corrimientoVisitaFija", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+    End Class
+
+    <Serializable()>
+    Public Class cnt_tipoContrato
+        Inherits tabla
+        Public Sub New(ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
+        Public Property a_str_tipoContrato As String
+            Get
+                Return f_str("tipoContrato")
+            End Get
+            Set(ByVal value As String)
+                s_valor("tipoContrato", value)
+            End Set
+        End Property
+        Public Shared Function f_dttcnt_tipoContratos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+            Return f_dtt_leer("cnt_tipoContrato", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+    End Class
+
+    <Serializable()>
+    Public Class cnt_visitaFija
+        Inherits tabla
+        Public Sub New(ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
+        Public Property a_dat_fecha_ff As Date
+            Get
+                Return f_dat("fecha_ff")
+            End Get
+            Set(ByVal value As Date)
+                s_valor("fecha_ff", value)
+            End Set
+        End Property
+        Public Property a_int_id_contratoEquipo As Integer
+            Get
+                Return f_int("id_contratoEquipo")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_contratoEquipo", value)
+            End Set
+        End Property
+        Public Property a_int_id_documento_ot As Integer
+            Get
+                Return f_int("id_documento.ot")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_documento.ot", value)
+            End Set
+        End Property
+        Public Shared Function f_dttcnt_visitaFijas(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+            Return f_dtt_leer("cnt_visitaFija", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+    End Class
+
+    <Serializable()>
+    Public Class cnt_visitaFija_catalogo
+        Inherits tabla
+        Public Sub New(ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
+        Public Shared Function f_dttcnt_visitaFija_catalogos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+            Return f_dtt_leer("cnt_visitaFija_catalogo", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+    End Class
+
+End Namespace
