@@ -42,7 +42,7 @@ Namespace samm_logica
 
         ''' <summary>Una empresa es hoja cuando ninguna otra la tiene como padre.</summary>
         Public Shared Function f_bol_esEmpresaHoja(ByVal p_str_eid As String) As Boolean
-            Return Idae.f_dtt_consultar("select h.id from gen_empresa h join gen_empresa p on h.id_padre = p.id where p.codigo = @p0 and h.active = 1", p_str_eid).Rows.Count = 0
+            Return Idae.f_dtt_consultar("select h.id from gen_empresa h join gen_empresa p on h.id_empresa = p.id where p.codigo = @p0 and h.active = 1", p_str_eid).Rows.Count = 0
         End Function
 
         Public Shared Function f_bol_instalacionMultiempresa() As Boolean
