@@ -265,7 +265,6 @@ create table [cat_catalogo.equipo_atributo] (
   [orden] int not null default 0,
   [ValorMaximo] decimal(18,4) not null default 0,
   [valorMinimo] decimal(18,4) not null default 0,
-  [cat_atributo_atributo] varchar(200),
   [id_atributo] int not null default 0,
   [id_catalogo.equipo] int not null default 0,
   [eid] varchar(10),
@@ -294,8 +293,8 @@ create table [cat_catalogo.equipo_catalogo.tempario] (
 );
 create table [cat_catalogo.equipo_pruebaCheckList] (
   [id] int auto_increment primary key,
-  [id_pruebaCheckList] int not null default 0,
   [id_catalogo.equipo] int not null default 0,
+  [id_pruebaCheckList] int not null default 0,
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -354,12 +353,12 @@ create table [cat_detalleRepuesto] (
 );
 create table [cat_detalleTempario] (
   [id] int auto_increment primary key,
-  [id_Sistema] int not null default 0,
+  [id_catalogo.tempario] int not null default 0,
   [id_catalogo] int not null default 0,
+  [id_Sistema] int not null default 0,
   [detalleTempario] text,
   [id_detalleTempario_padre] int not null default 0,
   [cantidadTropicalizada] decimal(18,4) not null default 0,
-  [id_catalogo.tempario] int not null default 0,
   [orden] int not null default 0,
   [eid] varchar(10),
   [uid] varchar(64),
@@ -436,15 +435,9 @@ create table [cat_pruebaCheckList_atributo] (
 );
 create table [cat_reemplazo] (
   [id] int auto_increment primary key,
-  [cat_catalogo.repuesto_catalogo.repuesto] varchar(200),
-  [cat_catalogo_repuesto_codigoInventario] varchar(200),
-  [cat_catalogo_repuesto_catalogo_codigo] varchar(200),
-  [cat_catalogo.repuesto_1_catalogo.repuesto] varchar(200),
-  [cat_catalogo_repuesto_1_catalogo_codigo] varchar(200),
-  [cat_catalogo_repuesto_1_codigoInventario] varchar(200),
-  [id_tipoReemplazo] int not null default 0,
   [id_catalogo.repuesto] int not null default 0,
   [id_catalogo.repuesto_1] int not null default 0,
+  [id_tipoReemplazo] int not null default 0,
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -516,8 +509,8 @@ create table [cat_tarifaCatalogo] (
 );
 create table [cat_versionEquipo] (
   [id] int auto_increment primary key,
-  [versionequipo] varchar(200),
   [id_catalogo.equipo] int not null default 0,
+  [versionequipo] varchar(200),
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -761,6 +754,7 @@ create table [doc_documento.alquiler] (
   [documento.alquiler] varchar(200),
   [fechaFin_ff] datetime,
   [mesVencido] tinyint(1) not null default 0,
+  [ejecutaDevolucion] varchar(200),
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -773,8 +767,8 @@ create table [doc_documento.alquiler] (
 );
 create table [doc_documento_contacto] (
   [id] int auto_increment primary key,
-  [id_contacto] int not null default 0,
   [id_documento] int not null default 0,
+  [id_contacto] int not null default 0,
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -988,6 +982,8 @@ create table [doc_estadoTipoDocumento] (
 );
 create table [doc_estadoTipoDocumento_perfil] (
   [id] int auto_increment primary key,
+  [id_estadoTipoDocumento] int not null default 0,
+  [id_perfil] int not null default 0,
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -1955,8 +1951,8 @@ create table [seg_grupo] (
 );
 create table [seg_perfil_bloqueHome] (
   [id] int auto_increment primary key,
-  [id_bloquehome] int not null default 0,
   [id_perfil] int not null default 0,
+  [id_bloqueHome] int not null default 0,
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -1983,10 +1979,9 @@ create table [seg_perfil_subtipoDocumento] (
 );
 create table [seg_usuario_catalogo.equipo] (
   [id] int auto_increment primary key,
-  [id_tiposervicio] int not null default 0,
-  [cat_catalogo_equipo_id_familia] varchar(200),
   [id_usuario] int not null default 0,
   [id_catalogo.equipo] int not null default 0,
+  [id_tipoServicio] int not null default 0,
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -2351,7 +2346,7 @@ create table [cat_sistema_catalogo.equipo] (
   [id] int auto_increment primary key,
   [id_catalogo.equipo] int not null default 0,
   [id_sistema] int not null default 0,
-  [id_versionequipo] int not null default 0,
+  [id_versionEquipo] int not null default 0,
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -2602,19 +2597,6 @@ create table [doc_estrategiaPrioridad] (
   [fechaCreacion] datetime as (fecha_creo) virtual,
   [fechaModificacion] datetime as (fecha_modifico) virtual
 );
-create table [V_documentoSucursal] (
-  [id] int auto_increment primary key,
-  [codigoRecursiva] varchar(200),
-  [eid] varchar(10),
-  [uid] varchar(64),
-  [id_usuario_creo] int,
-  [fecha_creo] datetime,
-  [id_usuario_modifico] int,
-  [fecha_modifico] datetime,
-  [active] tinyint(1) not null default 1,
-  [fechaCreacion] datetime as (fecha_creo) virtual,
-  [fechaModificacion] datetime as (fecha_modifico) virtual
-);
 create table [_idae] (
   [id] int auto_increment primary key,
   [k] varchar(200),
@@ -2634,6 +2616,9 @@ create table [_idae] (
 create procedure _nombreReporteTecnico(p_id int) select concat('ReporteTecnico_', p_id) as nombreArchivo;
 create function f_dat_fechasemana(p_fecha datetime, p_semana int, p_inicio varchar(1)) returns datetime deterministic
   return str_to_date(concat(year(p_fecha), ' ', lpad(p_semana, 2, '0'), ' Monday'), '%x %v %W') + interval if(p_inicio = '1', 0, 6) day;
+-- Documentos con el código recursivo de su sucursal (sugeridos.ascx filtra los pendientes por sucursal).
+create view V_documentoSucursal as
+  select d.id, d.id_tipodocumento as id_tipoDocumento, s.codigorecursiva as codigoRecursiva from doc_documento d left join ter_sucursal s on s.id = d.id_sucursal;
 
 create view view__idae as
   select t.*
@@ -2676,7 +2661,7 @@ create view view_cat_catalogo_equipo as
   left join [cat_subtipoCatalogo] j4 on j4.id = tp.[id_subtipocatalogo]
   left join [gen_familia] j5 on j5.id = t.[id_familia];
 create view view_cat_catalogo_equipo_atributo as
-  select t.*, j1.[esVariable] as [cat_atributo_esVariable], j1.[id_seccionAtributo] as [cat_atributo_id_seccionAtributo], j1.[id_tipoAtributo] as [cat_atributo_id_tipoAtributo], j1.[atributo_codigo] as [cat_atributo_atributo_codigo], j1.[atributo] as [atributo_aux], j2p.[catalogo] as [cat_catalogo_equipo_catalogo], j2p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j2p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j2p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j2.[id_familia] as [cat_catalogo_equipo_id_familia], j2.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j2p.[catalogo] as [catalogo.equipo_aux], j2p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j2.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j2.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j2.[garantiameses] as [cat_catalogo.equipo_garantiameses]
+  select t.*, j1.[esVariable] as [cat_atributo_esVariable], j1.[id_seccionAtributo] as [cat_atributo_id_seccionAtributo], j1.[id_tipoAtributo] as [cat_atributo_id_tipoAtributo], j1.[atributo] as [cat_atributo_atributo], j1.[atributo_codigo] as [cat_atributo_atributo_codigo], j1.[atributo] as [atributo_aux], j2p.[catalogo] as [cat_catalogo_equipo_catalogo], j2p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j2p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j2p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j2.[id_familia] as [cat_catalogo_equipo_id_familia], j2.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j2p.[catalogo] as [catalogo.equipo_aux], j2p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j2.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j2.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j2.[garantiameses] as [cat_catalogo.equipo_garantiameses]
   from [cat_catalogo.equipo_atributo] t
   left join [cat_atributo] j1 on j1.id = t.[id_atributo]
   left join [cat_catalogo.equipo] j2 on j2.id = t.[id_catalogo.equipo]
@@ -2689,11 +2674,11 @@ create view view_cat_catalogo_equipo_catalogo_tempario as
   left join [cat_catalogo.tempario] j2 on j2.id = t.[id_catalogo.tempario]
   left join [cat_catalogo] j2p on j2p.id = j2.id;
 create view view_cat_catalogo_equipo_pruebaCheckList as
-  select t.*, j1.[pruebaCheckList] as [cat_pruebaCheckList_pruebaCheckList], j1.[pruebachecklist_codigo] as [cat_pruebaCheckList_pruebachecklist_codigo], j1.[pruebaCheckList] as [pruebaCheckList_aux], j2p.[catalogo] as [cat_catalogo_equipo_catalogo], j2p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j2p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j2p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j2.[id_familia] as [cat_catalogo_equipo_id_familia], j2.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j2p.[catalogo] as [catalogo.equipo_aux], j2p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j2.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j2.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j2.[garantiameses] as [cat_catalogo.equipo_garantiameses]
+  select t.*, j1p.[catalogo] as [cat_catalogo_equipo_catalogo], j1p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j1p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j1p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j1.[id_familia] as [cat_catalogo_equipo_id_familia], j1.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j1p.[catalogo] as [catalogo.equipo_aux], j2.[pruebaCheckList] as [cat_pruebaCheckList_pruebaCheckList], j2.[pruebachecklist_codigo] as [cat_pruebaCheckList_pruebachecklist_codigo], j2.[pruebaCheckList] as [pruebaCheckList_aux], j1p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j1.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j1.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j1.[garantiameses] as [cat_catalogo.equipo_garantiameses]
   from [cat_catalogo.equipo_pruebaCheckList] t
-  left join [cat_pruebaCheckList] j1 on j1.id = t.[id_pruebaCheckList]
-  left join [cat_catalogo.equipo] j2 on j2.id = t.[id_catalogo.equipo]
-  left join [cat_catalogo] j2p on j2p.id = j2.id;
+  left join [cat_catalogo.equipo] j1 on j1.id = t.[id_catalogo.equipo]
+  left join [cat_catalogo] j1p on j1p.id = j1.id
+  left join [cat_pruebaCheckList] j2 on j2.id = t.[id_pruebaCheckList];
 create view view_cat_catalogo_listaPrecio as
   select t.*, j1.[catalogo] as [cat_catalogo_catalogo], j1.[codigoInventario] as [cat_catalogo_codigoInventario], j1.[precioVenta] as [cat_catalogo_precioVenta], j1.[id_subtipocatalogo] as [cat_catalogo_id_subtipocatalogo], j1.[catalogo_codigo] as [cat_catalogo_catalogo_codigo], j1.[catalogo] as [catalogo_aux], j2.[id_moneda] as [cat_listaPrecio_id_moneda], j2.[listaPrecio] as [cat_listaPrecio_listaPrecio], j2.[listaPrecio] as [listaPrecio_aux]
   from [cat_catalogo_listaPrecio] t
@@ -2735,13 +2720,13 @@ create view view_cat_detalleRepuesto as
   left join [cat_catalogo.repuesto] j2 on j2.id = t.[id_catalogo.repuesto_hijo]
   left join [cat_catalogo] j2p on j2p.id = j2.id;
 create view view_cat_detalleTempario as
-  select t.*, j1.[sistema] as [cat_sistema_sistema], j1.[sistema] as [Sistema_aux], j2.[catalogo] as [cat_catalogo_catalogo], j2.[codigoInventario] as [cat_catalogo_codigoInventario], j2.[precioVenta] as [cat_catalogo_precioVenta], j2.[id_subtipocatalogo] as [cat_catalogo_id_subtipocatalogo], j2.[catalogo_codigo] as [cat_catalogo_catalogo_codigo], j2.[catalogo] as [catalogo_aux], j3.[detalleTempario] as [cat_detalleTempario_padre_detalleTempario], j3.[detalleTempario] as [detalleTempario_padre_aux], j4p.[catalogo] as [cat_catalogo_tempario_catalogo], j4p.[catalogo_codigo] as [cat_catalogo_tempario_catalogo_codigo], j4p.[catalogo] as [catalogo.tempario_aux], j4p.[catalogo] as [cat_catalogo.tempario_catalogo.tempario], j4.[duracionEstimada] as [cat_catalogo.tempario_duracionEstimada], j4.[esCiclico] as [cat_catalogo.tempario_esCiclico], j4.[detieneEquipos] as [cat_catalogo.tempario_detieneEquipos], j4.[horasDetencion] as [cat_catalogo.tempario_horasDetencion], j4.[periodoHoras] as [cat_catalogo.tempario_periodoHoras], j4.[facturaTodo] as [cat_catalogo.tempario_facturaTodo], j4.[periodoDias] as [cat_catalogo.tempario_periodoDias], j4.[porcGarantia] as [cat_catalogo.tempario_porcGarantia], j4.[porcTropicalizacion] as [cat_catalogo.tempario_porcTropicalizacion]
+  select t.*, j1p.[catalogo] as [cat_catalogo_tempario_catalogo], j1p.[catalogo_codigo] as [cat_catalogo_tempario_catalogo_codigo], j1p.[catalogo] as [catalogo.tempario_aux], j2.[catalogo] as [cat_catalogo_catalogo], j2.[codigoInventario] as [cat_catalogo_codigoInventario], j2.[precioVenta] as [cat_catalogo_precioVenta], j2.[id_subtipocatalogo] as [cat_catalogo_id_subtipocatalogo], j2.[catalogo_codigo] as [cat_catalogo_catalogo_codigo], j2.[catalogo] as [catalogo_aux], j3.[sistema] as [cat_sistema_sistema], j3.[sistema] as [Sistema_aux], j4.[detalleTempario] as [cat_detalleTempario_padre_detalleTempario], j4.[detalleTempario] as [detalleTempario_padre_aux], j1p.[catalogo] as [cat_catalogo.tempario_catalogo.tempario], j1.[duracionEstimada] as [cat_catalogo.tempario_duracionEstimada], j1.[esCiclico] as [cat_catalogo.tempario_esCiclico], j1.[detieneEquipos] as [cat_catalogo.tempario_detieneEquipos], j1.[horasDetencion] as [cat_catalogo.tempario_horasDetencion], j1.[periodoHoras] as [cat_catalogo.tempario_periodoHoras], j1.[facturaTodo] as [cat_catalogo.tempario_facturaTodo], j1.[periodoDias] as [cat_catalogo.tempario_periodoDias], j1.[porcGarantia] as [cat_catalogo.tempario_porcGarantia], j1.[porcTropicalizacion] as [cat_catalogo.tempario_porcTropicalizacion]
   from [cat_detalleTempario] t
-  left join [cat_sistema] j1 on j1.id = t.[id_Sistema]
+  left join [cat_catalogo.tempario] j1 on j1.id = t.[id_catalogo.tempario]
+  left join [cat_catalogo] j1p on j1p.id = j1.id
   left join [cat_catalogo] j2 on j2.id = t.[id_catalogo]
-  left join [cat_detalleTempario] j3 on j3.id = t.[id_detalleTempario_padre]
-  left join [cat_catalogo.tempario] j4 on j4.id = t.[id_catalogo.tempario]
-  left join [cat_catalogo] j4p on j4p.id = j4.id;
+  left join [cat_sistema] j3 on j3.id = t.[id_Sistema]
+  left join [cat_detalleTempario] j4 on j4.id = t.[id_detalleTempario_padre];
 create view view_cat_dimension as
   select t.*
   from [cat_dimension] t;
@@ -2768,19 +2753,21 @@ create view view_cat_pruebaCheckList_atributo as
   left join [cat_atributo] j1 on j1.id = t.[id_atributo]
   left join [cat_pruebaCheckList] j2 on j2.id = t.[id_pruebaCheckList];
 create view view_cat_reemplazo as
-  select t.*, j1.[catalogo.repuesto] as [cat_catalogo_repuesto_catalogo.repuesto], j1.[catalogo.repuesto] as [catalogo.repuesto_aux], j2.[catalogo.repuesto] as [cat_catalogo_repuesto_1_catalogo.repuesto], j2.[catalogo.repuesto] as [catalogo.repuesto_1_aux]
+  select t.*, j1.[codigoInventario] as [cat_catalogo_repuesto_codigoInventario], j1.[catalogo_codigo] as [cat_catalogo_repuesto_catalogo_codigo], j1.[catalogo.repuesto] as [cat_catalogo_repuesto_catalogo.repuesto], j1.[catalogo.repuesto] as [catalogo.repuesto_aux], j2.[codigoInventario] as [cat_catalogo_repuesto_1_codigoInventario], j2.[catalogo_codigo] as [cat_catalogo_repuesto_1_catalogo_codigo], j2.[catalogo.repuesto] as [cat_catalogo_repuesto_1_catalogo.repuesto], j2.[catalogo.repuesto] as [catalogo.repuesto_1_aux], j1.[catalogo.repuesto] as [cat_catalogo.repuesto_catalogo.repuesto], j2.[catalogo.repuesto] as [cat_catalogo.repuesto_1_catalogo.repuesto]
   from [cat_reemplazo] t
   left join [cat_catalogo.repuesto] j1 on j1.id = t.[id_catalogo.repuesto]
   left join [cat_catalogo] j1p on j1p.id = j1.id
   left join [cat_catalogo.repuesto] j2 on j2.id = t.[id_catalogo.repuesto_1]
   left join [cat_catalogo] j2p on j2p.id = j2.id;
 create view view_cat_reemplazo_catalogo_equipo as
-  select t.*, j1p.[catalogo] as [cat_catalogo_equipo_catalogo], j1p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j1p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j1p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j1.[id_familia] as [cat_catalogo_equipo_id_familia], j1.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j1p.[catalogo] as [catalogo.equipo_aux], j2.[cat_catalogo_repuesto_catalogo_codigo] as [cat_reemplazo_cat_catalogo_repuesto_catalogo_codigo], j2.[cat_catalogo_repuesto_1_catalogo_codigo] as [cat_reemplazo_cat_catalogo_repuesto_1_catalogo_codigo], j2.[cat_catalogo_repuesto_1_codigoInventario] as [cat_reemplazo_cat_catalogo_repuesto_1_codigoInventario], j3.[versionequipo] as [cat_versionEquipo_versionequipo], j3.[versionequipo] as [versionEquipo_aux], j1p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j1.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j1.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j1.[garantiameses] as [cat_catalogo.equipo_garantiameses]
+  select t.*, j1p.[catalogo] as [cat_catalogo_equipo_catalogo], j1p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j1p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j1p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j1.[id_familia] as [cat_catalogo_equipo_id_familia], j1.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j1p.[catalogo] as [catalogo.equipo_aux], j2.[versionequipo] as [cat_versionEquipo_versionequipo], j2.[versionequipo] as [versionEquipo_aux], j4.[codigoInventario] as [cat_reemplazo_cat_catalogo_repuesto_1_codigoInventario], j1p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j1.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j1.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j1.[garantiameses] as [cat_catalogo.equipo_garantiameses]
   from [cat_reemplazo_catalogo.equipo] t
   left join [cat_catalogo.equipo] j1 on j1.id = t.[id_catalogo.equipo]
   left join [cat_catalogo] j1p on j1p.id = j1.id
-  left join [cat_reemplazo] j2 on j2.id = t.[id_reemplazo]
-  left join [cat_versionEquipo] j3 on j3.id = t.[id_versionEquipo];
+  left join [cat_versionEquipo] j2 on j2.id = t.[id_versionEquipo]
+  left join [cat_reemplazo] j3 on j3.id = t.[id_reemplazo]
+  left join [cat_catalogo.repuesto] j4 on j4.id = j3.[id_catalogo.repuesto_1]
+  left join [cat_catalogo] j4p on j4p.id = j4.id;
 create view view_cat_seccionAtributo as
   select t.*
   from [cat_seccionAtributo] t;
@@ -2788,12 +2775,12 @@ create view view_cat_sistema as
   select t.*
   from [cat_sistema] t;
 create view view_cat_sistema_catalogo_equipo as
-  select t.*, j1p.[catalogo] as [cat_catalogo_equipo_catalogo], j1p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j1p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j1p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j1.[id_familia] as [cat_catalogo_equipo_id_familia], j1.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j1p.[catalogo] as [catalogo.equipo_aux], j2.[sistema] as [cat_sistema_sistema], j2.[sistema] as [sistema_aux], j3.[versionequipo] as [cat_versionEquipo_versionequipo], j3.[versionequipo] as [versionequipo_aux], j1p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j1.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j1.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j1.[garantiameses] as [cat_catalogo.equipo_garantiameses]
+  select t.*, j1p.[catalogo] as [cat_catalogo_equipo_catalogo], j1p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j1p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j1p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j1.[id_familia] as [cat_catalogo_equipo_id_familia], j1.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j1p.[catalogo] as [catalogo.equipo_aux], j2.[sistema] as [cat_sistema_sistema], j2.[sistema] as [sistema_aux], j3.[versionequipo] as [cat_versionEquipo_versionequipo], j3.[versionequipo] as [versionEquipo_aux], j1p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j1.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j1.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j1.[garantiameses] as [cat_catalogo.equipo_garantiameses]
   from [cat_sistema_catalogo.equipo] t
   left join [cat_catalogo.equipo] j1 on j1.id = t.[id_catalogo.equipo]
   left join [cat_catalogo] j1p on j1p.id = j1.id
   left join [cat_sistema] j2 on j2.id = t.[id_sistema]
-  left join [cat_versionEquipo] j3 on j3.id = t.[id_versionequipo];
+  left join [cat_versionEquipo] j3 on j3.id = t.[id_versionEquipo];
 create view view_cat_subtipoCatalogo as
   select t.*, j1.[tipocatalogo] as [cat_tipoCatalogo_tipocatalogo], j1.[tipocatalogo] as [tipoCatalogo_aux]
   from [cat_subtipoCatalogo] t
@@ -2917,10 +2904,10 @@ create view view_doc_documento_alquiler as
   left join [seg_usuario] j12 on j12.id = tp.[id_usuario_recibe]
   left join [gen_zona] j13 on j13.id = tp.[id_zona];
 create view view_doc_documento_contacto as
-  select t.*, j1.[contacto] as [ter_contacto_contacto], j1.[Email] as [ter_contacto_Email], j1.[id_tercero] as [ter_contacto_id_tercero], j1.[id_usuario] as [ter_contacto_id_usuario], j1.[contacto] as [contacto_aux], j2.[contacto] as [doc_documento_contacto], j2.[documento] as [doc_documento_documento], j2.[documento_numero] as [doc_documento_documento_numero], j2.[fecha_fh] as [doc_documento_fecha_fh], j2.[fechaCierre_ff] as [doc_documento_fechaCierre_ff], j2.[id_documento] as [doc_documento_id_documento], j2.[id_estadoTipoDocumento] as [doc_documento_id_estadoTipoDocumento], j2.[id_prioridadDocumento] as [doc_documento_id_prioridadDocumento], j2.[id_subtipoDocumento] as [doc_documento_id_subtipoDocumento], j2.[id_tercero_cliente] as [doc_documento_id_tercero_cliente], j2.[id_tercero_proveedor] as [doc_documento_id_tercero_proveedor], j2.[prefijo] as [doc_documento_prefijo], j2.[documento] as [documento_aux]
+  select t.*, j1.[contacto] as [doc_documento_contacto], j1.[documento] as [doc_documento_documento], j1.[documento_numero] as [doc_documento_documento_numero], j1.[fecha_fh] as [doc_documento_fecha_fh], j1.[fechaCierre_ff] as [doc_documento_fechaCierre_ff], j1.[id_documento] as [doc_documento_id_documento], j1.[id_estadoTipoDocumento] as [doc_documento_id_estadoTipoDocumento], j1.[id_prioridadDocumento] as [doc_documento_id_prioridadDocumento], j1.[id_subtipoDocumento] as [doc_documento_id_subtipoDocumento], j1.[id_tercero_cliente] as [doc_documento_id_tercero_cliente], j1.[id_tercero_proveedor] as [doc_documento_id_tercero_proveedor], j1.[prefijo] as [doc_documento_prefijo], j1.[documento] as [documento_aux], j2.[contacto] as [ter_contacto_contacto], j2.[Email] as [ter_contacto_Email], j2.[id_tercero] as [ter_contacto_id_tercero], j2.[id_usuario] as [ter_contacto_id_usuario], j2.[contacto] as [contacto_aux]
   from [doc_documento_contacto] t
-  left join [ter_contacto] j1 on j1.id = t.[id_contacto]
-  left join [doc_documento] j2 on j2.id = t.[id_documento];
+  left join [doc_documento] j1 on j1.id = t.[id_documento]
+  left join [ter_contacto] j2 on j2.id = t.[id_contacto];
 create view view_doc_documento_cotizacion as
   select t.*, tp.[asunto] as [asunto], tp.[cargo] as [cargo], tp.[contacto] as [contacto], tp.[costo] as [costo], tp.[costoPlaneado] as [costoPlaneado], tp.[direccionEntrega] as [direccionEntrega], tp.[documento] as [documento], tp.[documento_numero] as [documento_numero], tp.[email] as [email], tp.[fax] as [fax], tp.[fecha_fh] as [fecha_fh], tp.[fechaCierre_ff] as [fechaCierre_ff], tp.[fechaLimite_fh] as [fechaLimite_fh], tp.[fechaSugerida_fh] as [fechaSugerida_fh], tp.[id_departamentoSolicitud] as [id_departamentoSolicitud], tp.[id_documento] as [id_documento], tp.[id_equipo] as [id_equipo], tp.[id_estadoTipoDocumento] as [id_estadoTipoDocumento], tp.[id_moneda] as [id_moneda], tp.[id_prioridadDocumento] as [id_prioridadDocumento], tp.[id_subtipoDocumento] as [id_subtipoDocumento], tp.[id_sucursal] as [id_sucursal], tp.[id_tercero_cliente] as [id_tercero_cliente], tp.[id_tercero_proveedor] as [id_tercero_proveedor], tp.[id_tipodocumento] as [id_tipodocumento], tp.[id_usuario_recibe] as [id_usuario_recibe], tp.[id_zona] as [id_zona], tp.[ivaPlaneado] as [ivaPlaneado], tp.[motivoServicio] as [motivoServicio], tp.[prefijo] as [prefijo], tp.[solicitante] as [solicitante], tp.[subtotalPlaneado] as [subtotalPlaneado], tp.[telefono] as [telefono], tp.[telefonoEntrega] as [telefonoEntrega], tp.[total] as [total], tp.[totalPlaneado] as [totalPlaneado], j1.[departamentoSolicitud] as [ort_departamentoSolicitud_departamentoSolicitud], j1.[departamentoSolicitud_codigo] as [ort_departamentoSolicitud_departamentoSolicitud_codigo], j1.[departamentoSolicitud] as [departamentoSolicitud_aux], j2.[contacto] as [doc_documento_contacto], j2.[documento] as [doc_documento_documento], j2.[documento_numero] as [doc_documento_documento_numero], j2.[fecha_fh] as [doc_documento_fecha_fh], j2.[fechaCierre_ff] as [doc_documento_fechaCierre_ff], j2.[id_documento] as [doc_documento_id_documento], j2.[id_estadoTipoDocumento] as [doc_documento_id_estadoTipoDocumento], j2.[id_prioridadDocumento] as [doc_documento_id_prioridadDocumento], j2.[id_subtipoDocumento] as [doc_documento_id_subtipoDocumento], j2.[id_tercero_cliente] as [doc_documento_id_tercero_cliente], j2.[id_tercero_proveedor] as [doc_documento_id_tercero_proveedor], j2.[prefijo] as [doc_documento_prefijo], j2.[documento] as [documento_aux], j3.[equipo] as [equ_equipo_equipo], j3.[equipo_codigo] as [equ_equipo_equipo_codigo], j3.[equipo_serial] as [equ_equipo_equipo_serial], j3.[horometroActual] as [equ_equipo_horometroActual], j3.[id_catalogo.equipo] as [equ_equipo_id_catalogo.equipo], j3.[ultimaLectura_fh] as [equ_equipo_ultimaLectura_fh], j3.[equipo] as [equipo_aux], j4.[color] as [doc_estadoTipoDocumento_color], j4.[descripcion] as [doc_estadoTipoDocumento_descripcion], j4.[estadoTipoDocumento] as [doc_estadoTipoDocumento_estadoTipoDocumento], j4.[estadoTipoDocumento_codigo] as [doc_estadoTipoDocumento_estadoTipoDocumento_codigo], j4.[id_tipoDocumento] as [doc_estadoTipoDocumento_id_tipoDocumento], j4.[observacionesObligatorio] as [doc_estadoTipoDocumento_observacionesObligatorio], j4.[estadoTipoDocumento] as [estadoTipoDocumento_aux], j5.[moneda] as [gen_moneda_moneda], j5.[moneda] as [moneda_aux], j6.[prioridadDocumento] as [doc_prioridadDocumento_prioridadDocumento], j6.[prioridadDocumento_codigo] as [doc_prioridadDocumento_prioridadDocumento_codigo], j6.[prioridadDocumento] as [prioridadDocumento_aux], j7.[bloquearDespacho] as [doc_subtipoDocumento_bloquearDespacho], j7.[cantidadAuxiliar] as [doc_subtipoDocumento_cantidadAuxiliar], j7.[cargarSolicitante] as [doc_subtipoDocumento_cargarSolicitante], j7.[cerrarSol] as [doc_subtipoDocumento_cerrarSol], j7.[consecutivo] as [doc_subtipoDocumento_consecutivo], j7.[id_tipoDocumento] as [doc_subtipoDocumento_id_tipoDocumento], j7.[prefijo] as [doc_subtipoDocumento_prefijo], j7.[programarPlaneadas] as [doc_subtipoDocumento_programarPlaneadas], j7.[subtipoDocumento] as [doc_subtipoDocumento_subtipoDocumento], j7.[subtipoDocumento_codigo] as [doc_subtipoDocumento_subtipoDocumento_codigo], j7.[tipoCobro] as [doc_subtipoDocumento_tipoCobro], j7.[valUrgente] as [doc_subtipoDocumento_valUrgente], j7.[verCentroCosto] as [doc_subtipoDocumento_verCentroCosto], j7.[verIncoterm] as [doc_subtipoDocumento_verIncoterm], j7.[subtipoDocumento] as [subtipoDocumento_aux], j8.[codigorecursiva] as [ter_sucursal_codigorecursiva], j8.[contacto] as [ter_sucursal_contacto], j8.[Direccion] as [ter_sucursal_Direccion], j8.[Email] as [ter_sucursal_Email], j8.[Fax] as [ter_sucursal_Fax], j8.[id_estadoTercero] as [ter_sucursal_id_estadoTercero], j8.[id_tercero] as [ter_sucursal_id_tercero], j8.[id_usuario_asesor] as [ter_sucursal_id_usuario_asesor], j8.[id_usuario_tecnico] as [ter_sucursal_id_usuario_tecnico], j8.[id_zona] as [ter_sucursal_id_zona], j8.[paraAlquiler] as [ter_sucursal_paraAlquiler], j8.[paraSoporte] as [ter_sucursal_paraSoporte], j8.[paraVenta] as [ter_sucursal_paraVenta], j8.[sucursal] as [ter_sucursal_sucursal], j8.[sucursal_codigo] as [ter_sucursal_sucursal_codigo], j8.[telefono] as [ter_sucursal_telefono], j8.[sucursal] as [sucursal_aux], j9.[contacto] as [ter_tercero_cliente_contacto], j9.[direccion] as [ter_tercero_cliente_direccion], j9.[id_zona] as [ter_tercero_cliente_id_zona], j9.[telefono] as [ter_tercero_cliente_telefono], j9.[tercero] as [ter_tercero_cliente_tercero], j9.[tercero_codigo] as [ter_tercero_cliente_tercero_codigo], j9.[tercero] as [tercero_cliente_aux], j10.[tercero] as [ter_tercero_proveedor_tercero], j10.[tercero_codigo] as [ter_tercero_proveedor_tercero_codigo], j10.[tercero] as [tercero_proveedor_aux], j11.[tipoDocumento] as [doc_tipoDocumento_tipoDocumento], j11.[tipoDocumento_codigo] as [doc_tipoDocumento_tipoDocumento_codigo], j11.[tipoDocumento] as [tipodocumento_aux], j12.[nombre] as [seg_usuario_recibe_nombre], j12.[usuario_codigo] as [seg_usuario_recibe_usuario_codigo], j12.[nombre] as [usuario_recibe_aux], j13.[zona] as [gen_zona_zona], j13.[zona_codigo] as [gen_zona_zona_codigo], j13.[zona] as [zona_aux], j14.[nombre] as [seg_usuario_asesor_nombre], j14.[usuario_codigo] as [seg_usuario_asesor_usuario_codigo], j14.[nombre] as [usuario_asesor_aux], tp.[prefijo] as [doc_documento_cotizacion_prefijo], tp.[documento_numero] as [doc_documento_cotizacion_documento_numero], j4.[estadoTipoDocumento_codigo] as [doc_documento_cotizacion_doc_estadoTipod__dotipodocumento_codigo], tp.[fecha_fh] as [doc_documento_cotizacion_fecha_fh], j4.[estadoTipoDocumento] as [doc_documento_cotizacion_doc_estadoTipoD__to_estadoTipoDocumento], j9.[tercero] as [doc_documento_cotizacion_ter_tercero_cliente_tercero], tp.[id_estadoTipoDocumento] as [doc_documento_cotizacion_id_estadoTipoDocumento], tp.[id_sucursal] as [doc_documento_cotizacion_id_sucursal]
   from [doc_documento.cotizacion] t join [doc_documento] tp on tp.id = t.id
@@ -3100,8 +3087,10 @@ create view view_doc_estadoTipoDocumento as
   from [doc_estadoTipoDocumento] t
   left join [doc_tipoDocumento] j1 on j1.id = t.[id_tipoDocumento];
 create view view_doc_estadoTipoDocumento_perfil as
-  select t.*
-  from [doc_estadoTipoDocumento_perfil] t;
+  select t.*, j1.[color] as [doc_estadoTipoDocumento_color], j1.[descripcion] as [doc_estadoTipoDocumento_descripcion], j1.[estadoTipoDocumento] as [doc_estadoTipoDocumento_estadoTipoDocumento], j1.[estadoTipoDocumento_codigo] as [doc_estadoTipoDocumento_estadoTipoDocumento_codigo], j1.[id_tipoDocumento] as [doc_estadoTipoDocumento_id_tipoDocumento], j1.[observacionesObligatorio] as [doc_estadoTipoDocumento_observacionesObligatorio], j1.[estadoTipoDocumento] as [estadoTipoDocumento_aux], j2.[perfil] as [seg_perfil_perfil], j2.[perfil] as [perfil_aux]
+  from [doc_estadoTipoDocumento_perfil] t
+  left join [doc_estadoTipoDocumento] j1 on j1.id = t.[id_estadoTipoDocumento]
+  left join [seg_perfil] j2 on j2.id = t.[id_perfil];
 create view view_doc_estadoTipoDocumento_subtipoDocumento as
   select t.*, j1.[estadoTipoDocumento] as [doc_estadoTipoDocumento_destino_estadoTipoDocumento], j1.[estadoTipoDocumento_codigo] as [doc_estadoTipoDocumento_destino_estadoTipoDocumento_codigo], j1.[estadoTipoDocumento] as [estadotipodocumento_destino_aux]
   from [doc_estadoTipoDocumento_subtipoDocumento] t
@@ -3455,10 +3444,10 @@ create view view_seg_perfil as
   select t.*
   from [seg_perfil] t;
 create view view_seg_perfil_bloqueHome as
-  select t.*, j1.[filtro] as [gui_bloqueHome_filtro], j1.[nombreControl] as [gui_bloqueHome_nombreControl], j1.[colorModulo] as [gui_bloqueHome_colorModulo], j1.[bloquehome] as [gui_bloqueHome_bloquehome], j1.[urlBusqueda] as [gui_bloqueHome_urlBusqueda], j1.[urlNuevo] as [gui_bloqueHome_urlNuevo], j1.[esGenerico] as [gui_bloqueHome_esGenerico], j1.[orden] as [gui_bloqueHome_orden], j1.[bloquehome] as [bloquehome_aux], j2.[perfil] as [seg_perfil_perfil], j2.[perfil] as [perfil_aux]
+  select t.*, j1.[perfil] as [seg_perfil_perfil], j1.[perfil] as [perfil_aux], j2.[filtro] as [gui_bloqueHome_filtro], j2.[nombreControl] as [gui_bloqueHome_nombreControl], j2.[colorModulo] as [gui_bloqueHome_colorModulo], j2.[bloquehome] as [gui_bloqueHome_bloquehome], j2.[urlBusqueda] as [gui_bloqueHome_urlBusqueda], j2.[urlNuevo] as [gui_bloqueHome_urlNuevo], j2.[esGenerico] as [gui_bloqueHome_esGenerico], j2.[orden] as [gui_bloqueHome_orden], j2.[bloquehome] as [bloqueHome_aux]
   from [seg_perfil_bloqueHome] t
-  left join [gui_bloqueHome] j1 on j1.id = t.[id_bloquehome]
-  left join [seg_perfil] j2 on j2.id = t.[id_perfil];
+  left join [seg_perfil] j1 on j1.id = t.[id_perfil]
+  left join [gui_bloqueHome] j2 on j2.id = t.[id_bloqueHome];
 create view view_seg_perfil_funcionalidad as
   select t.*, j1.[perfil] as [seg_perfil_perfil], j1.[perfil] as [perfil_aux], j2.[nombre] as [gui_funcionalidad_nombre], j2.[nombreControl] as [gui_funcionalidad_nombreControl], j2.[url] as [gui_funcionalidad_url], j2.[id_tipoFuncionalidad] as [gui_funcionalidad_id_tipoFuncionalidad], j2.[orden] as [gui_funcionalidad_orden], j2.[funcionalidad] as [gui_funcionalidad_funcionalidad], j2.[funcionalidad] as [funcionalidad_aux]
   from [seg_perfil_funcionalidad] t
@@ -3484,12 +3473,12 @@ create view view_seg_usuario as
   left join [seg_usuario] j4 on j4.id = t.[id_usuario]
   left join [gen_zona] j5 on j5.id = t.[id_zona];
 create view view_seg_usuario_catalogo_equipo as
-  select t.*, j1.[tipoServicio] as [gen_tipoServicio_tipoServicio], j1.[tipoServicio] as [tiposervicio_aux], j2.[usuario] as [seg_usuario_usuario], j2.[clave] as [seg_usuario_clave], j2.[nombre] as [seg_usuario_nombre], j2.[email] as [seg_usuario_email], j2.[id_perfil] as [seg_usuario_id_perfil], j2.[costoHora] as [seg_usuario_costoHora], j2.[direccion] as [seg_usuario_direccion], j2.[habilitado] as [seg_usuario_habilitado], j2.[id_cargo] as [seg_usuario_id_cargo], j2.[id_grupo] as [seg_usuario_id_grupo], j2.[id_zona] as [seg_usuario_id_zona], j2.[identificacion] as [seg_usuario_identificacion], j2.[profesion] as [seg_usuario_profesion], j2.[sexo] as [seg_usuario_sexo], j2.[telefono] as [seg_usuario_telefono], j2.[usuario_codigo] as [seg_usuario_usuario_codigo], j2.[nombre] as [usuario_aux], j3p.[catalogo] as [cat_catalogo_equipo_catalogo], j3p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j3p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j3p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j3.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j3p.[catalogo] as [catalogo.equipo_aux], j3p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j3.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j3.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j3.[garantiameses] as [cat_catalogo.equipo_garantiameses]
+  select t.*, j1.[usuario] as [seg_usuario_usuario], j1.[clave] as [seg_usuario_clave], j1.[nombre] as [seg_usuario_nombre], j1.[email] as [seg_usuario_email], j1.[id_perfil] as [seg_usuario_id_perfil], j1.[costoHora] as [seg_usuario_costoHora], j1.[direccion] as [seg_usuario_direccion], j1.[habilitado] as [seg_usuario_habilitado], j1.[id_cargo] as [seg_usuario_id_cargo], j1.[id_grupo] as [seg_usuario_id_grupo], j1.[id_zona] as [seg_usuario_id_zona], j1.[identificacion] as [seg_usuario_identificacion], j1.[profesion] as [seg_usuario_profesion], j1.[sexo] as [seg_usuario_sexo], j1.[telefono] as [seg_usuario_telefono], j1.[usuario_codigo] as [seg_usuario_usuario_codigo], j1.[nombre] as [usuario_aux], j2p.[catalogo] as [cat_catalogo_equipo_catalogo], j2p.[codigoInventario] as [cat_catalogo_equipo_codigoInventario], j2p.[id_subtipocatalogo] as [cat_catalogo_equipo_id_subtipocatalogo], j2p.[catalogo_codigo] as [cat_catalogo_equipo_catalogo_codigo], j2.[id_familia] as [cat_catalogo_equipo_id_familia], j2.[manejaHorometro] as [cat_catalogo_equipo_manejaHorometro], j2p.[catalogo] as [catalogo.equipo_aux], j3.[tipoServicio] as [gen_tipoServicio_tipoServicio], j3.[tipoServicio] as [tipoServicio_aux], j2p.[catalogo] as [cat_catalogo.equipo_catalogo.equipo], j2.[manejaHorometro] as [cat_catalogo.equipo_manejaHorometro], j2.[garantiaHoras] as [cat_catalogo.equipo_garantiahoras], j2.[garantiameses] as [cat_catalogo.equipo_garantiameses]
   from [seg_usuario_catalogo.equipo] t
-  left join [gen_tipoServicio] j1 on j1.id = t.[id_tiposervicio]
-  left join [seg_usuario] j2 on j2.id = t.[id_usuario]
-  left join [cat_catalogo.equipo] j3 on j3.id = t.[id_catalogo.equipo]
-  left join [cat_catalogo] j3p on j3p.id = j3.id;
+  left join [seg_usuario] j1 on j1.id = t.[id_usuario]
+  left join [cat_catalogo.equipo] j2 on j2.id = t.[id_catalogo.equipo]
+  left join [cat_catalogo] j2p on j2p.id = j2.id
+  left join [gen_tipoServicio] j3 on j3.id = t.[id_tipoServicio];
 create view view_ter_contacto as
   select t.*, j1.[tercero] as [ter_tercero_tercero], j1.[tercero_codigo] as [ter_tercero_tercero_codigo], j1.[tercero_nombreCorto] as [ter_tercero_tercero_nombreCorto], j1.[tercero] as [tercero_aux], j2.[usuario] as [seg_usuario_usuario], j2.[clave] as [seg_usuario_clave], j2.[nombre] as [seg_usuario_nombre], j2.[email] as [seg_usuario_email], j2.[id_perfil] as [seg_usuario_id_perfil], j2.[costoHora] as [seg_usuario_costoHora], j2.[direccion] as [seg_usuario_direccion], j2.[habilitado] as [seg_usuario_habilitado], j2.[id_cargo] as [seg_usuario_id_cargo], j2.[id_grupo] as [seg_usuario_id_grupo], j2.[id_zona] as [seg_usuario_id_zona], j2.[identificacion] as [seg_usuario_identificacion], j2.[profesion] as [seg_usuario_profesion], j2.[sexo] as [seg_usuario_sexo], j2.[telefono] as [seg_usuario_telefono], j2.[usuario_codigo] as [seg_usuario_usuario_codigo], j2.[nombre] as [usuario_aux]
   from [ter_contacto] t
@@ -3530,6 +3519,3 @@ create view view_ter_tercero_listaprecio as
   from [ter_tercero_listaprecio] t
   left join [cat_listaPrecio] j1 on j1.id = t.[id_listaprecio]
   left join [ter_tercero] j2 on j2.id = t.[id_tercero];
-create view view_V_documentoSucursal as
-  select t.*
-  from [V_documentoSucursal] t;

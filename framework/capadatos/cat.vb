@@ -117,9 +117,11 @@ Namespace capadatos.samm_datos
         Public Shared Function f_dttcat_catalogos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("cat_catalogo", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
-        ''' <summary>Cuántos elementos activos de cada tipo de catálogo tiene la familia (columnas tipoCatalogo, cantidad).</summary>
+        ''' <summary>Resumen de la familia en una fila: sus modelos de equipo, los equipos de esos modelos y sus fallas.</summary>
         Public Shared Function f_dtt_resumenCatalogoXFamilia(ByVal p_int_idFamilia As Integer, ByVal p_str_eid As String) As DataTable
-            Return Idae.f_dtt_consultar("select t.tipoCatalogo, count(c.id) as cantidad from cat_catalogo c join cat_tipoCatalogo t on t.id = c.id_tipoCatalogo where c.active = 1 and c.id_familia = @p0 and (@p1 = '' or c.eid = @p1) group by t.tipoCatalogo order by t.tipoCatalogo", p_int_idFamilia, If(p_str_eid, ""))
+            Return Idae.f_dtt_consultar("select (select count(*) from [cat_catalogo.equipo] where active = 1 and id_familia = @p0) as modelos, " &
+                "(select count(*) from equ_equipo e join [cat_catalogo.equipo] m on m.id = e.[id_catalogo.equipo] where e.active = 1 and m.id_familia = @p0) as equipos, " &
+                "(select count(*) from equ_familia_falla where active = 1 and id_familia = @p0) as fallas", p_int_idFamilia)
         End Function
 
         ''' <summary>Los movimientos del elemento: los ítems de documento activos que lo usan, del más reciente al más antiguo.</summary>
