@@ -61,7 +61,7 @@ Namespace capadatos.samm_datos
         Private Shared Function f_hst_columnas(ByVal p_str_tabla As String) As HashSet(Of String)
             SyncLock m_dic_columnas
                 If Not m_dic_columnas.ContainsKey(p_str_tabla) Then
-                    Dim l_dtt As DataTable = Idae.f_dtt_consultar("select column_name from information_schema.columns where table_schema = database() and table_name = @p0", p_str_tabla.ToLower)
+                    Dim l_dtt As DataTable = Idae.f_dtt_consultar("select column_name from information_schema.columns where table_schema = database() and table_name = @p0 and extra not like '%GENERATED%'", p_str_tabla.ToLower)
                     m_dic_columnas(p_str_tabla) = New HashSet(Of String)(l_dtt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))), StringComparer.OrdinalIgnoreCase)
                 End If
                 Return m_dic_columnas(p_str_tabla)
@@ -133,12 +133,15 @@ Namespace capadatos.samm_datos
             Return f_str("eid")
         End Function
 
-        ''' <summary>Los campos asignados que van a una tabla: los que ella tiene; a la última van además los que ninguna tiene (y la base da el error).</summary>
-        Private Function f_lst_columnas(ByVal p_lstV_tablas As List(Of String), ByVal p_int_nivel As Integer) As List(Of String)
+        ''' <summary>
+        ''' Los campos que van a una tabla del registro: los asignados (al insertar, también los cargados) que ella tiene;
+        ''' a la última van además los asignados que ninguna tiene, para que la base dé el error.
+        ''' </summary>
+        Private Function f_lst_columnas(ByVal p_lstV_tablas As List(Of String), ByVal p_int_nivel As Integer, ByVal p_bol_todos As Boolean) As List(Of String)
             Dim l_hst As HashSet(Of String) = f_hst_columnas(p_lstV_tablas(p_int_nivel))
             Dim l_bol_ultima As Boolean = p_int_nivel = p_lstV_tablas.Count - 1
-            Return m_lst_modificados.Where(Function(c) Not c.Equals("id", StringComparison.OrdinalIgnoreCase) AndAlso
-                (l_hst.Contains(c) OrElse (l_bol_ultima AndAlso Not p_lstV_tablas.Any(Function(t) f_hst_columnas(t).Contains(c))))).ToList
+            Return If(p_bol_todos, m_dic_valores.Keys.ToList, m_lst_modificados).Where(Function(c) Not c.Equals("id", StringComparison.OrdinalIgnoreCase) AndAlso
+                (l_hst.Contains(c) OrElse (l_bol_ultima AndAlso m_lst_modificados.Contains(c, StringComparer.OrdinalIgnoreCase) AndAlso Not p_lstV_tablas.Any(Function(t) f_hst_columnas(t).Contains(c))))).ToList
         End Function
 
         ''' <summary>Corre p_fun en la transacción dada o en una propia (que confirma si p_fun devuelve "").</summary>
@@ -163,7 +166,7 @@ Namespace capadatos.samm_datos
                 Try
                     Dim l_int_id As Integer = 0
                     For l_int_i As Integer = 0 To l_lst_tablas.Count - 1
-                        Dim l_lst As List(Of String) = f_lst_columnas(l_lst_tablas, l_int_i)
+                        Dim l_lst As List(Of String) = f_lst_columnas(l_lst_tablas, l_int_i, True)
                         Dim l_objV As List(Of Object) = l_lst.Select(Function(c) m_dic_valores(c)).ToList
                         If l_int_i > 0 Then l_lst.Insert(0, "id") : l_objV.Insert(0, l_int_id)
                         Dim l_lng As Long = Idae.f_lng_ejecutar(tx, "insert into [" & l_lst_tablas(l_int_i) & "] (" & String.Join(", ", l_lst.Select(Function(c) "[" & c & "]")) & ") values (" & String.Join(", ", l_lst.Select(Function(c, i) "@p" & i)) & ")", l_objV.ToArray)
@@ -186,7 +189,7 @@ Namespace capadatos.samm_datos
             Dim l_lst_tablas As List(Of String) = f_strV_tablas()
             Dim l_str As String = f_str_enTransaccion(p_obj_tx, Function(tx)
                 For l_int_i As Integer = 0 To l_lst_tablas.Count - 1
-                    Dim l_lst As List(Of String) = f_lst_columnas(l_lst_tablas, l_int_i)
+                    Dim l_lst As List(Of String) = f_lst_columnas(l_lst_tablas, l_int_i, False)
                     Dim l_objV As List(Of Object) = l_lst.Select(Function(c) m_dic_valores(c)).ToList
                     l_objV.Add(a_int_id)
                     Dim l_str_error As String = Idae.f_str_ejecutar(tx, "update [" & l_lst_tablas(l_int_i) & "] set " & String.Join(", ", l_lst.Select(Function(c, i) "[" & c & "] = @p" & i)) & " where id = @p" & l_lst.Count, l_objV.ToArray)
