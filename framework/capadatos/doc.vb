@@ -653,7 +653,7 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
-        Public Shared Function f_dttdoc_estadoTipoDocumento_perfils(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+        Public Shared Function f_dttdoc_estadoTipoDocumento_perfiles(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("doc_estadoTipoDocumento_perfil", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
         ''' <summary>Deja activos, del estado, exactamente los perfiles dados.</summary>
@@ -1323,7 +1323,7 @@ Namespace capadatos.samm_datos
                 s_valor("documento.alquiler", value)
             End Set
         End Property
-        Public Shared Function f_dttdoc_documento_alquilers(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+        Public Shared Function f_dttdoc_documento_alquileres(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("doc_documento_alquiler", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
         ''' <summary>Pasa el valor "ejecuta devolución" del subtipo a los alquileres de ese subtipo; devuelve "" o el error.</summary>
@@ -1715,7 +1715,7 @@ Namespace capadatos.samm_datos
                 s_valor("documento.requisicion", value)
             End Set
         End Property
-        Public Shared Function f_dttdoc_documento_requisicions(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+        Public Shared Function f_dttdoc_documento_requisiciones(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("doc_documento_requisicion", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
     End Class

@@ -20,7 +20,7 @@ Namespace capadatos.samm_datos
                 s_valor("fechaCompromiso_ff", value)
             End Set
         End Property
-        Public Shared Function f_dttequ_alquilers(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+        Public Shared Function f_dttequ_alquileres(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("equ_alquiler", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
     End Class
