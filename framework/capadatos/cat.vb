@@ -921,8 +921,9 @@ Namespace capadatos.samm_datos
     <Serializable()>
     Public Class cat_tipoCatalogo
         Inherits tabla
-        Public Sub New(ByVal p_int_idUsuario As Integer)
-            MyBase.New(p_int_idUsuario)
+        ''' <summary>El código la llama con el usuario de un registro nuevo o con el id de uno existente (ver tabla).</summary>
+        Public Sub New(ByVal p_int_idUsuarioOId As Integer)
+            MyBase.New(p_int_idUsuarioOId, True)
         End Sub
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)

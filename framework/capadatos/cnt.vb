@@ -6,8 +6,9 @@ Namespace capadatos.samm_datos
     <Serializable()>
     Public Class cnt_contrato
         Inherits tabla
-        Public Sub New(ByVal p_int_idUsuario As Integer)
-            MyBase.New(p_int_idUsuario)
+        ''' <summary>El código la llama con el usuario de un registro nuevo o con el id de uno existente (ver tabla).</summary>
+        Public Sub New(ByVal p_int_idUsuarioOId As Integer)
+            MyBase.New(p_int_idUsuarioOId, True)
         End Sub
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
@@ -58,8 +59,9 @@ Namespace capadatos.samm_datos
     <Serializable()>
     Public Class cnt_contratoEquipo
         Inherits tabla
-        Public Sub New(ByVal p_int_idUsuario As Integer)
-            MyBase.New(p_int_idUsuario)
+        ''' <summary>El código la llama con el usuario de un registro nuevo o con el id de uno existente (ver tabla).</summary>
+        Public Sub New(ByVal p_int_idUsuarioOId As Integer)
+            MyBase.New(p_int_idUsuarioOId, True)
         End Sub
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
@@ -142,6 +144,9 @@ Namespace capadatos.samm_datos
         Inherits tabla
         Public Sub New(ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_str_id As String)
+            MyBase.New(CInt(Val(p_str_id)), -1)
         End Sub
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)

@@ -110,6 +110,13 @@ Namespace capadatos.samm_datos
     <Serializable()>
     Public Class gas_gasto
         Inherits tabla
+        ''' <summary>El código la llama con el usuario de un registro nuevo o con el id de uno existente (ver tabla).</summary>
+        Public Sub New(ByVal p_int_idUsuarioOId As Integer)
+            MyBase.New(p_int_idUsuarioOId, True)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
         Public Property a_bol_consignado As Boolean
             Get
                 Return f_bol("consignado")
@@ -193,21 +200,9 @@ Namespace capadatos.samm_datos
         Public Shared Function f_dttgas_gastos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("gas_gasto", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
-        Private ReadOnly m_int_idGasto As Integer
-
-        ''' <summary>Gasto nuevo del usuario dado; en New gas_gasto(id).f_dtt_detalleGastos el número es el del gasto.</summary>
-        Public Sub New(ByVal p_int_idUsuario As Integer)
-            MyBase.New(p_int_idUsuario)
-            m_int_idGasto = p_int_idUsuario
-        End Sub
-
-        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
-            MyBase.New(p_int_id, p_int_idUsuario)
-        End Sub
-
         ''' <summary>Los detalles activos del gasto.</summary>
         Public Function f_dtt_detalleGastos() As DataTable
-            Return Idae.f_dtt_consultar("select * from view_gas_detalleGasto where active = 1 and id_gasto = @p0 order by id", If(a_int_id > 0, a_int_id, m_int_idGasto))
+            Return Idae.f_dtt_consultar("select * from view_gas_detalleGasto where active = 1 and id_gasto = @p0 order by id", a_int_id)
         End Function
 
         ''' <summary>Deshace la legalización del gasto: desactiva los ítems que creó en las órdenes de trabajo y los desliga de sus detalles; devuelve "" o el error.</summary>

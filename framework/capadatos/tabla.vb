@@ -13,6 +13,7 @@ Namespace capadatos.samm_datos
         Private ReadOnly m_dic_valores As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly m_lst_modificados As New List(Of String)
         Protected m_int_idUsuario As Integer
+        Private m_int_idPendiente As Integer
         Private Shared ReadOnly m_dic_columnas As New Dictionary(Of String, HashSet(Of String))(StringComparer.OrdinalIgnoreCase)
 
         Protected Sub New()
@@ -22,8 +23,21 @@ Namespace capadatos.samm_datos
             m_int_idUsuario = p_int_idUsuario
         End Sub
 
+        ''' <summary>
+        ''' New X(n) de las clases que el código llama tanto con el usuario de un registro nuevo como con el id de uno
+        ''' existente: si se lee un campo antes de asignar ninguno, n es el id y se carga ese registro.
+        ''' </summary>
+        Protected Sub New(ByVal p_int_idUsuarioOId As Integer, ByVal p_bol_puedeSerId As Boolean)
+            m_int_idUsuario = p_int_idUsuarioOId
+            If p_bol_puedeSerId Then m_int_idPendiente = p_int_idUsuarioOId
+        End Sub
+
         Protected Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             m_int_idUsuario = p_int_idUsuario
+            s_cargar(p_int_id)
+        End Sub
+
+        Private Sub s_cargar(ByVal p_int_id As Integer)
             For Each l_str_tabla As String In f_strV_tablas()
                 Dim l_dtt As DataTable = Idae.f_dtt_consultar("select * from [" & l_str_tabla & "] where id = @p0", p_int_id)
                 If l_dtt.Rows.Count = 0 Then Exit For
@@ -69,6 +83,11 @@ Namespace capadatos.samm_datos
         End Function
 
         Protected Function f_obj_valor(ByVal p_str_columna As String) As Object
+            If m_int_idPendiente <> 0 Then
+                s_cargar(m_int_idPendiente)
+                If m_dic_valores.Count > 0 Then m_int_idUsuario = -1
+                m_int_idPendiente = 0
+            End If
             Dim l_obj As Object = Nothing
             If m_dic_valores.TryGetValue(p_str_columna, l_obj) AndAlso Not IsDBNull(l_obj) Then Return l_obj
             Return Nothing
@@ -103,6 +122,7 @@ Namespace capadatos.samm_datos
         End Function
 
         Protected Sub s_valor(ByVal p_str_columna As String, ByVal p_obj_valor As Object)
+            m_int_idPendiente = 0
             m_dic_valores(p_str_columna) = p_obj_valor
             If Not m_lst_modificados.Contains(p_str_columna, StringComparer.OrdinalIgnoreCase) Then m_lst_modificados.Add(p_str_columna)
         End Sub
@@ -112,6 +132,7 @@ Namespace capadatos.samm_datos
                 Return f_int("id")
             End Get
             Set(ByVal value As Integer)
+                m_int_idPendiente = 0
                 m_dic_valores("id") = value
             End Set
         End Property
