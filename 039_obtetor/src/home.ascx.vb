@@ -4,7 +4,7 @@ Imports System.Web.UI.HtmlControls
 Imports capadatos
 Imports samm_web
 Imports samm_controles
-Partial Class controles_home
+Partial Public Class controles_home
     Inherits Componente
     Private Const COL_IDUSUARIO As String = "columnaidusuario"
     Public Property a_str_tabla As String
