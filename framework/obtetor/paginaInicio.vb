@@ -49,10 +49,10 @@ Namespace obtetor
 
         ''' <summary>Lista los recordatorios de la pestaña: "propios" los del usuario actual, "todos" los de la empresa.</summary>
         Public Sub s_seleccionTab(ByVal p_str_tab As String)
-            Dim l_str_sql As String = "select documentoComentario as titulo, comentario, fechaOriginal_fh as fecha from view_doc_documentoComentario where recordar = 1 and active = 1 and eid = @p0"
+            Dim l_str_sql As String = "select documentoComentario as titulo, comentario, fechaOriginal as fecha from view_doc_documentoComentario where recordar = 1 and active = 1 and eid = @p0"
             If p_str_tab <> "todos" Then l_str_sql &= " and id_usuarioOriginal = @p1"
             Try
-                grd_recordatorios.DataSource = capadatos.Idae.f_dtt_consultar(l_str_sql & " order by fechaOriginal_fh desc", web.f_str_empresaActual(), web.f_int_usuarioActual())
+                grd_recordatorios.DataSource = capadatos.Idae.f_dtt_consultar(l_str_sql & " order by fechaOriginal desc", web.f_str_empresaActual(), web.f_int_usuarioActual())
             Catch ex As Exception
                 grd_recordatorios.DataSource = Nothing
                 grd_recordatorios.EmptyDataText = ex.Message

@@ -37,7 +37,7 @@ Namespace samcore
     Public Interface ILicencia
         Function f_str_obtenerLicencia(ByVal p_bln_completa As Boolean) As String
         Function f_str_obtenerValorConfiguracion(ByVal p_enu_clave As enu_claveConfiguracion) As String
-        Function f_str_guardarValorConfiguracion(ByVal p_enu_clave As enu_claveConfiguracion, ByVal p_str_valor As String) As String
+        Function f_str_guardarValorConfiguracion(ByVal p_enu_clave As enu_claveConfiguracion, ByVal p_str_valor As String, Optional ByVal p_int_idUsuario As Integer = 0) As String
         Function f_bln_validarLicencia(ByRef p_str_mensaje As String) As Boolean
         Function f_bln_licenciaApp() As Boolean
     End Interface
@@ -109,7 +109,10 @@ Namespace samcore
             Return If(ConfigurationManager.AppSettings(p_enu_clave.ToString), "")
         End Function
 
-        Public Function f_str_guardarValorConfiguracion(ByVal p_enu_clave As enu_claveConfiguracion, ByVal p_str_valor As String) As String Implements ILicencia.f_str_guardarValorConfiguracion
+        ''' <summary>Sólo con la licencia aceptada por el servidor de licencias se cambia una clave; si no, devuelve el rechazo.</summary>
+        Public Function f_str_guardarValorConfiguracion(ByVal p_enu_clave As enu_claveConfiguracion, ByVal p_str_valor As String, Optional ByVal p_int_idUsuario As Integer = 0) As String Implements ILicencia.f_str_guardarValorConfiguracion
+            Dim l_str_mensaje As String = ""
+            If Not f_bln_validarLicencia(l_str_mensaje) Then Return l_str_mensaje
             Try
                 Dim l_cfg As System.Configuration.Configuration = WebConfigurationManager.OpenWebConfiguration("~")
                 l_cfg.AppSettings.Settings.Remove(p_enu_clave.ToString)

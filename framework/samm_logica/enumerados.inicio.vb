@@ -53,3 +53,18 @@ Namespace samm_logica
     End Enum
 
 End Namespace
+
+Namespace samm_logica
+
+    ''' <summary>Las claves de configuración de la instalación con el nombre de samm_logica (las mismas de samcore).</summary>
+    Public Enum enu_claveConfiguracion
+        IP_LicenceServer = samcore.enu_claveConfiguracion.IP_LicenceServer
+        PuertoLicenceServer = samcore.enu_claveConfiguracion.PuertoLicenceServer
+        Licencia = samcore.enu_claveConfiguracion.Licencia
+        CantidadLicencias = samcore.enu_claveConfiguracion.CantidadLicencias
+        numeroEmpresas = samcore.enu_claveConfiguracion.numeroEmpresas
+        funcionalidadesQueConstrulle = samcore.enu_claveConfiguracion.funcionalidadesQueConstrulle
+        segundaClaveConfiguracion = samcore.enu_claveConfiguracion.segundaClaveConfiguracion
+    End Enum
+
+End Namespace
