@@ -21,7 +21,53 @@ insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario
 insert into gui_funcionalidad (id, nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
 (1, 'Sitio enlazado', 'sitio', '', 0, 0, '01', uuid(), 1, now()),
 (2, 'Inicio', 'inicio', '~/forms/general/inicio.aspx', 1, 1, '01', uuid(), 1, now()),
-(3, 'Cambiar contraseña', 'cambiarClave', '~/forms/general/cambiarClave.aspx', 1, 2, '01', uuid(), 1, now());
+(3, 'Cambiar contraseña', 'cambiarClave', '~/forms/general/cambiarClave.aspx', 1, 2, '01', uuid(), 1, now()),
+(4, 'Enviar correo', 'enviarMail', '~/forms/general/enviarMail.aspx', 1, 3, '01', uuid(), 1, now()),
+(5, 'Consola SQL', 'query', '~/forms/general/query.aspx', 1, 90, '01', uuid(), 1, now()),
+(6, 'Claves de configuración', 'keys', '~/forms/sadmin/keys.aspx', 1, 91, '01', uuid(), 1, now());
+
+-- Ventanas que cargan las páginas generales por nombre (acciones, tipo 5): formNuevo, sus popups, la segunda
+-- contraseña de keys y la pestaña de preferencias de cambiarClave; y el color de los bloques de inicio
+-- (nombreComando = gui_bloqueHome.colorModulo, nombreControl = color CSS).
+insert into gui_funcionalidad (id, nombre, funcionalidad, nombreControl, url, id_tipoFuncionalidad, id_padre, id_funcionalidad, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo) values
+(7, 'Nuevo registro', 'Nuevo registro', 'formNuevo', '~/forms/general/formNuevo.aspx', 5, 0, 0, 'formNuevo', 0, '01', uuid(), 1, now()),
+(8, 'Segunda contraseña', 'Segunda contraseña', 'pop_segundaClave', '~/controles/sadmin/pop_segundaClave.ascx', 5, 6, 6, 'segundaClave', 0, '01', uuid(), 1, now()),
+(9, 'Cargar ayuda', 'Cargar ayuda', 'pop_cargarAyuda', '~/controles/gui/pop_cargarAyuda.ascx', 5, 7, 7, 'ayu', 0, '01', uuid(), 1, now()),
+(10, 'Preferencias', 'Preferencias', 'apariencia', '~/controles/paginainicio/apariencia.ascx', 5, 3, 3, 'preferencias', 0, '01', uuid(), 1, now()),
+(11, 'Color azul', 'Color azul', '#3a6ea5', '', 0, 0, 0, 'azul', 0, '01', uuid(), 1, now()),
+(12, 'Color verde', 'Color verde', '#4a8c3c', '', 0, 0, 0, 'verde', 0, '01', uuid(), 1, now());
+
+-- Un perfil sin administración (pruebas de permisos): perfil 2 y su usuario tecnico (contraseña Samm2026), con inicio y cambiarClave.
+insert into seg_perfil (id, perfil, eid, uid, id_usuario_creo, fecha_creo) values (2, 'Técnico', '01', uuid(), 1, now());
+insert into seg_usuario (id, usuario, clave, nombre, email, id_perfil, cambiarClave, eid, uid, id_usuario_creo, fecha_creo)
+values (2, 'tecnico', 'YA4uV5kCTjPzZvAw+9O9nz3lhXbq1s/ou2MPBlaue0Q=', 'Técnico de pruebas', 'tecnico@samm.local', 2, 0, '01', uuid(), 1, now());
+insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
+select 2, id, '', 'buscar', '01', uuid(), 1, now() from gui_funcionalidad where id in (2, 3);
+
+-- Política de contraseñas, API de la aplicación (vacío: cambio local), recordatorios y archivos en carpeta.
+insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo) values
+('claveLongitudMinima', 'seguridad', '8', 'Largo mínimo de una contraseña', '01', uuid(), 1, now()),
+('claveExigeMayusculas', 'seguridad', '1', 'La contraseña exige mayúscula y minúscula (1)', '01', uuid(), 1, now()),
+('claveExigeNumeros', 'seguridad', '1', 'La contraseña exige un número (1)', '01', uuid(), 1, now()),
+('claveExigeSimbolos', 'seguridad', '0', 'La contraseña exige un símbolo (1)', '01', uuid(), 1, now()),
+('claveExpiraDias', 'seguridad', '0', 'Avisa el cambio obligado de contraseña (1)', '01', uuid(), 1, now()),
+('urlAPI', 'general', '', 'URL del API REST de la aplicación (vacío: sin API)', '01', uuid(), 1, now()),
+('tokenAPI', 'general', '', 'Token del API REST de la aplicación', '01', uuid(), 1, now()),
+('usarRecordatorios', 'documentos', '1', 'Muestra el bloque de recordatorios en inicio (1)', '01', uuid(), 1, now()),
+('archivosEnDb', 'general', '0', 'Archivos adjuntos en la base (1) o en carpetas (0)', '01', uuid(), 1, now());
+
+-- Bloques de la página de inicio: uno genérico (usuarios contados por perfil, buscables por usuario) y los recordatorios.
+insert into gui_bloqueHome (id, bloqueHome, nombreControl, urlBusqueda, urlNuevo, colorModulo, filtro, esGenerico, orden, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Usuarios', 'seg_usuario', '#', '#', 'azul', '', 1, 1, '01', uuid(), 1, now()),
+(2, 'Recordatorios', 'recordatorios', '#', '#', 'verde', '', 0, 2, '01', uuid(), 1, now());
+insert into gui_detalleBloqueHome (id_bloqueHome, detalleBloqueHome, tipoCampo, tipoBloqueHome, orden, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'id_perfil', 3, 1, 1, '01', uuid(), 1, now()),
+(1, 'usuario', 1, 2, 2, '01', uuid(), 1, now());
+insert into seg_perfil_bloqueHome (id_perfil, id_bloqueHome, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 1, '01', uuid(), 1, now()), (1, 2, '01', uuid(), 1, now()), (2, 1, '01', uuid(), 1, now());
+
+-- Ayudas de las páginas (su archivo se carga por formNuevo.aspx?t=ayu&id=).
+insert into gui_ayuda (id, ayuda, ayuda_codigo, eid, uid, id_usuario_creo, fecha_creo) values (1, 'Inicio', '', '01', uuid(), 1, now());
 
 insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
-select 1, id, '', 'crear,editar,eliminar,imprimir,exportar,buscar,compartir,duplicar,adjuntarArchivo,ajustarCronograma,PuedeLegalizar,importarOptAtbDpt', '01', uuid(), 1, now() from gui_funcionalidad where id > 1;
+select 1, id, '', 'crear,editar,eliminar,imprimir,exportar,buscar,compartir,duplicar,adjuntarArchivo,ajustarCronograma,PuedeLegalizar,importarOptAtbDpt', '01', uuid(), 1, now() from gui_funcionalidad where id > 1 and id_tipoFuncionalidad > 0;

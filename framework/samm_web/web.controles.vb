@@ -65,13 +65,14 @@ Namespace samm_web
             End Try
         End Function
 
-        ''' <summary>Archivos de una carpeta (ruta virtual o física): nombre, ruta, tamano, fecha.</summary>
+        ''' <summary>Archivos de una carpeta (ruta virtual o física): nombre, ruta, tamano, fecha y archivo (el nombre, como lo leen 018, 035 y 039).</summary>
         Public Shared Function f_dtt_archivosXcarpeta(ByVal p_str_carpeta As String) As DataTable
             Dim l_dtt As New DataTable
             l_dtt.Columns.Add("nombre")
             l_dtt.Columns.Add("ruta")
             l_dtt.Columns.Add("tamano", GetType(Long))
             l_dtt.Columns.Add("fecha", GetType(Date))
+            l_dtt.Columns.Add("archivo", GetType(String), "nombre")
             Dim l_str_fisica As String = If(Path.IsPathRooted(p_str_carpeta), p_str_carpeta, HttpContext.Current.Server.MapPath(p_str_carpeta))
             If Directory.Exists(l_str_fisica) Then
                 For Each l_obj As FileInfo In New DirectoryInfo(l_str_fisica).GetFiles.OrderBy(Function(f) f.Name)

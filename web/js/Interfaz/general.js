@@ -81,3 +81,24 @@ function checkUtilizarCookies() {
     }
     aviso.style.display = 'block';
 }
+
+/* Páginas generales: ventana de formNuevo, navegador y teclas numéricas. */
+var g_browser = { isNS: !document.all, isIE: !!document.all };
+
+// Abre formNuevo.aspx (nc: formulario o control; t: tipo de ventana; extra: más parámetros "&x=y").
+function popup_ventanaNuevo(nc, t, p3, p4, extra) {
+    var url = '/forms/general/formNuevo.aspx?nc=' + encodeURIComponent(nc || '-') + (t ? '&t=' + encodeURIComponent(t) : '') + (extra || '');
+    window.open(url, 'samm_nuevo', 'width=900,height=600,scrollbars=yes,resizable=yes');
+    return false;
+}
+
+// Sólo deja escribir dígitos, el separador decimal (si decimales) y el signo (si negativos).
+function pulsaNumero(e, id, decimales, negativos, separador) {
+    var k = e.which || e.keyCode;
+    if (k < 32) return true;
+    var c = String.fromCharCode(k);
+    if (c >= '0' && c <= '9') return true;
+    if (decimales !== false && c === (separador || '.')) return true;
+    if (negativos && c === '-') return true;
+    return false;
+}
