@@ -79,6 +79,38 @@ Public Class PaginasGeneralesTests
         End Using
     End Sub
 
+    ' Cambiar clave con urlAPI puesto: la página llama al API de la aplicación (aquí su sustituto, stubs/api),
+    ' que con la sesión del usuario cambia la clave; y muestra la respuesta del API si la clave actual no es.
+    <Fact>
+    Public Sub cambiarClave_PorElApi()
+        Dim l_str_repo = AppContext.BaseDirectory
+        While Not File.Exists(Path.Combine(l_str_repo, "samm.sln"))
+            l_str_repo = Path.GetDirectoryName(l_str_repo.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Dim l_int_puerto = New Random().Next(30000, 60000)
+        Dim l_obj_inicio As New ProcessStartInfo("dotnet") With {.RedirectStandardOutput = True}
+        For Each l_str In {Path.Combine(l_str_repo, "stubs", "api", "bin", "Debug", "net10.0", "api.dll"), CStr(l_int_puerto), a_str_db}
+            l_obj_inicio.ArgumentList.Add(l_str)
+        Next
+        Dim l_obj_api = Process.Start(l_obj_inicio)
+        Try
+            l_obj_api.StandardOutput.ReadLine()
+            f_int_ejecutar("update gen_config set valor = @v where config = 'urlAPI'", "@v", "http://127.0.0.1:" & l_int_puerto & "/")
+            Dim l_int = f_int_usuario("Inicial2026")
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_CAMBIAR, l_int))
+                Dim l_obj_mal = f_obj_cambiarClave(l_obj_nav, l_obj, "Otra2026", "PorApi2026", "PorApi2026")
+                Assert.Equal("La contraseña no es correcta.", Navegador.f_str_texto(l_obj_mal.a_str_html, "lbl_claveIncorrecta"))
+                l_obj = f_obj_cambiarClave(l_obj_nav, l_obj, "Inicial2026", "PorApi2026", "PorApi2026")
+                Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_claveIncorrecta"))
+                Assert.Equal(f_str_hash("PorApi2026"), CStr(f_obj_escalar("select clave from seg_usuario where id = @i", "@i", l_int)))
+            End Using
+        Finally
+            f_int_ejecutar("update gen_config set valor = '' where config = 'urlAPI'")
+            l_obj_api.Kill()
+        End Try
+    End Sub
+
     ' Mis datos: la pestaña muestra los datos del usuario y guarda los cambios.
     <Fact>
     Public Sub cambiarClave_MisDatos()
