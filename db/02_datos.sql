@@ -29,13 +29,13 @@ insert into gui_funcionalidad (id, nombre, nombreControl, url, id_tipoFuncionali
 -- Ventanas que cargan las páginas generales por nombre (acciones, tipo 5): formNuevo, sus popups, la segunda
 -- contraseña de keys y la pestaña de preferencias de cambiarClave; y el color de los bloques de inicio
 -- (nombreComando = gui_bloqueHome.colorModulo, nombreControl = color CSS).
-insert into gui_funcionalidad (id, nombre, funcionalidad, nombreControl, url, id_tipoFuncionalidad, id_padre, id_funcionalidad, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo) values
-(7, 'Nuevo registro', 'Nuevo registro', 'formNuevo', '~/forms/general/formNuevo.aspx', 5, 0, 0, 'formNuevo', 0, '01', uuid(), 1, now()),
-(8, 'Segunda contraseña', 'Segunda contraseña', 'pop_segundaClave', '~/controles/sadmin/pop_segundaClave.ascx', 5, 6, 6, 'segundaClave', 0, '01', uuid(), 1, now()),
-(9, 'Cargar ayuda', 'Cargar ayuda', 'pop_cargarAyuda', '~/controles/gui/pop_cargarAyuda.ascx', 5, 7, 7, 'ayu', 0, '01', uuid(), 1, now()),
-(10, 'Preferencias', 'Preferencias', 'apariencia', '~/controles/paginainicio/apariencia.ascx', 5, 3, 3, 'preferencias', 0, '01', uuid(), 1, now()),
-(11, 'Color azul', 'Color azul', '#3a6ea5', '', 0, 0, 0, 'azul', 0, '01', uuid(), 1, now()),
-(12, 'Color verde', 'Color verde', '#4a8c3c', '', 0, 0, 0, 'verde', 0, '01', uuid(), 1, now());
+insert into gui_funcionalidad (id, nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo) values
+(7, 'Nuevo registro', 'formNuevo', '~/forms/general/formNuevo.aspx', 5, 0, 'formNuevo', 0, '01', uuid(), 1, now()),
+(8, 'Segunda contraseña', 'pop_segundaClave', '~/controles/sadmin/pop_segundaClave.ascx', 5, 6, 'segundaClave', 0, '01', uuid(), 1, now()),
+(9, 'Cargar ayuda', 'pop_cargarAyuda', '~/controles/gui/pop_cargarAyuda.ascx', 5, 7, 'ayu', 0, '01', uuid(), 1, now()),
+(10, 'Preferencias', 'apariencia', '~/controles/paginainicio/apariencia.ascx', 5, 3, 'preferencias', 0, '01', uuid(), 1, now()),
+(11, 'Color azul', '#3a6ea5', '', 0, 0, 'azul', 0, '01', uuid(), 1, now()),
+(12, 'Color verde', '#4a8c3c', '', 0, 0, 'verde', 0, '01', uuid(), 1, now());
 
 -- Un perfil sin administración (pruebas de permisos): perfil 2 y su usuario tecnico (contraseña Samm2026), con inicio y cambiarClave.
 insert into seg_perfil (id, perfil, eid, uid, id_usuario_creo, fecha_creo) values (2, 'Técnico', '01', uuid(), 1, now());
@@ -67,7 +67,7 @@ insert into seg_perfil_bloqueHome (id_perfil, id_bloqueHome, eid, uid, id_usuari
 (1, 1, '01', uuid(), 1, now()), (1, 2, '01', uuid(), 1, now()), (2, 1, '01', uuid(), 1, now());
 
 -- Ayudas de las páginas (su archivo se carga por formNuevo.aspx?t=ayu&id=).
-insert into gui_ayuda (id, ayuda, ayuda_codigo, eid, uid, id_usuario_creo, fecha_creo) values (1, 'Inicio', '', '01', uuid(), 1, now());
+insert into gui_ayuda (id, ayuda_codigo, eid, uid, id_usuario_creo, fecha_creo) values (1, '', '01', uuid(), 1, now());
 
 insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
 select 1, id, '', 'crear,editar,eliminar,imprimir,exportar,buscar,compartir,duplicar,adjuntarArchivo,ajustarCronograma,PuedeLegalizar,importarOptAtbDpt', '01', uuid(), 1, now() from gui_funcionalidad where id > 1 and id_tipoFuncionalidad > 0;

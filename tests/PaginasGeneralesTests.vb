@@ -49,7 +49,7 @@ Public Class PaginasGeneralesTests
             Assert.Contains("Usuarios", l_obj.a_str_html)
             Assert.Contains(">Superadministrador</a>", l_obj.a_str_html)
             Assert.Contains(">Recordatorios<", l_obj.a_str_html)
-            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnkFiltro", f_dic_campos(l_obj.a_str_html, "txt_buscar", "tecnico")))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnkFiltro_0", f_dic_campos(l_obj.a_str_html, "txt_buscar_0", "tecnico")))
             Assert.Contains(">Técnico</a>", l_obj.a_str_html)
             Assert.DoesNotContain(">Superadministrador</a>", l_obj.a_str_html)
         End Using
@@ -62,7 +62,7 @@ Public Class PaginasGeneralesTests
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
             Assert.DoesNotContain("Llamar al cliente", l_obj.a_str_html)
-            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "tbp_lnk_todos"))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_todos_0"))
             Assert.Contains("Llamar al cliente", l_obj.a_str_html)
         End Using
     End Sub
@@ -179,7 +179,7 @@ Public Class PaginasGeneralesTests
             l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", f_dic_campos(l_obj.a_str_html, "drpTipoComando", "4", "txtComando", "select usuario from seg_usuario where id = 1")))
             Assert.StartsWith("Total datos en la tabla: 1.", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
             Assert.Contains(">admin<", l_obj.a_str_html)
-            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", f_dic_campos(l_obj.a_str_html, "drpTipoComando", "1", "txtComando", "update gui_ayuda set ayuda = 'Inicio' where id = 1")))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", f_dic_campos(l_obj.a_str_html, "drpTipoComando", "1", "txtComando", "update gui_ayuda set ayuda_codigo = ayuda_codigo where id = 1")))
             Assert.Equal("1", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
             l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", f_dic_campos(l_obj.a_str_html, "drpTipoComando", "4", "txtComando", "select * from no_existe")))
             Assert.StartsWith("Error: ", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
