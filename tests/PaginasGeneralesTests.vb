@@ -181,6 +181,10 @@ Public Class PaginasGeneralesTests
             Assert.Contains(">admin<", l_obj.a_str_html)
             l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", f_dic_campos(l_obj.a_str_html, "drpTipoComando", "1", "txtComando", "update gui_ayuda set ayuda_codigo = ayuda_codigo where id = 1")))
             Assert.Equal("1", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", f_dic_campos(l_obj.a_str_html, "drpTipoComando", "1", "txtComando", "create procedure prueba_query() select 42")))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", f_dic_campos(l_obj.a_str_html, "drpTipoComando", "2", "txtComando", "prueba_query")))
+            Assert.Equal("OK", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
+            Assert.Contains("select 42", l_obj.a_str_html)
             l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", f_dic_campos(l_obj.a_str_html, "drpTipoComando", "4", "txtComando", "select * from no_existe")))
             Assert.StartsWith("Error: ", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
         End Using
