@@ -1,0 +1,53 @@
+Imports capadatos
+
+Namespace samm_logica
+
+    ''' <summary>Existencias de los elementos del catálogo por bodega (cat_catalogo_bodega) y unificación de elementos.</summary>
+    Partial Public Class Catalogo
+
+        ''' <summary>Existencias activas del elemento en cada bodega: id, id_bodega, existencia, reservado, disponible, costo.</summary>
+        Public Shared Function f_dtt_cargarDatosCatalogos(ByVal p_int_idCatalogo As Integer, ByVal p_str_eid As String) As DataTable
+            Return Idae.f_dtt_consultar("select id, id_bodega, existencia, reservado, disponible, costo from cat_catalogo_bodega " &
+                                        "where id_catalogo = @p0 and active = 1 and (@p1 = '' or eid = @p1) order by id_bodega", p_int_idCatalogo, If(p_str_eid, ""))
+        End Function
+
+        ''' <summary>
+        ''' Deja en la existencia destino las cantidades dadas (las sumas de origen y destino) y el costo promedio
+        ''' ponderado de las dos; devuelve "" o el error.
+        ''' </summary>
+        Public Shared Function f_str_actualizarExistencia(ByVal p_int_idDestino As Integer, ByVal p_int_idOrigen As Integer, ByVal p_dbl_existencia As Double, ByVal p_dbl_reservado As Double, ByVal p_dbl_disponible As Double, ByVal p_int_idUsuario As Integer) As String
+            Return Idae.f_str_ejecutarComandoSQL("update cat_catalogo_bodega d join cat_catalogo_bodega o on o.id = @p1 " &
+                "set d.costo = case when d.existencia + o.existencia > 0 then (d.costo * d.existencia + o.costo * o.existencia) / (d.existencia + o.existencia) else d.costo end, " &
+                "d.existencia = @p2, d.reservado = @p3, d.disponible = @p4, d.id_usuario_modifico = @p5, d.fecha_modifico = now() where d.id = @p0",
+                p_int_idDestino, p_int_idOrigen, p_dbl_existencia, p_dbl_reservado, p_dbl_disponible, p_int_idUsuario)
+        End Function
+
+        ''' <summary>Crea para el elemento destino la existencia de la bodega de la existencia origen, con sus cantidades; devuelve "" o el error.</summary>
+        Public Shared Function f_str_insertarExistencia(ByVal p_int_idOrigen As Integer, ByVal p_int_idUsuario As Integer, ByVal p_int_idCatalogoDestino As Integer, ByVal p_str_licencia As String, ByVal p_str_eid As String) As String
+            Dim l_obj_origen As New samm_datos.cat_catalogo_bodega(p_int_idOrigen, p_int_idUsuario)
+            Dim l_obj As New samm_datos.cat_catalogo_bodega(p_int_idUsuario)
+            l_obj.a_int_id_catalogo = p_int_idCatalogoDestino
+            l_obj.a_int_id_bodega = l_obj_origen.a_int_id_bodega
+            l_obj.a_dbl_existencia = l_obj_origen.a_dbl_existencia
+            l_obj.a_dbl_reservado = l_obj_origen.a_dbl_reservado
+            l_obj.a_dbl_disponible = l_obj_origen.a_dbl_disponible
+            l_obj.a_dbl_enOrdenes = l_obj_origen.a_dbl_enOrdenes
+            l_obj.a_dbl_costo = l_obj_origen.a_dbl_costo
+            l_obj.a_dbl_existenciaMinima = l_obj_origen.a_dbl_existenciaMinima
+            l_obj.a_dbl_existenciaMaxima = l_obj_origen.a_dbl_existenciaMaxima
+            l_obj.a_str_localizacion = l_obj_origen.a_str_localizacion
+            Return l_obj.f_strInsertar(p_str_licencia, p_str_eid)
+        End Function
+
+        ''' <summary>Desactiva el registro origen de una unificación (p_str_tabla: la tabla con "_", como la clase de datos).</summary>
+        Public Shared Sub s_eliminarOrigen(ByVal p_str_tabla As String, ByVal p_int_idOrigen As Integer, ByVal p_int_idUsuario As Integer)
+            Dim l_str_tabla As String = samm_datos.tabla.f_str_nombreBD(p_str_tabla)
+            Dim l_lst As New List(Of String) From {l_str_tabla}
+            If l_str_tabla.Contains(".") Then l_lst.Insert(0, l_str_tabla.Split("."c)(0))
+            For Each l_str As String In l_lst
+                Idae.f_str_ejecutarComandoSQL("update [" & l_str.Replace("]", "") & "] set active = 0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p0", p_int_idOrigen, p_int_idUsuario)
+            Next
+        End Sub
+    End Class
+
+End Namespace
