@@ -122,6 +122,10 @@ create table [gui_funcionalidad] (
   [nombreComando] varchar(200),
   [esmenu] varchar(200),
   [gui_tipoFuncionalidad_tipofuncionalidad] varchar(200),
+  [urlImagen] varchar(200) not null default '',
+  [targetUrl] varchar(50) not null default '',
+  [urlFormulario] varchar(200) not null default '',
+  [funcionalidad_codigo] varchar(200) not null default '',
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -2275,6 +2279,10 @@ create table [doc_pendienteDocumento] (
   [id_tipoDocumento] int not null default 0,
   [cat_tipocatalogo_tipocatalogo] varchar(200),
   [id_documento] int not null default 0,
+  [id_catalogo] int not null default 0,
+  [cantidad] decimal(18,4) not null default 0,
+  [id_reporteTecnico] int not null default 0,
+  [id_tipoPendiente] int not null default 0,
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,
@@ -3115,10 +3123,12 @@ create view view_doc_medioSolicitud as
   select t.*
   from [doc_medioSolicitud] t;
 create view view_doc_pendienteDocumento as
-  select t.*, j1.[tipoDocumento] as [doc_tipoDocumento_tipoDocumento], j1.[tipoDocumento_codigo] as [doc_tipoDocumento_tipoDocumento_codigo], j1.[tipoDocumento] as [tipoDocumento_aux], j2.[contacto] as [doc_documento_contacto], j2.[documento] as [doc_documento_documento], j2.[documento_numero] as [doc_documento_documento_numero], j2.[fecha_fh] as [doc_documento_fecha_fh], j2.[fechaCierre_ff] as [doc_documento_fechaCierre_ff], j2.[id_documento] as [doc_documento_id_documento], j2.[id_estadoTipoDocumento] as [doc_documento_id_estadoTipoDocumento], j2.[id_prioridadDocumento] as [doc_documento_id_prioridadDocumento], j2.[id_subtipoDocumento] as [doc_documento_id_subtipoDocumento], j2.[id_tercero_cliente] as [doc_documento_id_tercero_cliente], j2.[id_tercero_proveedor] as [doc_documento_id_tercero_proveedor], j2.[prefijo] as [doc_documento_prefijo], j2.[documento] as [documento_aux]
+  select t.*, j1.[tipoDocumento] as [doc_tipoDocumento_tipoDocumento], j1.[tipoDocumento_codigo] as [doc_tipoDocumento_tipoDocumento_codigo], j1.[tipoDocumento] as [tipoDocumento_aux], j2.[contacto] as [doc_documento_contacto], j2.[documento] as [doc_documento_documento], j2.[documento_numero] as [doc_documento_documento_numero], j2.[fecha_fh] as [doc_documento_fecha_fh], j2.[fechaCierre_ff] as [doc_documento_fechaCierre_ff], j2.[id_documento] as [doc_documento_id_documento], j2.[id_estadoTipoDocumento] as [doc_documento_id_estadoTipoDocumento], j2.[id_prioridadDocumento] as [doc_documento_id_prioridadDocumento], j2.[id_subtipoDocumento] as [doc_documento_id_subtipoDocumento], j2.[id_tercero_cliente] as [doc_documento_id_tercero_cliente], j2.[id_tercero_proveedor] as [doc_documento_id_tercero_proveedor], j2.[prefijo] as [doc_documento_prefijo], j2.[documento] as [documento_aux], j3.[catalogo] as [cat_catalogo_catalogo], j3.[codigoInventario] as [cat_catalogo_codigoInventario], j3.[catalogo] as [catalogo_aux], j4.[reporteTecnico] as [ort_reporteTecnico_reporteTecnico], j4.[reporteTecnico_codigo] as [ort_reporteTecnico_reporteTecnico_codigo], j4.[numero] as [ort_reporteTecnico_numero], j4.[reporteTecnico] as [reporteTecnico_aux]
   from [doc_pendienteDocumento] t
   left join [doc_tipoDocumento] j1 on j1.id = t.[id_tipoDocumento]
-  left join [doc_documento] j2 on j2.id = t.[id_documento];
+  left join [doc_documento] j2 on j2.id = t.[id_documento]
+  left join [cat_catalogo] j3 on j3.id = t.[id_catalogo]
+  left join [ort_reporteTecnico] j4 on j4.id = t.[id_reporteTecnico];
 create view view_doc_pendienteDocumento_doc_itemDocumento as
   select t.*, j1.[cantidadEjecutado] as [doc_itemDocumento_cantidadEjecutado], j1.[cantidadPlaneado] as [doc_itemDocumento_cantidadPlaneado], j1.[detalle] as [doc_itemDocumento_detalle], j1.[id_catalogo] as [doc_itemDocumento_id_catalogo], j1.[itemDocumento] as [doc_itemDocumento_itemDocumento], j1.[porcdto] as [doc_itemDocumento_porcdto], j1.[porciva] as [doc_itemDocumento_porciva], j1.[valorUnitarioPlaneado] as [doc_itemDocumento_valorUnitarioPlaneado], j1.[totalPlaneado] as [doc_itemDocumento_totalPlaneado], j1.[totalEjecutado] as [doc_itemDocumento_totalEjecutado], j1.[costoPlaneado] as [doc_itemDocumento_costoPlaneado], j1.[costoEjecutado] as [doc_itemDocumento_costoEjecutado], j1.[IVAplaneado] as [doc_itemDocumento_IVAplaneado], j1.[SUBTOTALplaneado] as [doc_itemDocumento_SUBTOTALplaneado], j1.[subtotalEjecutado] as [doc_itemDocumento_subtotalEjecutado], j1.[ivaEjecutado] as [doc_itemDocumento_ivaEjecutado], j1.[cantAuxiliar] as [doc_itemDocumento_cantAuxiliar], j1.[itemDocumento] as [itemDocumento_aux], j2.[id_documento] as [doc_pendienteDocumento_id_documento]
   from [doc_pendienteDocumento_doc_itemDocumento] t

@@ -54,7 +54,8 @@ insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario
 ('urlAPI', 'general', '', 'URL del API REST de la aplicación (vacío: sin API)', '01', uuid(), 1, now()),
 ('tokenAPI', 'general', '', 'Token del API REST de la aplicación', '01', uuid(), 1, now()),
 ('usarRecordatorios', 'documentos', '1', 'Muestra el bloque de recordatorios en inicio (1)', '01', uuid(), 1, now()),
-('archivosEnDb', 'general', '0', 'Archivos adjuntos en la base (1) o en carpetas (0)', '01', uuid(), 1, now());
+('archivosEnDb', 'general', '0', 'Archivos adjuntos en la base (1) o en carpetas (0)', '01', uuid(), 1, now()),
+('archivosEnBD', 'general', '0', 'Archivos adjuntos en la base (1) o en carpetas (0), como lo leen la barra de herramientas, unificar y archivos', '01', uuid(), 1, now());
 
 -- Bloques de la página de inicio: uno genérico (usuarios contados por perfil, buscables por usuario) y los recordatorios.
 insert into gui_bloqueHome (id, bloqueHome, nombreControl, urlBusqueda, urlNuevo, colorModulo, filtro, esGenerico, orden, eid, uid, id_usuario_creo, fecha_creo) values
@@ -68,6 +69,30 @@ insert into seg_perfil_bloqueHome (id_perfil, id_bloqueHome, eid, uid, id_usuari
 
 -- Ayudas de las páginas (su archivo se carga por formNuevo.aspx?t=ayu&id=).
 insert into gui_ayuda (id, ayuda_codigo, eid, uid, id_usuario_creo, fecha_creo) values (1, '', '01', uuid(), 1, now());
+
+-- Barras de herramientas (029): una fila de comandos por página (tipo 3, nombreControl = nombre de la página) con sus
+-- botones (tipo 2: nombreComando; sin url vuelven a la página con AccionBarra "comando|nombreControl", nombreControl
+-- es la ventana del módulo que la página abre; con url y urlFormulario abren formNuevo) y separadores (tipo 4).
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select concat('Barra de ', p.pagina), p.pagina, '', 3, 0, '', 0, '01', uuid(), 1, now() from (
+  select 'ort_reporteTecnico' as pagina union all select 'frm_ort_departamentoSolicitud' union all select 'ort_motivoCancelacion'
+  union all select 'frm_gas_gasto' union all select 'tercero') p;
+insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormulario, funcionalidad_codigo, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select b.nombre, b.control, b.url, b.imagen, b.formulario, b.codigo, b.tipo, c.id, b.comando, b.orden, '01', uuid(), 1, now() from (
+  select 'ort_reporteTecnico' as pagina, 'Archivos' as nombre, '' as control, '#' as url, 'archivos.png' as imagen, 'ort_reporteTecnico' as formulario, '' as codigo, 2 as tipo, 'archivos' as comando, 1 as orden
+  union all select 'ort_reporteTecnico', 'sep_firmas', '', '', '', '', '', 4, '', 2
+  union all select 'ort_reporteTecnico', 'Firmar', 'pop_firmarReporte', '', 'ort_firmar.jpg', '', 'formatos/reporteTecnico', 2, 'firmar', 3
+  union all select 'ort_reporteTecnico', 'Firmar con código', 'pop_firmarReporte', '', 'ort_firmar.jpg', '', 'formatos/reporteTecnico', 2, 'firmarCodigo', 4
+  union all select 'frm_ort_departamentoSolicitud', 'Archivos', '', '#', 'archivos.png', 'ort_departamentoSolicitud', '', 2, 'archivos', 1
+  union all select 'ort_motivoCancelacion', 'Archivos', '', '#', 'archivos.png', 'ort_motivoCancelacion', '', 2, 'archivos', 1
+  union all select 'frm_gas_gasto', 'Archivos', '', '#', 'archivos.png', 'gas_gasto', '', 2, 'archivos', 1
+  union all select 'frm_gas_gasto', 'sep_gasto', '', '', '', '', '', 4, '', 2
+  union all select 'frm_gas_gasto', 'Aprobar', 'pop_aprobarGasto', '', 'aprobar.png', '', '', 2, 'aprobarGasto', 3
+  union all select 'frm_gas_gasto', 'Legalizar', 'pop_legalizar', '', 'legalizar.png', '', '', 2, 'legalizar', 4
+  union all select 'frm_gas_gasto', 'Deslegalizar', 'pop_deslegalizar', '', 'deslegalizar.png', '', '', 2, 'deslegalizar', 5
+  union all select 'frm_gas_gasto', 'Importar gastos', '', '', 'importar.png', '', '', 2, 'importarGastos', 6
+  union all select 'tercero', 'Archivos', '', '#', 'archivos.png', 'ter_tercero', '', 2, 'archivos', 1) b
+join gui_funcionalidad c on c.nombreControl = b.pagina and c.id_tipoFuncionalidad = 3;
 
 insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
 select 1, id, '', 'crear,editar,eliminar,imprimir,exportar,buscar,compartir,duplicar,adjuntarArchivo,ajustarCronograma,PuedeLegalizar,importarOptAtbDpt', '01', uuid(), 1, now() from gui_funcionalidad where id > 1 and id_tipoFuncionalidad > 0;

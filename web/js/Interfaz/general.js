@@ -102,3 +102,21 @@ function pulsaNumero(e, id, decimales, negativos, separador) {
     if (negativos && c === '-') return true;
     return false;
 }
+
+// Marca o desmarca, como la casilla del encabezado, las casillas de su columna en las filas de la grilla
+// (n filas; columna '1' descartar, '2' agregar). s_checkTodoEnable deja quietas las deshabilitadas.
+function s_marcarColumna(chk, n, soloHabilitadas) {
+    var celda = chk.parentNode;
+    while (celda && celda.tagName !== 'TD' && celda.tagName !== 'TH') celda = celda.parentNode;
+    var tabla = celda;
+    while (tabla && tabla.tagName !== 'TABLE') tabla = tabla.parentNode;
+    if (!celda || !tabla) return;
+    for (var i = 1; i < tabla.rows.length && i <= n; i++) {
+        var c = tabla.rows[i].cells[celda.cellIndex];
+        var cajas = c ? c.getElementsByTagName('input') : [];
+        for (var j = 0; j < cajas.length; j++)
+            if (cajas[j].type === 'checkbox' && !(soloHabilitadas && cajas[j].disabled)) cajas[j].checked = chk.checked;
+    }
+}
+function s_checkTodoEnable(chk, n, columna) { s_marcarColumna(chk, n, true); }
+function s_dosCheckTodo(chk, n, columna) { s_marcarColumna(chk, n, false); }
