@@ -1,0 +1,134 @@
+' Los controles de 008, 029 y 038 en páginas de solo-prueba: la barra de herramientas de una página de la
+' semilla (pruebas/seccion3/frm_gas_gasto.aspx) y el cargue, unificar y sugeridos alojados en pruebas/seccion3/controles.aspx.
+
+Imports System.Net.Http.Headers
+
+Public Class ControlesSeccion3Tests
+
+    ' res_mensajes.actualizacionSatisfactoria
+    Private Const STR_ACTUALIZADO As String = "Los datos se actualizaron correctamente."
+
+    Private Function f_str_html(p_obj_resp As Respuesta) As String
+        Assert.True(p_obj_resp.a_int_estado = 200, p_obj_resp.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj_resp.a_str_html))
+        Return p_obj_resp.a_str_html
+    End Function
+
+    Private Function f_int(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
+        Return CInt(f_obj_escalar(p_str_sql, p_obj_parametros))
+    End Function
+
+    ' Barra: botones de gui_funcionalidad de la página; el perfil técnico sólo tiene habilitado el que se le
+    ' permite, el administrador todos; pulsar uno avisa AccionBarra con "comando|ventana".
+    <Fact>
+    Public Sub barraHerramientas_BotonesPermitidosYAccionBarra()
+        f_int_ejecutar("insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo) " &
+                       "select 2, b.id, '', '', '01', uuid(), 1, now() from gui_funcionalidad b join gui_funcionalidad c on c.id = b.id_padre " &
+                       "where c.nombreControl = 'frm_gas_gasto' and c.id_tipoFuncionalidad = 3 and b.nombreComando = 'legalizar' " &
+                       "and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 2 and p.id_funcionalidad = b.id)")
+        Using l_obj_nav As New Navegador()
+            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/seccion3/frm_gas_gasto.aspx", 2))
+            Assert.NotNull(Navegador.f_str_destino_postback(l_str, "lnk_legalizar"))
+            Assert.Null(Navegador.f_str_destino_postback(l_str, "lnk_aprobarGasto"))
+            Assert.Contains("Aprobar", Navegador.f_str_texto(l_str, "lnk_aprobarGasto"))
+            Assert.NotNull(Navegador.f_dic_elemento(l_str, "img_sep_gasto"))
+            l_str = f_str_html(l_obj_nav.f_clic_enlace(l_str, l_obj_nav.a_obj_ultima.a_str_url, "lnk_legalizar"))
+            Assert.Equal("AccionBarra legalizar|pop_legalizar", Navegador.f_str_texto(l_str, "lbl_evento"))
+        End Using
+        Using l_obj_nav As New Navegador()
+            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/seccion3/frm_gas_gasto.aspx"))
+            Assert.Contains("popup_ventanaNuevo('gas_gasto'", WebUtility.HtmlDecode(l_str))
+            l_str = f_str_html(l_obj_nav.f_clic_enlace(l_str, l_obj_nav.a_obj_ultima.a_str_url, "lnk_aprobarGasto"))
+            Assert.Equal("AccionBarra aprobarGasto|pop_aprobarGasto", Navegador.f_str_texto(l_str, "lbl_evento"))
+        End Using
+    End Sub
+
+    ' Cargue: sube un CSV, empareja sus columnas con las de gen_zona por nombre e inserta sus filas con el log.
+    <Fact>
+    Public Sub cargueArchivos_ImportaUnCsv()
+        Dim l_str_url = "/pruebas/seccion3/controles.aspx?c=cargue&nc=gen_zona"
+        Using l_obj_nav As New Navegador()
+            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, l_str_url))
+            Assert.Contains("Importar", Navegador.f_str_texto(l_str, "lbl_titulo"))
+            Dim l_str_csv = "zona_codigo;zona" & vbLf & "ZC1;Zona cargada uno" & vbLf & "ZC2;Zona cargada dos" & vbLf
+            l_str = f_str_html(f_obj_subir(l_obj_nav, l_str, l_str_url, "ful_archivo", "zonas.csv", l_str_csv, "imbAceptar"))
+            Assert.Matches("<option selected=""selected"" value=""zona_codigo"">", l_str)
+            l_str = f_str_html(l_obj_nav.f_clic_imagen(l_str, l_obj_nav.a_obj_ultima.a_str_url, "imbAceptarIniciar"))
+            Assert.Contains(STR_ACTUALIZADO, l_str)
+            Assert.Equal(1, f_int("select count(*) from gen_zona where zona_codigo = 'ZC2' and zona = 'Zona cargada dos' and active = 1"))
+            Assert.Contains("2 registro(s) insertados", File.ReadAllText(Path.Combine(a_str_sitio, "plantillas", "temp", "logzona_1.txt")))
+        End Using
+    End Sub
+
+    ' Unificar: lo que apuntaba a la zona origen pasa a la destino y el origen queda inactivo.
+    <Fact>
+    Public Sub unificar_UneDosRegistros()
+        f_int_ejecutar("insert into gen_zona (zona, zona_codigo, eid, uid, id_usuario_creo, fecha_creo) values ('Zona origen U', 'ZU1', '01', uuid(), 1, now()), ('Zona destino U', 'ZU2', '01', uuid(), 1, now())")
+        Dim l_int_origen = f_int("select id from gen_zona where zona_codigo = 'ZU1'")
+        Dim l_int_destino = f_int("select id from gen_zona where zona_codigo = 'ZU2'")
+        f_int_ejecutar("insert into ter_tercero (tercero, id_zona, eid, uid, id_usuario_creo, fecha_creo) values ('Tercero de la zona U', @z, '01', uuid(), 1, now())", "@z", l_int_origen)
+        Using l_obj_nav As New Navegador()
+            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/seccion3/controles.aspx?c=unificar&tabla=gen_zona"))
+            Dim l_dic = f_dic_campos(l_str, "bus_Origen_drpListado", CStr(l_int_origen), "bus_Destino_drpListado", CStr(l_int_destino), "chb_eliminarOrigen", "on")
+            l_str = f_str_html(l_obj_nav.f_clic_imagen(l_str, l_obj_nav.a_obj_ultima.a_str_url, "bti_aceptar", l_dic))
+            Assert.Equal(STR_ACTUALIZADO, Navegador.f_str_texto(l_str, "lbl_respuesta"))
+            Assert.Equal(l_int_destino, f_int("select id_zona from ter_tercero where tercero = 'Tercero de la zona U'"))
+            Assert.Equal(0, f_int("select active from gen_zona where id = @o", "@o", l_int_origen))
+        End Using
+    End Sub
+
+    ' Sugeridos: lista los elementos pendientes del tipo de documento, descarta uno y lleva el otro al documento destino.
+    <Fact>
+    Public Sub sugeridos_ListaDescartaYAgrega()
+        f_int_ejecutar("insert into doc_tipoDocumento (id, tipoDocumento, tipoDocumento_codigo, eid, uid, id_usuario_creo, fecha_creo) values (2, 'Orden de trabajo', 'doc_documento_ot', '01', uuid(), 1, now()), (3, 'Cotización', 'doc_documento_cotizacion', '01', uuid(), 1, now()) on duplicate key update tipoDocumento = values(tipoDocumento)")
+        f_int_ejecutar("insert into doc_subtipoDocumento (subtipoDocumento, prefijo, id_tipoDocumento, eid, uid, id_usuario_creo, fecha_creo) values ('OT sugeridos', 'OTS', 2, '01', uuid(), 1, now())")
+        Dim l_int_subtipo = f_int("select max(id) from doc_subtipoDocumento where prefijo = 'OTS'")
+        f_int_ejecutar("insert into doc_documento (documento, prefijo, documento_numero, id_subtipoDocumento, eid, uid, id_usuario_creo, fecha_creo) values ('OT de origen', 'OTS', 7, @s, '01', uuid(), 1, now()), ('Cotización destino', 'COS', 1, 0, '01', uuid(), 1, now())", "@s", l_int_subtipo)
+        Dim l_int_origen = f_int("select max(id) from doc_documento where documento = 'OT de origen'")
+        Dim l_int_destino = f_int("select max(id) from doc_documento where documento = 'Cotización destino'")
+        f_int_ejecutar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Filtro sugerido', '01', uuid(), 1, now()), ('Correa sugerida', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into doc_pendienteDocumento (id_tipoDocumento, id_documento, id_catalogo, cantidad, cat_tipocatalogo_tipocatalogo, eid, uid, id_usuario_creo, fecha_creo) " &
+                       "select 3, @o, id, 2, 'Repuestos', '01', uuid(), 1, now() from cat_catalogo where catalogo in ('Filtro sugerido', 'Correa sugerida') order by catalogo", "@o", l_int_origen)
+        Using l_obj_nav As New Navegador()
+            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/seccion3/controles.aspx?c=sugeridos&v=" & Uri.EscapeDataString("Cotización|0|") & "&id=" & l_int_destino))
+            Assert.Contains("Filtro sugerido", l_str)
+            Assert.Contains("OTS - 7</a>", l_str)
+            Dim l_dic As New Dictionary(Of String, String) From {{f_str_casilla(l_str, "Correa sugerida", "chb_seleccionarElim"), "on"}, {f_str_casilla(l_str, "Filtro sugerido", "chb_seleccionar"), "on"}}
+            l_str = f_str_html(l_obj_nav.f_clic_boton(l_str, l_obj_nav.a_obj_ultima.a_str_url, "btn_ejecutar", l_dic))
+            Assert.Equal(1, f_int("select count(*) from doc_itemDocumento i join cat_catalogo c on c.id = i.id_catalogo where i.id_documento = @d and c.catalogo = 'Filtro sugerido' and i.cantidadPlaneado = 2", "@d", l_int_destino))
+            Assert.Equal(1, f_int("select count(*) from doc_pendienteDocumento p join cat_catalogo c on c.id = p.id_catalogo where c.catalogo = 'Correa sugerida' and p.olvidar = 1"))
+            Assert.DoesNotContain("Correa sugerida", l_str)
+            Assert.Contains("COS - 1</a>", l_str)
+        End Using
+    End Sub
+
+    ' El name de la casilla p_str_id de la fila de la grilla que muestra p_str_texto.
+    Private Function f_str_casilla(p_str_html As String, p_str_texto As String, p_str_id As String) As String
+        Dim l_str_fila = Regex.Matches(p_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains(p_str_texto)).Value
+        Return Regex.Match(l_str_fila, "name=""([^""]*\$" & p_str_id & ")""").Groups(1).Value
+    End Function
+
+    ' Postback multipart con un archivo en el FileUpload (id que termina en p_str_campo) y un ImageButton pulsado.
+    Private Function f_obj_subir(p_obj_nav As Navegador, p_str_html As String, p_str_url As String, p_str_campo As String, p_str_archivo As String, p_str_contenido As String, p_str_boton As String) As Respuesta
+        Dim l_str_archivo = Navegador.f_str_nombre(p_str_html, p_str_campo)
+        Dim l_str_boton = Navegador.f_str_nombre(p_str_html, p_str_boton)
+        Using l_obj_cliente As New HttpClient(New HttpClientHandler With {.CookieContainer = p_obj_nav.a_obj_cookies, .AllowAutoRedirect = False}),
+              l_obj_contenido As New MultipartFormDataContent()
+            For Each l_par In Navegador.f_lst_campos_formulario(p_str_html)
+                If l_par.Key <> l_str_archivo Then l_obj_contenido.Add(New StringContent(If(l_par.Value, "")), l_par.Key)
+            Next
+            l_obj_contenido.Add(New StringContent("5"), l_str_boton & ".x")
+            l_obj_contenido.Add(New StringContent("5"), l_str_boton & ".y")
+            Dim l_obj_archivo As New ByteArrayContent(Encoding.UTF8.GetBytes(p_str_contenido))
+            l_obj_archivo.Headers.ContentType = New MediaTypeHeaderValue("text/csv")
+            l_obj_contenido.Add(l_obj_archivo, l_str_archivo, p_str_archivo)
+            Dim l_str_url = f_str_url(p_str_url)
+            Using l_obj_http = l_obj_cliente.PostAsync(l_str_url, l_obj_contenido).GetAwaiter().GetResult()
+                Dim l_obj As New Respuesta With {.a_int_estado = CInt(l_obj_http.StatusCode), .a_str_url = l_str_url,
+                                                 .a_str_html = l_obj_http.Content.ReadAsStringAsync().GetAwaiter().GetResult()}
+                p_obj_nav.a_obj_ultima = l_obj
+                Return l_obj
+            End Using
+        End Using
+    End Function
+
+End Class
