@@ -1,5 +1,6 @@
 ' Los controles de 008, 029 y 038 en páginas de solo-prueba: la barra de herramientas de una página de la
 ' semilla (pruebas/seccion3/frm_gas_gasto.aspx) y el cargue, unificar y sugeridos alojados en pruebas/seccion3/controles.aspx.
+' Las zonas de estas pruebas no se llaman "Zona…": las de DatosTests cuentan ésas.
 
 Imports System.Net.Http.Headers
 
@@ -49,12 +50,12 @@ Public Class ControlesSeccion3Tests
         Using l_obj_nav As New Navegador()
             Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, l_str_url))
             Assert.Contains("Importar", Navegador.f_str_texto(l_str, "lbl_titulo"))
-            Dim l_str_csv = "zona_codigo;zona" & vbLf & "ZC1;Zona cargada uno" & vbLf & "ZC2;Zona cargada dos" & vbLf
+            Dim l_str_csv = "zona_codigo;zona" & vbLf & "ZC1;Región cargada uno" & vbLf & "ZC2;Región cargada dos" & vbLf
             l_str = f_str_html(f_obj_subir(l_obj_nav, l_str, l_str_url, "ful_archivo", "zonas.csv", l_str_csv, "imbAceptar"))
             Assert.Matches("<option selected=""selected"" value=""zona_codigo"">", l_str)
             l_str = f_str_html(l_obj_nav.f_clic_imagen(l_str, l_obj_nav.a_obj_ultima.a_str_url, "imbAceptarIniciar"))
             Assert.Contains(STR_ACTUALIZADO, l_str)
-            Assert.Equal(1, f_int("select count(*) from gen_zona where zona_codigo = 'ZC2' and zona = 'Zona cargada dos' and active = 1"))
+            Assert.Equal(1, f_int("select count(*) from gen_zona where zona_codigo = 'ZC2' and zona = 'Región cargada dos' and active = 1"))
             Assert.Contains("2 registro(s) insertados", File.ReadAllText(Path.Combine(a_str_sitio, "plantillas", "temp", "logzona_1.txt")))
         End Using
     End Sub
@@ -62,16 +63,16 @@ Public Class ControlesSeccion3Tests
     ' Unificar: lo que apuntaba a la zona origen pasa a la destino y el origen queda inactivo.
     <Fact>
     Public Sub unificar_UneDosRegistros()
-        f_int_ejecutar("insert into gen_zona (zona, zona_codigo, eid, uid, id_usuario_creo, fecha_creo) values ('Zona origen U', 'ZU1', '01', uuid(), 1, now()), ('Zona destino U', 'ZU2', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into gen_zona (zona, zona_codigo, eid, uid, id_usuario_creo, fecha_creo) values ('Región origen U', 'ZU1', '01', uuid(), 1, now()), ('Región destino U', 'ZU2', '01', uuid(), 1, now())")
         Dim l_int_origen = f_int("select id from gen_zona where zona_codigo = 'ZU1'")
         Dim l_int_destino = f_int("select id from gen_zona where zona_codigo = 'ZU2'")
-        f_int_ejecutar("insert into ter_tercero (tercero, id_zona, eid, uid, id_usuario_creo, fecha_creo) values ('Tercero de la zona U', @z, '01', uuid(), 1, now())", "@z", l_int_origen)
+        f_int_ejecutar("insert into ter_tercero (tercero, id_zona, eid, uid, id_usuario_creo, fecha_creo) values ('Tercero de la región U', @z, '01', uuid(), 1, now())", "@z", l_int_origen)
         Using l_obj_nav As New Navegador()
             Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/seccion3/controles.aspx?c=unificar&tabla=gen_zona"))
             Dim l_dic = f_dic_campos(l_str, "bus_Origen_drpListado", CStr(l_int_origen), "bus_Destino_drpListado", CStr(l_int_destino), "chb_eliminarOrigen", "on")
             l_str = f_str_html(l_obj_nav.f_clic_imagen(l_str, l_obj_nav.a_obj_ultima.a_str_url, "bti_aceptar", l_dic))
             Assert.Equal(STR_ACTUALIZADO, Navegador.f_str_texto(l_str, "lbl_respuesta"))
-            Assert.Equal(l_int_destino, f_int("select id_zona from ter_tercero where tercero = 'Tercero de la zona U'"))
+            Assert.Equal(l_int_destino, f_int("select id_zona from ter_tercero where tercero = 'Tercero de la región U'"))
             Assert.Equal(0, f_int("select active from gen_zona where id = @o", "@o", l_int_origen))
         End Using
     End Sub
