@@ -5,6 +5,7 @@ Namespace samm_logica
 
         ''' <summary>Carga las funcionalidades y acciones que tiene el perfil.</summary>
         Public Sub s_setPermisos(ByVal p_str_perfil As String)
+            a_int_idPerfil = CInt(Val(p_str_perfil))
             m_dtt_permisos = capadatos.Idae.f_dtt_consultar("select gui_funcionalidad_nombreControl as nombreControl, acciones from view_seg_perfil_funcionalidad where id_perfil = @p0 and active = 1", p_str_perfil)
         End Sub
 

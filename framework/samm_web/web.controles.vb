@@ -82,9 +82,16 @@ Namespace samm_web
             Return l_dtt
         End Function
 
-        ''' <summary>Envía la tabla al navegador como hoja de Excel (tabla HTML con tipo de contenido de Excel).</summary>
-        Public Shared Sub s_exportarExcel(ByVal p_dtt As DataTable, ByVal p_str_nombre As String, Optional ByVal p_obj_respuesta As HttpResponse = Nothing)
-            Dim l_obj_resp As HttpResponse = If(p_obj_respuesta, HttpContext.Current.Response)
+        ''' <summary>
+        ''' Envía la tabla al navegador como hoja de Excel (tabla HTML con tipo de contenido de Excel). El tercer
+        ''' argumento es la respuesta a usar o, como lo pasa el visor de reportes (guardarExcel), un nombre de archivo
+        ''' con que la hoja queda además en plantillas/temp.
+        ''' </summary>
+        Public Shared Sub s_exportarExcel(ByVal p_dtt As DataTable, ByVal p_str_nombre As String, Optional ByVal p_obj_respuesta As Object = Nothing)
+            If TypeOf p_obj_respuesta Is String AndAlso CStr(p_obj_respuesta) <> "" Then
+                File.WriteAllText(Path.Combine(reportes.samm_web.f_str_carpetaTemporal(), reportes.samm_web.f_str_nombreArchivo(CStr(p_obj_respuesta)) & ".xls"), f_str_tablaHtml(p_dtt), Encoding.UTF8)
+            End If
+            Dim l_obj_resp As HttpResponse = If(TryCast(p_obj_respuesta, HttpResponse), HttpContext.Current.Response)
             l_obj_resp.Clear()
             l_obj_resp.ContentType = "application/vnd.ms-excel"
             l_obj_resp.ContentEncoding = Encoding.UTF8

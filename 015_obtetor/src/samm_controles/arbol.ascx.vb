@@ -333,7 +333,7 @@ Partial Class controles_rep_arbol
     End Function
 
     Private Function getIndicadorPage() As String
-        Dim reportePredeterminado = Configuration.ConfigurationManager.AppSettings("reportePredeterminado")
+        Dim reportePredeterminado = System.Configuration.ConfigurationManager.AppSettings("reportePredeterminado")
         If (String.IsNullOrEmpty(reportePredeterminado)) Then
             reportePredeterminado = "rep_indicador.aspx"
         Else

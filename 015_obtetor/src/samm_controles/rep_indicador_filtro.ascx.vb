@@ -915,10 +915,10 @@ Partial Class controles_rep_filtro
 
 
             loTxt = CType(loDtiFiltro.FindControl("txt_numero"), TextBox)
-            loTxt.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,false,false,'" & Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator & "');"
+            loTxt.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,false,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator & "');"
 
             loTxt = CType(loDtiFiltro.FindControl("txt_numero_bus"), TextBox)
-            loTxt.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,false,false,'" & Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator & "');"
+            loTxt.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,false,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator & "');"
         Next
     End Sub
 
@@ -944,7 +944,7 @@ Partial Class controles_rep_filtro
     End Sub
 
     Private Function getIndicadorPage() As String
-        Dim reporte As String = Configuration.ConfigurationManager.AppSettings("reportePredeterminado")
+        Dim reporte As String = System.Configuration.ConfigurationManager.AppSettings("reportePredeterminado")
         If String.IsNullOrEmpty(reporte) Then
             Return "rep_indicador.aspx"
         Else
