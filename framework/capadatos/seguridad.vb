@@ -220,8 +220,9 @@ Namespace capadatos.samm_datos
     <Serializable()>
     Public Class seg_usuario
         Inherits tabla
-        Public Sub New(ByVal p_int_idUsuario As Integer)
-            MyBase.New(p_int_idUsuario)
+        ''' <summary>Usuario nuevo o, si se lee antes de asignar (inventario: New seg_usuario(usuario actual)), el usuario n.</summary>
+        Public Sub New(ByVal p_int_idUsuarioOId As Integer)
+            MyBase.New(p_int_idUsuarioOId, True)
         End Sub
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
