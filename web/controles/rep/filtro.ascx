@@ -5,7 +5,7 @@
     <tr>
         <td class="tbl_filtro_titulo">
             <img id="imb_ext" runat="server" src="~/img/menuAnterior.svg" alt="" width="12" />
-            <asp:Label ID="lbl_indicador" runat="server" CssClass="lbl_indicador" />
+            <asp:Label ID="lbl_indicador" runat="server" CssClass="lbl_indicador" Text="Filtro" />
         </td>
     </tr>
     <tr>
