@@ -2,13 +2,8 @@ Imports capadatos
 
 Namespace samm_logica
 
-    ''' <summary>Registros por empresa y unificación de registros (controles de cargue y de unificar).</summary>
+    ''' <summary>Unificación de registros (control de unificar).</summary>
     Partial Public Class Aplicacion
-
-        ''' <summary>La tabla guarda sus registros por empresa (tiene la columna eid).</summary>
-        Public Shared Function f_bol_tablaMultiempresa(ByVal p_str_tabla As String) As Boolean
-            Return Idae.f_dtt_consultar("select 1 from information_schema.columns where table_schema = database() and table_name = @p0 and column_name = 'eid'", If(p_str_tabla, "")).Rows.Count > 0
-        End Function
 
         ''' <summary>
         ''' Pasa al registro destino todo lo que apunta al origen: en cada tabla, las claves foráneas id_&lt;nombre&gt; e
