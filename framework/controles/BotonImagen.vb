@@ -1,8 +1,16 @@
 Namespace controles
 
-    ''' <summary>Botón de imagen de los formularios; muestra el texto alterno cuando no hay imagen.</summary>
+    ''' <summary>Botón de imagen de los formularios; sin texto alterno muestra el nombre de su acción (imbGuardar → Guardar).</summary>
     Public Class BotonImagen
         Inherits ImageButton
+
+        Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
+            MyBase.OnPreRender(e)
+            If AlternateText = "" AndAlso ID IsNot Nothing Then
+                Dim l_str_accion As String = Regex.Replace(ID, "^(imb|bti|btn|img|imgb)_?", "", RegexOptions.IgnoreCase)
+                If l_str_accion <> "" Then AlternateText = Char.ToUpper(l_str_accion(0)) & l_str_accion.Substring(1)
+            End If
+        End Sub
     End Class
 
 End Namespace
