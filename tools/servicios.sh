@@ -254,6 +254,8 @@ http {
         server_name localhost;
         root $SRV_SITIO;
         index default.aspx index.html;
+        # Mono no pone el juego de caracteres en Content-Type: el sitio responde en UTF-8.
+        charset utf-8;
         # La primera petición a una página compila su marcado: puede tardar.
         fastcgi_read_timeout 900s;
         fastcgi_send_timeout 900s;
