@@ -1424,7 +1424,7 @@ create table [gen_archivo] (
   [id] int auto_increment primary key,
   [archivo] varchar(200),
   [archivo_codigo] varchar(200),
-  [archivoBinario] varchar(200),
+  [archivoBinario] longtext,
   [descripcion] text,
   [esPrincipal] tinyint(1) not null default 0,
   [idObjeto] int not null default 0,

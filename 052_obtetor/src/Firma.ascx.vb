@@ -2,7 +2,7 @@ Imports capadatos
 Imports capadatos.samm_datos
 Imports System.IO
 
-Partial Class servicios_reporte_Firma
+Partial Public Class servicios_reporte_Firma
     Inherits System.Web.UI.UserControl
 
     Protected WithEvents lbl_contraseña As System.Web.UI.WebControls.Label
