@@ -6,10 +6,16 @@ Namespace samcore
 
     ''' <summary>Textos de los archivos de recursos (Resources.res_*).</summary>
     Public Class Aplicacion
+        Private Shared ReadOnly m_dic_recursos As New Concurrent.ConcurrentDictionary(Of String, System.Resources.ResourceManager)(StringComparer.OrdinalIgnoreCase)
+
+        ''' <summary>El lector del archivo de recursos Resources.&lt;archivo&gt;: uno por archivo para todo el sitio.</summary>
+        Public Shared Function f_obj_recursos(ByVal p_str_archivo As String) As System.Resources.ResourceManager
+            Return m_dic_recursos.GetOrAdd(p_str_archivo, Function(a) New System.Resources.ResourceManager("Resources." & a, GetType(Aplicacion).Assembly))
+        End Function
+
         Public Shared Function f_str_textoRecurso(ByVal p_str_archivo As String, ByVal p_str_clave As String) As String
             Try
-                Dim l_obj_rm As New System.Resources.ResourceManager("Resources." & p_str_archivo, GetType(Aplicacion).Assembly)
-                Return If(l_obj_rm.GetString(p_str_clave, Globalization.CultureInfo.CurrentUICulture), p_str_clave)
+                Return If(f_obj_recursos(p_str_archivo).GetString(p_str_clave, Globalization.CultureInfo.CurrentUICulture), p_str_clave)
             Catch ex As System.Resources.MissingManifestResourceException
                 Return p_str_clave
             End Try

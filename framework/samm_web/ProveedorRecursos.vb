@@ -12,7 +12,7 @@ Namespace samm_web
         Inherits ResourceProviderFactory
 
         Public Overrides Function CreateGlobalResourceProvider(ByVal p_str_clase As String) As IResourceProvider
-            Return New Proveedor(New ResourceManager("Resources." & p_str_clase, GetType(ProveedorRecursos).Assembly))
+            Return New Proveedor(samcore.Aplicacion.f_obj_recursos(p_str_clase))
         End Function
 
         Public Overrides Function CreateLocalResourceProvider(ByVal p_str_ruta As String) As IResourceProvider
