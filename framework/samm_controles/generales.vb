@@ -2,7 +2,7 @@ Imports samm_web
 
 ''' <summary>Globo de ayuda de las maestras: el div que muestra s_mostrarBocadillo.</summary>
 Public Class controles_general_bocadillo
-    Inherits UserControl
+    Inherits obtetor.controles_general_bocadillo
 End Class
 
 Namespace samm_controles
