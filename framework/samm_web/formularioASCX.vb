@@ -25,6 +25,7 @@ Namespace samm_web
             End Get
             Set(ByVal value As enu_estadoFormulario)
                 ViewState("a_enu_estadoFormulario") = value
+                s_cambiarEstadoControles()
             End Set
         End Property
 
@@ -98,7 +99,7 @@ Namespace samm_web
             Return ""
         End Function
 
-        ''' <summary>Habilita los campos en edición y búsqueda; en consulta los deja de sólo lectura.</summary>
+        ''' <summary>Habilita los campos en edición y búsqueda; en consulta los deja de sólo lectura. Corre cada vez que cambia el estado.</summary>
         Protected Overridable Sub s_cambiarEstadoControles()
             s_habilitar(Me, a_enu_estadoFormulario = enu_estadoFormulario.edicion OrElse a_enu_estadoFormulario = enu_estadoFormulario.busqueda)
         End Sub
