@@ -3,7 +3,7 @@
 
 insert into gen_empresa (codigo, empresa, eid, uid, id_usuario_creo, fecha_creo) values ('01', 'Empresa principal', '01', uuid(), 1, now());
 
-insert into seg_perfil (id, perfil, eid, uid, id_usuario_creo, fecha_creo) values (1, 'Superadministrador', '01', uuid(), 1, now());
+insert into seg_perfil (id, perfil, eid, uid, id_usuario_creo, fecha_creo) values (1, 'Superadministrador', '01', '00000000-0000-0000-0000-000000000001', 1, now());
 
 insert into seg_usuario (id, usuario, clave, nombre, email, id_perfil, cambiarClave, eid, uid, id_usuario_creo, fecha_creo)
 values (1, 'admin', 'YA4uV5kCTjPzZvAw+9O9nz3lhXbq1s/ou2MPBlaue0Q=', 'Superadministrador', 'admin@samm.local', 1, 0, '01', uuid(), 1, now());
@@ -93,6 +93,12 @@ select b.nombre, b.control, b.url, b.imagen, b.formulario, b.codigo, b.tipo, c.i
   union all select 'frm_gas_gasto', 'Importar gastos', '', '', 'importar.png', '', '', 2, 'importarGastos', 6
   union all select 'tercero', 'Archivos', '', '#', 'archivos.png', 'ter_tercero', '', 2, 'archivos', 1) b
 join gui_funcionalidad c on c.nombreControl = b.pagina and c.id_tipoFuncionalidad = 3;
+
+-- Pantallas de tablas en la página genérica (forms/<módulo>/<tabla>.aspx, nombreControl = tabla). Sus pestañas son filas
+-- de tipo 1 sin url con id_padre = la pantalla: la del formulario (nombreControl = tabla) y las de controles/<módulo>/.
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
+('Usuarios', 'seg_usuario', '~/forms/seg/seg_usuario.aspx', 1, 10, '01', uuid(), 1, now()),
+('Zonas', 'gen_zona', '~/forms/gen/gen_zona.aspx', 1, 11, '01', uuid(), 1, now());
 
 insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
 select 1, id, '', 'crear,editar,eliminar,imprimir,exportar,buscar,compartir,duplicar,adjuntarArchivo,ajustarCronograma,PuedeLegalizar,importarOptAtbDpt', '01', uuid(), 1, now() from gui_funcionalidad where id > 1 and id_tipoFuncionalidad > 0;

@@ -67,6 +67,19 @@ Namespace samm_logica
         Public Shared Function f_str_correoSoporte() As String
             Return f_str_parametroGeneral("correoSoporte", "otros", "")
         End Function
+
+        ''' <summary>
+        ''' Lo que se antepone a las columnas de la consulta de una grilla: "top n " con las filas que la grilla muestra
+        ''' cuando no hay filtro; con filtro (una búsqueda) se traen todas las que lo cumplen.
+        ''' </summary>
+        Public Shared Function f_str_topBusquedas(ByVal p_str_filtro As String, ByVal p_int_registros As Integer) As String
+            Return If(String.IsNullOrWhiteSpace(p_str_filtro), "top " & p_int_registros & " ", "")
+        End Function
+
+        ''' <summary>Los registros que trae la instalación (uid con el prefijo del uid nulo) no se eliminan.</summary>
+        Public Shared Function f_bln_registroPorDefecto(ByVal p_str_uid As String) As Boolean
+            Return If(p_str_uid, "").StartsWith("00000000-0000-0000-0000-")
+        End Function
     End Class
 
 End Namespace

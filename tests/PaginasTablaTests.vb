@@ -1,0 +1,61 @@
+' La página genérica de las tablas (forms/<módulo>/<tabla>.aspx) con el formulario genérico de una tabla sin formulario
+' propio (gen_zona), y la página de usuarios con el formulario de 007.
+
+Public Class PaginasTablaTests
+
+    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
+        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
+        Return p_obj
+    End Function
+
+    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
+    End Function
+
+    ' gen_zona desde el menú: nueva zona, su edición, la búsqueda que la lista y la desactivación tras confirmar.
+    <Fact>
+    Public Sub tablaGenerica_InsertaEditaBuscaYDesactiva()
+        Dim l_str_zona = "Zona " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("seg/seg_usuario.aspx", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/gen/gen_zona.aspx"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_zona", l_str_zona, "fld_zona_codigo", "ZN", "fld_nivel", "2")
+            Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            Dim l_dtt = f_dtt_consulta("select id, zona_codigo, nivel, eid, active from gen_zona where zona = @z", "@z", l_str_zona)
+            Assert.Equal(1, l_dtt.Rows.Count)
+            Assert.Equal({"ZN", "2", "01", "True"}, {CStr(l_dtt.Rows(0)("zona_codigo")), CStr(l_dtt.Rows(0)("nivel")), CStr(l_dtt.Rows(0)("eid")), CStr(l_dtt.Rows(0)("active"))})
+            Dim l_int_id = CInt(l_dtt.Rows(0)("id"))
+
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_zona_codigo", "ZN2", "fld_nivel", "dos")
+            Assert.StartsWith("El valor debe ser un número.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_zona_codigo", "ZN2", "fld_nivel", "3")
+            Assert.Equal("ZN2|3", CStr(f_obj_escalar("select concat(zona_codigo, '|', nivel) from gen_zona where id = @i", "@i", l_int_id)))
+
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar")
+            Assert.Equal("", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "fld_zona")))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar", "fld_zona", l_str_zona.Substring(5))
+            Assert.Contains(l_str_zona, Navegador.f_str_texto(l_obj.a_str_html, "grvLista"))
+            Assert.Contains("1 registros", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+
+            l_obj = f_obj_ok(l_obj_nav.f_postback("ctl00$cph_grilla$griPrincipal$grvLista", p_str_event_argument:="Select$0"))
+            Assert.Equal("ZN2", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "fld_zona_codigo")))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbEliminar")
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar"))
+            Assert.Equal(0, CInt(f_obj_escalar("select active from gen_zona where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' El nombre de la zona es obligatorio: sin él no se guarda nada.
+    <Fact>
+    Public Sub tablaGenerica_NombreObligatorio()
+        Using l_obj_nav As New Navegador()
+            Dim l_int_antes = CInt(f_obj_escalar("select count(*) from gen_zona"))
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gen/gen_zona.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_zona_codigo", "SIN")
+            Assert.Equal(l_int_antes, CInt(f_obj_escalar("select count(*) from gen_zona")))
+            Assert.Equal("", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+        End Using
+    End Sub
+End Class
