@@ -1,5 +1,6 @@
 ' La página genérica de las tablas (forms/<módulo>/<tabla>.aspx) con el formulario genérico de una tabla sin formulario
-' propio (gen_zona), y la página de usuarios con el formulario de 007.
+' propio (gen_zona), y la página de usuarios con el formulario de 007; las páginas que abren sus botones: exportarDatos.aspx
+' (las filas de la grilla como hoja de Excel, sólo de una tabla de la base) y la ayuda de la página (ayuda/indice/ayuda.aspx).
 
 Public Class PaginasTablaTests
 
@@ -58,4 +59,53 @@ Public Class PaginasTablaTests
             Assert.Equal("", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
         End Using
     End Sub
+
+    ' Exportar desde la grilla buscada: la hoja de Excel lleva las filas del filtro (con sus comillas como alt_39) y no las demás.
+    <Fact>
+    Public Sub exportarDatos_FilasDelFiltro()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        For Each l_str_zona In {"Norte", "Sur"}
+            f_int_ejecutar("insert into gen_zona (zona, zona_codigo, eid, uid, id_usuario_creo, fecha_creo, active) values (@z, @c, '01', uuid(), 1, now(), 1)",
+                           "@z", "Zona " & l_str_zona & " " & l_str, "@c", l_str_zona & l_str)
+        Next
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gen/gen_zona.aspx")), "imbBuscar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar", "fld_zona_codigo", "Norte" & l_str)
+            Dim l_str_enlace = Regex.Match(WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_obj.a_str_html, "imbExportar")("onclick")), "exportarDatos\.aspx\?[^']*").Value
+            Assert.Contains("alt_491", l_str_enlace)
+            l_obj = l_obj_nav.f_get("/forms/general/" & l_str_enlace)
+            Assert.True(l_obj.a_int_estado = 200, Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            Assert.Contains("application/vnd.ms-excel", l_obj.a_dic_encabezados("Content-Type"))
+            Assert.Contains("attachment; filename=gen_zona.xls", l_obj.a_dic_encabezados("Content-Disposition"))
+            Assert.Contains("<td>Zona Norte " & l_str & "</td>", l_obj.a_str_html)
+            Assert.DoesNotContain("Zona Sur " & l_str, l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' Exportar: un nombre que no es una tabla de la base no llega a la consulta.
+    <Fact>
+    Public Sub exportarDatos_RechazaLoQueNoEsTabla()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/exportarDatos.aspx?tbl=" & Uri.EscapeDataString("gen_zona where 1 = 1 union select 1 --") & "&f=")
+            Assert.True(l_obj.a_int_estado = 200, Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            Assert.False(l_obj.a_dic_encabezados.ContainsKey("Content-Disposition"))
+            Assert.Contains("La tabla pedida no existe.", l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' Ayuda: la de la página que la pide (fila de gui_ayuda y su archivo, como los deja formNuevo t=ayu), o el aviso.
+    <Fact>
+    Public Sub ayuda_MuestraLaDeLaPagina()
+        Dim l_str_carpeta = Path.Combine(a_str_sitio, "ayuda", "es-CO")
+        Directory.CreateDirectory(l_str_carpeta)
+        File.WriteAllText(Path.Combine(l_str_carpeta, "ter_tercero.html"), "<html><body><h1>Terceros</h1><p>Cómo crear un tercero.</p></body></html>")
+        f_int_ejecutar("insert into gui_ayuda (ayuda_codigo, eid, uid, id_usuario_creo, fecha_creo, active) values ('ter_tercero', '01', uuid(), 1, now(), 1)")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = l_obj_nav.f_get("/ayuda/indice/ayuda.aspx?frm=ter_tercero.aspx%20")
+            Assert.True(l_obj.a_int_estado = 200, Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            Assert.Contains("<p>Cómo crear un tercero.</p>", l_obj.a_str_html)
+            Assert.Contains("Esta página no tiene ayuda.", l_obj_nav.f_get("/ayuda/indice/ayuda.aspx?frm=gen_zona.aspx").a_str_html)
+        End Using
+    End Sub
+
 End Class
