@@ -31,10 +31,10 @@ Namespace samm_web
             Return f_str_parametroGeneral("tokenAPI", "general", f_str_empresaActual("gen_config"))
         End Function
 
-        ''' <summary>Quita del texto lo que rompe un parámetro de URL (saltos, comillas, #, &amp;, ;).</summary>
+        ''' <summary>Deja el texto listo para un parámetro de URL: los saltos pasan a espacio y las comillas, #, &amp; y ; se escriben en %xx (así un filtro con 'texto' llega entero).</summary>
         Public Shared Function f_str_limpiarUrl(ByVal p_str_texto As Object) As String
             Dim l_str As String = If(p_str_texto Is Nothing OrElse IsDBNull(p_str_texto), "", CStr(p_str_texto))
-            Return Regex.Replace(l_str, "[\r\n'""#&;]+", " ").Trim
+            Return Regex.Replace(Regex.Replace(l_str, "[\r\n]+", " "), "['""#&;]", Function(m) Uri.HexEscape(m.Value(0))).Trim
         End Function
 
         ''' <summary>Filas por página de las grillas: preferencia del usuario o 20.</summary>
