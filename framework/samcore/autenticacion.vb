@@ -32,6 +32,7 @@ Namespace samcore
         Function f_est_validarUsuario(ByVal p_str_usuario As String, ByVal p_str_clave As String, ByVal p_str_eid As String, ByVal p_str_sesion As String, Optional ByVal p_str_token As String = "") As est_VariablesAutenticacion
         Function f_str_usuarioYaEstaLogeado(ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_eidUsuario As String, ByVal p_str_campo As String) As String
         Sub s_cerrarSesionesHuerfanas(ByVal p_str_eid As String, ByVal p_int_minutos As Integer)
+        Function f_int_numerodeSuperAdministradores(ByVal p_str_eid As String) As Integer
     End Interface
 
     Public Interface ILicencia
@@ -40,6 +41,7 @@ Namespace samcore
         Function f_str_guardarValorConfiguracion(ByVal p_enu_clave As enu_claveConfiguracion, ByVal p_str_valor As String, Optional ByVal p_int_idUsuario As Integer = 0) As String
         Function f_bln_validarLicencia(ByRef p_str_mensaje As String) As Boolean
         Function f_bln_licenciaApp() As Boolean
+        Function f_str_actualizarKeySuperAdministrador(ByVal p_int_idUsuario As Integer, ByVal p_int_idPerfil As Integer, ByVal p_int_idPerfilAnterior As Integer, ByVal p_bln_eliminado As Boolean, ByVal p_int_licencia As Integer) As String
     End Interface
 
     Public Class FabricaUsuario
@@ -99,6 +101,11 @@ Namespace samcore
             If p_int_minutos <= 0 Then p_int_minutos = 60
             Idae.f_str_ejecutarComandoSQL("update seg_sesion set active = 0, fecha_cierre = now() where active = 1 and fecha_creo < @p0", Now.AddMinutes(-p_int_minutos))
         End Sub
+
+        ''' <summary>Usuarios habilitados con el perfil Superadministrador (1), de la empresa si se da.</summary>
+        Public Function f_int_numerodeSuperAdministradores(ByVal p_str_eid As String) As Integer Implements IUsuario.f_int_numerodeSuperAdministradores
+            Return CInt(Idae.f_dtt_consultar("select count(*) from seg_usuario where id_perfil = 1 and habilitado = 1 and active = 1 and (@p0 = '' or eid = @p0)", If(p_str_eid, "")).Rows(0)(0))
+        End Function
     End Class
 
     ''' <summary>Cliente del servidor de licencias: la instalación se valida contra el servidor que indica IP_LicenceServer.</summary>
@@ -130,7 +137,22 @@ Namespace samcore
 
         ''' <summary>Pregunta al servidor de licencias; responde "1|..." si acepta o "0|mensaje" si rechaza.</summary>
         Public Function f_bln_validarLicencia(ByRef p_str_mensaje As String) As Boolean Implements ILicencia.f_bln_validarLicencia
-            Dim l_str_url As String = "http://" & f_str_obtenerValorConfiguracion(enu_claveConfiguracion.IP_LicenceServer) & ":" & f_str_obtenerValorConfiguracion(enu_claveConfiguracion.PuertoLicenceServer) & "/licencia?l=" & Uri.EscapeDataString(f_str_obtenerLicencia(True))
+            Return f_bln_preguntarServidor("licencia?l=" & Uri.EscapeDataString(f_str_obtenerLicencia(True)), p_str_mensaje)
+        End Function
+
+        ''' <summary>
+        ''' Lleva al servidor de licencias el cambio de perfil de un usuario que entra o sale del perfil Superadministrador,
+        ''' que la licencia cuenta; devuelve "" si el servidor lo acepta o su mensaje de rechazo.
+        ''' </summary>
+        Public Function f_str_actualizarKeySuperAdministrador(ByVal p_int_idUsuario As Integer, ByVal p_int_idPerfil As Integer, ByVal p_int_idPerfilAnterior As Integer, ByVal p_bln_eliminado As Boolean, ByVal p_int_licencia As Integer) As String Implements ILicencia.f_str_actualizarKeySuperAdministrador
+            Dim l_str_mensaje As String = ""
+            If f_bln_preguntarServidor("superAdministrador?l=" & p_int_licencia & "&u=" & p_int_idUsuario & "&p=" & p_int_idPerfil & "&a=" & p_int_idPerfilAnterior & "&e=" & If(p_bln_eliminado, 1, 0), l_str_mensaje) Then Return ""
+            Return l_str_mensaje
+        End Function
+
+        ''' <summary>Pide la ruta al servidor de licencias: True si responde "1|...", si no False con el mensaje.</summary>
+        Private Function f_bln_preguntarServidor(ByVal p_str_ruta As String, ByRef p_str_mensaje As String) As Boolean
+            Dim l_str_url As String = "http://" & f_str_obtenerValorConfiguracion(enu_claveConfiguracion.IP_LicenceServer) & ":" & f_str_obtenerValorConfiguracion(enu_claveConfiguracion.PuertoLicenceServer) & "/" & p_str_ruta
             Dim l_str_respuesta As String
             Try
                 Using l_obj_cliente As New WebClient
