@@ -1,0 +1,33 @@
+Imports capadatos.samm_datos
+
+Namespace samm_logica
+
+    ''' <summary>Los terceros de los que un usuario es contacto (ter_contacto.id_usuario).</summary>
+    Public Class Tercero
+
+        ''' <summary>
+        ''' El usuario que cambia de jefe pasa de los terceros del jefe anterior a los del nuevo: se desactivan sus contactos
+        ''' en los terceros del anterior y se le crea uno, con sus datos, en cada tercero del nuevo en que no lo es.
+        ''' </summary>
+        Public Shared Sub s_editarContactosDelJefe(ByVal p_int_idUsuario As Integer, ByVal p_int_idJefe As Integer, ByVal p_int_idJefeAnterior As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuarioActual As Integer)
+            If p_int_idJefeAnterior > 0 Then
+                Idae.f_str_ejecutarComandoSQL("update ter_contacto c join (select distinct id_tercero from ter_contacto where id_usuario = @p1 and active = 1) j on j.id_tercero = c.id_tercero " &
+                    "set c.active = 0, c.id_usuario_modifico = @p2, c.fecha_modifico = now() where c.id_usuario = @p0 and c.active = 1", p_int_idUsuario, p_int_idJefeAnterior, p_int_idUsuarioActual)
+            End If
+            If p_int_idJefe <= 0 Then Return
+            Dim l_obj_usuario As New seg_usuario(p_int_idUsuario, p_int_idUsuarioActual)
+            For Each l_row As DataRow In Idae.f_dtt_consultar("select distinct id_tercero from ter_contacto where id_usuario = @p0 and active = 1 and id_tercero not in " &
+                                                              "(select id_tercero from ter_contacto where id_usuario = @p1 and active = 1)", p_int_idJefe, p_int_idUsuario).Rows
+                Dim l_obj_contacto As New ter_contacto(p_int_idUsuarioActual)
+                l_obj_contacto.a_int_id_tercero = CInt(l_row(0))
+                l_obj_contacto.a_int_id_usuario = p_int_idUsuario
+                l_obj_contacto.a_str_contacto = l_obj_usuario.a_str_nombre
+                l_obj_contacto.a_str_Email = l_obj_usuario.a_str_email
+                l_obj_contacto.a_str_telefono = l_obj_usuario.a_str_telefono
+                l_obj_contacto.a_str_Direccion = l_obj_usuario.a_str_direccion
+                l_obj_contacto.f_strInsertar(p_str_licencia, p_str_eid)
+            Next
+        End Sub
+    End Class
+
+End Namespace
