@@ -99,19 +99,24 @@ Namespace samm_web
             Return ""
         End Function
 
-        ''' <summary>Habilita los campos en edición y búsqueda; en consulta los deja de sólo lectura. Corre cada vez que cambia el estado.</summary>
+        ''' <summary>
+        ''' Habilita los campos en edición y búsqueda; en consulta los deja de sólo lectura. Los validadores sólo valen en
+        ''' edición (buscar no exige campos). Corre cada vez que cambia el estado.
+        ''' </summary>
         Protected Overridable Sub s_cambiarEstadoControles()
-            s_habilitar(Me, a_enu_estadoFormulario = enu_estadoFormulario.edicion OrElse a_enu_estadoFormulario = enu_estadoFormulario.busqueda)
+            s_habilitar(Me, a_enu_estadoFormulario = enu_estadoFormulario.edicion OrElse a_enu_estadoFormulario = enu_estadoFormulario.busqueda, a_enu_estadoFormulario = enu_estadoFormulario.edicion)
         End Sub
 
-        Private Shared Sub s_habilitar(ByVal p_ctl As Control, ByVal p_bln As Boolean)
+        Private Shared Sub s_habilitar(ByVal p_ctl As Control, ByVal p_bln As Boolean, ByVal p_bln_validar As Boolean)
             For Each l_ctl As Control In p_ctl.Controls
                 If TypeOf l_ctl Is TextBox Then
                     CType(l_ctl, TextBox).ReadOnly = Not p_bln
                 ElseIf TypeOf l_ctl Is ListControl OrElse TypeOf l_ctl Is CheckBox Then
                     CType(l_ctl, WebControl).Enabled = p_bln
+                ElseIf TypeOf l_ctl Is BaseValidator Then
+                    CType(l_ctl, BaseValidator).Enabled = p_bln_validar
                 End If
-                If Not TypeOf l_ctl Is UserControl Then s_habilitar(l_ctl, p_bln)
+                If Not TypeOf l_ctl Is UserControl Then s_habilitar(l_ctl, p_bln, p_bln_validar)
             Next
         End Sub
 
