@@ -76,13 +76,13 @@ Partial Class controles_seg_seg_usuario
         ' The currency decimal separator of the current culture is the only extra character the
         ' extenders allow. When that separator is a comma, the pulsaNumero key handler is added as
         ' well.
-        ftb_costoHora.ValidChars = Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator
+        ftb_costoHora.ValidChars = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator
         If ftb_costoHora.ValidChars = "," Then
             txt_costoHora.Attributes("onkeypress") = "javascript:pulsaNumero(event,this.id);"
         End If
 
         lbl_porcentajeComision.Text = Resources.res_metadata.seg_usuario_porcentajecomision
-        ftb_porcentajeComision.ValidChars = Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator
+        ftb_porcentajeComision.ValidChars = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator
         If ftb_porcentajeComision.ValidChars = "," Then
             txt_porcentajeComision.Attributes("onkeypress") = "javascript:pulsaNumero(event,this.id);"
         End If
@@ -348,7 +348,7 @@ Partial Class controles_seg_seg_usuario
             ' The stored values are shown in the current culture. Example: 12.5 appears as
             ' "$12.50" under en-US with {0:C}, and a commission of 7.5 appears as "7.50" with
             ' {0:F}.
-            txt_costoHora.Text = String.Format("{0:C}", t_obj_usuario.a_dbl_costoHora)
+            txt_costoHora.Text = String.Format("{0:C2}", t_obj_usuario.a_dbl_costoHora)
             txt_porcentajeComision.Text = String.Format("{0:F}", t_obj_usuario.a_dbl_porcentajeComision)
 
             If t_obj_usuario.a_bol_accesoActivo Then
@@ -499,7 +499,7 @@ Partial Class controles_seg_seg_usuario
             Else
                 If t_bol_ascendida Then
                     Dim t_obj_seguridad As New samm_logica.Seguridad
-                    t_str_error = t_obj_licencia.f_str_actualizarKeySuperAdministrador(t_obj_usuario.a_int_id, t_obj_usuario.a_int_id_perfil, t_int_idPerfilAnterior, False, CInt(f_str_licencia(True)))
+                    t_str_error = t_obj_licencia.f_str_actualizarKeySuperAdministrador(t_obj_usuario.a_int_id, t_obj_usuario.a_int_id_perfil, t_int_idPerfilAnterior, False, Val(f_str_licencia(True)))
                 End If
 
                 ' After an insert, a_int_id holds the new id, so later state changes and the
@@ -532,7 +532,7 @@ Partial Class controles_seg_seg_usuario
     ''' Otherwise logins must be unique across all companies.
     ''' </summary>
     Private Function f_bol_existeLogin() As Boolean
-        Dim t_dtb_permisos As DataTable = samm_datos.seg_usuario.f_dttseg_usuarios("usuario ='" & Replace(Me.txt_usuario.Text, "'", "''") & "'", "", "id", IIf(samm_logica.Aplicacion.f_bol_tablaMultiempresa("seg_usuario"), f_str_empresaActual(), ""))
+        Dim t_dtb_permisos As DataTable = samm_datos.seg_usuario.f_dttseg_usuarios("usuario ='" & Replace(Me.txt_usuario.Text, "'", "''") & "' and id<>" & a_int_idRegistroSeleccionado, "", "id", IIf(samm_logica.Aplicacion.f_bol_tablaMultiempresa("seg_usuario"), f_str_empresaActual(), ""))
         If t_dtb_permisos.Rows.Count > 0 Then
             Return True
         Else
@@ -584,16 +584,16 @@ Partial Class controles_seg_seg_usuario
         ' with the invariant culture, so the SQL always uses a dot. Example: "12,5" typed under a
         ' comma culture becomes "[costoHora] >= 12.5". Non-numeric input is ignored, not rejected.
         If txt_costoHora.Text <> "" And IsNumeric(txt_costoHora.Text) Then
-            t_str_filtro &= " and [costoHora] >= " & CDbl(txt_costoHora.Text).ToString(Globalization.CultureInfo.InvariantCulture)
+            t_str_filtro &= " and [costoHora] >= " & CDbl(txt_costoHora.Text).ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
         If txt_costoHora_bus.Text <> "" And IsNumeric(txt_costoHora_bus.Text) Then
-            t_str_filtro &= " and [costoHora] <= " & CDbl(txt_costoHora_bus.Text).ToString(Globalization.CultureInfo.InvariantCulture)
+            t_str_filtro &= " and [costoHora] <= " & CDbl(txt_costoHora_bus.Text).ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
         If txt_porcentajeComision.Text <> "" And IsNumeric(txt_porcentajeComision.Text) Then
-            t_str_filtro &= " and [porcentajeComision] >= " & CDbl(txt_porcentajeComision.Text).ToString(Globalization.CultureInfo.InvariantCulture)
+            t_str_filtro &= " and [porcentajeComision] >= " & CDbl(txt_porcentajeComision.Text).ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
         If txt_porcentajeComision_bus.Text <> "" And IsNumeric(txt_porcentajeComision_bus.Text) Then
-            t_str_filtro &= " and [porcentajeComision] <= " & CDbl(txt_porcentajeComision_bus.Text).ToString(Globalization.CultureInfo.InvariantCulture)
+            t_str_filtro &= " and [porcentajeComision] <= " & CDbl(txt_porcentajeComision_bus.Text).ToString(System.Globalization.CultureInfo.InvariantCulture)
         End If
 
         ' The radio values are "1" and "0" and go into the filter as bare numbers. An empty
