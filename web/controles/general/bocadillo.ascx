@@ -1,2 +1,2 @@
 <%@ Control Language="VB" AutoEventWireup="false" Inherits="controles_general_bocadillo" %>
-<div id="bocadillo" class="bocadillo" style="display:none;position:absolute;"></div>
+<div id="tbl_bocadillo" class="bocadillo" style="display:none;position:absolute;"></div>

@@ -1,8 +1,8 @@
 /* Funciones de interfaz generales del sitio SAMM (las que llama el código del servidor). */
 
-/* Muestra el bocadillo (div #bocadillo del control bocadillo.ascx) junto al puntero con el texto dado. */
+/* Muestra el bocadillo (#tbl_bocadillo del control bocadillo.ascx, el id que usa el código) junto al puntero con el texto dado. */
 function s_mostrarBocadillo(e, texto) {
-    var bocadillo = document.getElementById('bocadillo');
+    var bocadillo = document.getElementById('tbl_bocadillo');
     if (!bocadillo) { return; }
     e = e || window.event;
     var x = 0, y = 0;
@@ -23,11 +23,14 @@ function s_mostrarBocadillo(e, texto) {
     bocadillo.style.display = 'block';
 }
 
-/* Oculta el bocadillo. */
-function ocultar_bocadillo() {
-    var bocadillo = document.getElementById('bocadillo');
-    if (bocadillo) { bocadillo.style.display = 'none'; }
+/* Oculta el elemento de ese id (ocultar('tbl_bocadillo') al salir de un campo con ayuda). */
+function ocultar(id) {
+    var elemento = document.getElementById(id);
+    if (elemento) { elemento.style.display = 'none'; }
 }
+
+/* Oculta el bocadillo. */
+function ocultar_bocadillo() { ocultar('tbl_bocadillo'); }
 
 /* Llama un servicio REST con XMLHttpRequest. Si es síncrono devuelve el texto de la respuesta. */
 function consumirWSRest(url, metodo, datos, asincronico) {
