@@ -146,6 +146,7 @@ Public Class frm_tabla
 
     Protected Sub imbNuevo_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles imbNuevo.Click
         s_estadoInicial()
+        m_obj_formulario.s_limpiarControles()
         m_obj_formulario.Focus()
         m_obj_formulario.a_enu_estadoFormulario = enu_estadoFormulario.crear
         s_llenarInformacion()
