@@ -60,6 +60,84 @@ Public Class PaginasTablaTests
         End Using
     End Sub
 
+    Private Const STR_USUARIOS As String = "/forms/seg/seg_usuario.aspx"
+
+    ' Llena las listas de cargo y zona del formulario de usuarios (su botón de búsqueda) y devuelve la página.
+    Private Shared Function f_obj_listasUsuario(p_obj_nav As Navegador, p_obj As Respuesta) As Respuesta
+        For Each l_str In {"bus_cargo", "bus_zona"}
+            p_obj = f_obj_clic(p_obj_nav, p_obj, l_str & "_bti_busqueda")
+        Next
+        Return p_obj
+    End Function
+
+    Private Shared Function f_str_idLista(p_str_tabla As String, p_str_columna As String, p_str_valor As String) As String
+        Return CStr(f_obj_escalar("select min(id) from " & p_str_tabla & " where " & p_str_columna & " = @v", "@v", p_str_valor))
+    End Function
+
+    ' El bloque "Usuarios" de inicio enlaza a la página de usuarios con el filtro del perfil: lista sólo los de ese perfil.
+    <Fact>
+    Public Sub usuarios_DesdeElBloqueDeInicio()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Dim l_str_enlace = WebUtility.HtmlDecode(Regex.Match(l_obj.a_str_html, "href=""([^""]*seg_usuario\.aspx\?qry=[^""]*T[^""]*cnico[^""]*)""").Groups(1).Value)
+            Assert.Contains("%27", l_str_enlace)
+            l_obj = f_obj_ok(l_obj_nav.f_get(New Uri(l_str_enlace).PathAndQuery))
+            Dim l_str_grilla = Navegador.f_str_texto(l_obj.a_str_html, "grvLista")
+            Assert.Contains("tecnico@samm.local", l_str_grilla)
+            Assert.DoesNotContain("admin@samm.local", l_str_grilla)
+        End Using
+    End Sub
+
+    ' Usuarios: uno nuevo con perfil, cargo y zona; su edición (el usuario propio no cuenta como repetido) y la búsqueda
+    ' por usuario y rango de costo. Un usuario que ya existe se rechaza con el mensaje del formulario y no se guarda.
+    <Fact>
+    Public Sub usuarios_CreaEditaBuscaYRechazaRepetido()
+        Dim l_str_usuario = "u" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_USUARIOS)), "imbNuevo")
+            l_obj = f_obj_listasUsuario(l_obj_nav, l_obj)
+            Dim l_str_campos = {"txt_usuario", l_str_usuario, "bus_perfil_drpListado", "2", "bus_cargo_drpListado", f_str_idLista("seg_cargo", "cargo", "Administrador"),
+                                "bus_zona_drpListado", f_str_idLista("gen_zona", "zona", "General"), "txt_nombre", "Usuaria nueva", "txt_email", l_str_usuario & "@samm.local",
+                                "txt_costoHora", "15000", "rbl_aplicaRecargo_1", "0", "rbl_sexo_1", "0", "rbl_habilitado_0", "1"}
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_str_campos)
+            Dim l_dtt = f_dtt_consulta("select id, id_perfil, nombre, costoHora, habilitado from seg_usuario where usuario = @u", "@u", l_str_usuario)
+            Assert.Equal(1, l_dtt.Rows.Count)
+            Assert.Equal({"2", "Usuaria nueva", "15000", "True"}, {CStr(l_dtt.Rows(0)("id_perfil")), CStr(l_dtt.Rows(0)("nombre")), CInt(l_dtt.Rows(0)("costoHora")).ToString, CStr(l_dtt.Rows(0)("habilitado"))})
+            Dim l_int_id = CInt(l_dtt.Rows(0)("id"))
+
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_nombre", "Usuaria editada")
+            Assert.Equal("", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mansajeError"))
+            Assert.Equal("Usuaria editada", CStr(f_obj_escalar("select nombre from seg_usuario where id = @i", "@i", l_int_id)))
+
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_usuario", l_str_usuario.Substring(0, 6), "txt_costoHora", "14000", "txt_costoHora_bus", "16000")
+            Dim l_str_grilla = Navegador.f_str_texto(l_obj.a_str_html, "grvLista")
+            Assert.Contains(l_str_usuario, l_str_grilla)
+            Assert.DoesNotContain("admin@samm.local", l_str_grilla)
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbBuscar"), "imbGuardar", "txt_usuario", l_str_usuario.Substring(0, 6), "txt_costoHora", "16001")
+            Assert.DoesNotContain(l_str_usuario, Navegador.f_str_texto(l_obj.a_str_html, "grvLista"))
+
+            l_obj = f_obj_listasUsuario(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbNuevo"))
+            l_str_campos(1) = "admin"
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_str_campos)
+            Assert.Equal("Ya existe un usuario con ese nombre de usuario.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mansajeError"))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from seg_usuario where usuario = 'admin'")))
+        End Using
+    End Sub
+
+    ' En edición cargo, perfil y zona son obligatorios: sin cargo no se guarda el usuario y el resumen lo nombra.
+    <Fact>
+    Public Sub usuarios_CargoObligatorio()
+        Dim l_str_usuario = "u" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_listasUsuario(l_obj_nav, f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_USUARIOS)), "imbNuevo"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_usuario", l_str_usuario, "bus_perfil_drpListado", "2", "bus_zona_drpListado", f_str_idLista("gen_zona", "zona", "General"),
+                               "txt_email", l_str_usuario & "@samm.local", "rbl_aplicaRecargo_1", "0", "rbl_sexo_1", "0")
+            Assert.Equal(0, CInt(f_obj_escalar("select count(*) from seg_usuario where usuario = @u", "@u", l_str_usuario)))
+            Assert.Contains("*", Navegador.f_str_texto(l_obj.a_str_html, "bus_cargo_rfv_listado"))
+        End Using
+    End Sub
+
     ' Exportar desde la grilla buscada: la hoja de Excel lleva las filas del filtro (con sus comillas como alt_39) y no las demás.
     <Fact>
     Public Sub exportarDatos_FilasDelFiltro()

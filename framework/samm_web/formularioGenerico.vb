@@ -135,7 +135,6 @@ Namespace samm_web
             Next
             If m_rfv_nombre IsNot Nothing Then m_rfv_nombre.Enabled = a_bln_edita
             imbGuardar.Visible = a_bln_edita OrElse l_bln_busqueda
-            imbGuardar.CausesValidation = a_bln_edita
             imbGuardar.ToolTip = web.f_str_textoDesdeArchivoRecurso("res_controles", If(l_bln_busqueda, "buscar", "guardar"))
             If a_bln_edita AndAlso a_int_idRegistroSeleccionado = 0 AndAlso a_enu_estadoFormulario <> enu_estadoFormulario.duplicar Then s_limpiarControles()
         End Sub
@@ -170,8 +169,6 @@ Namespace samm_web
                 Return
             End If
             If Not a_bln_edita Then Return
-            Page.Validate("form")
-            If Not Page.IsValid Then Return
             If Not If(a_int_idRegistroSeleccionado > 0, a_bln_puedeEditar, a_bln_puedeCrear) Then Return
             Dim l_obj_registro As samm_datos.tabla
             If a_int_idRegistroSeleccionado > 0 Then
