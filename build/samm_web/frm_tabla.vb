@@ -88,27 +88,23 @@ Public Class frm_tabla
         imbExportar = f_imb_boton("Exportar")
         imbGirar = f_imb_boton("Girar")
         imbAyuda = f_imb_boton("Ayuda")
-        griPrincipal = CType(LoadControl("~/controles/general/grilla.ascx"), controles_grilla)
-        griPrincipal.ID = "griPrincipal"
+        griPrincipal = CType(f_ctl_cargar("grilla", "griPrincipal", "cph_grilla"), controles_grilla)
         AddHandler griPrincipal.Seleccionar, AddressOf s_seleccionarItemGrilla
-        s_agregar("cph_grilla", griPrincipal)
-        barraHerramientas = CType(LoadControl("~/controles/general/barraHerramientas.ascx"), controles_barraHerramientas)
-        barraHerramientas.ID = "barraHerramientas"
-        s_agregar("cph_barraHerramientas", barraHerramientas)
-        InformacionMovil = CType(LoadControl("~/controles/general/informacionMovil.ascx"), controles_general_informacionMovil)
-        InformacionMovil.ID = "InformacionMovil"
-        s_agregar("cph_informacionMovil", InformacionMovil)
-        infPrincipal = CType(LoadControl("~/controles/general/informacion.ascx"), controles_general_informacion)
-        infPrincipal.ID = "infPrincipal"
-        s_agregar("cph_informacion", infPrincipal)
-        Tabs = CType(LoadControl("~/controles/general/tabs.ascx"), controles_generales_tabs)
-        Tabs.ID = "Tabs"
+        barraHerramientas = CType(f_ctl_cargar("barraHerramientas", "barraHerramientas", "cph_barraHerramientas"), controles_barraHerramientas)
+        InformacionMovil = CType(f_ctl_cargar("informacionMovil", "InformacionMovil", "cph_informacionMovil"), controles_general_informacionMovil)
+        infPrincipal = CType(f_ctl_cargar("informacion", "infPrincipal", "cph_informacion"), controles_general_informacion)
+        Tabs = CType(f_ctl_cargar("tabs", "Tabs", "cph_general"), controles_generales_tabs)
         AddHandler Tabs.Tab, AddressOf s_mostrarTab
-        s_agregar("cph_general", Tabs)
-        popupInterno = CType(LoadControl("~/controles/general/popup.ascx"), controles_general_popup)
-        popupInterno.ID = "popupInterno"
-        s_agregar("cph_general", popupInterno)
+        popupInterno = CType(f_ctl_cargar("popup", "popupInterno", "cph_general"), controles_general_popup)
     End Sub
+
+    ''' <summary>Carga el control compartido controles/general/&lt;archivo&gt;.ascx con su ID en el marcador de la maestra.</summary>
+    Private Function f_ctl_cargar(ByVal p_str_archivo As String, ByVal p_str_id As String, ByVal p_str_marcador As String) As Control
+        Dim l_ctl As Control = LoadControl("~/controles/general/" & p_str_archivo & ".ascx")
+        l_ctl.ID = p_str_id
+        s_agregar(p_str_marcador, l_ctl)
+        Return l_ctl
+    End Function
 
     Private Function f_imb_boton(ByVal p_str_accion As String) As controles.BotonImagen
         Dim l_imb As New controles.BotonImagen With {.ID = "imb" & p_str_accion, .ImageUrl = "~/images/botones/" & p_str_accion.ToLower & ".gif", .CausesValidation = False,
