@@ -16,7 +16,7 @@ Public Class PaginasTablaTests
     ' gen_zona desde el menú: nueva zona, su edición, la búsqueda que la lista y la desactivación tras confirmar.
     <Fact>
     Public Sub tablaGenerica_InsertaEditaBuscaYDesactiva()
-        Dim l_str_zona = "Zona " & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_str_zona = "Sector " & Guid.NewGuid().ToString("N").Substring(0, 8)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
             Assert.Contains("seg/seg_usuario.aspx", l_obj.a_str_html)
@@ -36,7 +36,7 @@ Public Class PaginasTablaTests
 
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar")
             Assert.Equal("", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "fld_zona")))
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar", "fld_zona", l_str_zona.Substring(5))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar", "fld_zona", l_str_zona.Substring(7))
             Assert.Contains(l_str_zona, Navegador.f_str_texto(l_obj.a_str_html, "grvLista"))
             Assert.Contains("1 registros", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
 
@@ -144,7 +144,7 @@ Public Class PaginasTablaTests
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
         For Each l_str_zona In {"Norte", "Sur"}
             f_int_ejecutar("insert into gen_zona (zona, zona_codigo, eid, uid, id_usuario_creo, fecha_creo, active) values (@z, @c, '01', uuid(), 1, now(), 1)",
-                           "@z", "Zona " & l_str_zona & " " & l_str, "@c", l_str_zona & l_str)
+                           "@z", "Sector " & l_str_zona & " " & l_str, "@c", l_str_zona & l_str)
         Next
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gen/gen_zona.aspx")), "imbBuscar")
@@ -155,8 +155,8 @@ Public Class PaginasTablaTests
             Assert.True(l_obj.a_int_estado = 200, Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
             Assert.Contains("application/vnd.ms-excel", l_obj.a_dic_encabezados("Content-Type"))
             Assert.Contains("attachment; filename=gen_zona.xls", l_obj.a_dic_encabezados("Content-Disposition"))
-            Assert.Contains("<td>Zona Norte " & l_str & "</td>", l_obj.a_str_html)
-            Assert.DoesNotContain("Zona Sur " & l_str, l_obj.a_str_html)
+            Assert.Contains("<td>Sector Norte " & l_str & "</td>", l_obj.a_str_html)
+            Assert.DoesNotContain("Sector Sur " & l_str, l_obj.a_str_html)
         End Using
     End Sub
 
