@@ -60,6 +60,40 @@ Public Class PaginasTablaTests
         End Using
     End Sub
 
+    ' Girar pasa el formulario al lado de la grilla (cookie samm_disposicionPantalla) y de vuelta debajo.
+    <Fact>
+    Public Sub tablaGenerica_GirarCambiaLaDisposicion()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gen/gen_zona.aspx"))
+            Assert.DoesNotContain("tbl_grillaFormulario", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGirar")))
+            Assert.Equal("0", l_obj_nav.f_str_cookie("samm_disposicionPantalla"))
+            Assert.Contains("tbl_grillaFormulario", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGirar")))
+            Assert.DoesNotContain("tbl_grillaFormulario", l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' Pestañas: con sus filas (la del formulario y otra de controles/gen/) la página las muestra; sin registro sólo la del
+    ' formulario está habilitada y, elegido uno, la otra lo recibe.
+    <Fact>
+    Public Sub tablaGenerica_PestanaRecibeElRegistro()
+        Dim l_str_pagina = "(select id from (select min(id) as id from gui_funcionalidad where nombreControl = 'gen_zona' and url <> '') p)"
+        f_int_ejecutar("insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, orden, eid, uid, id_usuario_creo, fecha_creo) " &
+                       "select 'Zona', 'gen_zona', '', 1, " & l_str_pagina & ", 1, '01', uuid(), 1, now() union all select 'Prueba', 'pruebaPestana', '', 1, " & l_str_pagina & ", 2, '01', uuid(), 1, now()")
+        f_int_ejecutar("insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo) " &
+                       "select 1, id, '', 'buscar', '01', uuid(), 1, now() from gui_funcionalidad where url = '' and nombreControl in ('gen_zona', 'pruebaPestana')")
+        Dim l_int_id = CInt(f_obj_escalar("select min(id) from gen_zona where zona = 'General'"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gen/gen_zona.aspx"))
+            Assert.Contains("aspNetDisabled", Navegador.f_dic_elemento(l_obj.a_str_html, "lnk_pruebaPestana")("class"))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/gen/gen_zona.aspx?id=" & l_int_id))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_pruebaPestana"))
+            Assert.Equal("Registro " & l_int_id, Navegador.f_str_texto(l_obj.a_str_html, "lbl_registro"))
+        End Using
+        f_int_ejecutar("delete from gui_funcionalidad where url = '' and nombreControl in ('gen_zona', 'pruebaPestana')")
+    End Sub
+
     Private Const STR_USUARIOS As String = "/forms/seg/seg_usuario.aspx"
 
     ' Llena las listas de cargo y zona del formulario de usuarios (su botón de búsqueda) y devuelve la página.

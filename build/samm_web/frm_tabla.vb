@@ -46,16 +46,12 @@ Public Class frm_tabla
     End Property
 
     Protected Sub Page_PreInit(ByVal sender As Object, ByVal e As EventArgs) Handles Me.PreInit
-        If f_bol_horizontal() Then
+        If web.f_bol_formularioHorizontal() Then
             Me.MasterPageFile = "~/master/master/mas_grillaFormularioHorizontal.master"
         Else
             Me.MasterPageFile = "~/master/master/mas_grillaFormularioVertical.master"
         End If
     End Sub
-
-    Private Shared Function f_bol_horizontal() As Boolean
-        Return Not web.f_str_leerPreferencia("samm_disposicionPantalla") = "" AndAlso Not web.f_str_leerPreferencia("samm_disposicionPantalla") = "1"
-    End Function
 
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Init
         m_str_tabla = IO.Path.GetFileNameWithoutExtension(Request.Path)
@@ -285,7 +281,7 @@ Public Class frm_tabla
             If l_str_nombreControl <> m_str_tabla Then
                 l_ctl_controlAAgregar = LoadControl("~/controles/" & l_str_modulo & "/" & l_str_nombreControl & ".ascx")
             Else
-                l_ctl_controlAAgregar = LoadControl("~/controles/" & If(f_bol_horizontal(), "formsH", "formsV") & "/" & m_str_tabla & ".ascx")
+                l_ctl_controlAAgregar = LoadControl("~/controles/" & If(web.f_bol_formularioHorizontal(), "formsH", "formsV") & "/" & m_str_tabla & ".ascx")
                 m_obj_formulario = CType(l_ctl_controlAAgregar, formularioASCX)
                 AddHandler m_obj_formulario.ActualizaGrilla, AddressOf s_enlazarGrilla
             End If

@@ -21,9 +21,9 @@ Namespace samm_web
             Return f_str_leerPreferencia("ocultarBotones") = "1"
         End Function
 
-        ''' <summary>Formulario al lado de la grilla (preferencia 1) o debajo de ella.</summary>
+        ''' <summary>Formulario al lado de la grilla: la disposición samm_disposicionPantalla que guarda Girar es "0" (con "1" o sin ella, debajo).</summary>
         Public Shared Function f_bol_formularioHorizontal() As Boolean
-            Return f_str_leerPreferencia("formularioHorizontal") = "1"
+            Return Not f_str_leerPreferencia("samm_disposicionPantalla") = "" AndAlso Not f_str_leerPreferencia("samm_disposicionPantalla") = "1"
         End Function
 
         ''' <summary>Token del API de la aplicación (parámetro tokenAPI de gen_config).</summary>

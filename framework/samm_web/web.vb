@@ -97,7 +97,10 @@ Namespace samm_web
             Return ""
         End Function
 
+        ''' <summary>Preferencia del usuario: la cookie del mismo nombre (la disposición de pantalla que guarda Girar) o su fila de seg_preferencia.</summary>
         Public Shared Function f_str_leerPreferencia(ByVal p_str_preferencia As String) As String
+            Dim l_cok As HttpCookie = If(HttpContext.Current Is Nothing, Nothing, HttpContext.Current.Request.Cookies(p_str_preferencia))
+            If l_cok IsNot Nothing Then Return l_cok.Value
             Dim l_dtt As DataTable = Idae.f_dtt_consultar("select valor from seg_preferencia where id_usuario_creo = @p0 and preferencia = @p1 and active = 1 order by id desc", f_int_usuarioActual(), p_str_preferencia)
             Return If(l_dtt.Rows.Count = 0 OrElse IsDBNull(l_dtt.Rows(0)(0)), "", CStr(l_dtt.Rows(0)(0)))
         End Function
