@@ -159,6 +159,27 @@ Public Class PaginasTablaTests
         End Using
     End Sub
 
+    ' Sin permiso de editar el usuario elegido queda de sólo lectura; la casilla de ayuda pone y quita el globo de los campos.
+    <Fact>
+    Public Sub usuarios_SoloLecturaYAyuda()
+        f_int_ejecutar("insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo) " &
+                       "select 2, id, '', 'buscar', '01', uuid(), 1, now() from gui_funcionalidad f where nombreControl = 'seg_usuario' and url <> '' and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 2 and p.id_funcionalidad = f.id)")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_USUARIOS & "?id=1", 2))
+            Dim l_dic = Navegador.f_dic_elemento(l_obj.a_str_html, "txt_nombre")
+            Assert.Equal("Superadministrador", l_dic("value"))
+            Assert.Equal("txt_formulario_blo", l_dic("class"))
+            Assert.True(l_dic.ContainsKey("readonly"))
+        End Using
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_USUARIOS & "?id=1"))
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Navegador.f_str_nombre(l_obj.a_str_html, "chb_ayudaCampo"), f_dic_campos(l_obj.a_str_html, "chb_ayudaCampo", "on")))
+            Assert.Contains("s_mostrarBocadillo", Navegador.f_dic_elemento(l_obj.a_str_html, "txt_nombre")("onclick"))
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Navegador.f_str_nombre(l_obj.a_str_html, "chb_ayudaCampo"), f_dic_campos(l_obj.a_str_html, "chb_ayudaCampo", Nothing)))
+            Assert.DoesNotContain("s_mostrarBocadillo", If(Navegador.f_dic_elemento(l_obj.a_str_html, "txt_nombre").GetValueOrDefault("onclick"), ""))
+        End Using
+    End Sub
+
     ' En edición cargo, perfil y zona son obligatorios: sin cargo no se guarda el usuario y el resumen lo nombra.
     <Fact>
     Public Sub usuarios_CargoObligatorio()
