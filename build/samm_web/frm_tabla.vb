@@ -41,7 +41,7 @@ Public Class frm_tabla
     ''' <summary>La clase de la capa de datos de la tabla (capadatos.samm_datos.&lt;tabla&gt;).</summary>
     Private ReadOnly Property a_tip_clase As Type
         Get
-            Return GetType(samm_datos.tabla).Assembly.GetType("capadatos.samm_datos." & m_str_tabla, True, True)
+            Return samm_datos.tabla.f_tip_clase(m_str_tabla)
         End Get
     End Property
 

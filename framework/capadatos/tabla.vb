@@ -72,7 +72,13 @@ Namespace capadatos.samm_datos
             Return f_lst_tablas(Me.GetType)
         End Function
 
-        Private Shared Function f_hst_columnas(ByVal p_str_tabla As String) As HashSet(Of String)
+        ''' <summary>La clase de tabla de ese nombre (capadatos.samm_datos.&lt;tabla&gt;, sin distinguir mayúsculas); error si no existe.</summary>
+        Public Shared Function f_tip_clase(ByVal p_str_tabla As String) As Type
+            Return GetType(tabla).Assembly.GetType("capadatos.samm_datos." & p_str_tabla, True, True)
+        End Function
+
+        ''' <summary>Las columnas que se escriben de la tabla de la base (sin las calculadas), leídas una vez.</summary>
+        Friend Shared Function f_hst_columnas(ByVal p_str_tabla As String) As HashSet(Of String)
             SyncLock m_dic_columnas
                 If Not m_dic_columnas.ContainsKey(p_str_tabla) Then
                     Dim l_dtt As DataTable = Idae.f_dtt_consultar("select column_name from information_schema.columns where table_schema = database() and table_name = @p0 and extra not like '%GENERATED%'", p_str_tabla.ToLower)

@@ -29,7 +29,7 @@ Namespace samm_web
 
         Private ReadOnly Property a_tip_clase As Type
             Get
-                Return GetType(samm_datos.tabla).Assembly.GetType("capadatos.samm_datos." & a_str_tabla, True, True)
+                Return samm_datos.tabla.f_tip_clase(a_str_tabla)
             End Get
         End Property
 
@@ -46,7 +46,7 @@ Namespace samm_web
         ''' <summary>Los campos se crean en cada petición, antes de que se lean sus valores.</summary>
         Protected Overrides Sub OnInit(ByVal e As EventArgs)
             MyBase.OnInit(e)
-            Dim l_hst_columnas As New HashSet(Of String)(Idae.f_dtt_consultar("select column_name from information_schema.columns where table_schema = database() and table_name = @p0", samm_datos.tabla.f_str_nombreBD(a_tip_clase.Name).ToLower).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))), StringComparer.OrdinalIgnoreCase)
+            Dim l_hst_columnas As HashSet(Of String) = samm_datos.tabla.f_hst_columnas(samm_datos.tabla.f_str_nombreBD(a_tip_clase.Name))
             Dim l_tbl As New Table With {.CssClass = "tbl_formulario"}
             For Each l_pri As PropertyInfo In a_tip_clase.GetProperties(BindingFlags.Public Or BindingFlags.Instance)
                 If Not Regex.IsMatch(l_pri.Name, "^a_(str|int|lng|dbl|dec|bol|dat)_") OrElse Not l_pri.CanWrite OrElse Not l_hst_columnas.Contains(f_str_columna(l_pri)) OrElse l_pri.Name = "a_int_id" OrElse l_pri.Name = "a_bol_active" Then Continue For
