@@ -99,6 +99,3 @@ join gui_funcionalidad c on c.nombreControl = b.pagina and c.id_tipoFuncionalida
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
 ('Usuarios', 'seg_usuario', '~/forms/seg/seg_usuario.aspx', 1, 10, '01', uuid(), 1, now()),
 ('Zonas', 'gen_zona', '~/forms/gen/gen_zona.aspx', 1, 11, '01', uuid(), 1, now());
-
-insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
-select 1, id, '', 'crear,editar,eliminar,imprimir,exportar,buscar,compartir,duplicar,adjuntarArchivo,ajustarCronograma,PuedeLegalizar,importarOptAtbDpt', '01', uuid(), 1, now() from gui_funcionalidad where id > 1 and id_tipoFuncionalidad > 0;
