@@ -11,6 +11,12 @@ Namespace samm_logica
                                         "where id_catalogo = @p0 and active = 1 and (@p1 = '' or eid = @p1) order by id_bodega", p_int_idCatalogo, If(p_str_eid, ""))
         End Function
 
+        ''' <summary>El precio de venta del elemento en cada lista de precio activa que lo tiene: listaprecio, precioVenta, porcDto.</summary>
+        Public Shared Function f_dtt_listasDePrecioXCatalogo(ByVal p_int_idCatalogo As Integer, ByVal p_str_filtro As String, ByVal p_str_eid As String) As DataTable
+            Return Idae.f_dtt_consultar("select l.listaPrecio as listaprecio, c.PrecioVenta as precioVenta, c.porcDto from cat_catalogo_listaPrecio c join cat_listaPrecio l on l.id = c.id_listaPrecio " &
+                                        "where c.id_catalogo = @p0 and c.active = 1 and l.active = 1 and (@p1 = '' or c.eid = @p1) order by l.listaPrecio", p_int_idCatalogo, If(p_str_eid, ""))
+        End Function
+
         ''' <summary>
         ''' Deja en la existencia destino las cantidades dadas (las sumas de origen y destino) y el costo promedio
         ''' ponderado de las dos; devuelve "" o el error.

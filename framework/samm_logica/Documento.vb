@@ -9,6 +9,7 @@ Namespace samm_logica
         cotizacion = 3
         documento_alquiler = 4
         ordencompra = 5
+        compra = 5
         entrada = 6
         salida = 7
         documentoAdjunto = 8

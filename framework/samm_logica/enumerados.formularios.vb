@@ -47,4 +47,9 @@ Namespace samm_logica
         Accion = 5
     End Enum
 
+    ''' <summary>El mismo tipo de fila de gui_funcionalidad con el nombre que usa la página de terceros (030).</summary>
+    Public Enum tipo_funcionalidades
+        Ventana = enu_tipoFuncionalidad.Ventana
+    End Enum
+
 End Namespace
