@@ -338,6 +338,15 @@ Namespace capadatos.samm_datos
         Public Shared Function f_dttter_sucursales(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("ter_sucursal", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
+        ''' <summary>Desactivar una sucursal que usan documentos activos se niega con el aviso; lo demás, como en toda tabla.</summary>
+        Public Shadows Function f_strActivar(Optional ByVal p_obj_tx As DbTransaction = Nothing) As String
+            If Not a_bol_active AndAlso f_bol_usadoEnDocumentos("id_sucursal = @p0", a_int_id) Then Return Resources.res_mensajes.registroUsadoEnDocumentos
+            Return MyBase.f_strActivar(p_obj_tx)
+        End Function
+        ''' <summary>Hay documentos activos (doc_documento) que cumplen la condición sobre el registro @p0.</summary>
+        Friend Shared Function f_bol_usadoEnDocumentos(ByVal p_str_condicion As String, ByVal p_int_id As Integer) As Boolean
+            Return Idae.f_dtt_consultar("select 1 from doc_documento where active = 1 and (" & p_str_condicion & ") limit 1", p_int_id).Rows.Count > 0
+        End Function
         ''' <summary>La sucursal y todas las que dependen de ella (id_sucursal), con las columnas dadas.</summary>
         Public Shared Function f_dtt_sucursaleshijas(ByVal p_int_id As Integer, ByVal p_str_columnas As String) As DataTable
             Return Idae.f_dtt_consultar("with recursive h as (select id from ter_sucursal where id = @p0 union all select s.id from ter_sucursal s join h on s.id_sucursal = h.id and s.id <> s.id_sucursal) " &
@@ -374,6 +383,38 @@ Namespace capadatos.samm_datos
             End Get
             Set(ByVal value As Boolean)
                 s_valor("esCliente", value)
+            End Set
+        End Property
+        Public Property a_bol_esProveedor As Boolean
+            Get
+                Return f_bol("esProveedor")
+            End Get
+            Set(ByVal value As Boolean)
+                s_valor("esProveedor", value)
+            End Set
+        End Property
+        Public Property a_bol_esFabricante As Boolean
+            Get
+                Return f_bol("esFabricante")
+            End Get
+            Set(ByVal value As Boolean)
+                s_valor("esFabricante", value)
+            End Set
+        End Property
+        Public Property a_bol_esTransportador As Boolean
+            Get
+                Return f_bol("esTransportador")
+            End Get
+            Set(ByVal value As Boolean)
+                s_valor("esTransportador", value)
+            End Set
+        End Property
+        Public Property a_bol_esProspecto As Boolean
+            Get
+                Return f_bol("esProspecto")
+            End Get
+            Set(ByVal value As Boolean)
+                s_valor("esProspecto", value)
             End Set
         End Property
         Public Property a_int_id_estadoTercero As Integer
@@ -482,6 +523,11 @@ Namespace capadatos.samm_datos
         End Property
         Public Shared Function f_dttter_terceros(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("ter_tercero", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+        ''' <summary>Desactivar un tercero que usan documentos activos (de cliente, de proveedor o por sus sucursales) se niega con el aviso.</summary>
+        Public Shadows Function f_strActivar(Optional ByVal p_obj_tx As DbTransaction = Nothing) As String
+            If Not a_bol_active AndAlso ter_sucursal.f_bol_usadoEnDocumentos("id_tercero_cliente = @p0 or id_tercero_proveedor = @p0 or id_sucursal in (select id from ter_sucursal where id_tercero = @p0)", a_int_id) Then Return Resources.res_mensajes.registroUsadoEnDocumentos
+            Return MyBase.f_strActivar(p_obj_tx)
         End Function
     End Class
 

@@ -6,6 +6,18 @@ Namespace samm_logica
     Public Class Tercero
 
         ''' <summary>
+        ''' El nombre del otro tercero activo de la empresa con esa identificación (tercero_nit), o "" si no lo hay o la
+        ''' identificación está vacía. p_int_idTercero es el propio registro, que no cuenta; p_bol_incluirInactivos cuenta también
+        ''' los desactivados.
+        ''' </summary>
+        Public Shared Function f_str_nitExistente(ByVal p_int_idTercero As Integer, ByVal p_str_nit As String, ByVal p_str_eid As String, ByVal p_bol_incluirInactivos As Boolean) As String
+            If Trim(p_str_nit) = "" Then Return ""
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select tercero from ter_tercero where trim(tercero_nit) = trim(@p0) and id <> @p1 and (@p2 = '' or eid = @p2) and (active = 1 or @p3 = 1) limit 1",
+                                                           p_str_nit, p_int_idTercero, If(p_str_eid, ""), If(p_bol_incluirInactivos, 1, 0))
+            Return If(l_dtt.Rows.Count > 0, Convert.ToString(l_dtt.Rows(0)(0)), "")
+        End Function
+
+        ''' <summary>
         ''' El usuario que cambia de jefe pasa de los terceros del jefe anterior a los del nuevo: se desactivan sus contactos
         ''' en los terceros del anterior y se le crea uno, con sus datos, en cada tercero del nuevo en que no lo es.
         ''' </summary>

@@ -162,6 +162,11 @@ Namespace samm_web
             Return If(TypeOf l_ctl Is TextBox, CType(l_ctl, TextBox).Text.Trim, CType(l_ctl, ListControl).SelectedValue)
         End Function
 
+        ''' <summary>Las reglas de la tabla antes de guardar el registro ya lleno: "" o el aviso que se muestra (ninguna aquí).</summary>
+        Protected Overridable Function f_str_validar(ByVal p_obj_registro As samm_datos.tabla) As String
+            Return ""
+        End Function
+
         ''' <summary>En edición guarda (nuevo si no hay registro elegido); en búsqueda pide a la página filtrar la grilla.</summary>
         Protected Sub imbGuardar_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles imbGuardar.Click
             If a_enu_estadoFormulario = enu_estadoFormulario.busqueda Then
@@ -191,7 +196,11 @@ Namespace samm_web
                     Return
                 End Try
             Next
-            Dim l_str_error As String
+            Dim l_str_error As String = f_str_validar(l_obj_registro)
+            If l_str_error <> "" Then
+                lbl_mensaje.Text = l_str_error
+                Return
+            End If
             If a_int_idRegistroSeleccionado > 0 Then
                 l_str_error = l_obj_registro.f_strActualizar(Nothing)
             Else
