@@ -516,7 +516,7 @@ Partial Class frm_ter_tercero
                     Dim l_dtt_tabla As DataTable
                     'Capacidad para eliminar sucursales a la vez
                     l_dtt_tabla = samm_datos.ter_sucursal.f_dttter_sucursales("id_tercero = " & a_int_idRegistroSeleccionado, "", "id, active,sucursal, id_tercero", web.f_str_empresaActual())
-                    If l_dtt_tabla.Rows.Count = 1 And Not m_obj_formulario.a_enu_estadoFormulario = enu_estadoFormulario.crear Then
+                    If l_dtt_tabla.Rows.Count = 1 And Not m_obj_formulario.a_int_idRegistroSeleccionado = 0 Then
                         With New samm_datos.ter_sucursal(CInt(l_dtt_tabla.Rows(0).Item("id")), web.f_int_usuarioActual)
                             .a_bol_active = False
                             l_str_error = .f_strActivar(Nothing)

@@ -214,6 +214,7 @@ Partial Class forms_cat_consultaPrecio
         gri_resultado.s_enlazar(dtt_resultado, False)
 
         gri_resultado.Visible = True
+        bti_exportar.Visible = dtt_resultado.Rows.Count > 0
     End Sub
 #End Region
 

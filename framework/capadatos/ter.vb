@@ -338,9 +338,12 @@ Namespace capadatos.samm_datos
         Public Shared Function f_dttter_sucursales(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("ter_sucursal", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
-        ''' <summary>Desactivar una sucursal que usan documentos activos se niega con el aviso; lo demás, como en toda tabla.</summary>
+        ''' <summary>
+        ''' Desactivar una sucursal que usan documentos activos (los suyos, y los de su tercero que no nombran sucursal) se niega con
+        ''' el aviso; lo demás, como en toda tabla.
+        ''' </summary>
         Public Shadows Function f_strActivar(Optional ByVal p_obj_tx As DbTransaction = Nothing) As String
-            If Not a_bol_active AndAlso f_bol_usadoEnDocumentos("id_sucursal = @p0", a_int_id) Then Return Resources.res_mensajes.registroUsadoEnDocumentos
+            If Not a_bol_active AndAlso f_bol_usadoEnDocumentos("id_sucursal = @p0 or (id_sucursal = 0 and (select id_tercero from ter_sucursal where id = @p0) in (id_tercero_cliente, id_tercero_proveedor))", a_int_id) Then Return Resources.res_mensajes.registroUsadoEnDocumentos
             Return MyBase.f_strActivar(p_obj_tx)
         End Function
         ''' <summary>Hay documentos activos (doc_documento) que cumplen la condición sobre el registro @p0.</summary>
