@@ -93,6 +93,22 @@ Public Class TercerosTests
         End Using
     End Sub
 
+    ' Duplicar un tercero elegido guarda otro con sus datos (con otra identificación); girar pasa el formulario al lado de la grilla.
+    <Fact>
+    Public Sub tercero_DuplicaYGira()
+        Dim l_str = f_str_unico()
+        Dim l_int_id = f_int_tercero("Duplicado " & l_str, "D" & l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_accion(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_TERCEROS & "?id=" & l_int_id)), "imbDuplicar")
+            Assert.Equal("Duplicado " & l_str, Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "fld_tercero")))
+            l_obj = f_obj_accion(l_obj_nav, l_obj, "imbGuardar", p_strV_pares:={"fld_tercero_nit", "E" & l_str})
+            Assert.Equal(2, CInt(f_obj_escalar("select count(*) from ter_tercero where tercero = @t and active = 1", "@t", "Duplicado " & l_str)))
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGirar")))
+            Assert.Equal("0", l_obj_nav.f_str_cookie("samm_disposicionPantalla"))
+            Assert.Contains("tbl_grillaFormulario", l_obj.a_str_html)
+        End Using
+    End Sub
+
     ' Un tercero elegido: la barra enlaza sus archivos (formNuevo t=arc) y eliminar, tras confirmar, lo desactiva con su única sucursal.
     <Fact>
     Public Sub tercero_ArchivosYEliminaConSuSucursal()
