@@ -178,7 +178,7 @@ Public Class frm_tabla
         m_obj_formulario.Focus()
 
         Tabs.s_habilitarLinks(a_int_idRegistroSeleccionado)
-        barraHerramientas.a_str_parametrosLink = "archivos,t=arc&tab=" & m_str_tabla & "&id=" & a_int_idRegistroSeleccionado
+        barraHerramientas.a_str_parametrosLink = "archivos,t=arc&tab=" & m_str_tabla & "&id=" & a_int_idRegistroSeleccionado & f_str_parametrosBarra()
         barraHerramientas.a_bln_inhabilitarTodos = False
         barraHerramientas.a_str_ocultarBotonBarra = ""
         barraHerramientas.s_enlazar(True)
@@ -361,14 +361,28 @@ Public Class frm_tabla
             l_obj_registro.a_int_id = a_int_idRegistroSeleccionado
             l_obj_registro.a_bol_active = False
             Dim l_str_error As String = l_obj_registro.f_strActivar(Nothing)
-            If l_str_error <> "" Then Throw New Exception(l_str_error)
+            If l_str_error <> "" Then
+                ' La regla que lo impide se muestra en el mismo popup, como aviso.
+                popupInterno.a_str_parametro = "aviso|" & l_str_error
+                popupInterno.a_bol_visible = True
+                Return
+            End If
 
             m_obj_formulario.a_enu_estadoFormulario = enu_estadoFormulario.buscar
             s_enlazarGrilla(Nothing, Nothing)
             s_estadoInicial()
+        ElseIf popupInterno.a_bol_abreDesdeTab AndAlso e.CommandName <> "aceptar" AndAlso e.CommandName <> "aceptarConfirmar" Then
+            ' Guardó o eliminó el popup de una pestaña: se cierra y la pestaña vuelve a leer el registro.
+            popupInterno.a_bol_visible = False
+            s_mostrarTab(Tabs.a_str_tabActivo)
         End If
         CType(Master.FindControl("upp_detalle"), UpdatePanel).Update()
     End Sub
+
+    ''' <summary>Cada botón de la barra de la página abre formNuevo con t=&lt;comando&gt; y el registro elegido (p. ej. t=rdlReporte&amp;id=).</summary>
+    Private Function f_str_parametrosBarra() As String
+        Return String.Concat(Idae.f_dtt_consultar("select b.nombreComando from gui_funcionalidad b join gui_funcionalidad c on c.id = b.id_padre and c.id_tipoFuncionalidad = 3 and c.nombreControl = @p0 where b.id_tipoFuncionalidad = 2 and b.active = 1 and b.nombreComando <> 'archivos'", m_str_tabla).Rows.Cast(Of DataRow).Select(Function(r) "|" & CStr(r(0)) & ",t=" & CStr(r(0)) & "&id=" & a_int_idRegistroSeleccionado))
+    End Function
 
     Private Sub s_parametrosURL()
         If Request.QueryString("nuevo") = "1" Then imbNuevo_Click(Nothing, Nothing)

@@ -117,6 +117,14 @@ Namespace capadatos.samm_datos
         Public Shared Function f_dttrep_categorias(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("rep_categoria", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
+
+        ''' <summary>Una categoría que aún tiene reportes (rep_reporte_categoria activos) no se desactiva.</summary>
+        Public Overrides Function f_strActivar(Optional ByVal p_obj_tx As DbTransaction = Nothing) As String
+            If Not a_bol_active AndAlso Idae.f_dtt_consultar("select id from rep_reporte_categoria where id_categoria = @p0 and active = 1 limit 1", a_int_id).Rows.Count > 0 Then
+                Return samm_web.web.f_str_textoDesdeArchivoRecurso("res_mensajes", "categoriaConReportes")
+            End If
+            Return MyBase.f_strActivar(p_obj_tx)
+        End Function
     End Class
 
     <Serializable()>

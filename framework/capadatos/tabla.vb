@@ -229,7 +229,7 @@ Namespace capadatos.samm_datos
         End Function
 
         ''' <summary>Guarda el estado activo del registro (borrado lógico); devuelve "" o el error.</summary>
-        Public Function f_strActivar(Optional ByVal p_obj_tx As DbTransaction = Nothing) As String
+        Public Overridable Function f_strActivar(Optional ByVal p_obj_tx As DbTransaction = Nothing) As String
             Return f_str_activar(f_strV_tablas(), a_int_id, a_bol_active, m_int_idUsuario, p_obj_tx)
         End Function
 
