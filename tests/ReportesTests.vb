@@ -1,0 +1,80 @@
+' Reportes: la configuración de los reportes (forms/rep/rep_reporte.aspx, en la página genérica de tablas) con sus
+' pestañas y popups de 015 (categorías, campos, orígenes de datos y su procedimiento, indicadores, opciones) y su barra
+' (diseño del reporte por formNuevo t=rdlReporte, encabezado y pie), las categorías (forms/rep/rep_categoria.aspx) y la
+' página de reportes (forms/rep/rep_indicador.aspx) con el árbol, el filtro y el reporte.
+Public Class ReportesTests
+
+    Private Const STR_CONFIGURACION As String = "/forms/rep/rep_reporte.aspx"
+
+    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
+        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
+        Return p_obj
+    End Function
+
+    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
+    End Function
+
+    Private Shared Function f_obj_pestana(p_obj_nav As Navegador, p_obj As Respuesta, p_str_pestana As String) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, "lnk_" & p_str_pestana))
+    End Function
+
+    ' Elige la fila p_int_fila de la grilla de la pestaña (cada celda hace "Select$n").
+    Private Shared Function f_obj_fila(p_obj_nav As Navegador, p_obj As Respuesta, p_str_grilla As String, p_int_fila As Integer) As Respuesta
+        Dim l_str_destino = Regex.Match(p_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*" & p_str_grilla & ")(?:'|&#39;),(?:'|&#39;)Select\$" & p_int_fila).Groups(1).Value
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_destino, p_str_event_argument:="Select$" & p_int_fila))
+    End Function
+
+    ' Un reporte nuevo desde la página de configuración; devuelve la página con el reporte elegido y deja su id.
+    Private Shared Function f_obj_reporteNuevo(p_obj_nav As Navegador, p_str_nombre As String, p_str_codigo As String, ByRef p_int_id As Integer) As Respuesta
+        Dim l_obj = f_obj_clic(p_obj_nav, f_obj_ok(f_obj_entrar(p_obj_nav, STR_CONFIGURACION)), "imbNuevo")
+        l_obj = f_obj_clic(p_obj_nav, l_obj, "imbGuardar", "fld_reporte", p_str_nombre, "fld_reporte_codigo", p_str_codigo)
+        p_int_id = CInt(f_obj_escalar("select id from rep_reporte where reporte = @r", "@r", p_str_nombre))
+        Return l_obj
+    End Function
+
+    ' De la configuración a la página de reportes: categoría, reporte, su categoría, su origen y un campo parámetro;
+    ' desde el menú Reportes el árbol lo lista, el filtro pide el campo y el reporte muestra los datos del origen.
+    <Fact>
+    Public Sub configuracion_ReporteDefinidoSeVeEnLaPaginaDeReportes()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("rep/rep_reporte.aspx", l_obj.a_str_html)
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/rep/rep_categoria.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_categoria", "Categoria " & l_str)
+            Dim l_int_cat = CInt(f_obj_escalar("select id from rep_categoria where categoria = @c", "@c", "Categoria " & l_str))
+
+            Dim l_int As Integer
+            l_obj = f_obj_reporteNuevo(l_obj_nav, "Usuarios " & l_str, "usuarios", l_int)
+            l_obj = f_obj_pestana(l_obj_nav, l_obj, "inc_categorias")
+            Dim l_str_nodo = Regex.Match(l_obj.a_str_html, "trv_categorias_(\d+)_txt""[^>]*>Categoria " & l_str & "<").Groups(1).Value
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_aceptar", Regex.Match(l_obj.a_str_html, "name=""([^""]*trv_categorias_cs_" & l_str_nodo & ")""").Groups(1).Value, "on")
+            Assert.Equal("Categoria " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "lbl_ruta"))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from rep_reporte_categoria where id_reporte = @r and id_categoria = @c and active = 1", "@r", l_int, "@c", l_int_cat)))
+
+            l_obj = f_obj_clic(l_obj_nav, f_obj_pestana(l_obj_nav, l_obj, "inc_origenDato"), "bti_nuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "select usuario, nombre from seg_usuario", "txt_duracion", "30")
+            IO.File.WriteAllText("/tmp/h15/ori.html", l_obj.a_str_html)
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from rep_origenDato where id_reporte = @r and active = 1", "@r", l_int)))
+            Assert.Contains("select usuario, nombre from seg_usuario", Navegador.f_str_texto(l_obj.a_str_html, "gri_origen"))
+
+            l_obj = f_obj_clic(l_obj_nav, f_obj_pestana(l_obj_nav, l_obj, "inc_campoReporte"), "bti_nuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_campoReporte", "usuario", "bus_tipoCampo_drpListado", "1", "txt_tabla", "seg_usuario",
+                               "txt_carpoReporteCodigo", "usuario", "rbl_esParamtero_0", "1", "rbl_esSerie_1", "0")
+            IO.File.WriteAllText("/tmp/h15/campo.html", l_obj.a_str_html)
+            Assert.Contains("Texto", Navegador.f_str_texto(l_obj.a_str_html, "gri_campos"))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from rep_campoReporte where id_reporte = @r and campoReporte = 'usuario' and id_tipoCampoReporte = 1 and esParametro = 1", "@r", l_int)))
+
+            l_obj = f_obj_ok(l_obj_nav.f_get_siguiendo("/forms/rep/rep_indicador.aspx?t=&key=ri"))
+            Dim l_grp = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)([^'&]+)(?:'|&#39;)\)""[^>]*>Usuarios " & l_str).Groups
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_grp(1).Value, p_str_event_argument:=l_grp(2).Value)))
+            Assert.Contains("rep_indicador.aspx?r=" & l_int, l_obj.a_str_url)
+            l_obj = l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bti_aceptar", New Dictionary(Of String, String) From {{Regex.Match(l_obj.a_str_html, "name=""([^""]*\$txt_texto)""").Groups(1).Value, "tecnico"}})
+            Dim l_str_html = f_obj_ok(l_obj_nav.f_seguir(l_obj)).a_str_html
+            Assert.Contains("<td>tecnico</td>", l_str_html)
+            Assert.DoesNotContain("<td>admin</td>", l_str_html)
+        End Using
+    End Sub
+
+End Class
