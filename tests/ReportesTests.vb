@@ -77,4 +77,36 @@ Public Class ReportesTests
         End Using
     End Sub
 
+    ' Indicadores, opciones y campos en sus popups: nuevo, edición de la fila elegida y eliminación tras confirmar.
+    <Fact>
+    Public Sub configuracion_IndicadoresOpcionesYCampos()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Using l_obj_nav As New Navegador()
+            Dim l_int As Integer
+            Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_reporteNuevo(l_obj_nav, "Indicador " & l_str, "ind" & l_str, l_int), "inc_indicador")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bti_nuevo"), "bti_guardar", "txt_indicador", "Horas " & l_str, "txt_indicadorcodigo", "horas", "Txt_titulo", "Horas por mes")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_editar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "Txt_titulo", "Horas por semana")
+            Assert.Contains("Horas por semana", Navegador.f_str_texto(l_obj.a_str_html, "gri_origen"))
+            Assert.Equal("Horas por semana", CStr(f_obj_escalar("select titulo from rep_indicador where id_reporte = @r and active = 1", "@r", l_int)))
+
+            l_obj = f_obj_pestana(l_obj_nav, l_obj, "inc_opcionReporte")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bti_nuevo"), "bti_guardar", "txt_opcionReporte", "Con detalle", "txt_opcionCodigo", "detalle", "rbl_defecto_0", "1")
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from rep_opcionReporte where id_reporte = @r and opcionReporte_codigo = 'detalle' and defecto = 1 and active = 1", "@r", l_int)))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_opcion", 0), "bti_eliminar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar")
+            Assert.Equal(0, CInt(f_obj_escalar("select count(*) from rep_opcionReporte where id_reporte = @r and active = 1", "@r", l_int)))
+            Assert.DoesNotContain("Con detalle", Navegador.f_str_texto(l_obj.a_str_html, "gri_opcion"))
+
+            l_obj = f_obj_pestana(l_obj_nav, l_obj, "inc_campoReporte")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bti_nuevo"), "bti_guardar", "txt_campoReporte", "fecha", "bus_tipoCampo_drpListado", "3", "txt_tabla", "seg_usuario",
+                               "txt_carpoReporteCodigo", "fecha", "rbl_esParamtero_0", "1", "rbl_esSerie_1", "0")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_campos", 0), "bti_editar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "bus_tipoCampo_drpListado", "6")
+            Assert.Contains("Fecha y hora", Navegador.f_str_texto(l_obj.a_str_html, "gri_campos"))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_campos", 0), "bti_eliminar"), "bti_guardar")
+            Assert.Equal(0, CInt(f_obj_escalar("select count(*) from rep_campoReporte where id_reporte = @r and active = 1", "@r", l_int)))
+        End Using
+    End Sub
+
 End Class

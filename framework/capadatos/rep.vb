@@ -3,6 +3,13 @@ Imports System.Data.Common
 ' Tablas del módulo reportes (rep_): cada clase declara sus columnas; la base tabla hace la carga, el guardado y la lectura de su vista.
 Namespace capadatos.samm_datos
 
+    ''' <summary>Las partes de un reporte (campos, indicadores, opciones, orígenes) se leen sólo activas: eliminarlas es desactivarlas.</summary>
+    Friend Module rep_activos
+        Friend Function f_str_activos(ByVal p_str_filtro As String) As String
+            Return "active = 1" & If(String.IsNullOrWhiteSpace(p_str_filtro), "", " and (" & p_str_filtro & ")")
+        End Function
+    End Module
+
     <Serializable()>
     Public Class rep_campoReporte
         Inherits tabla
@@ -85,7 +92,7 @@ Namespace capadatos.samm_datos
             End Set
         End Property
         Public Shared Function f_dttrep_campoReportes(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
-            Return f_dtt_leer("rep_campoReporte", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+            Return f_dtt_leer("rep_campoReporte", f_str_activos(p_str_filtro), p_str_orden, p_str_columnas, p_str_eid)
         End Function
         Private m_str_valor As String = ""
 
@@ -201,7 +208,7 @@ Namespace capadatos.samm_datos
             End Set
         End Property
         Public Shared Function f_dttrep_indicadores(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
-            Return f_dtt_leer("rep_indicador", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+            Return f_dtt_leer("rep_indicador", f_str_activos(p_str_filtro), p_str_orden, p_str_columnas, p_str_eid)
         End Function
     End Class
 
@@ -247,7 +254,7 @@ Namespace capadatos.samm_datos
             End Set
         End Property
         Public Shared Function f_dttrep_opcionReportes(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
-            Return f_dtt_leer("rep_opcionReporte", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+            Return f_dtt_leer("rep_opcionReporte", f_str_activos(p_str_filtro), p_str_orden, p_str_columnas, p_str_eid)
         End Function
     End Class
 
@@ -296,7 +303,7 @@ Namespace capadatos.samm_datos
             End Set
         End Property
         Public Shared Function f_dttrep_origenDatos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
-            Return f_dtt_leer("rep_origenDato", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+            Return f_dtt_leer("rep_origenDato", f_str_activos(p_str_filtro), p_str_orden, p_str_columnas, p_str_eid)
         End Function
     End Class
 
