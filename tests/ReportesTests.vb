@@ -109,4 +109,45 @@ Public Class ReportesTests
         End Using
     End Sub
 
+    ' Barra del reporte elegido: "Diseño del reporte" abre formNuevo t=rdlReporte con su id; "Encabezado y pie" lleva los del
+    ' .rdlc del reporte a los .rdlc de reportes/<módulo>, en copias bajo plantillas/reportes y en plantillas/reportes.zip.
+    <Fact>
+    Public Sub barra_DisenoYEncabezadoPie()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_str_rdlc = "<?xml version=""1.0"" encoding=""utf-8""?><Report xmlns=""http://schemas.microsoft.com/sqlserver/reporting/2008/01/reportdefinition"">" &
+                         "<Body /><PageHeader><Height>1cm</Height><ReportItems><Textbox Name=""enc""><Value>{0}</Value></Textbox></ReportItems></PageHeader></Report>"
+        Dim l_str_reportes = Path.Combine(a_str_sitio, "reportes")
+        Dim l_lst_archivos As New List(Of String) From {Path.Combine(l_str_reportes, "enc" & l_str & ".rdlc")}
+        For Each l_str_carpeta In {"cat", "cnt", "doc", "equ", "formatos", "ort", "ter"}
+            Directory.CreateDirectory(Path.Combine(l_str_reportes, l_str_carpeta))
+            l_lst_archivos.Add(Path.Combine(l_str_reportes, l_str_carpeta, "r" & l_str & ".rdlc"))
+        Next
+        For Each l_str_archivo In l_lst_archivos
+            File.WriteAllText(l_str_archivo, String.Format(l_str_rdlc, If(l_str_archivo = l_lst_archivos(0), "Empresa " & l_str, "Viejo")))
+        Next
+        Try
+            Using l_obj_nav As New Navegador()
+                Dim l_int As Integer
+                Dim l_obj = f_obj_reporteNuevo(l_obj_nav, "Barra " & l_str, "enc" & l_str, l_int)
+                Dim l_str_extra = Regex.Match(WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_obj.a_str_html, "imb_rdlReporte")("onclick")), "popup_ventanaNuevo\('([^']*)'.*'&([^']*)'\)").Groups
+                Assert.Equal("t=rdlReporte&id=" & l_int, l_str_extra(2).Value)
+                Dim l_str_html = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=" & l_str_extra(1).Value & "&" & l_str_extra(2).Value)).a_str_html
+                Assert.EndsWith("reportes/enc" & l_str & ".rdlc", Navegador.f_dic_elemento(l_str_html, "hyp_rdl")("href"))
+
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_encpie")
+                Assert.Contains("Empresa " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "txt_encabezado"))
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", "chb_enc", "on")
+                Assert.Equal("../../plantillas/reportes.zip", Navegador.f_dic_elemento(l_obj.a_str_html, "hyp_link")("href"))
+                Dim l_str_copia = Path.Combine(a_str_sitio, "plantillas", "reportes", "ort", "r" & l_str & ".rdlc")
+                Assert.Contains("Empresa " & l_str, File.ReadAllText(l_str_copia))
+                Assert.Contains("Viejo", File.ReadAllText(l_lst_archivos(6)))
+                Using l_obj_zip = IO.Compression.ZipFile.OpenRead(Path.Combine(a_str_sitio, "plantillas", "reportes.zip"))
+                    Assert.Contains("reportes/ort/r" & l_str & ".rdlc", l_obj_zip.Entries.Select(Function(e) e.FullName))
+                End Using
+            End Using
+        Finally
+            l_lst_archivos.ForEach(Sub(a) File.Delete(a))
+        End Try
+    End Sub
+
 End Class

@@ -73,6 +73,7 @@ Namespace samm_web
             l_dtt.Columns.Add("tamano", GetType(Long))
             l_dtt.Columns.Add("fecha", GetType(Date))
             l_dtt.Columns.Add("archivo", GetType(String), "nombre")
+            l_dtt.Columns.Add("link", GetType(String), "ruta")
             Dim l_str_fisica As String = If(Path.IsPathRooted(p_str_carpeta), p_str_carpeta, HttpContext.Current.Server.MapPath(p_str_carpeta))
             If Directory.Exists(l_str_fisica) Then
                 For Each l_obj As FileInfo In New DirectoryInfo(l_str_fisica).GetFiles.OrderBy(Function(f) f.Name)

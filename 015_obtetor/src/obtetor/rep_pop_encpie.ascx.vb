@@ -102,7 +102,7 @@ Partial Class controles_rep_pop_encpie
                 If hacerOperacion Then
                     ' For example, "C:\site\reportes\cat\a.rdlc" becomes
                     ' "C:\site\plantillas\reportes\cat\a.rdlc".
-                    p_str_sitio = p_str_archivos(i).Replace("\reportes\", "\plantillas\reportes\")
+                    p_str_sitio = p_str_archivos(i).Replace("\reportes\".Replace("\"c, Path.DirectorySeparatorChar), "\plantillas\reportes\".Replace("\"c, Path.DirectorySeparatorChar))
                     s_crearDirectorio(p_str_sitio)
                     doc.Save(p_str_sitio)
                 End If
@@ -111,7 +111,7 @@ Partial Class controles_rep_pop_encpie
     End Sub
     Public Sub s_crearDirectorio(p_str_path As String)
         ' This cuts at the last backslash, so "C:\x\y\a.rdlc" becomes "C:\x\y".
-        p_str_path = p_str_path.Remove(p_str_path.Length - (p_str_path.Length - p_str_path.LastIndexOf("\")))
+        p_str_path = p_str_path.Remove(p_str_path.Length - (p_str_path.Length - p_str_path.LastIndexOf(Path.DirectorySeparatorChar)))
         If Not Directory.Exists(p_str_path) Then
             Directory.CreateDirectory(p_str_path)
         End If
