@@ -150,4 +150,97 @@ Public Class ReportesTests
         End Try
     End Sub
 
+    ' Un reporte con un origen y una categoría, insertados; devuelve su id.
+    Private Shared Function f_int_reporte(p_str_nombre As String, p_str_origen As String, p_int_categoria As Integer) As Integer
+        Dim l_int = CInt(f_obj_escalar("insert into rep_reporte (reporte, reporte_codigo, eid, uid, id_usuario_creo, fecha_creo) values (@n, 'usuarios', '01', uuid(), 1, now()); select last_insert_id()", "@n", p_str_nombre))
+        f_int_ejecutar("insert into rep_origenDato (id_reporte, origenDato, duracion, eid, uid, id_usuario_creo, fecha_creo) values (@r, @o, 30, '01', uuid(), 1, now())", "@r", l_int, "@o", p_str_origen)
+        If p_int_categoria > 0 Then f_int_ejecutar("insert into rep_reporte_categoria (id_categoria, id_reporte, reporte_categoria, eid, uid, id_usuario_creo, fecha_creo) values (@c, @r, '', '01', uuid(), 1, now())", "@c", p_int_categoria, "@r", l_int)
+        Return l_int
+    End Function
+
+    Private Shared Function f_int_categoria(p_str_nombre As String) As Integer
+        Return CInt(f_obj_escalar("insert into rep_categoria (categoria, id_categoria, eid, uid, id_usuario_creo, fecha_creo) values (@n, 0, '01', uuid(), 1, now()); select last_insert_id()", "@n", p_str_nombre))
+    End Function
+
+    ' Pestaña de categorías: al elegir una categoría marcada del reporte se editan en su popup el nombre y la categoría.
+    <Fact>
+    Public Sub categorias_EditaLaCategoriaDelReporte()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_int_cat = f_int_categoria("Categoria " & l_str)
+        Dim l_int_otra = f_int_categoria("Otra " & l_str)
+        Dim l_int = f_int_reporte("Categorias " & l_str, "seg_usuario", l_int_cat)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_CONFIGURACION & "?id=" & l_int)), "inc_categorias")
+            Dim l_str_nodo = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)([^'&]+)(?:'|&#39;)\)""[^>]*>Categoria " & l_str).Groups
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_nodo(1).Value, p_str_event_argument:=l_str_nodo(2).Value))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_reportecategoria", "usuarios_" & l_str, "bus_categoria_drpListado", CStr(l_int_otra))
+            Dim l_dtt = f_dtt_consulta("select id_categoria, reporte_categoria from rep_reporte_categoria where id_reporte = @r and active = 1", "@r", l_int)
+            Assert.Equal({CStr(l_int_otra), "usuarios_" & l_str}, {CStr(l_dtt.Rows(0)(0)), CStr(l_dtt.Rows(0)(1))})
+            Assert.Contains("Otra " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "lbl_ruta"))
+        End Using
+    End Sub
+
+    ' Procedimiento de un origen: sin procedimiento lo avisa y el texto dado lo crea (y luego muestra su cuerpo); un texto
+    ' que borra (drop, delete, update) no se ejecuta.
+    <Fact>
+    Public Sub origenDato_ProcedimientoDelOrigen()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_int = f_int_reporte("Procedimiento " & l_str, "p_" & l_str, 0)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_CONFIGURACION & "?id=" & l_int)), "inc_origenDato")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_EditarSP")
+            Assert.Equal("No hay un procedimiento almacenado con el nombre del origen de datos.", Navegador.f_str_texto(l_obj.a_str_html, "txt_origenDato"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "drop table rep_reporte")
+            Assert.StartsWith("El texto no es válido", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "create procedure p_" & l_str & "() select usuario from seg_usuario")
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from information_schema.routines where routine_schema = database() and routine_name = @n", "@n", "p_" & l_str)))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_EditarSP")
+            Assert.Equal("select usuario from seg_usuario", Navegador.f_str_texto(l_obj.a_str_html, "txt_origenDato"))
+        End Using
+    End Sub
+
+    ' Un origen cuyo SQL falla: la página de reportes muestra el mensaje de la base y no hay datos.
+    <Fact>
+    Public Sub origen_ConSqlQueFallaMuestraSuMensaje()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_int = f_int_reporte("Falla " & l_str, "select noExiste from seg_usuario", f_int_categoria("Categoria " & l_str))
+        Using l_obj_nav As New Navegador()
+            Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/rep/rep_indicador.aspx?r=" & l_int & "&acep=1")).a_str_html
+            Assert.Contains("noExiste", Navegador.f_str_texto(l_str_html, "rpv_lbl_mensaje"))
+            Assert.DoesNotContain("<td>admin</td>", l_str_html)
+        End Using
+    End Sub
+
+    ' Un campo sin tipo no se guarda: el tipo es obligatorio en su popup.
+    <Fact>
+    Public Sub campo_SinTipoNoSeGuarda()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_int = f_int_reporte("Sin tipo " & l_str, "seg_usuario", 0)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_CONFIGURACION & "?id=" & l_int)), "inc_campoReporte")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bti_nuevo"), "bti_guardar", "txt_campoReporte", "usuario", "txt_tabla", "seg_usuario",
+                               "txt_carpoReporteCodigo", "usuario", "rbl_esParamtero_0", "1", "rbl_esSerie_1", "0")
+            Assert.Equal(0, CInt(f_obj_escalar("select count(*) from rep_campoReporte where id_reporte = @r", "@r", l_int)))
+            Assert.Contains("*", Navegador.f_str_texto(l_obj.a_str_html, "bus_tipoCampo_rfv_listado"))
+        End Using
+    End Sub
+
+    ' Una categoría que aún tiene reportes no se elimina: el popup lo dice y sigue activa; sin reportes, sí.
+    <Fact>
+    Public Sub categoria_ConReportesNoSeElimina()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_int_cat = f_int_categoria("Categoria " & l_str)
+        Dim l_int = f_int_reporte("Con categoria " & l_str, "seg_usuario", l_int_cat)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/rep/rep_categoria.aspx?id=" & l_int_cat)), "imbEliminar")
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar"))
+            Assert.Contains("La categoría tiene reportes", Navegador.f_str_texto(l_obj.a_str_html, "pnl_popup"))
+            Assert.True(CBool(f_obj_escalar("select active from rep_categoria where id = @c", "@c", l_int_cat)))
+            f_int_ejecutar("update rep_reporte_categoria set active = 0 where id_reporte = @r", "@r", l_int)
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/rep/rep_categoria.aspx?id=" & l_int_cat)), "imbEliminar")
+            f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar"))
+            Assert.False(CBool(f_obj_escalar("select active from rep_categoria where id = @c", "@c", l_int_cat)))
+        End Using
+    End Sub
+
 End Class
