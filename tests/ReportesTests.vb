@@ -34,7 +34,8 @@ Public Class ReportesTests
     End Function
 
     ' De la configuración a la página de reportes: categoría, reporte, su categoría, su origen y un campo parámetro;
-    ' desde el menú Reportes el árbol lo lista, el filtro pide el campo y el reporte muestra los datos del origen.
+    ' desde el menú Reportes (y formNuevo t=imp2) el árbol lo lista, el filtro pide el campo y vuelve con su valor y
+    ' acep=1, y el reporte muestra los datos del origen.
     <Fact>
     Public Sub configuracion_ReporteDefinidoSeVeEnLaPaginaDeReportes()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
@@ -66,11 +67,13 @@ Public Class ReportesTests
             Assert.Contains("Texto", Navegador.f_str_texto(l_obj.a_str_html, "gri_campos"))
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from rep_campoReporte where id_reporte = @r and campoReporte = 'usuario' and id_tipoCampoReporte = 1 and esParametro = 1", "@r", l_int)))
 
-            l_obj = f_obj_ok(l_obj_nav.f_get_siguiendo("/forms/rep/rep_indicador.aspx?t=&key=ri"))
+            Assert.Contains("rep/rep_indicador.aspx?t=&amp;key=ri", f_obj_ok(l_obj_nav.f_get("/forms/general/inicio.aspx")).a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get_siguiendo("/forms/general/formNuevo.aspx?t=imp2"))
             Dim l_grp = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)([^'&]+)(?:'|&#39;)\)""[^>]*>Usuarios " & l_str).Groups
             l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_grp(1).Value, p_str_event_argument:=l_grp(2).Value)))
             Assert.Contains("rep_indicador.aspx?r=" & l_int, l_obj.a_str_url)
             l_obj = l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bti_aceptar", New Dictionary(Of String, String) From {{Regex.Match(l_obj.a_str_html, "name=""([^""]*\$txt_texto)""").Groups(1).Value, "tecnico"}})
+            Assert.Contains("usuario=tecnico&acep=1", l_obj.a_str_ubicacion)
             Dim l_str_html = f_obj_ok(l_obj_nav.f_seguir(l_obj)).a_str_html
             Assert.Contains("<td>tecnico</td>", l_str_html)
             Assert.DoesNotContain("<td>admin</td>", l_str_html)
@@ -150,11 +153,11 @@ Public Class ReportesTests
         End Try
     End Sub
 
-    ' Un reporte con un origen y una categoría, insertados; devuelve su id.
-    Private Shared Function f_int_reporte(p_str_nombre As String, p_str_origen As String, p_int_categoria As Integer) As Integer
-        Dim l_int = CInt(f_obj_escalar("insert into rep_reporte (reporte, reporte_codigo, eid, uid, id_usuario_creo, fecha_creo) values (@n, 'usuarios', '01', uuid(), 1, now()); select last_insert_id()", "@n", p_str_nombre))
+    ' Un reporte con un origen y, si se da, una categoría (con su tabla, la que elige ?t= en el árbol), insertados; devuelve su id.
+    Private Shared Function f_int_reporte(p_str_nombre As String, p_str_origen As String, p_int_categoria As Integer, Optional p_str_tabla As String = "", Optional p_int_orden As Integer = 0) As Integer
+        Dim l_int = CInt(f_obj_escalar("insert into rep_reporte (reporte, reporte_codigo, orden, eid, uid, id_usuario_creo, fecha_creo) values (@n, 'usuarios', @o, '01', uuid(), 1, now()); select last_insert_id()", "@n", p_str_nombre, "@o", p_int_orden))
         f_int_ejecutar("insert into rep_origenDato (id_reporte, origenDato, duracion, eid, uid, id_usuario_creo, fecha_creo) values (@r, @o, 30, '01', uuid(), 1, now())", "@r", l_int, "@o", p_str_origen)
-        If p_int_categoria > 0 Then f_int_ejecutar("insert into rep_reporte_categoria (id_categoria, id_reporte, reporte_categoria, eid, uid, id_usuario_creo, fecha_creo) values (@c, @r, '', '01', uuid(), 1, now())", "@c", p_int_categoria, "@r", l_int)
+        If p_int_categoria > 0 Then f_int_ejecutar("insert into rep_reporte_categoria (id_categoria, id_reporte, reporte_categoria, eid, uid, id_usuario_creo, fecha_creo) values (@c, @r, @t, '01', uuid(), 1, now())", "@c", p_int_categoria, "@r", l_int, "@t", p_str_tabla)
         Return l_int
     End Function
 
@@ -240,6 +243,44 @@ Public Class ReportesTests
             l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/rep/rep_categoria.aspx?id=" & l_int_cat)), "imbEliminar")
             f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar"))
             Assert.False(CBool(f_obj_escalar("select active from rep_categoria where id = @c", "@c", l_int_cat)))
+        End Using
+    End Sub
+
+    Private Const STR_PAGINA As String = "/forms/rep/rep_indicador.aspx"
+
+    ' Árbol: sin reporte elegido va al primero de la tabla (?t), muestra la categoría con sus reportes y al elegir
+    ' otro vuelve a la página de reportes con su id.
+    <Fact>
+    Public Sub arbol_ListaLosReportesYAbreElElegido()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_int_cat = f_int_categoria("Categoria " & l_str)
+        Dim l_int_r1 = f_int_reporte("Usuarios " & l_str, "seg_usuario", l_int_cat, "prueba_" & l_str, 1)
+        Dim l_int_r2 = f_int_reporte("Perfiles " & l_str, "seg_perfil", l_int_cat, "prueba_" & l_str, 2)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?t=prueba_" & l_str))
+            Assert.Contains("r=" & l_int_r1, l_obj.a_str_url)
+            Assert.Contains("Categoria " & l_str, l_obj.a_str_html)
+            Assert.Contains("Usuarios " & l_str, l_obj.a_str_html)
+            Dim l_str_enlace = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)([^'&]+)(?:'|&#39;)\)""[^>]*>Perfiles " & l_str).Groups
+            Assert.True(l_str_enlace(1).Success, "sin enlace al segundo reporte")
+            l_obj = l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_enlace(1).Value, p_str_event_argument:=l_str_enlace(2).Value)
+            Assert.True(l_obj.a_bln_redireccion, l_obj.ToString())
+            Assert.Contains("rep_indicador.aspx?r=" & l_int_r2, l_obj.a_str_ubicacion)
+        End Using
+    End Sub
+
+    ' Visor: con acep=1 corre el reporte y muestra los datos de su origen; su enlace PDF da el reporte en PDF.
+    <Fact>
+    Public Sub reportView_MuestraLosDatosDelReporte()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_int = f_int_reporte("Usuarios " & l_str, "select usuario, nombre from seg_usuario", f_int_categoria("Categoria " & l_str), "prueba_" & l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?r=" & l_int & "&t=prueba_" & l_str & "&acep=1")).a_str_html
+            Assert.Contains("<td>Superadministrador</td>", l_str_html)
+            Assert.Contains("<td>tecnico</td>", l_str_html)
+            Dim l_obj = l_obj_nav.f_get(New Uri(New Uri(f_str_url(STR_PAGINA)), WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_str_html, "rpv_btn_exportarPDF")("href"))).ToString())
+            Assert.Equal(200, l_obj.a_int_estado)
+            Assert.StartsWith("%PDF", l_obj.a_str_html)
         End Using
     End Sub
 
