@@ -4,15 +4,6 @@
 
 Public Class PaginasTablaTests
 
-    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
-        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
-        Return p_obj
-    End Function
-
-    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
-        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
-    End Function
-
     ' gen_zona desde el menú: nueva zona, su edición, la búsqueda que la lista y la desactivación tras confirmar.
     <Fact>
     Public Sub tablaGenerica_InsertaEditaBuscaYDesactiva()

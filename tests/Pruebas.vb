@@ -60,4 +60,15 @@ Public Module Pruebas
         Return Regex.Matches(p_str_texto, Regex.Escape(p_str_buscado)).Count
     End Function
 
+    ' La respuesta, que debe ser 200 (si no, la prueba falla con su texto).
+    Public Function f_obj_ok(p_obj As Respuesta) As Respuesta
+        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
+        Return p_obj
+    End Function
+
+    ' Pulsa un ImageButton con los campos dados por el final de su id ("fld_zona", "Norte", ...); la respuesta debe ser 200.
+    Public Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
+    End Function
+
 End Module
