@@ -2,7 +2,7 @@
 ' este uso) para la consola SQL de 035 query.aspx, que habla con SQL Server directamente. Aquí no hay SQL Server:
 ' las mismas clases llevan sus órdenes a la base MariaDB de la cadena de conexión del sitio, con las formas de
 ' SQL Server traducidas por capadatos.Idae y los catálogos sys.sql_modules / sys.objects leídos de sus vistas
-' (view_sys_sql_modules, view_sys_objects). Se compila dentro de samm_web: el compilador toma la clase del
+' (view_sys_sql_modules, view_sys_objects). Se compila dentro de samm_web y de App: el compilador toma la clase del
 ' propio proyecto antes que la de System.Data.
 Imports System.Data.Common
 Imports MySqlConnector
