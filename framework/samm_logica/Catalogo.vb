@@ -54,6 +54,12 @@ Namespace samm_logica
                 Idae.f_str_ejecutarComandoSQL("update [" & l_str.Replace("]", "") & "] set active = 0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p0", p_int_idOrigen, p_int_idUsuario)
             Next
         End Sub
+
+        ''' <summary>Valor del tempario: la suma de cantidad por precio de venta de los elementos de su detalle.</summary>
+        Public Shared Function dbl_sumatoriaTempario(ByVal p_obj_tempario As samm_datos.cat_catalogo_tempario, ByVal p_str_eid As String) As Double
+            Return CDbl(Idae.f_dtt_consultar("select coalesce(sum(case when t.cantidadTropicalizada > 0 then t.cantidadTropicalizada else 1 end * c.precioVenta), 0) from cat_detalleTempario t join cat_catalogo c on c.id = t.id_catalogo " &
+                                             "where t.[id_catalogo.tempario] = @p0 and t.active = 1", p_obj_tempario.a_int_id).Rows(0)(0))
+        End Function
     End Class
 
 End Namespace

@@ -55,6 +55,25 @@ Namespace samm_logica.samm_notificacion
                 Return ex.Message
             End Try
         End Function
+
+        ''' <summary>
+        ''' Avisa el estado del documento por correo (plantilla cuerpo_cambioEstado) al correo del documento o, sin él, al del
+        ''' cliente, con copia al usuario. Sin destinatarios no envía. "" o el error.
+        ''' </summary>
+        Public Function f_str_enviarCorreoCambioEstado(ByVal p_obj_documento As capadatos.samm_datos.doc_documento, ByVal p_str_eid As String, ByVal p_str_uid As String, ByVal p_int_idUsuario As Integer, ByVal p_obj_a As Object, ByVal p_obj_b As Object, ByVal p_obj_c As Object, ByVal p_str_texto As String) As String
+            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select d.prefijo, d.documento_numero, coalesce(nullif(d.email, ''), t.email, '') as para, coalesce(e.estadoTipoDocumento, '') as estado, " &
+                "coalesce(t.tercero, '') as tercero, coalesce(u.email, '') as usuario from doc_documento d left join ter_tercero t on t.id = d.id_tercero_cliente " &
+                "left join doc_estadoTipoDocumento e on e.id = d.id_estadoTipoDocumento left join seg_usuario u on u.id = @p1 where d.id = @p0", p_obj_documento.a_int_id, p_int_idUsuario)
+            If l_dtt.Rows.Count = 0 Then Return ""
+            Dim l_row As DataRow = l_dtt.Rows(0)
+            Dim l_obj As New CorreoModel
+            If CStr(l_row("para")) <> "" Then l_obj.m_strV_destinatarios.Add(CStr(l_row("para")))
+            If CStr(l_row("usuario")) <> "" Then l_obj.m_strV_bcc.Add(CStr(l_row("usuario")))
+            If l_obj.m_strV_destinatarios.Count = 0 Then Return ""
+            Dim l_str_documento As String = l_row("prefijo") & "-" & l_row("documento_numero")
+            l_obj.m_msg_mail = New MailMessage With {.Subject = l_str_documento & ": " & CStr(l_row("estado"))}
+            Return f_str_enviarEMail(l_obj, Aplicacion.f_str_textoRecurso("res_plantillaMail", "cuerpo_cambioEstado"), {l_str_documento, CStr(l_row("estado")), CStr(l_row("tercero")), p_str_texto}, p_int_idUsuario)
+        End Function
     End Class
 
 End Namespace

@@ -18,14 +18,25 @@ Namespace samm_logica
                 "order by e.orden, e.id", p_int_idDocumento, p_int_idPerfil)
         End Function
 
-        ''' <summary>Lleva el documento al estado y deja el cambio en su historia (doc_documento_estadoTipoDocumento); "" o el error.</summary>
-        Public Function f_str_cambiarEstadoDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String) As String
-            If Idae.f_dtt_consultar("select id from doc_estadoTipoDocumento where id = @p0 and active = 1", p_int_idEstado).Rows.Count = 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "estadoNoPermitidoGuardar")
+        ''' <summary>
+        ''' Lleva el documento al estado y deja el cambio en su historia (doc_documento_estadoTipoDocumento, con las notas);
+        ''' "" o el error. El estado debe ser de su tipo y de los que su perfil alcanza desde el actual, y llevar notas si las exige.
+        ''' Las formas de 8 y 13 argumentos (notas, fecha, avisar y tres objetos del flujo) son la misma.
+        ''' </summary>
+        Public Function f_str_cambiarEstadoDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String,
+                                                     Optional ByVal p_str_notas As String = "", Optional ByVal p_dat_fecha As Date = Nothing, Optional ByVal p_bol_notificar As Boolean = True,
+                                                     Optional ByVal p_obj_a As Object = Nothing, Optional ByVal p_obj_b As Object = Nothing, Optional ByVal p_obj_c As Object = Nothing) As String
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select observacionesObligatorio, id_tipoDocumento from doc_estadoTipoDocumento where id = @p0 and active = 1", p_int_idEstado)
+            If l_dtt.Rows.Count = 0 OrElse CInt(l_dtt.Rows(0)("id_tipoDocumento")) <> p_obj_documento.a_int_id_tipodocumento Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "estadoNoPermitidoGuardar")
+            Dim l_dtt_perfil As DataTable = Idae.f_dtt_consultar("select id_perfil from seg_usuario where id = @p0", p_int_idUsuario)
+            Dim l_int_perfil As Integer = If(l_dtt_perfil.Rows.Count = 0, 0, CInt(l_dtt_perfil.Rows(0)(0)))
+            If Not f_dtt_estadosDocumentoActual(p_obj_documento.a_int_id, p_int_idUsuario, p_str_eid, l_int_perfil).Rows.Cast(Of DataRow).Any(Function(r) CInt(r("id")) = p_int_idEstado) Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "estadoNoPermitidoGuardar")
+            If CBool(l_dtt.Rows(0)("observacionesObligatorio")) AndAlso Trim(p_str_notas) = "" Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "observacionesObligatorias")
             Dim l_str As String = Idae.f_str_ejecutarComandoSQL("update doc_documento set id_estadoTipoDocumento = @p0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p2", p_int_idEstado, p_int_idUsuario, p_obj_documento.a_int_id)
             If l_str <> "" Then Return l_str
             p_obj_documento.a_int_id_estadoTipoDocumento = p_int_idEstado
-            Return Idae.f_str_ejecutarComandoSQL("insert into doc_documento_estadoTipoDocumento (id_documento, id_estadoTipoDocumento, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p2, uuid(), @p3, now(), 1)",
-                                                 p_obj_documento.a_int_id, p_int_idEstado, p_str_eid, p_int_idUsuario)
+            Return Idae.f_str_ejecutarComandoSQL("insert into doc_documento_estadoTipoDocumento (id_documento, id_estadoTipoDocumento, notas, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p4, @p2, uuid(), @p3, now(), 1)",
+                                                 p_obj_documento.a_int_id, p_int_idEstado, p_str_eid, p_int_idUsuario, If(p_str_notas, ""))
         End Function
     End Class
 

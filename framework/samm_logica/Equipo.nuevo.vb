@@ -49,6 +49,89 @@ Namespace samm_logica
                    "SERIALES NO ENCONTRADOS" & vbNewLine & l_str_noEncontrados &
                    If(l_str_errores = "", "", "LECTURAS NO VÁLIDAS" & vbNewLine & l_str_errores)
         End Function
+
+        ''' <summary>El equipo está en un contrato activo (cnt_contratoEquipo); p_dtt_programas recibe sus filas (id_contrato).</summary>
+        Public Shared Function f_bln_enContrato(ByVal p_obj_equipo As equ_equipo, Optional ByRef p_dtt_programas As DataTable = Nothing) As Boolean
+            p_dtt_programas = capadatos.Idae.f_dtt_consultar("select e.id_contrato from cnt_contratoEquipo e join cnt_contrato c on c.id = e.id_contrato and c.active = 1 where e.id_equipo = @p0 and e.active = 1 order by e.id_contrato", p_obj_equipo.a_int_id)
+            Return p_obj_equipo.a_int_id > 0 AndAlso p_dtt_programas.Rows.Count > 0
+        End Function
+
+        ''' <summary>
+        ''' El equipo sigue en la garantía del distribuidor: no cancelada, antes del vencimiento y, si el modelo maneja
+        ''' horómetro con horas de garantía, por debajo de ellas.
+        ''' </summary>
+        Public Shared Function f_bln_enGarantiaDistribuidor(ByVal p_dat_vencimiento As Date, ByVal p_bol_manejaHorometro As Boolean, ByVal p_dbl_horometro As Double, ByVal p_int_garantiaHoras As Integer, ByVal p_str_garantiaCancelada As String) As Boolean
+            If {"1", "True"}.Contains(Convert.ToString(p_str_garantiaCancelada)) OrElse p_dat_vencimiento < Today Then Return False
+            Return Not (p_bol_manejaHorometro AndAlso p_int_garantiaHoras > 0 AndAlso p_dbl_horometro > p_int_garantiaHoras)
+        End Function
+
+        ''' <summary>El modelo (cat_catalogo.equipo) maneja horómetro.</summary>
+        Public Shared Function f_bol_manejaHorometro(ByVal p_int_idModelo As Integer) As Boolean
+            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select manejaHorometro from [cat_catalogo.equipo] where id = @p0", p_int_idModelo)
+            Return l_dtt.Rows.Count > 0 AndAlso CBool(l_dtt.Rows(0)(0))
+        End Function
+
+        ''' <summary>El serial no está vacío ni lo tiene otro equipo activo de la empresa: "" o res_mensajes.serialNoValido.</summary>
+        Public Shared Function f_str_validarSerial(ByVal p_int_idEquipo As Integer, ByVal p_str_serial As String, ByVal p_str_eid As String) As String
+            If Trim(p_str_serial) = "" OrElse capadatos.Idae.f_dtt_consultar("select id from equ_equipo where trim(equipo_serial) = trim(@p0) and id <> @p1 and active = 1 and (@p2 = '' or eid = @p2)", p_str_serial, p_int_idEquipo, If(p_str_eid, "")).Rows.Count > 0 Then
+                Return Aplicacion.f_str_textoRecurso("res_mensajes", "serialNoValido")
+            End If
+            Return ""
+        End Function
+
+        ''' <summary>Deja la lectura del horómetro en la trazabilidad del equipo (con el reporte, si lo hay). "" o el error.</summary>
+        Public Shared Function f_str_actualizarHorometro(ByVal p_int_idEquipo As Integer, ByVal p_int_idReporte As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, Optional ByVal p_int_idDocumento As Integer = 0, Optional ByVal p_int_idEstado As Integer = 0) As String
+            Dim l_obj_equipo As New equ_equipo(p_int_idEquipo, p_int_idUsuario)
+            Dim l_obj_traza As New equ_trazabilidad(p_int_idUsuario)
+            l_obj_traza.a_int_id_equipo = p_int_idEquipo
+            l_obj_traza.a_dbl_horometro = p_dbl_horometro
+            l_obj_traza.a_dat_fecha_ff = p_dat_fecha
+            l_obj_traza.a_int_id_reporteTecnico = p_int_idReporte
+            l_obj_traza.a_int_id_documento = p_int_idDocumento
+            l_obj_traza.a_int_id_estadoEquipo = p_int_idEstado
+            l_obj_traza.a_int_id_sucursal = l_obj_equipo.a_int_id_sucursal
+            l_obj_traza.a_int_id_tercero = l_obj_equipo.a_int_id_tercero
+            Dim l_str As String = l_obj_traza.f_strInsertar("", Aplicacion.f_str_EmpresaPorDefecto())
+            If l_str = "" AndAlso p_dat_fecha >= l_obj_equipo.a_dat_ultimaLectura_fh Then
+                l_str = capadatos.Idae.f_str_ejecutarComandoSQL("update equ_equipo set horometroActual = @p0, ultimaLectura_fh = @p1 where id = @p2", p_dbl_horometro, p_dat_fecha, p_int_idEquipo)
+            End If
+            Return l_str
+        End Function
+
+        ''' <summary>
+        ''' Variables del modelo del equipo (cat_catalogo.equipo_atributo de atributos variables) agrupadas por sección: una fila sin
+        ''' id_atributo por sección y luego sus atributos, con el último valor tomado (ultimovalor). Columnas id_atributo,
+        ''' cat_atributo_atributo, valorMinimo, ValorMaximo, ultimovalor, valor (el de este reporte).
+        ''' </summary>
+        Public Shared Function f_dtt_variablesAgrupadas(ByVal p_int_idEquipo As Integer, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer, ByVal p_int_idDocumento As Integer, ByVal p_int_idReporte As Integer) As DataTable
+            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select a.id as id_atributo, a.atributo as cat_atributo_atributo, coalesce(s.seccionAtributo, '') as seccion, ea.valorMinimo, ea.ValorMaximo, " &
+                "(select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = e.id and v.id_atributo = a.id and v.active = 1 order by v.fecha_ff desc, v.id desc limit 1) as ultimovalor, " &
+                "(select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = e.id and v.id_atributo = a.id and v.active = 1 and v.id_reporteTecnico = @p1 and @p1 > 0 limit 1) as valor " &
+                "from equ_equipo e join [cat_catalogo.equipo_atributo] ea on ea.[id_catalogo.equipo] = e.[id_catalogo.equipo] and ea.active = 1 join cat_atributo a on a.id = ea.id_atributo and a.active = 1 and a.esVariable = 1 " &
+                "left join cat_seccionAtributo s on s.id = a.id_seccionAtributo where e.id = @p0 order by s.seccionAtributo, ea.orden, a.atributo", p_int_idEquipo, p_int_idReporte)
+            Dim l_dtt_agrupada As DataTable = l_dtt.Clone
+            For Each l_grp In l_dtt.Rows.Cast(Of DataRow).GroupBy(Function(r) Convert.ToString(r("seccion")))
+                Dim l_row As DataRow = l_dtt_agrupada.NewRow
+                l_row("cat_atributo_atributo") = l_grp.Key
+                l_row("seccion") = l_grp.Key
+                l_dtt_agrupada.Rows.Add(l_row)
+                For Each l_row_atributo As DataRow In l_grp
+                    l_dtt_agrupada.ImportRow(l_row_atributo)
+                Next
+            Next
+            Return l_dtt_agrupada
+        End Function
+
+        ''' <summary>
+        ''' Atributos de la prueba (cat_pruebaCheckList_atributo) con el valor tomado en la OT para el equipo: id_atributo,
+        ''' cat_atributo_atributo, id_tipoAtributo, id (del valor), equipoAtributo, id_opcionAtributo, fecha_ff.
+        ''' </summary>
+        Public Shared Function f_dtt_variablesChecklist(ByVal p_int_idEquipo As Integer, ByVal p_int_idDocumento As Integer, ByVal p_str_eid As String, ByVal p_int_idPrueba As Integer) As DataTable
+            Return capadatos.Idae.f_dtt_consultar("select a.id as id_atributo, a.atributo as cat_atributo_atributo, a.id_tipoAtributo, v.id, v.equipoAtributo, v.id_opcionAtributo, v.fecha_ff " &
+                "from cat_pruebaCheckList_atributo p join cat_atributo a on a.id = p.id_atributo and a.active = 1 " &
+                "left join equ_equipoAtributo v on v.id_atributo = a.id and v.id_equipo = @p0 and v.[id_documento.ot] = @p1 and v.id_pruebaCheckList = @p2 and v.active = 1 " &
+                "where p.id_pruebaCheckList = @p2 and p.active = 1 order by a.atributo", p_int_idEquipo, p_int_idDocumento, p_int_idPrueba)
+        End Function
     End Class
 
 End Namespace

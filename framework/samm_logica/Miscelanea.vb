@@ -6,6 +6,18 @@ Namespace samm_logica
         Public Shared Function f_bol_esDBNULL(ByVal p_obj_valor As Object) As Boolean
             Return p_obj_valor Is Nothing OrElse IsDBNull(p_obj_valor) OrElse GetType(DBNull).Equals(p_obj_valor)
         End Function
+
+        ''' <summary>El número escrito con coma o punto decimal; 0 si no es número.</summary>
+        Public Shared Function f_dbl_stringADouble(ByVal p_str_valor As String) As Double
+            Dim l_dbl As Double
+            Double.TryParse(If(p_str_valor, "").Trim.Replace(",", "."), Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, l_dbl)
+            Return l_dbl
+        End Function
+
+        ''' <summary>p_int_cantidad espacios de HTML (&amp;nbsp;).</summary>
+        Public Shared Function f_str_espacios(ByVal p_int_cantidad As Integer) As String
+            Return String.Concat(Enumerable.Repeat("&nbsp;", Math.Max(p_int_cantidad, 0)))
+        End Function
     End Class
 
 End Namespace

@@ -32,6 +32,29 @@ Namespace samm_logica
             End Using
             Return New String(l_byteV.Select(Function(b) l_str_caracteres(b Mod l_str_caracteres.Length)).ToArray)
         End Function
+
+        ''' <summary>El cargo del usuario tiene la marca (seg_cargo.esTecnico, escoordinador, esComercial).</summary>
+        Private Shared Function f_bol_cargo(ByVal p_int_idUsuario As Integer, ByVal p_str_columna As String) As Boolean
+            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select c." & p_str_columna & " from seg_usuario u join seg_cargo c on c.id = u.id_cargo where u.id = @p0", p_int_idUsuario)
+            Return l_dtt.Rows.Count > 0 AndAlso {"1", "True"}.Contains(Convert.ToString(l_dtt.Rows(0)(0)))
+        End Function
+
+        Public Shared Function f_bol_esCoordinador(ByVal p_int_idUsuario As Integer) As Boolean
+            Return f_bol_cargo(p_int_idUsuario, "escoordinador")
+        End Function
+
+        Public Shared Function f_bol_esTecnico(ByVal p_int_idUsuario As Integer) As Boolean
+            Return f_bol_cargo(p_int_idUsuario, "esTecnico")
+        End Function
+
+        Public Shared Function f_bol_esComercial(ByVal p_int_idUsuario As Integer) As Boolean
+            Return f_bol_cargo(p_int_idUsuario, "esComercial")
+        End Function
+
+        ''' <summary>El perfil puede la acción sobre los ítems del tipo de documento (funcionalidad itemDocumento_&lt;tipo&gt; o itemDocumento).</summary>
+        Public Function f_bol_tienePermisoItemDocumento(ByVal p_int_tipoDocumento As Integer, ByVal p_str_accion As String) As Boolean
+            Return a_int_idPerfil = 1 OrElse f_bln_tienePermiso("itemDocumento_" & p_int_tipoDocumento, p_str_accion) OrElse f_bln_tienePermiso("itemDocumento", p_str_accion)
+        End Function
     End Class
 
     Public Class MiscelaneaBD

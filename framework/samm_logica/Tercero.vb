@@ -40,6 +40,31 @@ Namespace samm_logica
                 l_obj_contacto.f_strInsertar(p_str_licencia, p_str_eid)
             Next
         End Sub
+
+        ''' <summary>La sucursal principal del cliente recién creado, con sus datos (nombre, dirección, zona, teléfono, correo, contacto). "" o el error.</summary>
+        Public Shared Function f_str_crearSucursalParaCliente(ByVal p_obj_tercero As ter_tercero, ByVal p_int_idUsuario As Integer) As String
+            Dim l_obj_sucursal As New ter_sucursal(p_int_idUsuario)
+            l_obj_sucursal.a_int_id_tercero = p_obj_tercero.a_int_id
+            l_obj_sucursal.a_str_sucursal = p_obj_tercero.a_str_tercero
+            l_obj_sucursal.a_str_Direccion = p_obj_tercero.a_str_direccion
+            l_obj_sucursal.a_int_id_zona = p_obj_tercero.a_int_id_zona
+            l_obj_sucursal.a_str_telefono = p_obj_tercero.a_str_telefono
+            l_obj_sucursal.a_str_Email = p_obj_tercero.a_str_email
+            l_obj_sucursal.a_str_contacto = p_obj_tercero.a_str_contacto
+            l_obj_sucursal.a_int_id_estadoTercero = p_obj_tercero.a_int_id_estadoTercero
+            Return l_obj_sucursal.f_strInsertar("", Aplicacion.f_str_EmpresaPorDefecto())
+        End Function
+
+        ''' <summary>El usuario queda como contacto del cliente (ter_contacto), con sus datos. "" o el error.</summary>
+        Public Shared Function f_str_crearContactoParaCliente(ByVal p_obj_tercero As ter_tercero, ByVal p_obj_usuario As seg_usuario, ByVal p_obj_tx As Object) As String
+            Dim l_obj_contacto As New ter_contacto(p_obj_usuario.a_int_id)
+            l_obj_contacto.a_int_id_tercero = p_obj_tercero.a_int_id
+            l_obj_contacto.a_int_id_usuario = p_obj_usuario.a_int_id
+            l_obj_contacto.a_str_contacto = p_obj_usuario.a_str_nombre
+            l_obj_contacto.a_str_Email = p_obj_usuario.a_str_email
+            l_obj_contacto.a_str_telefono = p_obj_usuario.a_str_telefono
+            Return l_obj_contacto.f_strInsertar("", Aplicacion.f_str_EmpresaPorDefecto())
+        End Function
     End Class
 
 End Namespace

@@ -80,6 +80,48 @@ Namespace samm_logica
         contiene
         operadoresAritmeticos
         unicoValor
+        [Like]
+    End Enum
+
+    ''' <summary>Tipos de programación (ort_programacion.id_tipoProgramacion).</summary>
+    Public Enum enu_tipoProgramacion
+        ot = 1
+        planificacion = 2
+        inspeccion = 3
+        reemplazada = 4
+    End Enum
+
+    ''' <summary>Tipos de catálogo (cat_tipoCatalogo.id) que nombra el código.</summary>
+    Public Enum enu_tipoCatalogo
+        repuesto = 1
+        equipo = 2
+        actividad = 3
+        tempario = 4
+    End Enum
+
+    ''' <summary>Filtro de actividades del reporte técnico móvil.</summary>
+    Public Enum enu_FiltroActividades
+        PLANEADADS = 0
+        TEMPARIO = 1
+        TODAS = 2
+    End Enum
+
+    ''' <summary>Tipo de programación de un técnico en una OT.</summary>
+    Public Enum csTipoProgramacion
+        tecnico = 1
+    End Enum
+
+    ''' <summary>Documentos que se confirman desde la OT móvil (doc_confirm.aspx?t=): su tipo de documento.</summary>
+    Public Enum csDocumentosConfirm
+        devolucion = enu_tipoDocumento.entrada
+        requisiciones = enu_tipoDocumento.requisicion
+    End Enum
+
+    ''' <summary>Tipos de documento hijo en la solicitud móvil.</summary>
+    Public Enum tpdoc
+        sol = enu_tipoDocumento.solicitudServicio
+        ot = enu_tipoDocumento.orden_trabajo
+        rq = enu_tipoDocumento.requisicion
     End Enum
 
 End Namespace

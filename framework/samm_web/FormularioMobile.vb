@@ -8,6 +8,18 @@ Namespace samm_web
             If web.f_int_usuarioActual() = 0 Then Response.Redirect("~/mob/ini/login.aspx", True)
             MyBase.OnPreInit(e)
         End Sub
+
+        Protected ReadOnly Property Profile() As Profile.ProfileBase
+            Get
+                Return Context.Profile
+            End Get
+        End Property
+
+        Protected ReadOnly Property ApplicationInstance() As HttpApplication
+            Get
+                Return Context.ApplicationInstance
+            End Get
+        End Property
     End Class
 
 End Namespace

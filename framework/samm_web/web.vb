@@ -128,6 +128,14 @@ Namespace samm_web
                 Return ex.Message
             End Try
         End Function
+
+        ''' <summary>Colores de los días del calendario (clases CSS cronoPeque_&lt;color&gt;).</summary>
+        Public Enum enu_coloresCalendario
+            naranjaClaro
+            morado
+            verdeClaro
+            azulClaro
+        End Enum
     End Class
 
 End Namespace
