@@ -121,9 +121,9 @@ Partial Class mob_app_OT
         hyp_equipo.Visible = True
         ' The requisition link appears only if the flow has at least one destination state of
         ' category 3 from the current state. The return link below uses category 5 the same way.
-        l_dtt_flujo = samm_logica.Documento.f_dtt_estadosDestinoEnFlujoDocumento(l_doc_documento.a_int_id_subtipoDocumento, l_doc_documento.a_int_id_estadoTipoDocumento, 3, f_str_empresaActual("doc_flujoDocumento"))
+        l_dtt_flujo = samm_logica.Documento.f_dtt_estadosDestinoEnFlujoDocumento(l_doc_documento.a_int_id_subtipoDocumento, l_doc_documento.a_int_id_estadoTipoDocumento, csDocumentosConfirm.requisiciones, f_str_empresaActual("doc_flujoDocumento"))
         hyp_rq.Visible = l_dtt_flujo.Rows.Count > 0
-        l_dtt_flujo = samm_logica.Documento.f_dtt_estadosDestinoEnFlujoDocumento(l_doc_documento.a_int_id_subtipoDocumento, l_doc_documento.a_int_id_estadoTipoDocumento, 5, f_str_empresaActual("doc_flujoDocumento"))
+        l_dtt_flujo = samm_logica.Documento.f_dtt_estadosDestinoEnFlujoDocumento(l_doc_documento.a_int_id_subtipoDocumento, l_doc_documento.a_int_id_estadoTipoDocumento, csDocumentosConfirm.devolucion, f_str_empresaActual("doc_flujoDocumento"))
         hyp_devolucion.Visible = l_dtt_flujo.Rows.Count > 0
         lbl_ot.Visible = True
         lbl_documento.Visible = True

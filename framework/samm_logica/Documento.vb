@@ -16,7 +16,7 @@ Namespace samm_logica
         requisicion = 9
         ' Nombres con que los llama el sitio móvil.
         SOLICITUD = 1
-        T_COT = 3
+        T_COT = 4
         ENTRADA_SALIDA = 6
         T_REMIN = 9
         CUENTA_COBRAR = 10

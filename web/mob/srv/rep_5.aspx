@@ -1,0 +1,33 @@
+<%@ Page Language="VB" AutoEventWireup="false" Inherits="samm_mobile.mob_srv_rep_5" %>
+<!DOCTYPE html>
+<html>
+<head runat="server"><title>Gestión de mantenimiento</title><meta name="viewport" content="width=device-width" /></head>
+<body>
+<form id="form1" runat="server">
+<asp:HyperLink ID="HyperLink2" runat="server" /><br />
+<asp:HyperLink ID="HyperLink1" runat="server" /><br />
+<asp:HyperLink ID="hpr_siguiente" runat="server" /><br />
+<asp:Label ID="lbl_paso5" runat="server" /><br />
+<asp:Label ID="lbl_otT" runat="server" /><br />
+<asp:Label ID="lbl_clienteT" runat="server" /><br />
+<asp:Label ID="lblOT" runat="server" /><br />
+<asp:Label ID="lblCliente" runat="server" /><br />
+<asp:Label ID="lbl_equipo" runat="server" /><br />
+<asp:DropDownList ID="drp_equipo" runat="server" /><br />
+<asp:Label ID="lbl_fecha" runat="server" /><br />
+<asp:DropDownList ID="drpDia" runat="server" /><br />
+<asp:DropDownList ID="drpMes" runat="server" /><br />
+<asp:DropDownList ID="drpAno" runat="server" /><br />
+<asp:Label ID="lbl_hora" runat="server" /><br />
+<asp:DropDownList ID="drpHora" runat="server" /><br />
+<asp:DropDownList ID="drpMinuto" runat="server" /><br />
+<asp:Label ID="lbl_horometro" runat="server" /><br />
+<asp:TextBox ID="txthorometro" runat="server" /><br />
+<asp:Label ID="lbl_estado" runat="server" /><br />
+<asp:DropDownList ID="drp_estado" runat="server" /><br />
+<asp:GridView ID="grvAtributos" runat="server" AutoGenerateColumns="true" /><br />
+<asp:Button ID="btnAceptar" runat="server" /><br />
+<asp:Label ID="lbl_mensaje" runat="server" /><br />
+</form>
+</body>
+</html>
