@@ -58,3 +58,15 @@ insert into doc_flujoDocumento (id_subtipoDocumento_origen, id_subtipoDocumento_
 select o.id, d.id, 0, concat(o.prefijo, '-', d.prefijo), '01', uuid(), 1, now()
 from doc_subtipoDocumento o join doc_subtipoDocumento d on (o.id_tipoDocumento, d.id_tipoDocumento) in ((1, 2), (2, 9), (2, 6), (4, 4))
 where not exists (select 1 from doc_flujoDocumento f where f.id_subtipoDocumento_origen = o.id and f.id_subtipoDocumento_destino = d.id);
+
+-- Parámetros que leen las páginas móviles.
+insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo)
+select t.config, t.modulo, t.valor, t.descripcion, '01', uuid(), 1, now() from (
+  select 'SUBTIPO_TIPO_DOCUMENTO_OFERTA_SUPERIOR' as config, 'ots' as modulo, '0' as valor, 'Subtipo de la oferta superior (no se ofrece en la cotización móvil)' as descripcion
+  union all select 'SUBTIPO_TIPO_DOCUMENTO_PREOFERTA', 'ots', '0', 'Subtipo de la preoferta (no se ofrece en la cotización móvil)'
+  union all select 'SUBTIPO_TIPO_DOCUMENTO_ARRIENDO_DIRECTO', 'ots', '0', 'Subtipo del arriendo directo (no se ofrece en la cotización móvil)'
+  union all select 'CotClientesAsociados', 'documentos', '1', 'El asesor queda como contacto del cliente que crea'
+  union all select 'pci_ot_mobile_mostrarControlesCompromisos', 'mobile', '1', 'El reporte móvil pide compromisos'
+  union all select 'pci_ot_mobile_mostrarControlesRecomendaciones', 'mobile', '1', 'El reporte móvil pide recomendaciones'
+  union all select 'formatoOT', 'mobile', '', 'Reporte (rep_reporte) con que se imprime la OT en el móvil') t
+where not exists (select 1 from gen_config c where c.config = t.config and c.modulo = t.modulo);

@@ -64,7 +64,7 @@ Partial Class mob_app_programarOT
         'Si se encuentra la ot cargar los datos
         If obj_dtt.Rows.Count = 1 Then
             lblOT.Text = obj_dtt.Rows(0).Item("doc_documento_ot_doc_subtipodocumento_prefijo") & "-" & obj_dtt.Rows(0).Item("doc_documento_ot_documento_numero")
-            lblEquipo.Text = obj_dtt.Rows(0).Item("equ_equipo_equipo")
+            lblEquipo.Text = obj_dtt.Rows(0).Item("equ_equipo_equipo").ToString
             lblCliente.Text = obj_dtt.Rows(0).Item("doc_documento_ot_ter_tercero_cliente_tercero")
             s_cargarDrops()
             'Cargar Drops

@@ -10,7 +10,7 @@ Partial Class mob_app_buscarEquipo
         If Not IsPostBack Then
             s_inicializarControles()
             If Request.QueryString("id") <> "" AndAlso IsNumeric(Request.QueryString("id")) Then
-                hyp_volver.NavigateUrl = "OT.aspx?id=" & Request.QueryString("id")
+                hyp_volver.NavigateUrl = "../srv/OT.aspx?id=" & Request.QueryString("id")
                 s_cargarGrilla()
             End If
         End If
@@ -108,7 +108,7 @@ Partial Class mob_app_buscarEquipo
             Dim l_doc_ot As New samm_datos.doc_documento_ot(CInt(Request.QueryString("id")), -1)
             l_doc_ot.a_int_id_equipo = p_int_idNuevoEquipo
             l_doc_ot.f_strActualizar(Nothing)
-            Response.Redirect("OT.aspx?id=" & Request.QueryString("id"))
+            Response.Redirect("../srv/OT.aspx?id=" & Request.QueryString("id"))
         End If
     End Sub
 End Class

@@ -1034,7 +1034,7 @@ Namespace capadatos.samm_datos
         End Function
         ''' <summary>Las actividades activas de la empresa.</summary>
         Public Shared Function f_dttListacat_catalogo_actividades(ByVal p_str_eid As String) As DataTable
-            Return f_dttcat_catalogo_actividades("active = 1", "[catalogo.actividad]", "", p_str_eid)
+            Return f_dttcat_catalogo_actividades("active = 1", "[catalogo.actividad]", "id, [catalogo.actividad] as [cat_catalogo.actividad]", p_str_eid)
         End Function
 
         ''' <summary>Resumen de la actividad: en cuántos temparios y documentos está.</summary>

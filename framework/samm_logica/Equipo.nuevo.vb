@@ -101,12 +101,13 @@ Namespace samm_logica
         ''' <summary>
         ''' Variables del modelo del equipo (cat_catalogo.equipo_atributo de atributos variables) agrupadas por sección: una fila sin
         ''' id_atributo por sección y luego sus atributos, con el último valor tomado (ultimovalor). Columnas id_atributo,
-        ''' cat_atributo_atributo, valorMinimo, ValorMaximo, ultimovalor, valor (el de este reporte).
+        ''' cat_atributo_atributo, valorMinimo, ValorMaximo, ultimovalor, valor e id (el valor de este reporte; -1 en las secciones).
         ''' </summary>
         Public Shared Function f_dtt_variablesAgrupadas(ByVal p_int_idEquipo As Integer, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer, ByVal p_int_idDocumento As Integer, ByVal p_int_idReporte As Integer) As DataTable
             Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select a.id as id_atributo, a.atributo as cat_atributo_atributo, coalesce(s.seccionAtributo, '') as seccion, ea.valorMinimo, ea.ValorMaximo, " &
                 "(select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = e.id and v.id_atributo = a.id and v.active = 1 order by v.fecha_ff desc, v.id desc limit 1) as ultimovalor, " &
-                "(select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = e.id and v.id_atributo = a.id and v.active = 1 and v.id_reporteTecnico = @p1 and @p1 > 0 limit 1) as valor " &
+                "(select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = e.id and v.id_atributo = a.id and v.active = 1 and v.id_reporteTecnico = @p1 and @p1 > 0 limit 1) as valor, " &
+                "coalesce((select v.id from equ_equipoAtributo v where v.id_equipo = e.id and v.id_atributo = a.id and v.active = 1 and v.id_reporteTecnico = @p1 and @p1 > 0 limit 1), 0) as id " &
                 "from equ_equipo e join [cat_catalogo.equipo_atributo] ea on ea.[id_catalogo.equipo] = e.[id_catalogo.equipo] and ea.active = 1 join cat_atributo a on a.id = ea.id_atributo and a.active = 1 and a.esVariable = 1 " &
                 "left join cat_seccionAtributo s on s.id = a.id_seccionAtributo where e.id = @p0 order by s.seccionAtributo, ea.orden, a.atributo", p_int_idEquipo, p_int_idReporte)
             Dim l_dtt_agrupada As DataTable = l_dtt.Clone
@@ -114,6 +115,7 @@ Namespace samm_logica
                 Dim l_row As DataRow = l_dtt_agrupada.NewRow
                 l_row("cat_atributo_atributo") = l_grp.Key
                 l_row("seccion") = l_grp.Key
+                l_row("id") = -1
                 l_dtt_agrupada.Rows.Add(l_row)
                 For Each l_row_atributo As DataRow In l_grp
                     l_dtt_agrupada.ImportRow(l_row_atributo)

@@ -10,7 +10,7 @@
 <asp:Label ID="lbl_estado" runat="server" /><br />
 <asp:DropDownList ID="drp_estados" runat="server" /><br />
 <asp:Label ID="lbl_notas" runat="server" /><br />
-<asp:TextBox ID="txtNotas" runat="server" /><br />
+<asp:TextBox ID="txtNotas" runat="server" TextMode="MultiLine" Rows="3" /><br />
 <asp:Button ID="btnCrear" runat="server" /><br />
 <asp:Label ID="lbl_mensaje" runat="server" /><br />
 </form>

@@ -9,7 +9,9 @@
 <asp:Label ID="lbl_padreTit" runat="server" /><br />
 <asp:Label ID="lbl_padre" runat="server" /><br />
 <asp:Label ID="lbl_doc" runat="server" /><br />
-<asp:DataList ID="dtl_docs" runat="server" /><br />
+<asp:DataList ID="dtl_docs" runat="server">
+    <ItemTemplate><asp:HyperLink ID="hyp_doc" runat="server" NavigateUrl='<%# Eval("link") %>' Text='<%# Eval("prefijo") & " - " & Eval("numero") %>' /></ItemTemplate>
+</asp:DataList><br />
 </form>
 </body>
 </html>

@@ -21,7 +21,7 @@
 <asp:Label ID="lbl_email" runat="server" /><br />
 <asp:TextBox ID="txt_email" runat="server" /><br />
 <asp:Label ID="lbl_notas" runat="server" /><br />
-<asp:TextBox ID="txt_notas" runat="server" /><br />
+<asp:TextBox ID="txt_notas" runat="server" TextMode="MultiLine" Rows="3" /><br />
 <asp:Button ID="btnCrear" runat="server" /><br />
 <asp:Label ID="lbl_mensaje" runat="server" /><br />
 <asp:ValidationSummary ID="vsm_cat" runat="server" /><br />

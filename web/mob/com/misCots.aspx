@@ -16,7 +16,12 @@
 <asp:TextBox ID="txt_hasta" runat="server" /><br />
 <asp:Button ID="btn_buscar" runat="server" /><br />
 <asp:Label ID="lbl_mensaje" runat="server" /><br />
-<asp:GridView ID="grvCots" runat="server" AutoGenerateColumns="true" /><br />
+<asp:GridView ID="grvCots" runat="server" AutoGenerateColumns="true" AllowPaging="true" PageSize="20">
+    <Columns>
+        <asp:HyperLinkField DataNavigateUrlFields="id" DataNavigateUrlFormatString="nuevaCotizacion.aspx?id={0}" Text="Ver" />
+        <asp:HyperLinkField DataNavigateUrlFields="id" DataNavigateUrlFormatString="itemCot.aspx?doc={0}" Text="Ítems" />
+    </Columns>
+</asp:GridView><br />
 </form>
 </body>
 </html>

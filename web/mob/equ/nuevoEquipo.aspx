@@ -8,9 +8,9 @@
 <asp:Label ID="lbl_terCliente" runat="server" /><br />
 <asp:Label ID="lbl_tercero" runat="server" /><br />
 <asp:Label ID="lbl_sucursal" runat="server" /><br />
-<samtags:BusquedaMobile ID="bus_sucursal" runat="server" /><br />
+<samtags:BusquedaMobile ID="bus_sucursal" runat="server" a_str_tabla="ter_sucursal" /><br />
 <asp:Label ID="lbl_modelo" runat="server" /><br />
-<samtags:BusquedaMobile ID="bus_modelo" runat="server" /><br />
+<samtags:BusquedaMobile ID="bus_modelo" runat="server" a_str_tabla="cat_catalogo.equipo" /><br />
 <asp:Label ID="lbl_serial" runat="server" /><br />
 <asp:TextBox ID="txt_serial" runat="server" /><br />
 <asp:Label ID="lbl_codigo" runat="server" /><br />

@@ -17,7 +17,7 @@
 <asp:Label ID="lbl_estadop" runat="server" /><br />
 <asp:DropDownList ID="drpEstado" runat="server" /><br />
 <asp:Label ID="lbl_notas" runat="server" /><br />
-<asp:TextBox ID="txt_notas" runat="server" /><br />
+<asp:TextBox ID="txt_notas" runat="server" TextMode="MultiLine" Rows="3" /><br />
 <asp:HyperLink ID="hyp_firmar" runat="server" /><br />
 <asp:Button ID="btnAceptar" runat="server" /><br />
 <asp:Label ID="lbl_mensaje" runat="server" /><br />

@@ -24,7 +24,11 @@
 <asp:DropDownList ID="drp_tecnicos" runat="server" /><br />
 <table id="tbl_coordinador" runat="server"><tr><td></td></tr></table>
 <asp:Button ID="btn_buscar" runat="server" /><br />
-<asp:GridView ID="grvOtes" runat="server" AutoGenerateColumns="true" /><br />
+<asp:GridView ID="grvOtes" runat="server" AutoGenerateColumns="true" AllowPaging="true" PageSize="20">
+    <Columns>
+        <asp:HyperLinkField DataNavigateUrlFields="id" DataNavigateUrlFormatString="OT.aspx?id={0}" Text="Ver" />
+    </Columns>
+</asp:GridView><br />
 </form>
 </body>
 </html>

@@ -28,7 +28,9 @@
 <asp:DropDownList ID="drpMinuto2" runat="server" /><br />
 <asp:Label ID="lbl_actividades" runat="server" /><br />
 <table><tr id="tr_checkActividades" runat="server"><td></td></tr></table>
-<asp:RadioButtonList ID="rblFiltroActividades" runat="server" AutoPostBack="true" /><br />
+<asp:RadioButtonList ID="rblFiltroActividades" runat="server" AutoPostBack="true">
+    <asp:ListItem Value="0" /><asp:ListItem Value="1" /><asp:ListItem Value="2" Selected="True" />
+</asp:RadioButtonList><br />
 <table><tr id="tr1" runat="server"><td></td></tr></table>
 <asp:Label ID="lbl_Buscar" runat="server" /><br />
 <asp:TextBox ID="txt_busActividad" runat="server" /><br />
@@ -44,14 +46,14 @@
 <asp:DropDownList ID="drp_trabajos" runat="server" /><br />
 <asp:Button ID="btn_trabajos" runat="server" /><br />
 <asp:Label ID="lbl_trabajos" runat="server" /><br />
-<asp:TextBox ID="txt_trabajos" runat="server" /><br />
-<asp:RequiredFieldValidator ID="rfv_notas" runat="server" ControlToValidate="TODO" /><br />
+<asp:TextBox ID="txt_trabajos" runat="server" TextMode="MultiLine" Rows="3" /><br />
+<asp:RequiredFieldValidator ID="rfv_notas" runat="server" ControlToValidate="txt_trabajos" Text="*" /><br />
 <asp:Label ID="lbl_compromisos" runat="server" /><br />
-<asp:TextBox ID="txt_compromisos" runat="server" /><br />
+<asp:TextBox ID="txt_compromisos" runat="server" TextMode="MultiLine" Rows="3" /><br />
 <asp:CheckBox ID="chb_recordarCompromiso" runat="server" /><br />
 <table><tr id="tr_com" runat="server"><td></td></tr></table>
 <asp:Label ID="lbl_recomendaciones" runat="server" /><br />
-<asp:TextBox ID="txt_recomendaciones" runat="server" /><br />
+<asp:TextBox ID="txt_recomendaciones" runat="server" TextMode="MultiLine" Rows="3" /><br />
 <asp:CheckBox ID="chb_recordarRecomendaciones" runat="server" /><br />
 <table><tr id="tr_rec" runat="server"><td></td></tr></table>
 <asp:Button ID="btnAceptar" runat="server" /><br />

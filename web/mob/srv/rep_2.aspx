@@ -12,7 +12,14 @@
 <asp:Label ID="lbl_clienteT" runat="server" /><br />
 <asp:Label ID="lblOT" runat="server" /><br />
 <asp:Label ID="lblCliente" runat="server" /><br />
-<asp:GridView ID="grvTiempos" runat="server" AutoGenerateColumns="true" /><br />
+<asp:GridView ID="grvTiempos" runat="server" AutoGenerateColumns="false">
+    <Columns>
+        <asp:BoundField DataField="desde_fh" HeaderText="Inicio" />
+        <asp:TemplateField HeaderText="Fin"><ItemTemplate><asp:TextBox ID="txtCantidad" runat="server" Text='<%# Eval("hasta_h") %>' Columns="5" /></ItemTemplate></asp:TemplateField>
+        <asp:BoundField DataField="cat_catalogo.actividad_catalogo.actividad" HeaderText="Actividad" />
+        <asp:BoundField DataField="seg_usuario_nombre" HeaderText="Técnico" />
+    </Columns>
+</asp:GridView><br />
 <asp:Button ID="btnAceptar" runat="server" /><br />
 <asp:Label ID="lbl_mensaje" runat="server" /><br />
 </form>

@@ -18,7 +18,13 @@
 <asp:DropDownList ID="drp_otro" runat="server" AutoPostBack="true" /><br />
 <asp:Label ID="lbl_tecnicosGasto" runat="server" /><br />
 <asp:RadioButtonList ID="rbl_tecnicos" runat="server" /><br />
-<asp:GridView ID="grd_detalleGasto" runat="server" AutoGenerateColumns="true" /><br />
+<asp:GridView ID="grd_detalleGasto" runat="server" AutoGenerateColumns="false">
+    <Columns>
+        <asp:TemplateField HeaderText="Detalle"><ItemTemplate><asp:Label ID="lbl_id" runat="server" Text='<%# Eval("id") %>' Visible="false" /><%# Server.HtmlEncode(Convert.ToString(Eval("detalle"))) %></ItemTemplate></asp:TemplateField>
+        <asp:TemplateField HeaderText="Valor"><ItemTemplate><asp:TextBox ID="txt_valor" runat="server" Text='<%# Eval("valor") %>' Columns="8" /></ItemTemplate></asp:TemplateField>
+        <asp:TemplateField HeaderText="Cantidad"><ItemTemplate><asp:TextBox ID="txt_cantidad" runat="server" Text='<%# Eval("cantidad") %>' Columns="4" /></ItemTemplate></asp:TemplateField>
+    </Columns>
+</asp:GridView><br />
 <asp:Button ID="btnAceptar" runat="server" /><br />
 <asp:Button ID="bti_aprobar" runat="server" /><br />
 <asp:Label ID="lbl_mensaje" runat="server" /><br />

@@ -25,7 +25,18 @@
 <asp:TextBox ID="txthorometro" runat="server" /><br />
 <asp:Label ID="lbl_estado" runat="server" /><br />
 <asp:DropDownList ID="drp_estado" runat="server" /><br />
-<asp:GridView ID="grvAtributos" runat="server" AutoGenerateColumns="true" /><br />
+<asp:GridView ID="grvAtributos" runat="server" AutoGenerateColumns="false">
+    <Columns>
+        <asp:TemplateField>
+            <ItemTemplate><asp:HiddenField ID="hid_id" runat="server" Value='<%# Eval("id") %>' /><asp:Label ID="lbl_id" runat="server" Text='<%# Eval("id_atributo") %>' Visible="false" />
+                <%# Server.HtmlEncode(Convert.ToString(Eval("cat_atributo_atributo"))) %><%# Eval("ultimo_valor") %></ItemTemplate>
+        </asp:TemplateField>
+        <asp:TemplateField>
+            <ItemTemplate><asp:TextBox ID="txt_valor" runat="server" Text='<%# Eval("valor") %>' Columns="6" />
+                <asp:Label ID="lbl_vmn" runat="server" Text='<%# Eval("valorMinimo") %>' /> - <asp:Label ID="lbl_vmx" runat="server" Text='<%# Eval("ValorMaximo") %>' /></ItemTemplate>
+        </asp:TemplateField>
+    </Columns>
+</asp:GridView><br />
 <asp:Button ID="btnAceptar" runat="server" /><br />
 <asp:Label ID="lbl_mensaje" runat="server" /><br />
 </form>
