@@ -51,11 +51,11 @@ Partial Public Class mob_app_cambiarEstado
             Dim l_obj_cot As New samm_datos.doc_documento_cotizacion(p_int_idDoc, f_int_usuarioActual())
 
             lbl_doc.Text = l_obj_doc.a_str_prefijo & " - " & l_obj_doc.a_int_documento_numero & " v. " & l_obj_cot.a_int_version
-            lbl_doc.NavigateUrl = "nuevaCotizacion.aspx?id=" & l_obj_doc.a_int_id
+            lbl_doc.NavigateUrl = "../com/nuevaCotizacion.aspx?id=" & l_obj_doc.a_int_id
             hyp_menu.NavigateUrl = "menuComercial.aspx"
         Else
             lbl_doc.Text = l_obj_doc.a_str_prefijo & " - " & l_obj_doc.a_int_documento_numero
-            lbl_doc.NavigateUrl = "item.aspx?doc=" & l_obj_doc.a_int_id
+            lbl_doc.NavigateUrl = "../inv/item.aspx?doc=" & l_obj_doc.a_int_id
         End If
 
 
@@ -179,7 +179,7 @@ Partial Public Class mob_app_cambiarEstado
             End If
             If lbl_mensaje.Text = "" Then
                 If p_obj_doc.a_int_id_tipodocumento = 4 Then
-                    Response.Redirect("nuevaCotizacion.aspx?id=" & p_obj_doc.a_int_id)
+                    Response.Redirect("../com/nuevaCotizacion.aspx?id=" & p_obj_doc.a_int_id)
                 Else
                     ' Reloading by GET rebinds the states for the document's new state.
                     Response.Redirect(Request.RawUrl)
