@@ -43,6 +43,11 @@ select t.nombre, t.codigo, t.tipo, t.orden, t.edita, t.notas, '01', uuid(), 1, n
   union all select 'Nueva', 'NUE', 6, 1, 1, 0 union all select 'Nueva', 'NUE', 9, 1, 1, 0) t
 where not exists (select 1 from doc_estadoTipoDocumento e where e.id_tipoDocumento = t.tipo and e.estadoTipoDocumento_codigo = t.codigo);
 
+-- El perfil del técnico lleva los documentos a estos estados.
+insert into doc_estadoTipoDocumento_perfil (id_estadoTipoDocumento, id_perfil, eid, uid, id_usuario_creo, fecha_creo)
+select e.id, 2, '01', uuid(), 1, now() from doc_estadoTipoDocumento e
+where e.id_tipoDocumento in (1, 2, 4, 6, 9) and not exists (select 1 from doc_estadoTipoDocumento_perfil p where p.id_estadoTipoDocumento = e.id and p.id_perfil = 2);
+
 insert into doc_prioridadDocumento (prioridadDocumento, prioridadDocumento_codigo, id_tipoDocumento, orden, tiempoRespuesta, eid, uid, id_usuario_creo, fecha_creo)
 select t.nombre, t.codigo, t.tipo, t.orden, t.horas, '01', uuid(), 1, now() from (
   select 'Alta' as nombre, 'ALTA' as codigo, 2 as tipo, 1 as orden, 8 as horas union all select 'Normal', 'NORMAL', 2, 2, 48

@@ -260,7 +260,7 @@ Partial Class mob_srv_rep_5
 
         If txthorometro.Visible Then
             If IsNumeric(txthorometro.Text) AndAlso _Fecha > #1/1/1900# Then
-                Dim _dt As DataTable = samm_datos.equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & 3 & " and id_reporteTecnico=" & _obj_reporte.a_int_id() & "and id_equipo=" & _obj_equipo.a_int_id(), "fecha_ff desc", "top 1 id,id_equipo,fecha_ff,horometro", "")
+                Dim _dt As DataTable = samm_datos.equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & 3 & " and id_reporteTecnico=" & _obj_reporte.a_int_id() & " and id_equipo=" & _obj_equipo.a_int_id(), "fecha_ff desc", "top 1 id,id_equipo,fecha_ff,horometro", "")
                 If txthorometro.Text <> "" AndAlso _Fecha <> CDate("01/01/1900 00:00") Then
                     lbl_mensaje.Text &= samm_logica.Reporte.f_str_registraHorometro(_obj_programacion, _obj_equipo.a_int_id, samm_logica.Miscelanea.f_dbl_stringADouble(txthorometro.Text), _Fecha, f_int_usuarioActual(), f_str_empresaActual("ort_programacion"), f_str_licencia(True), _int_estado)
                 End If

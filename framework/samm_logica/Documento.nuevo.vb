@@ -7,10 +7,10 @@ Namespace samm_logica
         ''' <summary>
         ''' Los estados a los que el perfil puede llevar el documento: los de su tipo, desde el actual en adelante (o los
         ''' que permiten regresar), y para un perfil distinto del 1 sólo los de doc_estadoTipoDocumento_perfil.
-        ''' Columnas id, estadoTipoDocumento, estadoTipoDocumento_codigo, orden.
+        ''' Columnas id, estadoTipoDocumento (también como estado), estadoTipoDocumento_codigo, orden.
         ''' </summary>
         Public Shared Function f_dtt_estadosDocumentoActual(ByVal p_int_idDocumento As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_int_idPerfil As Integer) As DataTable
-            Return Idae.f_dtt_consultar("select e.id, e.estadoTipoDocumento, e.estadoTipoDocumento_codigo, e.orden from doc_documento d " &
+            Return Idae.f_dtt_consultar("select e.id, e.estadoTipoDocumento, e.estadoTipoDocumento_codigo, e.orden, e.estadoTipoDocumento as estado from doc_documento d " &
                 "join doc_estadoTipoDocumento e on e.id_tipoDocumento = d.id_tipodocumento and e.active = 1 " &
                 "left join doc_estadoTipoDocumento a on a.id = d.id_estadoTipoDocumento " &
                 "where d.id = @p0 and (a.id is null or e.orden >= a.orden or e.puedeRegresar = 1) " &

@@ -1,0 +1,179 @@
+' Sitio móvil (041, 042, 045, 046) para el técnico de la semilla (usuario 2), detrás de la licencia: el menú, la programación
+' del día, la OT desde la solicitud, el reporte paso a paso, programar técnicos, buscar y crear equipos, la cotización con sus
+' ítems y su correo, el cliente nuevo y el cambio de estado; luego las reglas: reportar sin técnico, ítem sin cantidad,
+' serial desconocido y el estado que sus reglas niegan.
+
+Public Class MovilTests
+
+    Private Const INT_TECNICO As Integer = 2
+
+    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_objV As Object()) As Integer
+        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_objV))
+    End Function
+
+    Private Shared Function f_int_estado(p_int_tipo As Integer, p_str_codigo As String) As Integer
+        Return CInt(f_obj_escalar("select id from doc_estadoTipoDocumento where id_tipoDocumento = @t and estadoTipoDocumento_codigo = @c", "@t", p_int_tipo, "@c", p_str_codigo))
+    End Function
+
+    Private Shared Function f_int_subtipo(p_int_tipo As Integer) As Integer
+        Return CInt(f_obj_escalar("select min(id) from doc_subtipoDocumento where id_tipoDocumento = @t", "@t", p_int_tipo))
+    End Function
+
+    ' Un cliente (con correo) y su sucursal; devuelve {tercero, sucursal}.
+    Private Shared Function f_intV_cliente(p_str_nombre As String) As Integer()
+        Dim l_int_ter = f_int_insertar("insert into ter_tercero (tercero, tercero_nit, email, esCliente, eid, uid, id_usuario_creo, fecha_creo) values (@n, @n, 'cliente@ejemplo.com', 1, '01', uuid(), 1, now())", "@n", p_str_nombre)
+        Return {l_int_ter, f_int_insertar("insert into ter_sucursal (sucursal, id_tercero, Direccion, eid, uid, id_usuario_creo, fecha_creo) values (@n, @t, 'Calle 1', '01', uuid(), 1, now())", "@n", "Sede " & p_str_nombre, "@t", l_int_ter)}
+    End Function
+
+    ' Un documento del subtipo del tipo dado en el estado dado, del cliente y equipo dados, hijo de p_int_padre.
+    Private Shared Function f_int_documento(p_int_tipo As Integer, p_str_estado As String, p_intV_cliente As Integer(), p_int_equipo As Integer, Optional p_int_padre As Integer = 0) As Integer
+        Dim l_int = f_int_insertar("insert into doc_documento (prefijo, documento_numero, id_documento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, id_equipo, fecha_fh, eid, uid, id_usuario_creo, fecha_creo, active) " &
+                                   "values ('T', @n, @p, @s, @e, @c, @u, @q, now(), '01', uuid(), 1, now(), 1)", "@n", New Random().Next(1000, 99999), "@p", p_int_padre, "@s", f_int_subtipo(p_int_tipo),
+                                   "@e", f_int_estado(p_int_tipo, p_str_estado), "@c", p_intV_cliente(0), "@u", p_intV_cliente(1), "@q", p_int_equipo)
+        Dim l_str_tabla = If(p_int_tipo = 1, "[doc_documento.solicitud]", "[doc_documento.ot]")
+        f_int_ejecutar("insert into " & l_str_tabla & " (id, " & If(p_int_tipo = 1, "", "id_equipo, ") & "eid, uid, id_usuario_creo, fecha_creo) values (@i, " & If(p_int_tipo = 1, "", "@q, ") & "'01', uuid(), 1, now())", "@i", l_int, "@q", p_int_equipo)
+        Return l_int
+    End Function
+
+    ' Un equipo de un modelo con horómetro, del cliente.
+    Private Shared Function f_int_equipo(p_intV_cliente As Integer(), p_str_serial As String) As Integer
+        Dim l_int_modelo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Compresor', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, manejaHorometro, eid, uid, id_usuario_creo, fecha_creo) values (@i, 1, '01', uuid(), 1, now())", "@i", l_int_modelo)
+        Return f_int_insertar("insert into equ_equipo (equipo, equipo_serial, [id_catalogo.equipo], id_tercero, id_sucursal, eid, uid, id_usuario_creo, fecha_creo) values (@s, @s, @m, @t, @u, '01', uuid(), 1, now())",
+                              "@s", p_str_serial, "@m", l_int_modelo, "@t", p_intV_cliente(0), "@u", p_intV_cliente(1))
+    End Function
+
+    ' Una OT en estado programada de una solicitud; con técnico: programada al técnico de la semilla desde hace tres horas, por dos.
+    Private Shared Function f_int_ot(Optional p_bln_tecnico As Boolean = True) As Integer
+        Dim l_intV = f_intV_cliente("Cliente " & Guid.NewGuid.ToString("N").Substring(0, 6))
+        Dim l_int_equipo = f_int_equipo(l_intV, "S-" & Guid.NewGuid.ToString("N").Substring(0, 6))
+        Dim l_int_ot = f_int_documento(2, "PRO", l_intV, l_int_equipo, f_int_documento(1, "NUE", l_intV, l_int_equipo))
+        If p_bln_tecnico Then
+            f_int_ejecutar("insert into ort_programacion ([id_documento.ot], id_usuario, id_tipoProgramacion, desde_fh, duracion, eid, uid, id_usuario_creo, fecha_creo, active) " &
+                           "values (@o, @u, 1, date_add(now(), interval -3 hour), 2, '01', uuid(), 1, now(), 1)", "@o", l_int_ot, "@u", INT_TECNICO)
+        End If
+        Return l_int_ot
+    End Function
+
+    ' Una actividad del catálogo (tipo 3); devuelve su id.
+    Private Shared Function f_int_actividad(p_str_nombre As String) As Integer
+        f_int_ejecutar("insert into cat_tipoCatalogo (id, tipocatalogo, eid, uid, id_usuario_creo, fecha_creo) select 3, 'Actividades', '01', uuid(), 1, now() from dual where not exists (select 1 from cat_tipoCatalogo where id = 3)")
+        Dim l_int_sub = f_int_insertar("insert into cat_subtipoCatalogo (subtipoCatalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Mano de obra', 3, '01', uuid(), 1, now())")
+        Dim l_int = f_int_insertar("insert into cat_catalogo (catalogo, id_subtipocatalogo, precioVenta, eid, uid, id_usuario_creo, fecha_creo) values (@n, @s, 1000, '01', uuid(), 1, now())", "@n", p_str_nombre, "@s", l_int_sub)
+        f_int_ejecutar("insert into [cat_catalogo.actividad] (id, eid, uid, id_usuario_creo, fecha_creo) values (@i, '01', uuid(), 1, now())", "@i", l_int)
+        Return l_int
+    End Function
+
+    Private Shared Function f_obj_boton(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_seguir(p_obj_nav.f_clic_boton(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares))))
+    End Function
+
+    ' Elige en una lista que hace postback.
+    Private Shared Function f_obj_elegir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_lista As String, p_str_valor As String) As Respuesta
+        Dim l_str = Navegador.f_str_nombre(p_obj.a_str_html, p_str_lista)
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str, New Dictionary(Of String, String) From {{l_str, p_str_valor}}))
+    End Function
+
+    ' El menú móvil abre desde la entrada de prueba y lleva a la programación, las solicitudes, las OT y el menú comercial.
+    <Fact>
+    Public Sub menu_LlevaALasPaginas()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/app/menu.aspx", INT_TECNICO))
+            For Each l_str In {"../srv/programacion.aspx", "../srv/sols.aspx", "../srv/ots.aspx", "menuComercial.aspx", "../inv/rq_confirm.aspx"}
+                Assert.Contains("href=""" & l_str & """", l_obj.a_str_html)
+                f_obj_ok(l_obj_nav.f_get("/mob/app/" & l_str))
+            Next
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/app/menuComercial.aspx"))
+            For Each l_str In {"../com/nuevaCotizacion.aspx", "../com/misCots.aspx", "../com/cliente.aspx"}
+                Assert.Contains("href=""" & l_str & """", l_obj.a_str_html)
+                f_obj_ok(l_obj_nav.f_get("/mob/app/" & l_str))
+            Next
+        End Using
+    End Sub
+
+    ' El calendario lleva al día, que lista la programación del técnico con su OT y el enlace para reportarla.
+    <Fact>
+    Public Sub programacion_VerElDia()
+        Dim l_int_ot = f_int_ot()
+        Dim l_dat = CDate(f_obj_escalar("select desde_fh from ort_programacion where [id_documento.ot] = @o", "@o", l_int_ot))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/programacion.aspx", INT_TECNICO))
+            Dim l_int_dia = (l_dat.Date - New Date(2000, 1, 1)).Days
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, "cld", Nothing, CStr(l_int_dia))))
+            Assert.Contains("programacionXdia.aspx", l_obj.a_str_url)
+            Assert.Contains("OT.aspx?id=" & l_int_ot, l_obj.a_str_html)
+            Assert.Contains("rep_1.aspx?ot=" & l_int_ot, l_obj.a_str_html)
+        End Using
+    End Sub
+    ' La página a la que se llegó debe ser p_str_url (si no, la prueba falla con el texto de la página).
+    Private Shared Sub s_en(p_obj As Respuesta, p_str_url As String)
+        Assert.True(p_obj.a_str_url.Contains(p_str_url), p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
+    End Sub
+
+    ' El nombre de la casilla de una CheckBoxList cuyo valor es p_str_valor.
+    Private Shared Function f_str_casilla(p_str_html As String, p_str_lista As String, p_str_valor As String) As String
+        Return Regex.Match(p_str_html, "name=""([^""]*" & p_str_lista & "\$\d+)"" value=""" & p_str_valor & """").Groups(1).Value
+    End Function
+
+    ' Paso 1 del reporte de la OT: ayer de 8:00 a 10:00, la actividad y los trabajos.
+    Private Shared Function f_obj_paso1(p_obj_nav As Navegador, p_int_ot As Integer, p_int_actividad As Integer) As Respuesta
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, "/mob/srv/rep_1.aspx?ot=" & p_int_ot, INT_TECNICO))
+        Dim l_dat = Date.Today.AddDays(-1)
+        Dim l_dic = f_dic_campos(l_obj.a_str_html, "drpDia", CStr(l_dat.Day), "drpMes", CStr(l_dat.Month), "drpAno", CStr(l_dat.Year), "drpHora", "8", "drpMinuto", "0", "drpHora2", "10", "drpMinuto2", "0", "txt_trabajos", "Cambio de filtro")
+        l_dic(f_str_casilla(l_obj.a_str_html, "cblActividades", CStr(p_int_actividad))) = CStr(p_int_actividad)
+        Return p_obj_nav.f_seguir(p_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", l_dic))
+    End Function
+
+    ' El reporte paso a paso: actividades y horas, el fin de cada actividad, las fallas, el horómetro, el gasto, la lista de
+    ' chequeo y el estado de la OT.
+    <Fact>
+    Public Sub reporte_PasoAPaso()
+        Dim l_int_ot = f_int_ot()
+        Dim l_int_actividad = f_int_actividad("Revisión " & l_int_ot)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_paso1(l_obj_nav, l_int_ot, l_int_actividad))
+            s_en(l_obj, "rep_2.aspx?r=")
+            Dim l_int_r = CInt(f_obj_escalar("select id from ort_reporteTecnico where [id_documento.ot] = @o", "@o", l_int_ot))
+            Assert.Equal("Cambio de filtro", CStr(f_obj_escalar("select trabajos from ort_reporteTecnico where id = @r", "@r", l_int_r)))
+            Assert.Equal(2D, CDec(f_obj_escalar("select duracion from ort_programacion where id_reporteTecnico = @r and [id_catalogo.actividad] = @a and id_usuario = @u", "@r", l_int_r, "@a", l_int_actividad, "@u", INT_TECNICO)))
+            ' Paso 2: la actividad termina a las 9:30.
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar", "grvTiempos$ctl02$txtCantidad", "09:30")
+            s_en(l_obj, "rep_3.aspx?r=" & l_int_r)
+            Assert.Equal(1.5D, CDec(f_obj_escalar("select duracion from ort_programacion where id_reporteTecnico = @r", "@r", l_int_r)))
+            ' Paso 3: la falla encontrada queda en la trazabilidad del equipo; sigue el horómetro (la OT tiene equipo).
+            Dim l_int_falla = f_int_insertar("insert into equ_falla (falla, equ_tipofalla_tipofalla, eid, uid, id_usuario_creo, fecha_creo) values ('Fuga', 'Mecánica', '01', uuid(), 1, now())")
+            f_int_ejecutar("insert into equ_estadoEquipo (estadoequipo, eid, uid, id_usuario_creo, fecha_creo) select 'Operativo', '01', uuid(), 1, now() from dual where not exists (select 1 from equ_estadoEquipo)")
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/rep_3.aspx?r=" & l_int_r))
+            Dim l_dic = f_dic_campos(l_obj.a_str_html)
+            l_dic(f_str_casilla(l_obj.a_str_html, "cblFallas", CStr(l_int_falla))) = CStr(l_int_falla)
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", l_dic)))
+            s_en(l_obj, "rep_5.aspx?r=" & l_int_r)
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from equ_trazabilidad t join dis_evento e on e.id = t.id_evento where t.id_reporteTecnico = @r and e.id_falla = @f and t.active = 1", "@r", l_int_r, "@f", l_int_falla)))
+            ' Horómetro del equipo.
+            Dim l_dat = Date.Today.AddDays(-1)
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar", "txthorometro", "1234", "drp_estado", CStr(f_obj_escalar("select min(id) from equ_estadoEquipo")),
+                                "drpDia", CStr(l_dat.Day), "drpMes", CStr(l_dat.Month), "drpAno", CStr(l_dat.Year), "drpHora", "10", "drpMinuto", "0")
+            s_en(l_obj, "rep_4.aspx?r=" & l_int_r)
+            Assert.Equal(1234D, CDec(f_obj_escalar("select horometroActual from equ_equipo e join doc_documento d on d.id_equipo = e.id where d.id = @o", "@o", l_int_ot)))
+            ' Paso de gastos: un insumo con su valor, y legalizar lleva a la lista de chequeo.
+            f_int_ejecutar("insert into cat_tipoCatalogo (id, tipocatalogo, eid, uid, id_usuario_creo, fecha_creo) select 6, 'Otros insumos', '01', uuid(), 1, now() from dual where not exists (select 1 from cat_tipoCatalogo where id = 6)")
+            Dim l_int_otro = f_int_insertar("insert into cat_subtipoCatalogo (subtipoCatalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Viáticos', 6, '01', uuid(), 1, now()); " &
+                                            "insert into cat_catalogo (catalogo, id_subtipocatalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Viáticos', last_insert_id(), '01', uuid(), 1, now())")
+            f_int_ejecutar("insert into [cat_catalogo.otro] (id, eid, uid, id_usuario_creo, fecha_creo) values (@i, '01', uuid(), 1, now())", "@i", l_int_otro)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/rep_4.aspx?r=" & l_int_r))
+            f_obj_elegir(l_obj_nav, l_obj, "drp_otro", CStr(l_int_otro))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/rep_4.aspx?r=" & l_int_r))
+            Dim l_int_gasto = CInt(f_obj_escalar("select id_gasto from ort_reporteTecnico where id = @r", "@r", l_int_r))
+            Assert.True(l_int_gasto > 0, Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar", "grd_detalleGasto$ctl02$txt_valor", "50000", "grd_detalleGasto$ctl02$txt_cantidad", "2")
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "bti_aprobar")
+            s_en(l_obj, "rep_6.aspx?r=" & l_int_r)
+            Assert.Equal(100000D, CDec(f_obj_escalar("select valor from gas_gasto where id = @g", "@g", l_int_gasto)))
+            ' Estado: cerrar la OT con notas.
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/estado.aspx?r=" & l_int_r))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar", "drpEstado", CStr(f_int_estado(2, "CER")), "txt_notas", "Equipo operando")
+            Assert.Equal(f_int_estado(2, "CER"), CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @o", "@o", l_int_ot)))
+            Assert.Equal("Equipo operando", CStr(f_obj_escalar("select notas from doc_documento_estadoTipoDocumento where id_documento = @o order by id desc limit 1", "@o", l_int_ot)))
+        End Using
+    End Sub
+End Class
