@@ -176,4 +176,59 @@ Public Class MovilTests
             Assert.Equal("Equipo operando", CStr(f_obj_escalar("select notas from doc_documento_estadoTipoDocumento where id_documento = @o order by id desc limit 1", "@o", l_int_ot)))
         End Using
     End Sub
+    ' Desde la solicitud se crea la OT (subtipo y tipo de servicio) y se avisa su estado por correo al cliente.
+    <Fact>
+    Public Sub ot_CrearDesdeLaSolicitud()
+        Dim l_int_ot = f_int_ot(False)
+        Dim l_int_sol = CInt(f_obj_escalar("select id_documento from doc_documento where id = @o", "@o", l_int_ot))
+        s_borrar_correos()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/sol.aspx?id=" & l_int_sol, INT_TECNICO))
+            Assert.Contains("OT.aspx?sol=" & l_int_sol, l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/OT.aspx?sol=" & l_int_sol))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "txtDiagnostico", "No enciende")
+            Dim l_dtt = f_dtt_consulta("select id, id_tipodocumento, id_estadoTipoDocumento from doc_documento where id_documento = @s and id <> @o", "@s", l_int_sol, "@o", l_int_ot)
+            Assert.Equal(1, l_dtt.Rows.Count)
+            Assert.Equal(2, CInt(l_dtt.Rows(0)("id_tipodocumento")))
+            Assert.Equal(f_int_estado(2, "NUE"), CInt(l_dtt.Rows(0)("id_estadoTipoDocumento")))
+            Assert.Equal("No enciende", CStr(f_obj_escalar("select diagnosticoInicial from [doc_documento.ot] where id = @i", "@i", l_dtt.Rows(0)("id"))))
+            Assert.Contains(f_lst_esperar_correos(), Function(c) c.a_str_para.Contains("cliente@ejemplo.com"))
+        End Using
+    End Sub
+
+    ' Programar técnicos en la OT deja su programación y su cita en archivos/temp; otra que se cruza se explica y no se guarda.
+    <Fact>
+    Public Sub ot_ProgramarTecnicos()
+        Dim l_int_ot = f_int_ot(False)
+        Dim l_dat = Date.Today.AddDays(2)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/programarOT.aspx?ot=" & l_int_ot, INT_TECNICO))
+            Dim l_str_fecha = {"drpDia", CStr(l_dat.Day), "drpMes", CStr(l_dat.Month), "drpAno", CStr(l_dat.Year), "drpHora", "8", "drpMinuto", "0", "drpHora2", "10", "drpMinuto2", "0"}
+            Dim l_dic = f_dic_campos(l_obj.a_str_html, l_str_fecha)
+            l_dic(f_str_casilla(l_obj.a_str_html, "cbl_tecnicos", CStr(INT_TECNICO))) = CStr(INT_TECNICO)
+            Dim l_obj2 = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", l_dic)))
+            Dim l_int_prog = CInt(f_obj_escalar("select id from ort_programacion where [id_documento.ot] = @o and id_usuario = @u and desde_fh = @d and duracion = 2", "@o", l_int_ot, "@u", INT_TECNICO, "@d", l_dat.AddHours(8)))
+            Assert.True(File.Exists(Path.Combine(a_str_sitio, "archivos", "temp", "programacion_" & l_int_prog & ".ics")))
+            ' La misma hora en otra OT se cruza.
+            Dim l_int_ot2 = f_int_ot(False)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/programarOT.aspx?ot=" & l_int_ot2))
+            l_dic = f_dic_campos(l_obj.a_str_html, l_str_fecha)
+            l_dic(f_str_casilla(l_obj.a_str_html, "cbl_tecnicos", CStr(INT_TECNICO))) = CStr(INT_TECNICO)
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", l_dic)))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where [id_documento.ot] = @o", "@o", l_int_ot2)))
+            Assert.Contains("cnico de pruebas", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+        End Using
+    End Sub
+
+    ' Reportar una OT sin técnico programado no crea el reporte y lo dice.
+    <Fact>
+    Public Sub reporte_SinTecnico()
+        Dim l_int_ot = f_int_ot(False)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_paso1(l_obj_nav, l_int_ot, f_int_actividad("Revisión " & l_int_ot)))
+            s_en(l_obj, "rep_1.aspx")
+            Assert.Contains("no tiene técnico programado", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_reporteTecnico where [id_documento.ot] = @o", "@o", l_int_ot)))
+        End Using
+    End Sub
 End Class
