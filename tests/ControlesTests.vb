@@ -137,20 +137,6 @@ Public Class ControlesTests
         End Using
     End Sub
 
-    ' Controles móviles (032): la búsqueda lista los registros de su tabla cuyo nombre contiene lo escrito
-    ' y da el elegido; la fecha arma la fecha con sus listas de día, mes, año, hora y minuto.
-    <Fact>
-    Public Sub mobile_BusquedaYFecha()
-        Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_entrar(l_obj_nav, "/pruebas/mobile.aspx")
-            l_obj = l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bus_bti", f_dic_campos(l_obj.a_str_html, "bus_txt", "adm"))
-            Assert.Matches("<option[^>]*value=""1"">admin</option>", l_obj.a_str_html)
-            Dim l_int_anio = Date.Today.Year
-            l_obj = l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_leer", f_dic_campos(l_obj.a_str_html, "bus_drp", "1", "fec_drpDia", "5", "fec_drpMes", "6", "fec_drpAno", CStr(l_int_anio), "fec_drpHora", "10", "fec_drpMinuto", "15"))
-            Assert.Equal("seleccion 1 fecha " & l_int_anio & "-06-05 10:15", f_str_evento(l_obj))
-        End Using
-    End Sub
-
     ' cargueArchivos: lee un CSV (punto y coma) y la hoja nombrada de un libro xlsx en filas.
     <Fact>
     Public Sub cargueArchivos_LeeCsvYExcel()

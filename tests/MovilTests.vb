@@ -91,7 +91,8 @@ Public Class MovilTests
         End Using
     End Sub
 
-    ' El calendario lleva al día, que lista la programación del técnico con su OT y el enlace para reportarla.
+    ' El calendario lleva al día, que lista la programación del técnico con su OT y el enlace para reportarla; la lista de sus OT
+    ' también la tiene.
     <Fact>
     Public Sub programacion_VerElDia()
         Dim l_int_ot = f_int_ot()
@@ -103,6 +104,8 @@ Public Class MovilTests
             Assert.Contains("programacionXdia.aspx", l_obj.a_str_url)
             Assert.Contains("OT.aspx?id=" & l_int_ot, l_obj.a_str_html)
             Assert.Contains("rep_1.aspx?ot=" & l_int_ot, l_obj.a_str_html)
+            ' Sus OT (las programadas al técnico) también la listan.
+            Assert.Contains("OT.aspx?id=" & l_int_ot & """", f_obj_ok(l_obj_nav.f_get("/mob/srv/ots.aspx")).a_str_html)
         End Using
     End Sub
     ' La página a la que se llegó debe ser p_str_url (si no, la prueba falla con el texto de la página).
@@ -229,6 +232,68 @@ Public Class MovilTests
             s_en(l_obj, "rep_1.aspx")
             Assert.Contains("no tiene técnico programado", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
             Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_reporteTecnico where [id_documento.ot] = @o", "@o", l_int_ot)))
+        End Using
+    End Sub
+    ' Buscar un serial que no está ofrece crear el equipo; el equipo nuevo (sucursal y modelo de sus búsquedas, horómetro y fecha
+    ' de lectura) queda en la OT y en su trazabilidad.
+    <Fact>
+    Public Sub equipo_BuscarYCrear()
+        Dim l_int_ot = f_int_ot()
+        Dim l_int_suc = CInt(f_obj_escalar("select id_sucursal from doc_documento where id = @o", "@o", l_int_ot))
+        Dim l_int_modelo = CInt(f_obj_escalar("select e.[id_catalogo.equipo] from equ_equipo e join doc_documento d on d.id_equipo = e.id where d.id = @o", "@o", l_int_ot))
+        Dim l_str_serial = "N-" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/equ/buscarEquipo.aspx?id=" & l_int_ot, INT_TECNICO))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "bti_aceptar", "txt_serial", l_str_serial)
+            Assert.DoesNotContain("bti_okSeleccionar", l_obj.a_str_html)
+            Assert.Contains("nuevoEquipo.aspx?id=" & l_int_ot, l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/equ/nuevoEquipo.aspx?id=" & l_int_ot))
+            ' La búsqueda de sucursales lista las del cliente de la OT que contienen lo escrito.
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "bus_sucursal$bti", "bus_sucursal$txt", "Sede")
+            Assert.Matches("<option[^>]*value=""" & l_int_suc & """>Sede ", l_obj.a_str_html)
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "bus_sucursal$drp", CStr(l_int_suc), "bus_modelo$drp", CStr(l_int_modelo), "txt_serial", l_str_serial, "txt_direccion", "Planta 2",
+                                "txt_horometro", "150", "fecha_mobile1$drpDia", "5", "fecha_mobile1$drpMes", "6", "fecha_mobile1$drpAno", CStr(Date.Today.Year), "fecha_mobile1$drpHora", "10", "fecha_mobile1$drpMinuto", "15", "chb_uptot", "on")
+            s_en(l_obj, "/mob/srv/OT.aspx?id=" & l_int_ot)
+            Dim l_dtt = f_dtt_consulta("select id, horometroActual, ultimaLectura_fh, id_sucursal from equ_equipo where equipo_serial = @s", "@s", l_str_serial)
+            Assert.Equal(1, l_dtt.Rows.Count)
+            Assert.Equal(150D, CDec(l_dtt.Rows(0)("horometroActual")))
+            Assert.Equal(New Date(Date.Today.Year, 6, 5, 10, 15, 0), CDate(l_dtt.Rows(0)("ultimaLectura_fh")))
+            Assert.Equal(CInt(l_dtt.Rows(0)("id")), CInt(f_obj_escalar("select id_equipo from view_doc_documento_ot where id = @o", "@o", l_int_ot)))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from equ_trazabilidad where id_equipo = @e and horometro = 150", "@e", l_dtt.Rows(0)("id"))))
+        End Using
+    End Sub
+    ' La cotización: se crea para el cliente y su sucursal y avisa su estado por correo; se le agrega un elemento del catálogo,
+    ' se guardan cantidad, valor y descuento con sus totales, y una línea sin cantidad no se guarda.
+    <Fact>
+    Public Sub cotizacion_CrearConItemsYCorreo()
+        Dim l_intV = f_intV_cliente("Cliente " & Guid.NewGuid.ToString("N").Substring(0, 6))
+        Dim l_str_codigo = "R" & Guid.NewGuid.ToString("N").Substring(0, 6)
+        Dim l_int_cat = f_int_insertar("insert into cat_catalogo (catalogo, codigoInventario, precioVenta, eid, uid, id_usuario_creo, fecha_creo) values ('Filtro de aire', @c, 1000, '01', uuid(), 1, now())", "@c", l_str_codigo)
+        s_borrar_correos()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/com/nuevaCotizacion.aspx?ter=" & l_intV(0), INT_TECNICO))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "drpSucursal", CStr(l_intV(1)), "txt_asunto", "Cambio de filtros", "txt_contacto", "Ana", "txt_email", "ana@ejemplo.com",
+                                "txt_encabezado", "Según su solicitud", "txt_notas", "Validez 30 días")
+            Dim l_int_cot = CInt(f_obj_escalar("select id from doc_documento where id_tercero_cliente = @t", "@t", l_intV(0)))
+            s_en(l_obj, "nuevoItem.aspx?doc=" & l_int_cot)
+            Assert.Equal(4, CInt(f_obj_escalar("select id_tipodocumento from doc_documento where id = @d", "@d", l_int_cot)))
+            Assert.Equal("Según su solicitud", CStr(f_obj_escalar("select encabezado from [doc_documento.cotizacion] where id = @d", "@d", l_int_cot)))
+            Assert.Contains(f_lst_esperar_correos(), Function(c) c.a_str_para.Contains("cliente@ejemplo.com"))
+            ' Agregar el elemento buscado.
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btn_buscarCatalogo", "txt_buscarCatalogo", l_str_codigo)
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAgregar", "drpCatalogo", CStr(l_int_cat))
+            s_en(l_obj, "itemCot.aspx?doc=" & l_int_cot)
+            Dim l_int_item = CInt(f_obj_escalar("select id from doc_itemDocumento where id_documento = @d and id_catalogo = @c and active = 1", "@d", l_int_cot, "@c", l_int_cat))
+            ' Cantidad 3, valor 1000 y 10 % de descuento: subtotal planeado 2700.
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "grv_items$ctl02$txt_cantidad", "3", "grv_items$ctl02$txt_valor", "1000", "grv_items$ctl02$txt_descuento", "10")
+            Assert.Equal(3D, CDec(f_obj_escalar("select cantidadPlaneado from doc_itemDocumento where id = @i", "@i", l_int_item)))
+            Assert.Equal(2700D, CDec(f_obj_escalar("select subtotalPlaneado from doc_documento where id = @d", "@d", l_int_cot)))
+            ' Sin cantidad la línea no se guarda.
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "grv_items$ctl02$txt_cantidad", "0", "grv_items$ctl02$txt_valor", "1000", "grv_items$ctl02$txt_descuento", "10")
+            Assert.Equal(3D, CDec(f_obj_escalar("select cantidadPlaneado from doc_itemDocumento where id = @i", "@i", l_int_item)))
+            Assert.Equal(2700D, CDec(f_obj_escalar("select subtotalPlaneado from doc_documento where id = @d", "@d", l_int_cot)))
+            ' Mis cotizaciones la lista.
+            Assert.Contains("itemCot.aspx?doc=" & l_int_cot, f_obj_ok(l_obj_nav.f_get("/mob/com/misCots.aspx")).a_str_html)
         End Using
     End Sub
 End Class

@@ -98,6 +98,8 @@ Namespace capadatos
             l_str = f_str_top(l_str)
             l_str = f_str_concatenar(l_str)
             l_str = Regex.Replace(l_str, "((?:\[[^\]]*|\b[\w.]*)_f[fh]\]?)\s*=\s*0\b", "ifnull($1, 0) = 0", l_str_i)
+            ' En MariaDB "#" abre un comentario también dentro de corchetes: el alias [#] va entre comillas invertidas.
+            l_str = l_str.Replace("[#]", "`#`")
             Return Regex.Replace(l_str, "\[[^\]]{65,}\]|\b[A-Za-z_]\w{64,}", Function(m) If(m.Value.StartsWith("["), "[" & f_str_nombreCorto(m.Value.Trim("["c, "]"c)) & "]", f_str_nombreCorto(m.Value)))
         End Function
 
