@@ -75,3 +75,8 @@ select t.config, t.modulo, t.valor, t.descripcion, '01', uuid(), 1, now() from (
   union all select 'pci_ot_mobile_mostrarControlesRecomendaciones', 'mobile', '1', 'El reporte móvil pide recomendaciones'
   union all select 'formatoOT', 'mobile', '', 'Reporte (rep_reporte) con que se imprime la OT en el móvil') t
 where not exists (select 1 from gen_config c where c.config = t.config and c.modulo = t.modulo);
+
+-- Naturalezas de tercero que pide el cliente nuevo del móvil.
+insert into ter_naturalezaTercero (naturalezaTercero, eid, uid, id_usuario_creo, fecha_creo)
+select t.nombre, '01', uuid(), 1, now() from (select 'Persona natural' as nombre union all select 'Persona jurídica') t
+where not exists (select 1 from ter_naturalezaTercero n where n.naturalezaTercero = t.nombre);

@@ -296,4 +296,81 @@ Public Class MovilTests
             Assert.Contains("itemCot.aspx?doc=" & l_int_cot, f_obj_ok(l_obj_nav.f_get("/mob/com/misCots.aspx")).a_str_html)
         End Using
     End Sub
+    ' El cliente nuevo queda con su sucursal y con el técnico como contacto, y abre su cotización; su ficha lo muestra. Un NIT
+    ' que ya existe no se repite.
+    <Fact>
+    Public Sub cliente_CrearYVer()
+        Dim l_str_nit = "NIT" & Guid.NewGuid.ToString("N").Substring(0, 8)
+        Dim l_str_zona = CStr(f_obj_escalar("select min(id) from gen_zona"))
+        Dim l_str_nat = CStr(f_obj_escalar("select min(id) from ter_naturalezaTercero"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/com/cliente.aspx", INT_TECNICO))
+            Dim l_strV = {"txt_cliente", "Talleres " & l_str_nit, "txt_nit", l_str_nit, "drp_zona", l_str_zona, "drp_naturaleza", l_str_nat, "txt_telefono", "3001234567", "txt_email", "t@ejemplo.com"}
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", l_strV)
+            Dim l_int_ter = CInt(f_obj_escalar("select id from ter_tercero where tercero_nit = @n", "@n", l_str_nit))
+            s_en(l_obj, "nuevaCotizacion.aspx?ter=" & l_int_ter)
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ter_sucursal where id_tercero = @t", "@t", l_int_ter)))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ter_contacto where id_tercero = @t and id_usuario = @u", "@t", l_int_ter, "@u", INT_TECNICO)))
+            Assert.Contains(l_str_nit, Navegador.f_str_sin_etiquetas(f_obj_ok(l_obj_nav.f_get("/mob/com/detalleCliente.aspx?id=" & l_int_ter)).a_str_html))
+            ' El mismo NIT otra vez.
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/com/cliente.aspx"))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", l_strV)
+            Assert.Contains("Talleres " & l_str_nit, Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ter_tercero where tercero_nit = @n", "@n", l_str_nit)))
+        End Using
+    End Sub
+    ' Cambio de estado de una cotización con notas y su aprobación (aprobarCot).
+    <Fact>
+    Public Sub estado_CambiarYAprobarCotizacion()
+        Dim l_intV = f_intV_cliente("Cliente " & Guid.NewGuid.ToString("N").Substring(0, 6))
+        Dim l_int_cot = f_int_insertar("insert into doc_documento (prefijo, documento_numero, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, eid, uid, id_usuario_creo, fecha_creo, active) " &
+                                       "values ('COT', 7, @s, @e, @c, @u, '01', uuid(), 1, now(), 1)", "@s", f_int_subtipo(4), "@e", f_int_estado(4, "NUE"), "@c", l_intV(0), "@u", l_intV(1))
+        f_int_ejecutar("insert into [doc_documento.cotizacion] (id, version, eid, uid, id_usuario_creo, fecha_creo) values (@i, 1, '01', uuid(), 1, now())", "@i", l_int_cot)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/app/cambiarEstado.aspx?doc=" & l_int_cot, INT_TECNICO))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "drp_estados", CStr(f_int_estado(4, "ENV")), "txtNotas", "Enviada al cliente")
+            s_en(l_obj, "nuevaCotizacion.aspx?id=" & l_int_cot)
+            Assert.Equal(f_int_estado(4, "ENV"), CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @d", "@d", l_int_cot)))
+            Assert.Equal("Enviada al cliente", CStr(f_obj_escalar("select notas from doc_documento_estadoTipoDocumento where id_documento = @d", "@d", l_int_cot)))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/app/cambiarEstado.aspx?doc=" & l_int_cot))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "drp_estados", CStr(f_int_estado(4, "APR")), "txtNotas", "Acepta")
+            s_en(l_obj, "aprobarCot.aspx?doc=" & l_int_cot)
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btn_aprobar")
+            Assert.Equal(f_int_estado(4, "APR"), CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @d", "@d", l_int_cot)))
+        End Using
+    End Sub
+
+    ' Las reglas de los estados en la OT: cerrarla sin reporte técnico y cancelarla sin notas se niegan y la dejan como está.
+    <Fact>
+    Public Sub estado_ReglasQueLoNiegan()
+        Dim l_int_ot = f_int_ot()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/OT.aspx?id=" & l_int_ot, INT_TECNICO))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "drpEstado", CStr(f_int_estado(2, "CER")))
+            Assert.Contains("no tiene reportes técnicos", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/OT.aspx?id=" & l_int_ot))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "drpEstado", CStr(f_int_estado(2, "CAN")))
+            Assert.Contains("El estado exige notas", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            Assert.Equal(f_int_estado(2, "PRO"), CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @o", "@o", l_int_ot)))
+        End Using
+    End Sub
+
+    ' Desde la OT se confirma una requisición: nace con los ítems de la OT y la lista de documentos hijos la muestra.
+    <Fact>
+    Public Sub documento_ConfirmarRequisicion()
+        Dim l_int_ot = f_int_ot()
+        Dim l_int_cat = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Empaque', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into doc_itemDocumento (id_documento, id_catalogo, itemDocumento, cantidadPlaneado, eid, uid, id_usuario_creo, fecha_creo) values (@o, @c, 'Empaque', 2, '01', uuid(), 1, now())", "@o", l_int_ot, "@c", l_int_cat)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/OT.aspx?id=" & l_int_ot, INT_TECNICO))
+            Dim l_str_rq = "../app/doc_confirm.aspx?t=" & 9 & "&amp;ot=" & l_int_ot
+            Assert.Contains(l_str_rq, l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/app/doc_confirm.aspx?t=" & 9 & "&ot=" & l_int_ot))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btn_aceptar", "drp_subtipo", CStr(f_int_subtipo(9)))
+            Dim l_int_rq = CInt(f_obj_escalar("select id from doc_documento where id_documento = @o and id_tipodocumento = 9", "@o", l_int_ot))
+            s_en(l_obj, "/mob/inv/item.aspx?doc=" & l_int_rq)
+            Assert.Equal(2D, CDec(f_obj_escalar("select cantidadPlaneado from doc_itemDocumento where id_documento = @r and id_catalogo = @c", "@r", l_int_rq, "@c", l_int_cat)))
+            Assert.Contains("item.aspx?doc=" & l_int_rq, f_obj_ok(l_obj_nav.f_get("/mob/app/docsHijos.aspx?id=" & l_int_ot)).a_str_html)
+        End Using
+    End Sub
 End Class
