@@ -54,7 +54,7 @@ Partial Class controles_gas_inc_detalleGasto
 
 #End Region
 
-    Public Overrides Sub s_enlazar(Optional ByVal p_id As Integer = -1)
+    Public Overrides Sub s_enlazar(ByVal p_id As Integer)
         MyBase.s_enlazar(p_id)
 
         Me.a_int_idDetalle = 0

@@ -4,7 +4,7 @@ Imports samm_web
 Partial Class forms_equ_inc_atendidosCampana
     Inherits obtetor.Componente
 
-    Public Overrides Sub s_enlazar(Optional p_id As Integer = cfg._PK_NULA)
+    Public Overrides Sub s_enlazar(p_id As Integer)
         MyBase.s_enlazar(p_id)
         
         ' Runs after the base binding, so the grid is rebuilt every time a record is bound.

@@ -626,6 +626,22 @@ Namespace capadatos.samm_datos
                 s_valor("id_equipo", value)
             End Set
         End Property
+        Public Property a_int_id_equipo_padre As Integer
+            Get
+                Return f_int("id_equipo_padre")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_equipo_padre", value)
+            End Set
+        End Property
+        Public Property a_int_id_evento As Integer
+            Get
+                Return f_int("id_evento")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_evento", value)
+            End Set
+        End Property
         Public Property a_int_id_estadoEquipo As Integer
             Get
                 Return f_int("id_estadoEquipo")

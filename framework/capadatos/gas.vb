@@ -205,11 +205,12 @@ Namespace capadatos.samm_datos
             Return Idae.f_dtt_consultar("select * from view_gas_detalleGasto where active = 1 and id_gasto = @p0 order by id", a_int_id)
         End Function
 
-        ''' <summary>Deshace la legalización del gasto: desactiva los ítems que creó en las órdenes de trabajo y los desliga de sus detalles; devuelve "" o el error.</summary>
+        ''' <summary>Deshace la legalización del gasto: desactiva los ítems que creó en las órdenes de trabajo, los desliga de sus detalles y devuelve el gasto a aprobado (anticipo) o nuevo (reembolso); devuelve "" o el error.</summary>
         Public Function f_str_deslegalizar(ByVal p_int_idGasto As Integer) As String
             Dim l_str_detalles As String = "select id from gas_detalleGasto where id_gasto = @p0"
             Dim l_str As String = Idae.f_str_ejecutarComandoSQL("update doc_itemDocumento set active = 0, id_usuario_modifico = @p1, fecha_modifico = now() where id in (select id_itemDocumento from [gas_documento.ot_detalleGasto] where id_detalleGasto in (" & l_str_detalles & "))", p_int_idGasto, m_int_idUsuario)
             If l_str = "" Then l_str = Idae.f_str_ejecutarComandoSQL("update [gas_documento.ot_detalleGasto] set id_itemDocumento = 0, id_usuario_modifico = @p1, fecha_modifico = now() where id_detalleGasto in (" & l_str_detalles & ")", p_int_idGasto, m_int_idUsuario)
+            If l_str = "" Then l_str = Idae.f_str_ejecutarComandoSQL("update gas_gasto g set id_estadoTipoDocumento = coalesce((select min(e.id) from doc_estadoTipoDocumento e where e.active = 1 and e.id_tipoDocumento = 0 and e.estadoTipoDocumento_codigo = if(g.id_tipogasto = 1, 'APR', 'NUE')), 0), id_usuario_modifico = @p1, fecha_modifico = now() where id = @p0", p_int_idGasto, m_int_idUsuario)
             Return l_str
         End Function
     End Class

@@ -77,6 +77,17 @@ Namespace samm_logica
             Next
             Return l_bol
         End Function
+        ''' <summary>El id del estado con ese código para el tipo de documento (0: los gastos); 0 si no hay.</summary>
+        Public Shared Function f_int_estadoDocumento(ByVal p_str_codigo As String, ByVal p_int_idTipoDocumento As Integer, ByVal p_str_eid As String) As Integer
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id from doc_estadoTipoDocumento where active = 1 and estadoTipoDocumento_codigo = @p0 and id_tipoDocumento = @p1 order by id", p_str_codigo, p_int_idTipoDocumento)
+            Return If(l_dtt.Rows.Count = 0, 0, CInt(l_dtt.Rows(0)(0)))
+        End Function
+
+        ''' <summary>Totaliza el documento con sus ítems activos: el total planeado (p_bol_planeado) o el ejecutado. Devuelve "" o el error.</summary>
+        Public Shared Function f_str_totalizarDocumento(ByVal p_int_idDocumento As Integer, ByVal p_bol_planeado As Boolean, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer) As String
+            If p_bol_planeado Then Return Idae.f_str_ejecutarComandoSQL("update doc_documento set totalPlaneado = (select coalesce(sum(totalPlaneado), 0) from doc_itemDocumento where active = 1 and id_documento = @p0), id_usuario_modifico = @p1, fecha_modifico = now() where id = @p0", p_int_idDocumento, p_int_idUsuario)
+            Return Idae.f_str_ejecutarComandoSQL("update doc_documento set total = (select coalesce(sum(totalEjecutado), 0) from doc_itemDocumento where active = 1 and id_documento = @p0), id_usuario_modifico = @p1, fecha_modifico = now() where id = @p0", p_int_idDocumento, p_int_idUsuario)
+        End Function
     End Class
 
 End Namespace

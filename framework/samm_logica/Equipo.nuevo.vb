@@ -49,6 +49,112 @@ Namespace samm_logica
                    "SERIALES NO ENCONTRADOS" & vbNewLine & l_str_noEncontrados &
                    If(l_str_errores = "", "", "LECTURAS NO VÁLIDAS" & vbNewLine & l_str_errores)
         End Function
+        ''' <summary>Tipos de trazabilidad (equ_trazabilidad.id_tipoTrazabilidad) que escriben estas reglas.</summary>
+        Private Const m_int_trazaLectura As Integer = 1
+        Private Const m_int_trazaMontaje As Integer = 3
+        Private Const m_int_trazaDesmontaje As Integer = 4
+
+        ''' <summary>El modelo (cat_catalogo.equipo) maneja horómetro; con p_bol_esEquipo el id es el de un equipo y se mira su modelo.</summary>
+        Public Shared Function f_bol_manejaHorometro(ByVal p_int_id As Integer, Optional ByVal p_bol_esEquipo As Boolean = False) As Boolean
+            Dim l_int_modelo As Integer = If(p_bol_esEquipo, New equ_equipo(p_int_id, -1).a_int_id_catalogo_equipo, p_int_id)
+            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select manejaHorometro from [cat_catalogo.equipo] where id = @p0", l_int_modelo)
+            Return l_dtt.Rows.Count > 0 AndAlso CBool(l_dtt.Rows(0)(0))
+        End Function
+
+        ''' <summary>
+        ''' La lectura vale si no es negativa, su fecha no es futura y, desde la última lectura del equipo, no es menor
+        ''' que el horómetro actual. Devuelve "" o el mensaje.
+        ''' </summary>
+        Public Shared Function f_str_horometroValido(ByVal p_dbl_horometro As Double, ByVal p_int_idEquipo As Integer, ByVal p_dat_fecha As Date) As String
+            Dim l_obj_equipo As New equ_equipo(p_int_idEquipo, -1)
+            If p_dbl_horometro < 0 OrElse p_dat_fecha > Now Then Return Resources.res_mensajes.horometroInvalido
+            If p_dat_fecha >= l_obj_equipo.a_dat_ultimaLectura_fh AndAlso p_dbl_horometro < l_obj_equipo.a_dbl_horometroActual Then Return Resources.res_mensajes.horometroInvalido
+            Return ""
+        End Function
+
+        ''' <summary>Pone la lectura y su fecha en el equipo y la deja en su trazabilidad (con el documento, si lo hay). Devuelve "" o el error.</summary>
+        Public Shared Function f_str_actualizarHorometro(ByVal p_int_idEquipo As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, Optional ByVal p_int_idDocumento As Integer = 0) As String
+            Dim l_obj_equipo As New equ_equipo(p_int_idEquipo, p_int_idUsuario)
+            l_obj_equipo.a_dbl_horometroActual = p_dbl_horometro
+            l_obj_equipo.a_dat_ultimaLectura_fh = p_dat_fecha
+            Dim l_str As String = l_obj_equipo.f_strActualizar()
+            If l_str = "" Then l_str = f_str_trazar(l_obj_equipo, m_int_trazaLectura, 0, p_int_idDocumento, p_dat_fecha, "", p_dbl_horometro, p_int_idUsuario)
+            Return l_str
+        End Function
+
+        ''' <summary>Un componente: el equipo está montado en otro o alguna vez lo estuvo (trazabilidad de montaje).</summary>
+        Public Shared Function f_bol_esComponente(ByVal p_obj_equipo As equ_equipo, ByVal p_int_idDocumento As Integer) As Boolean
+            If p_obj_equipo.a_int_id_equipo > 0 Then Return True
+            Return capadatos.Idae.f_dtt_consultar("select id from equ_trazabilidad where active = 1 and id_equipo = @p0 and id_tipoTrazabilidad = @p1 and (@p2 <= 0 or id_documento = @p2)", p_obj_equipo.a_int_id, m_int_trazaMontaje, p_int_idDocumento).Rows.Count > 0
+        End Function
+
+        ''' <summary>
+        ''' Desmonta el componente de su equipo padre y lo deja en la sucursal del tercero: trazabilidad de desmontaje con
+        ''' el padre, el documento, la fecha, las notas y la lectura. Devuelve "" o el error.
+        ''' </summary>
+        Public Shared Function f_str_registrarMovimientoHaciaSucursal(ByVal p_obj_equipo As equ_equipo, ByVal p_int_idTercero As Integer, ByVal p_int_idSucursal As Integer, ByVal p_int_idDocumento As Integer, ByVal p_dat_fecha As Date, ByVal p_str_notas As String, ByVal p_int_idUsuario As Integer, ByVal p_dbl_horometro As Double, ByVal p_int_idReporteTecnico As Integer, ByVal p_int_idEvento As Integer) As String
+            Dim l_int_padre As Integer = p_obj_equipo.a_int_id_equipo
+            If l_int_padre <= 0 Then Return Resources.res_mensajes.equipoNoMontado
+            p_obj_equipo.a_int_id_equipo = 0
+            p_obj_equipo.a_int_id_tercero = p_int_idTercero
+            p_obj_equipo.a_int_id_sucursal = p_int_idSucursal
+            Dim l_str As String = p_obj_equipo.f_strActualizar()
+            If l_str = "" Then l_str = f_str_trazar(p_obj_equipo, m_int_trazaDesmontaje, l_int_padre, p_int_idDocumento, p_dat_fecha, p_str_notas, p_dbl_horometro, p_int_idUsuario, p_int_idReporteTecnico, p_int_idEvento)
+            Return l_str
+        End Function
+
+        ''' <summary>Monta el componente en el equipo padre (con el documento, si lo hay) y deja la trazabilidad de montaje. Devuelve "" o el error.</summary>
+        Public Shared Function f_str_montarComponente(ByVal p_int_idComponente As Integer, ByVal p_int_idPadre As Integer, ByVal p_int_idDocumento As Integer, ByVal p_dat_fecha As Date, ByVal p_str_notas As String, ByVal p_int_idUsuario As Integer) As String
+            If p_int_idComponente <= 0 OrElse p_int_idPadre <= 0 OrElse p_int_idComponente = p_int_idPadre Then Return Resources.res_mensajes.noHaySeleccion
+            Dim l_obj_componente As New equ_equipo(p_int_idComponente, p_int_idUsuario)
+            If l_obj_componente.a_int_id_equipo > 0 Then Return Resources.res_mensajes.equipoYaMontado
+            l_obj_componente.a_int_id_equipo = p_int_idPadre
+            Dim l_str As String = l_obj_componente.f_strActualizar()
+            If l_str = "" Then l_str = f_str_trazar(l_obj_componente, m_int_trazaMontaje, p_int_idPadre, p_int_idDocumento, p_dat_fecha, p_str_notas, 0, p_int_idUsuario)
+            Return l_str
+        End Function
+
+        Private Shared Function f_str_trazar(ByVal p_obj_equipo As equ_equipo, ByVal p_int_tipo As Integer, ByVal p_int_idPadre As Integer, ByVal p_int_idDocumento As Integer, ByVal p_dat_fecha As Date, ByVal p_str_notas As String, ByVal p_dbl_horometro As Double, ByVal p_int_idUsuario As Integer, Optional ByVal p_int_idReporteTecnico As Integer = 0, Optional ByVal p_int_idEvento As Integer = 0) As String
+            Dim l_obj_traza As New equ_trazabilidad(p_int_idUsuario)
+            l_obj_traza.a_int_id_equipo = p_obj_equipo.a_int_id
+            l_obj_traza.a_int_id_tipoTrazabilidad = p_int_tipo
+            l_obj_traza.a_int_id_equipo_padre = p_int_idPadre
+            l_obj_traza.a_int_id_documento = p_int_idDocumento
+            l_obj_traza.a_dat_fecha_ff = If(p_dat_fecha = Date.MinValue, Now, p_dat_fecha)
+            l_obj_traza.a_str_trazabilidad = p_str_notas
+            l_obj_traza.a_dbl_horometro = p_dbl_horometro
+            l_obj_traza.a_int_id_sucursal = p_obj_equipo.a_int_id_sucursal
+            l_obj_traza.a_int_id_tercero = p_obj_equipo.a_int_id_tercero
+            l_obj_traza.a_int_id_reporteTecnico = p_int_idReporteTecnico
+            l_obj_traza.a_int_id_evento = p_int_idEvento
+            Return l_obj_traza.f_strInsertar("", p_obj_equipo.f_str_getEid)
+        End Function
+
+        ''' <summary>
+        ''' Copia el equipo con otro serial (todas sus columnas salvo id, serial y auditoría). Devuelve el id nuevo, la
+        ''' clave del mensaje serialRepetido o el error.
+        ''' </summary>
+        Public Shared Function f_str_duplicarEquipo(ByVal p_int_idEquipo As Integer, ByVal p_str_serial As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As String
+            If capadatos.Idae.f_dtt_consultar("select id from equ_equipo where active = 1 and equipo_serial = @p0", p_str_serial.Trim).Rows.Count > 0 Then Return "serialRepetido"
+            Dim l_str_columnas As String = ""
+            For Each l_row As DataRow In capadatos.Idae.f_dtt_consultar("select column_name from information_schema.columns where table_schema = database() and table_name = 'equ_equipo' and extra not like '%GENERATED%' and column_name not in ('id', 'uid', 'equipo_serial', 'id_usuario_creo', 'fecha_creo', 'id_usuario_modifico', 'fecha_modifico')").Rows
+                l_str_columnas &= "[" & CStr(l_row(0)) & "], "
+            Next
+            Try
+                Return CStr(capadatos.Idae.f_lng_ejecutar(Nothing, "insert into equ_equipo (" & l_str_columnas & "equipo_serial, uid, id_usuario_creo, fecha_creo) select " & l_str_columnas & "@p1, uuid(), @p2, now() from equ_equipo where id = @p0", p_int_idEquipo, p_str_serial.Trim, p_int_idUsuario))
+            Catch ex As Exception
+                Return ex.Message
+            End Try
+        End Function
+
+        ''' <summary>Los equipos de la campaña: los de los modelos de su lista de tareas; con p_bol_soloAtendidos, sólo los que tienen trazabilidad con un documento.</summary>
+        Public Shared Function f_dtt_equiposCampana(ByVal p_int_idCampana As Integer, ByVal p_bol_soloAtendidos As Boolean, ByVal p_str_eid As String, ByVal p_str_filtro As String) As DataTable
+            Dim l_int_tempario As Integer = New equ_campana(p_int_idCampana, -1).a_int_id_catalogo_tempario
+            Dim l_str_filtro As String = "active = 1 and [id_catalogo.equipo] in (select [id_catalogo.equipo] from [cat_catalogo.equipo_catalogo.tempario] where active = 1 and [id_catalogo.tempario] = " & l_int_tempario & ")"
+            If p_bol_soloAtendidos Then l_str_filtro &= " and id in (select id_equipo from equ_trazabilidad where active = 1 and id_documento > 0)"
+            If p_str_filtro <> "" Then l_str_filtro &= " and " & p_str_filtro
+            Return equ_equipo.f_dttequ_equipos(l_str_filtro, "equipo", "id, equipo, equipo_serial, equipo_codigo", p_str_eid)
+        End Function
     End Class
 
 End Namespace

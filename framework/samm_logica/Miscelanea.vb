@@ -6,6 +6,15 @@ Namespace samm_logica
         Public Shared Function f_bol_esDBNULL(ByVal p_obj_valor As Object) As Boolean
             Return p_obj_valor Is Nothing OrElse IsDBNull(p_obj_valor) OrElse GetType(DBNull).Equals(p_obj_valor)
         End Function
+        ''' <summary>Una lista de ids separados por comas como enteros (sin los vacíos).</summary>
+        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
+            Return If(p_str_lista, "").Split(","c).Where(Function(s) s.Trim <> "").Select(Function(s) CInt(s.Trim)).ToArray
+        End Function
+
+        ''' <summary>p_int_cantidad espacios de HTML.</summary>
+        Public Shared Function f_str_espacios(ByVal p_int_cantidad As Integer) As String
+            Return String.Concat(Enumerable.Repeat("&nbsp;", p_int_cantidad))
+        End Function
     End Class
 
 End Namespace

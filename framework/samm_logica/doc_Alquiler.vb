@@ -1,0 +1,24 @@
+Imports capadatos.samm_datos
+
+Namespace samm_logica
+
+    ''' <summary>Reglas de los documentos de alquiler y sus pagos (equ_pagoAlquiler).</summary>
+    Public Class doc_Alquiler
+
+        ''' <summary>Desactiva un pago no facturado y sus detalles; devuelve "", la clave de mensaje pagoFacturado o el error.</summary>
+        Public Shared Function f_str_eliminarPago(ByVal p_int_idPago As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer) As String
+            Dim l_obj_pago As New equ_pagoAlquiler(p_int_idPago, p_int_idUsuario)
+            If l_obj_pago.a_dbl_valorFacturado > 0 Then Return "pagoFacturado"
+            Dim l_str As String = Idae.f_str_ejecutarComandoSQL("update equ_detallePagoAlquiler set active = 0, id_usuario_modifico = @p1, fecha_modifico = now() where id_pagoAlquiler = @p0", p_int_idPago, p_int_idUsuario)
+            If l_str <> "" Then Return l_str
+            l_obj_pago.a_bol_active = False
+            Return l_obj_pago.f_strActivar()
+        End Function
+        ''' <summary>Factura lo que se debe del pago (valor por cobrar pasa a facturado, con el número y la fecha); devuelve "", la clave pagoFacturado o el error.</summary>
+        Public Shared Function f_str_facturarPago(ByVal p_int_idPago As Integer, ByVal p_str_factura As String, ByVal p_int_idUsuario As Integer) As String
+            If New equ_pagoAlquiler(p_int_idPago, p_int_idUsuario).a_dbl_valorPorCobrar <= 0 Then Return "pagoFacturado"
+            Return Idae.f_str_ejecutarComandoSQL("update equ_pagoAlquiler set valorFacturado = valorFacturado + valorPorCobrar, valorPorCobrar = 0, fecha_factura_ff = now(), pagoAlquiler = @p1, id_usuario_modifico = @p2, fecha_modifico = now() where id = @p0", p_int_idPago, p_str_factura, p_int_idUsuario)
+        End Function
+    End Class
+
+End Namespace
