@@ -17,6 +17,12 @@ Public Class EquiposGastosTests
         Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, p_str_enlace, f_dic_campos(p_obj.a_str_html, p_str_pares)))
     End Function
 
+    ' Elige la fila p_int_fila de la grilla (control Grilla) cuyo id termina en p_str_grilla.
+    Private Shared Function f_obj_fila(p_obj_nav As Navegador, p_obj As Respuesta, p_str_grilla As String, p_int_fila As Integer) As Respuesta
+        Dim l_str_destino = Regex.Match(p_obj.a_str_html, "__doPostBack\(&#39;([^&]*" & p_str_grilla & "\$grvLista)&#39;").Groups(1).Value
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_destino, Nothing, "Select$" & p_int_fila))
+    End Function
+
     Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
         Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
     End Function
@@ -69,6 +75,23 @@ Public Class EquiposGastosTests
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar")
             Assert.Equal("APR", f_str_estadoGasto(l_intV(0)))
             Assert.False(CBool(f_obj_escalar("select active from doc_itemDocumento where id = @i", "@i", l_int_item)))
+        End Using
+    End Sub
+    ' La pestaña de detalles: lista las líneas del gasto con el prefijo de su orden; elegida una, eliminarla la desactiva
+    ' con su enlace a la orden.
+    <Fact>
+    Public Sub gasto_PestanaDetallesListaYElimina()
+        Dim l_intV = f_intV_gasto(2)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gas/gas_gasto.aspx?id=" & l_intV(0)))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_detalleGasto")
+            Dim l_str = Navegador.f_str_texto(l_obj.a_str_html, "gri_detalle_grvLista")
+            Assert.Contains("Peajes", l_str)
+            Assert.Contains("OT-77", l_str)
+            l_obj = f_obj_fila(l_obj_nav, l_obj, "gri_detalle", 0)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_eliminar")
+            Assert.False(CBool(f_obj_escalar("select active from gas_detalleGasto where id = @d", "@d", l_intV(1))))
+            Assert.False(CBool(f_obj_escalar("select active from [gas_documento.ot_detalleGasto] where id_detalleGasto = @d", "@d", l_intV(1))))
         End Using
     End Sub
 End Class

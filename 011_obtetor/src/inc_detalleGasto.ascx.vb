@@ -139,7 +139,7 @@ Partial Class controles_gas_inc_detalleGasto
         For Each row As GridViewRow In gri_detall.Rows
 
             ' Cell index 9 depends on the grid's column order. Moving columns moves the tooltip.
-            row.Cells(9).ToolTip = str_equipoNombre
+            row.Cells(row.Cells.Count - 1).ToolTip = str_equipoNombre
 
         Next
 
