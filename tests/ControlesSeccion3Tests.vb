@@ -1,5 +1,5 @@
-' Los controles de 008, 029 y 038 en páginas de solo-prueba: la barra de herramientas de una página de la
-' semilla (pruebas/seccion3/frm_gas_gasto.aspx) y el cargue, unificar y sugeridos alojados en pruebas/seccion3/controles.aspx.
+' Los controles de 008, 029 y 038 en páginas de solo-prueba: el cargue, unificar y sugeridos alojados en
+' pruebas/seccion3/controles.aspx (la barra de herramientas se prueba en la página de gastos, EquiposGastosTests).
 ' Las zonas de estas pruebas no se llaman "Zona…": las de DatosTests cuentan ésas.
 
 Imports System.Net.Http.Headers
@@ -18,32 +18,6 @@ Public Class ControlesSeccion3Tests
         Return CInt(f_obj_escalar(p_str_sql, p_obj_parametros))
     End Function
 
-    ' Barra: botones de gui_funcionalidad de la página; el perfil técnico sólo tiene habilitado el que se le
-    ' permite, el administrador todos; pulsar uno avisa AccionBarra con "comando|ventana".
-    <Fact>
-    Public Sub barraHerramientas_BotonesPermitidosYAccionBarra()
-        f_int_ejecutar("insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo) " &
-                       "select 2, b.id, '', '', '01', uuid(), 1, now() from gui_funcionalidad b join gui_funcionalidad c on c.id = b.id_padre " &
-                       "where c.nombreControl = 'frm_gas_gasto' and c.id_tipoFuncionalidad = 3 and b.nombreComando = 'legalizar' " &
-                       "and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 2 and p.id_funcionalidad = b.id)")
-        Using l_obj_nav As New Navegador()
-            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/seccion3/frm_gas_gasto.aspx", 2))
-            Assert.NotNull(Navegador.f_str_destino_postback(l_str, "lnk_legalizar"))
-            Assert.Null(Navegador.f_str_destino_postback(l_str, "lnk_aprobarGasto"))
-            Assert.Contains("Aprobar", Navegador.f_str_texto(l_str, "lnk_aprobarGasto"))
-            Assert.NotNull(Navegador.f_dic_elemento(l_str, "img_sep_gasto"))
-            l_str = f_str_html(l_obj_nav.f_clic_enlace(l_str, l_obj_nav.a_obj_ultima.a_str_url, "lnk_legalizar"))
-            Assert.Equal("AccionBarra legalizar|pop_legalizar", Navegador.f_str_texto(l_str, "lbl_evento"))
-        End Using
-        Using l_obj_nav As New Navegador()
-            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/seccion3/frm_gas_gasto.aspx"))
-            Assert.Contains("popup_ventanaNuevo('gas_gasto'", WebUtility.HtmlDecode(l_str))
-            l_str = f_str_html(l_obj_nav.f_clic_enlace(l_str, l_obj_nav.a_obj_ultima.a_str_url, "lnk_aprobarGasto"))
-            Assert.Equal("AccionBarra aprobarGasto|pop_aprobarGasto", Navegador.f_str_texto(l_str, "lbl_evento"))
-        End Using
-    End Sub
-
-    ' Cargue: sube un CSV, empareja sus columnas con las de gen_zona por nombre e inserta sus filas con el log.
     <Fact>
     Public Sub cargueArchivos_ImportaUnCsv()
         Dim l_str_url = "/pruebas/seccion3/controles.aspx?c=cargue&nc=gen_zona"

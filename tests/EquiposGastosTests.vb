@@ -23,6 +23,11 @@ Public Class EquiposGastosTests
         Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_destino, Nothing, "Select$" & p_int_fila))
     End Function
 
+    ' El name de un control del popup (el primero bajo p_str_popup cuyo name termina en p_str_final).
+    Private Shared Function f_str_enPopup(p_obj As Respuesta, p_str_popup As String, p_str_final As String) As String
+        Return Regex.Match(p_obj.a_str_html, "name=""([^""]*" & p_str_popup & "\$[^""]*\$" & p_str_final & ")""").Groups(1).Value
+    End Function
+
     Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
         Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
     End Function
@@ -92,6 +97,63 @@ Public Class EquiposGastosTests
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_eliminar")
             Assert.False(CBool(f_obj_escalar("select active from gas_detalleGasto where id = @d", "@d", l_intV(1))))
             Assert.False(CBool(f_obj_escalar("select active from [gas_documento.ot_detalleGasto] where id_detalleGasto = @d", "@d", l_intV(1))))
+        End Using
+    End Sub
+    ' El registro de gastos desde el menú: elegido el tipo de gasto salen sus ítems; se guardan sólo las líneas con cantidad
+    ' y valor (la que no tiene valor no se guarda), el gasto queda con su total y se legaliza desde la página.
+    <Fact>
+    Public Sub registroGastos_RegistraTotalizaYLegaliza()
+        Dim l_str_tipo = "Viáticos " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_tipo = f_int_insertar("insert into cat_subtipoCatalogo (subtipoCatalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@s, 6, '01', uuid(), 1, now())", "@s", l_str_tipo)
+        f_int_ejecutar("insert into cat_catalogo (catalogo, id_tipoCatalogo, id_subtipocatalogo, precioVenta, eid, uid, id_usuario_creo, fecha_creo) values ('Almuerzo', 6, @t, 20000, '01', uuid(), 1, now()), ('Taxi', 6, @t, 0, '01', uuid(), 1, now())", "@t", l_int_tipo)
+        Dim l_str_concepto = "Visita " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("gas/gas_registroGastos.aspx", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/gas/gas_registroGastos.aspx"))
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Navegador.f_str_nombre(l_obj.a_str_html, "bus_tipoGasto_drpListado"),
+                                                  f_dic_campos(l_obj.a_str_html, "bus_tipoGasto_drpListado", CStr(l_int_tipo), "fecFecha_txt_fecha", Date.Today.ToString("dd/MM/yyyy"), "txt_detalleGasto", l_str_concepto)))
+            Assert.Contains("Almuerzo", Navegador.f_str_texto(l_obj.a_str_html, "grd_gastos"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", "ctl00$cph_general$grd_gastos$ctl02$txt_cantidad", "3", "ctl00$cph_general$grd_gastos$ctl02$txt_valor", "20000",
+                               "ctl00$cph_general$grd_gastos$ctl03$txt_cantidad", "1", "ctl00$cph_general$grd_gastos$ctl03$txt_valor", "")
+            Dim l_dtt = f_dtt_consulta("select g.id, g.valor, count(d.id) as lineas from gas_gasto g join gas_detalleGasto d on d.id_gasto = g.id where g.concepto = @c group by g.id, g.valor", "@c", l_str_concepto)
+            Assert.Equal(1, l_dtt.Rows.Count)
+            Assert.Equal({"60000", "1"}, {CDec(l_dtt.Rows(0)("valor")).ToString("0"), CStr(l_dtt.Rows(0)("lineas"))})
+            Dim l_int_gasto = CInt(l_dtt.Rows(0)("id"))
+            Assert.Equal("NUE", f_str_estadoGasto(l_int_gasto))
+
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_legalizar_registroGastos")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, f_str_enPopup(l_obj, "popup1", "bti_aceptar"))
+            Assert.Equal("CER", f_str_estadoGasto(l_int_gasto))
+        End Using
+    End Sub
+    ' La barra de la página de gastos según el perfil: el técnico ve aprobar pero sin poder pulsarlo (aprobar sin permiso),
+    ' y sí legalizar, que se le permite; el administrador puede aprobar. Aprobar un gasto ya aprobado no se ofrece.
+    <Fact>
+    Public Sub gasto_AprobarSinPermisoNoSeOfrece()
+        Dim l_intV = f_intV_gasto(1)
+        f_int_ejecutar("insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo) " &
+                       "select 2, b.id, '', '', '01', uuid(), 1, now() from gui_funcionalidad b join gui_funcionalidad c on c.id = b.id_padre " &
+                       "where c.nombreControl = 'gas_gasto' and c.id_tipoFuncionalidad = 3 and b.nombreComando = 'legalizar' " &
+                       "and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 2 and p.id_funcionalidad = b.id)")
+        f_int_ejecutar("update gas_gasto set id_tipogasto = 2 where id = @g", "@g", l_intV(0))
+        Using l_obj_nav As New Navegador()
+            Dim l_str = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gas/gas_gasto.aspx?id=" & l_intV(0), 2)).a_str_html
+            Assert.NotNull(Navegador.f_str_destino_postback(l_str, "lnk_legalizar"))
+            Assert.NotNull(Navegador.f_dic_elemento(l_str, "img_sep_gasto"))
+        End Using
+        f_int_ejecutar("update gas_gasto set id_tipogasto = 1 where id = @g", "@g", l_intV(0))
+        Using l_obj_nav As New Navegador()
+            Dim l_str = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gas/gas_gasto.aspx?id=" & l_intV(0), 2)).a_str_html
+            Assert.Contains("Aprobar", Navegador.f_str_texto(l_str, "lnk_aprobarGasto"))
+            Assert.Null(Navegador.f_str_destino_postback(l_str, "lnk_aprobarGasto"))
+        End Using
+        Using l_obj_nav As New Navegador()
+            Dim l_str = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gas/gas_gasto.aspx?id=" & l_intV(0))).a_str_html
+            Assert.NotNull(Navegador.f_str_destino_postback(l_str, "lnk_aprobarGasto"))
+            f_int_ejecutar("update gas_gasto set id_estadoTipoDocumento = (select id from doc_estadoTipoDocumento where id_tipoDocumento = 0 and estadoTipoDocumento_codigo = 'APR') where id = @g", "@g", l_intV(0))
+            l_str = f_obj_ok(l_obj_nav.f_get("/forms/gas/gas_gasto.aspx?id=" & l_intV(0))).a_str_html
+            Assert.Null(Navegador.f_str_destino_postback(l_str, "lnk_aprobarGasto"))
         End Using
     End Sub
 End Class
