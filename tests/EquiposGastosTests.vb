@@ -156,4 +156,56 @@ Public Class EquiposGastosTests
             Assert.Null(Navegador.f_str_destino_postback(l_str, "lnk_aprobarGasto"))
         End Using
     End Sub
+    Private Shared Function f_int_equipo(p_str_nombre As String, Optional p_int_padre As Integer = 0) As Integer
+        Return f_int_insertar("insert into equ_equipo (equipo, equipo_serial, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@n, @s, @p, '01', uuid(), 1, now())",
+                              "@n", p_str_nombre, "@s", "S-" & Guid.NewGuid().ToString("N").Substring(0, 8), "@p", p_int_padre)
+    End Function
+
+    ' Duplicar un equipo desde su página: la copia lleva el serial nuevo; un serial que ya existe no se repite.
+    <Fact>
+    Public Sub equipo_DuplicarConOtroSerial()
+        Dim l_int_equipo = f_int_equipo("Compresor")
+        Dim l_str_serial = "DUP-" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("equ/equ_equipo.aspx", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/equ/equ_equipo.aspx?id=" & l_int_equipo))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_duplicarEquipo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txtSerial", l_str_serial)
+            Assert.Equal("Compresor", CStr(f_obj_escalar("select equipo from equ_equipo where equipo_serial = @s and id <> @e", "@s", l_str_serial, "@e", l_int_equipo)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txtSerial", l_str_serial)
+            Assert.Equal("Ya existe un equipo con ese serial.", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from equ_equipo where equipo_serial = @s", "@s", l_str_serial)))
+        End Using
+    End Sub
+
+    ' Desmontar un componente de su equipo (trazabilidad de desmontaje con el padre) y montarlo de nuevo desde el mismo
+    ' popup (trazabilidad de montaje); un equipo que no es componente, o que ya no está montado, no se desmonta.
+    <Fact>
+    Public Sub equipo_DesmontarYMontarComponente()
+        Dim l_int_padre = f_int_equipo("Camión")
+        Dim l_int_componente = f_int_equipo("Motor", l_int_padre)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_equipo.aspx?id=" & l_int_componente))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_desmontarEquipo")
+            Assert.Equal("Camión", Navegador.f_str_texto(l_obj.a_str_html, "lblEquipoPadre"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, f_str_enPopup(l_obj, "popupInterno", "bti_aceptar"), "txt_notas", "Cambio de motor")
+            Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+            Assert.Equal(0, CInt(f_obj_escalar("select id_equipo from equ_equipo where id = @c", "@c", l_int_componente)))
+            Assert.Equal("4|" & l_int_padre & "|Cambio de motor", CStr(f_obj_escalar("select concat(id_tipoTrazabilidad, '|', id_equipo_padre, '|', trazabilidad) from equ_trazabilidad where id_equipo = @c", "@c", l_int_componente)))
+
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_montar", f_dic_campos(l_obj.a_str_html, "ddl_componente", CStr(l_int_componente))))
+            Assert.Equal(l_int_padre, CInt(f_obj_escalar("select id_equipo from equ_equipo where id = @c", "@c", l_int_componente)))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from equ_trazabilidad where id_equipo = @c and id_tipoTrazabilidad = 3 and id_equipo_padre = @p", "@c", l_int_componente, "@p", l_int_padre)))
+        End Using
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_equipo.aspx?id=" & l_int_padre))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_desmontarEquipo")
+            Assert.Equal("No se puede desmontar: el equipo no es un componente.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+            f_int_ejecutar("update equ_equipo set id_equipo = 0 where id = @c", "@c", l_int_componente)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/equ/equ_equipo.aspx?id=" & l_int_componente))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_desmontarEquipo")
+            Assert.Equal("No se puede desmontar: el componente no está montado.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+        End Using
+    End Sub
 End Class

@@ -89,15 +89,15 @@ Namespace samm_logica
         End Function
 
         ''' <summary>
-        ''' Desmonta el componente de su equipo padre y lo deja en la sucursal del tercero: trazabilidad de desmontaje con
+        ''' Desmonta el componente de su equipo padre y lo deja en la sucursal del tercero (los que se den): trazabilidad de desmontaje con
         ''' el padre, el documento, la fecha, las notas y la lectura. Devuelve "" o el error.
         ''' </summary>
         Public Shared Function f_str_registrarMovimientoHaciaSucursal(ByVal p_obj_equipo As equ_equipo, ByVal p_int_idTercero As Integer, ByVal p_int_idSucursal As Integer, ByVal p_int_idDocumento As Integer, ByVal p_dat_fecha As Date, ByVal p_str_notas As String, ByVal p_int_idUsuario As Integer, ByVal p_dbl_horometro As Double, ByVal p_int_idReporteTecnico As Integer, ByVal p_int_idEvento As Integer) As String
             Dim l_int_padre As Integer = p_obj_equipo.a_int_id_equipo
             If l_int_padre <= 0 Then Return Resources.res_mensajes.equipoNoMontado
             p_obj_equipo.a_int_id_equipo = 0
-            p_obj_equipo.a_int_id_tercero = p_int_idTercero
-            p_obj_equipo.a_int_id_sucursal = p_int_idSucursal
+            If p_int_idTercero > 0 Then p_obj_equipo.a_int_id_tercero = p_int_idTercero
+            If p_int_idSucursal > 0 Then p_obj_equipo.a_int_id_sucursal = p_int_idSucursal
             Dim l_str As String = p_obj_equipo.f_strActualizar()
             If l_str = "" Then l_str = f_str_trazar(p_obj_equipo, m_int_trazaDesmontaje, l_int_padre, p_int_idDocumento, p_dat_fecha, p_str_notas, p_dbl_horometro, p_int_idUsuario, p_int_idReporteTecnico, p_int_idEvento)
             Return l_str
