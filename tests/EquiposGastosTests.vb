@@ -208,4 +208,41 @@ Public Class EquiposGastosTests
             Assert.Equal("No se puede desmontar: el componente no está montado.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
         End Using
     End Sub
+    ' Pestañas del equipo: datos (un campo por atributo de su modelo; guardar deja el valor) y resumen (cuentas del equipo).
+    <Fact>
+    Public Sub equipo_PestanasDatosYResumen()
+        Dim l_int_modelo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Modelo X', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, eid, uid, id_usuario_creo, fecha_creo) values (@m, '01', uuid(), 1, now())", "@m", l_int_modelo)
+        Dim l_int_atributo = f_int_insertar("insert into cat_atributo (atributo, eid, uid, id_usuario_creo, fecha_creo) values ('Color', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into [cat_catalogo.equipo_atributo] ([id_catalogo.equipo], id_atributo, eid, uid, id_usuario_creo, fecha_creo) values (@m, @a, '01', uuid(), 1, now())", "@m", l_int_modelo, "@a", l_int_atributo)
+        Dim l_int_equipo = f_int_equipo("Grúa")
+        f_int_ejecutar("update equ_equipo set [id_catalogo.equipo] = @m where id = @e", "@m", l_int_modelo, "@e", l_int_equipo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_equipo.aspx?id=" & l_int_equipo))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_datosEquipo")
+            Assert.Contains("Color", f_str_texto(l_obj))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_guardar", f_dic_campos(l_obj.a_str_html, "txt_atributo" & l_int_atributo, "Amarillo")))
+            Assert.Equal("Amarillo", CStr(f_obj_escalar("select equipoAtributo from equ_equipoAtributo where id_equipo = @e and id_atributo = @a and active = 1", "@e", l_int_equipo, "@a", l_int_atributo)))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_resumenEquipo")
+            Assert.Matches("Atributos\s*1", Navegador.f_str_texto(l_obj.a_str_html, "grd"))
+        End Using
+    End Sub
+    ' Devolver los equipos de un préstamo desde su página: una fecha anterior al préstamo no vale; con una válida el equipo
+    ' marcado queda devuelto.
+    <Fact>
+    Public Sub prestamo_DevolverEquipos()
+        Dim l_int_equipo = f_int_equipo("Taladro")
+        Dim l_int_prestamo = f_int_insertar("insert into equ_prestamo (fechaPrestamo_ff, fechaCompromiso_ff, eid, uid, id_usuario_creo, fecha_creo) values (date_sub(curdate(), interval 5 day), curdate(), '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into equ_prestamo_equipo (id_prestamo, id_equipo, fechaDevolucion_ff, eid, uid, id_usuario_creo, fecha_creo) values (@p, @e, '0000-00-00', '01', uuid(), 1, now())", "@p", l_int_prestamo, "@e", l_int_equipo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_prestamo.aspx?id=" & l_int_prestamo))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_devolver")
+            Assert.Contains("Taladro", Navegador.f_str_texto(l_obj.a_str_html, "grd_horometro"))
+            Dim l_str_marca = f_str_enPopup(l_obj, "popupInterno", "ctl02\$chb_habilitar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, f_str_enPopup(l_obj, "popupInterno", "bti_aceptar"), l_str_marca, "on", f_str_enPopup(l_obj, "popupInterno", "txt_fecha"), Date.Today.AddDays(-9).ToString("dd/MM/yyyy"))
+            Assert.Equal("La fecha de devolución debe ser posterior a la del préstamo.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, f_str_enPopup(l_obj, "popupInterno", "bti_aceptar"), l_str_marca, "on", f_str_enPopup(l_obj, "popupInterno", "txt_fecha"), Date.Today.ToString("dd/MM/yyyy"))
+            Assert.Equal(Date.Today, CDate(f_obj_escalar("select fechaDevolucion_ff from equ_prestamo_equipo where id_prestamo = @p", "@p", l_int_prestamo)).Date)
+        End Using
+    End Sub
 End Class

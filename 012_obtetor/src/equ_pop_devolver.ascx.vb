@@ -33,7 +33,7 @@ Partial Class controles_equ_pop_devolver
         MyBase.s_establecerParametro(p_str)
 
         a_int_idPrestamo = p_str.Split("|")(0)
-        a_int_idRegistro = p_str.Split("|")(1)
+        a_int_idRegistro = (p_str & "|0").Split("|")(1)
 
 
         Dim prestamo As New equ_prestamo(a_int_idPrestamo, 1)
