@@ -245,4 +245,53 @@ Public Class EquiposGastosTests
             Assert.Equal(Date.Today, CDate(f_obj_escalar("select fechaDevolucion_ff from equ_prestamo_equipo where id_prestamo = @p", "@p", l_int_prestamo)).Date)
         End Using
     End Sub
+    ' Pestañas del alquiler: pagos (eliminar uno no facturado; uno facturado no se elimina; su detalle y registrar el pago
+    ' de lo que se debe en sus popups) y documentos (los de su trazabilidad, con enlace a su página).
+    <Fact>
+    Public Sub alquiler_PestanasPagosYDocumentos()
+        Dim l_int_alquiler = f_int_insertar("insert into equ_alquiler (eid, uid, id_usuario_creo, fecha_creo) values ('01', uuid(), 1, now())")
+        Dim l_int_debe = f_int_insertar("insert into equ_pagoAlquiler (id_alquiler, valorPorCobrar, fechaesperadapago_ff, pagoAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@a, 500, curdate(), 'P1', '01', uuid(), 1, now())", "@a", l_int_alquiler)
+        Dim l_int_facturado = f_int_insertar("insert into equ_pagoAlquiler (id_alquiler, valorFacturado, fechaesperadapago_ff, pagoAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@a, 700, curdate(), 'P2', '01', uuid(), 1, now())", "@a", l_int_alquiler)
+        Dim l_int_subtipo = f_int_insertar("insert into doc_subtipoDocumento (subtipoDocumento, id_tipoDocumento, eid, uid, id_usuario_creo, fecha_creo) values ('Entregas', 7, '01', uuid(), 1, now())")
+        Dim l_int_doc = f_int_insertar("insert into doc_documento (documento, prefijo, documento_numero, id_subtipoDocumento, eid, uid, id_usuario_creo, fecha_creo) values ('Entrega de grúa', 'ENT', 12, @s, '01', uuid(), 1, now())", "@s", l_int_subtipo)
+        f_int_ejecutar("insert into equ_detallePagoAlquiler (id_documento, id_pagoAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@d, @p, '01', uuid(), 1, now())", "@d", l_int_doc, "@p", l_int_facturado)
+        f_int_ejecutar("insert into equ_trazabilidad (id_documento, [id_documento.alquiler], eid, uid, id_usuario_creo, fecha_creo) values (@d, @a, '01', uuid(), 1, now())", "@d", l_int_doc, "@a", l_int_alquiler)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_alquiler.aspx?id=" & l_int_alquiler))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_documentosAlquiler")
+            Assert.Contains("ENT-12", Navegador.f_str_texto(l_obj.a_str_html, "grd_documentos"))
+            Assert.Contains("doc_documento_salida.aspx?id=" & l_int_doc, l_obj.a_str_html)
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_pagosAlquiler")
+            Assert.Contains("P2", Navegador.f_str_texto(l_obj.a_str_html, "gri_pagos_grvLista"))
+            l_obj = f_obj_fila(l_obj_nav, l_obj, "gri_pagos", 1)
+            Assert.Equal("aspNetDisabled", Navegador.f_dic_elemento(l_obj.a_str_html, "bti_eliminar")("class"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_detallarPago")
+            Assert.Contains("Entrega de grúa", Navegador.f_str_texto(l_obj.a_str_html, "grd_detalle"))
+            l_obj = f_obj_fila(l_obj_nav, l_obj, "gri_pagos", 0)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_pagar")
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_pagar", f_dic_campos(l_obj.a_str_html, "txt_factura", "FV-9")))
+            Assert.Equal("500|0|FV-9", CStr(f_obj_escalar("select concat(round(valorFacturado), '|', round(valorPorCobrar), '|', pagoAlquiler) from equ_pagoAlquiler where id = @p", "@p", l_int_debe)))
+            f_int_ejecutar("update equ_pagoAlquiler set valorFacturado = 0, valorPorCobrar = 500 where id = @p", "@p", l_int_debe)
+            l_obj = f_obj_fila(l_obj_nav, l_obj, "gri_pagos", 0)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_eliminar")
+            Assert.False(CBool(f_obj_escalar("select active from equ_pagoAlquiler where id = @p", "@p", l_int_debe)))
+            Assert.True(CBool(f_obj_escalar("select active from equ_pagoAlquiler where id = @p", "@p", l_int_facturado)))
+        End Using
+    End Sub
+
+    ' Pestaña de la campaña: los equipos de los modelos de su lista de tareas.
+    <Fact>
+    Public Sub campana_PestanaEquiposAtendidos()
+        Dim l_int_tempario = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Revisión anual', '01', uuid(), 1, now())")
+        Dim l_int_modelo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Modelo campaña', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into [cat_catalogo.equipo_catalogo.tempario] ([id_catalogo.equipo], [id_catalogo.tempario], eid, uid, id_usuario_creo, fecha_creo) values (@m, @t, '01', uuid(), 1, now())", "@m", l_int_modelo, "@t", l_int_tempario)
+        Dim l_int_equipo = f_int_equipo("Montacargas de campaña")
+        f_int_ejecutar("update equ_equipo set [id_catalogo.equipo] = @m where id = @e", "@m", l_int_modelo, "@e", l_int_equipo)
+        Dim l_int_campana = f_int_insertar("insert into equ_campana ([id_catalogo.tempario], eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", l_int_tempario)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_campana.aspx?id=" & l_int_campana))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_atendidosCampana")
+            Assert.Contains("Montacargas de campaña", Navegador.f_str_texto(l_obj.a_str_html, "griEquipos_grvLista"))
+        End Using
+    End Sub
 End Class
