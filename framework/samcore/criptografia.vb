@@ -62,20 +62,16 @@ Namespace samcore
             End Using
         End Function
 
-        ''' <summary>Descifra lo que cifró f_str_encriptar con la misma clave; sin clave (sin licencia) no hay descifrado y devuelve "".</summary>
+        ''' <summary>Descifra lo que cifró f_str_encriptar con la misma clave (también la vacía, como cifran los enlaces
+        ''' públicos); un texto que no se descifra lanza la excepción, que es como lo validan sus llamadores.</summary>
         Public Function f_str_decriptar(ByVal p_str_texto As String, ByVal p_str_clave As String) As String Implements ICriptografia.f_str_decriptar
-            If String.IsNullOrEmpty(p_str_clave) Then Return ""
-            Try
-                Dim l_byteV_todo() As Byte = f_byteV_hex(p_str_texto)
-                Using l_obj_aes As Aes = Aes.Create()
-                    l_obj_aes.Key = f_byteV_llave(p_str_clave)
-                    l_obj_aes.IV = l_byteV_todo.Take(16).ToArray()
-                    Dim l_byteV_plano() As Byte = l_obj_aes.CreateDecryptor().TransformFinalBlock(l_byteV_todo, 16, l_byteV_todo.Length - 16)
-                    Return Encoding.UTF8.GetString(l_byteV_plano)
-                End Using
-            Catch ex As Exception
-                Return ""
-            End Try
+            Dim l_byteV_todo() As Byte = f_byteV_hex(p_str_texto)
+            Using l_obj_aes As Aes = Aes.Create()
+                l_obj_aes.Key = f_byteV_llave(p_str_clave)
+                l_obj_aes.IV = l_byteV_todo.Take(16).ToArray()
+                Dim l_byteV_plano() As Byte = l_obj_aes.CreateDecryptor().TransformFinalBlock(l_byteV_todo, 16, l_byteV_todo.Length - 16)
+                Return Encoding.UTF8.GetString(l_byteV_plano)
+            End Using
         End Function
 
         Public Function f_str_encriptarAutenticacion(ByVal p_str_usuario As String, ByVal p_str_clave As String, ByVal p_str_token As String, ByVal p_str_licencia As String) As String Implements ICriptografia.f_str_encriptarAutenticacion

@@ -19,7 +19,7 @@ Namespace samm_logica
         End Function
 
         ''' <summary>Escapa comillas y barras para que el texto no cambie la instrucción SQL en que se pega.</summary>
-        Public Shared Function f_str_AsegurarSQL(ByVal p_str_texto As String, ByVal p_bln_esClave As Boolean, ByVal p_enu_tipo As enu_tipoConsulta) As String
+        Public Shared Function f_str_AsegurarSQL(ByVal p_str_texto As String, ByVal p_bln_esClave As Boolean, Optional ByVal p_enu_tipo As enu_tipoConsulta = enu_tipoConsulta.filtro) As String
             Return If(p_str_texto, "").Replace("\", "\\").Replace("'", "''")
         End Function
 
