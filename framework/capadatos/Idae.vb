@@ -254,6 +254,10 @@ Namespace capadatos
                     l_dtt.Load(l_obj_lector)
                 End Using
             End Using
+            ' El largo que Load toma del esquema (0 para un literal '') no deja a las páginas llenar esas columnas.
+            For Each l_col As DataColumn In l_dtt.Columns
+                If l_col.DataType Is GetType(String) Then l_col.MaxLength = -1
+            Next
             Return l_dtt
         End Function
 

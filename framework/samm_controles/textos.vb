@@ -155,6 +155,8 @@ Namespace samm_controles
             End Get
             Set(ByVal value As String)
                 ViewState("textoHtml") = value
+                ' Una página que lo da después de s_eligeTabla (043 srv_evaluacion) también lo ve en el bloque.
+                If ltl_informacion IsNot Nothing Then s_eligeTabla()
             End Set
         End Property
 

@@ -1,0 +1,119 @@
+Imports System.Security.Cryptography
+Imports System.Text
+
+' Interfaces y servicios: el visor de plantillas de listas de chequeo (forms/samm/checkdest.aspx), el servicio JSON del
+' inventario (servicios/json/inv_base.aspx, con el token de una sesión abierta), la encuesta pública de un documento
+' (srv/evaluacion.aspx) y las páginas de interfaces con los sustitutos del ERP (stubs/interfaces, datos erp_*).
+
+Public Class InterfacesTests
+
+    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
+        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
+        Return p_obj
+    End Function
+
+    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
+    End Function
+
+    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
+        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
+    End Function
+
+    ' Cifra como samcore.Criptografia con la clave vacía de los enlaces públicos: AES, IV delante, en hexadecimal.
+    Private Shared Function f_str_cifrar(p_str As String) As String
+        Using l_aes = Aes.Create()
+            l_aes.Key = SHA256.HashData(Encoding.UTF8.GetBytes(""))
+            Dim l_byt = Encoding.UTF8.GetBytes(p_str)
+            Return Convert.ToHexString(l_aes.IV.Concat(l_aes.CreateEncryptor().TransformFinalBlock(l_byt, 0, l_byt.Length)).ToArray())
+        End Using
+    End Function
+
+    ' Una plantilla con una sección y dos atributos (texto y lista con sus opciones), abierta desde el menú.
+    <Fact>
+    Public Sub checkdest_MuestraPlantilla()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_pla = f_int_insertar("insert into cat_pruebaCheckList (pruebaCheckList, pruebachecklist_codigo, eid, active) values (@n, 'PLA-1', '01', 1)", "@n", "Revisión " & l_str)
+        Dim l_int_sec = f_int_insertar("insert into cat_seccionAtributo (seccionAtributo, seccionAtributo_codigo, orden, eid, active) values ('Datos del equipo', 'EQU-1', 1, '01', 1)")
+        Dim l_int_a1 = f_int_insertar("insert into cat_atributo (atributo, id_tipoAtributo, id_seccionAtributo, eid, active) values ('Observación', 1, @s, '01', 1)", "@s", l_int_sec)
+        Dim l_int_a2 = f_int_insertar("insert into cat_atributo (atributo, id_tipoAtributo, id_seccionAtributo, eid, active) values ('Estado general', 4, @s, '01', 1)", "@s", l_int_sec)
+        f_int_ejecutar("insert into cat_pruebaCheckList_atributo (id_pruebaCheckList, id_atributo, orden, eid, active) values (@p, @a1, 1, '01', 1), (@p, @a2, 2, '01', 1)", "@p", l_int_pla, "@a1", l_int_a1, "@a2", l_int_a2)
+        f_int_ejecutar("insert into equ_opcionAtributo (id_atributo, opcionatributo, eid, active) values (@a, 'Bueno', '01', 1), (@a, 'Malo', '01', 1)", "@a", l_int_a2)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("samm/checkdest.aspx", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/samm/checkdest.aspx?id=" & l_int_pla))
+            Assert.Equal("Revisión " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "lblTituloPlantilla"))
+            Dim l_str_texto = Navegador.f_str_sin_etiquetas(l_obj.a_str_html)
+            Assert.Contains("domain Datos del equipo", l_str_texto)
+            Assert.Contains("text_format Observación", l_str_texto)
+            Assert.Contains("list Estado general", l_str_texto)
+            Assert.Matches("divAtributo_" & l_int_a2 & "[^>]*>\s*<span class=""opcion"">Bueno</span>\s*<span class=""opcion"">Malo</span>", l_obj.a_str_html)
+            Assert.Contains("var globalLista=" & l_int_pla & ";var gToken='" & l_obj_nav.f_str_cookie("ASP.NET_SessionId") & "'", l_obj.a_str_html)
+            Assert.Contains("menu([", l_obj.a_str_html)
+            Assert.Contains("asignar([", l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' El cliente de inventario pide con el token (la sesión abierta) bodegas, repuestos sugeridos de una OT y existencias
+    ' cambiadas; un bd desconocido da las existencias y un token sin sesión no da datos.
+    <Fact>
+    Public Sub jsonInventario_DatosPorToken()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_bod = f_int_insertar("insert into gen_bodega (bodega, bodega_codigo, eid, uid, fecha_creo, active) values (@b, @c, '01', uuid(), now(), 1)", "@b", "Bodega " & l_str, "@c", "J" & l_str)
+        Dim l_int_cat = f_int_insertar("insert into cat_catalogo (catalogo, codigoInventario, eid, fecha_creo, active) values ('Filtro JSON', @c, '01', now(), 1)", "@c", "R" & l_str)
+        f_int_ejecutar("insert into cat_catalogo_bodega (id_bodega, id_catalogo, existencia, eid, fecha_creo, active) values (@b, @c, 7, '01', now(), 1)", "@b", l_int_bod, "@c", l_int_cat)
+        f_int_ejecutar("insert into doc_pendienteDocumento (id_documento, id_catalogo, cantidad, olvidar, eid, active) values (987654, @c, 2, 0, '01', 1)", "@c", l_int_cat)
+        Using l_obj_nav As New Navegador()
+            f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Dim l_str_t = l_obj_nav.f_str_cookie("ASP.NET_SessionId")
+            Dim l_obj = f_obj_ok(l_obj_nav.f_get("/servicios/json/inv_base.aspx?t=" & l_str_t & "&bd=bod"))
+            Assert.Contains("application/json", l_obj.a_dic_encabezados("Content-Type"))
+            Assert.Contains("""bodega"": ""Bodega " & l_str & """", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/servicios/json/inv_base.aspx?t=" & l_str_t & "&bd=sug&idOT=987654"))
+            Assert.Contains("""codigoInventario"": ""R" & l_str & """", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/servicios/json/inv_base.aspx?t=" & l_str_t & "&bd=xyz&k=J" & l_str & "&f=" & Now.AddDays(-1).ToString("yyyyMMddHHmmss")))
+            Assert.Matches("""codigoInventario"": ""R" & l_str & """[\s\S]*""existencia"": 7", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/servicios/json/inv_base.aspx?t=no-es-un-token&bd=bod"))
+            Assert.Equal("[]", l_obj.a_str_html.Trim())
+        End Using
+    End Sub
+
+    ' La encuesta de un documento: la cabecera y las preguntas; enviar guarda las respuestas una sola vez.
+    <Fact>
+    Public Sub encuesta_GuardaRespuestas()
+        Dim l_int_doc = f_int_insertar("insert into doc_documento (prefijo, documento_numero, id_tipodocumento, fecha_fh, eid, uid, fecha_creo, active) values ('ENC', 77, 8, now(), '01', uuid(), now(), 1)")
+        Dim l_int_eval = 900 + New Random().Next(99)
+        Dim l_int_p1 = f_int_insertar("insert into doc_pregunta (pregunta, id_evaluacion, activa, orden, eid, active) values ('¿Lo atendieron a tiempo?', @e, 1, 1, '01', 1)", "@e", l_int_eval)
+        Using l_obj_nav As New Navegador()
+            Dim l_str_url = "/srv/evaluacion.aspx?d=" & f_str_cifrar(CStr(l_int_doc)) & "&e=" & f_str_cifrar(CStr(l_int_eval))
+            Dim l_obj = f_obj_ok(l_obj_nav.f_get(l_str_url))
+            Assert.Contains("ENC - 77", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            Assert.Contains("¿Lo atendieron a tiempo?", l_obj.a_str_html)
+            Dim l_str_rbl = Navegador.f_str_nombre(l_obj.a_str_html, "rbl_valor_0").Replace("$0", "")
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_enviar", New Dictionary(Of String, String) From {{l_str_rbl, "4"}}))
+            Assert.Equal("Gracias por responder la encuesta.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensajeEncuesta"))
+            Assert.Equal(4, CInt(f_obj_escalar("select valor from doc_documento_pregunta where id_documento = @d and id_pregunta = @p", "@d", l_int_doc, "@p", l_int_p1)))
+            l_obj = f_obj_ok(l_obj_nav.f_get(l_str_url))
+            Assert.Equal("Esta encuesta ya fue respondida. Gracias.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensajeEncuesta"))
+        End Using
+    End Sub
+
+    ' Un enlace cuyo d no se descifra, o que apunta a un documento que no existe, no muestra la encuesta.
+    <Fact>
+    Public Sub encuesta_EnlaceInvalido()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(l_obj_nav.f_get("/srv/evaluacion.aspx?d=abc&e=" & f_str_cifrar("0")))
+            Assert.DoesNotContain("btn_enviar", l_obj.a_str_html)
+            Assert.Equal("El enlace no es válido.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            Dim l_str_url = f_str_texto_mensaje(l_obj_nav, "/srv/evaluacion.aspx?d=" & f_str_cifrar("999999") & "&e=" & f_str_cifrar("0"))
+            Assert.Equal("El documento o la encuesta del enlace no existen.", l_str_url)
+        End Using
+    End Sub
+
+    Private Shared Function f_str_texto_mensaje(p_obj_nav As Navegador, p_str_url As String) As String
+        Dim l_obj = f_obj_ok(p_obj_nav.f_get(p_str_url))
+        Assert.DoesNotContain("btn_enviar", l_obj.a_str_html)
+        Return Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje")
+    End Function
+End Class
