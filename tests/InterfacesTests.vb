@@ -89,8 +89,8 @@ Public Class InterfacesTests
             Dim l_str_url = "/srv/evaluacion.aspx?d=" & f_str_cifrar(CStr(l_int_doc)) & "&e=" & f_str_cifrar(CStr(l_int_eval))
             Dim l_obj = f_obj_ok(l_obj_nav.f_get(l_str_url))
             Assert.Contains("ENC - 77", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
-            Assert.Contains("¿Lo atendieron a tiempo?", l_obj.a_str_html)
-            Dim l_str_rbl = Navegador.f_str_nombre(l_obj.a_str_html, "rbl_valor_0").Replace("$0", "")
+            Assert.Contains("Lo atendieron a tiempo?", l_obj.a_str_html)
+            Dim l_str_rbl = Navegador.f_str_nombre(l_obj.a_str_html, "rbl_valor_0_0")
             l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_enviar", New Dictionary(Of String, String) From {{l_str_rbl, "4"}}))
             Assert.Equal("Gracias por responder la encuesta.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensajeEncuesta"))
             Assert.Equal(4, CInt(f_obj_escalar("select valor from doc_documento_pregunta where id_documento = @d and id_pregunta = @p", "@d", l_int_doc, "@p", l_int_p1)))
@@ -116,4 +116,86 @@ Public Class InterfacesTests
         Assert.DoesNotContain("btn_enviar", l_obj.a_str_html)
         Return Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje")
     End Function
+    ' Las bodegas B01 y B02 del juego de datos del ERP, en la empresa 01.
+    Private Shared Function f_int_bodega(p_str_codigo As String) As Integer
+        f_int_ejecutar("insert into gen_bodega (bodega, bodega_codigo, eid, uid, fecha_creo, active) select concat('Bodega ', @c), @c, '01', uuid(), now(), 1 from dual where not exists (select 1 from gen_bodega where bodega_codigo = @c)", "@c", p_str_codigo)
+        Return CInt(f_obj_escalar("select id from gen_bodega where bodega_codigo = @c", "@c", p_str_codigo))
+    End Function
+
+    ' Existencias de SAP (sustituto de Cylanix) de una bodega por texto; sin texto no se consulta.
+    <Fact>
+    Public Sub cylanix_ConsultaExistencias()
+        Dim l_int_bod = f_int_bodega("B01")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("interfaces/cylanix/inventario.aspx", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/interfaces/cylanix/inventario.aspx"))
+            Assert.Equal("Consulta de inventario SAP", Navegador.f_str_texto(l_obj.a_str_html, "lbl_titulo"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_busqueda", "txt_busqueda", "B01")
+            Dim l_obj_vacio = f_obj_clic(l_obj_nav, l_obj, "btiBuscar", "drpListado", CStr(l_int_bod))
+            Assert.DoesNotContain("FIL-100", l_obj_vacio.a_str_html)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiBuscar", "txt_buscar", "FIL", "drpListado", CStr(l_int_bod))
+            Dim l_str = Navegador.f_str_texto(l_obj.a_str_html, "gri_datos")
+            Assert.Contains("FIL-100", l_str)
+            Assert.Contains("FIL-200", l_str)
+            Assert.DoesNotContain("COR-300", l_str)
+        End Using
+    End Sub
+
+    ' Inventario ASW: buscar repuestos por texto y ver el detalle por bodega del elegido.
+    <Fact>
+    Public Sub asw_BuscaYDetalle()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/interfaces/telrezo/inventario.aspx"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiBuscar", "txt_buscar", "filtro")
+            Dim l_str = Navegador.f_str_texto(l_obj.a_str_html, "gri_datos")
+            Assert.Contains("Filtro de aceite", l_str)
+            Assert.DoesNotContain("COR-300", l_str)
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, "ctl00$cph_general$gri_datos", p_str_event_argument:="Select$0"))
+            l_str = Navegador.f_str_texto(l_obj.a_str_html, "gri_detalle")
+            Assert.Contains("B01", l_str)
+            Assert.Contains("B02", l_str)
+        End Using
+    End Sub
+
+    ' Inventario de la mina: buscar una referencia, ver sus existencias por bodega y sincronizar las de las bodegas
+    ' del sitio (el repuesto que el catálogo no tiene se crea).
+    <Fact>
+    Public Sub mina_BuscaYSincroniza()
+        Dim l_int_b1 = f_int_bodega("B01")
+        f_int_bodega("B02")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/interfaces/telrezo/invMina.aspx"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_BuscarReferencia", "txt_producto", "FIL-1")
+            Assert.Contains("Filtro de aceite", Navegador.f_str_texto(l_obj.a_str_html, "grv_referencias"))
+            Assert.DoesNotContain("Filtro de aire", Navegador.f_str_texto(l_obj.a_str_html, "grv_referencias"))
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, "ctl00$cph_general$grv_referencias", p_str_event_argument:="Select$0"))
+            Assert.Matches("B01[\s\S]*B02", Navegador.f_str_texto(l_obj.a_str_html, "grv_bodegas"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_sincronizar")
+            Assert.Equal(12D, CDec(f_obj_escalar("select cb.existencia from cat_catalogo_bodega cb join cat_catalogo c on c.id = cb.id_catalogo where c.codigoInventario = 'FIL-100' and cb.id_bodega = @b", "@b", l_int_b1)))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from [cat_catalogo.repuesto] where codigoInventario = 'FIL-100'")))
+        End Using
+    End Sub
+
+    ' Sincronización con el ERP: todo (clientes, equipos con su cliente, repuestos y precios, facturas); otra vez sin
+    ' nada nuevo desde la fecha guardada.
+    <Fact>
+    Public Sub maestros_ImportaDelERP()
+        f_int_ejecutar("update gen_config set valor = '' where modulo = 'interfaz'")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("interfaces/telrezo/maestros.aspx", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/interfaces/telrezo/maestros.aspx"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbActualizarTodo")
+            Assert.Equal("Se Crearon: 2 Se Actualizaron: 2", Navegador.f_str_texto(l_obj.a_str_html, "lbl_numClientes"))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from equ_equipo e join ter_tercero t on t.id = e.id_tercero where e.equipo_serial = 'SER-1001' and t.tercero_codigo = 'C001'")))
+            Assert.Equal(45000D, CDec(f_obj_escalar("select precioVenta from cat_catalogo where codigoInventario = 'FIL-100'")))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_documento d join ter_tercero t on t.id = d.id_tercero_cliente where d.prefijo = 'FAC' and d.documento_numero = 5002 and t.tercero_codigo = 'C002'")))
+            Assert.Equal(Now.ToString("yyyyMMdd"), Navegador.f_str_texto(l_obj.a_str_html, "lbl_fechaClientes0"))
+
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbActualizarClientes")
+            Assert.Equal("Se Crearon: 0 Se Actualizaron: 0", Navegador.f_str_texto(l_obj.a_str_html, "lbl_numClientes"))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from ter_tercero where tercero_codigo = 'C001'")))
+        End Using
+    End Sub
 End Class

@@ -103,9 +103,11 @@ Namespace interfaces.QUAVAVAN.interfaces.ASW
             Return True
         End Function
 
-        ''' <summary>Crea las facturas nuevas como documentos (prefijo FAC, número, fecha, cliente y total).</summary>
+        ''' <summary>Crea las facturas nuevas como documentos (prefijo FAC, número, fecha, cliente y total); antes crea sus clientes que falten.</summary>
         Public Function f_bln_traerFacturas(ByVal p_str_sql As String, ByVal p_strV_parametros() As String, ByVal p_str_eid As String, ByVal p_str_eidDocumento As String, ByVal p_str_eidConfig As String, ByVal p_str_licencia As String) As Boolean
-            For Each l_drw As DataRow In f_dtt_datos(p_str_sql, p_strV_parametros).Rows
+            Dim l_dtt As DataTable = f_dtt_datos(p_str_sql, p_strV_parametros)
+            s_crearClientes(l_dtt, p_str_eid)
+            For Each l_drw As DataRow In l_dtt.Rows
                 If capadatos.samm_datos.Idae.f_dtt_consultar("select id from doc_documento where prefijo = 'FAC' and documento_numero = @p0 and eid = @p1", l_drw("numero"), p_str_eidDocumento).Rows.Count = 0 Then
                     capadatos.samm_datos.Idae.f_str_ejecutarComandoSQL("insert into doc_documento (prefijo, documento_numero, documento, fecha_fh, id_tercero_cliente, total, eid, uid, id_usuario_creo, fecha_creo, active) values ('FAC', @p0, concat('FAC - ', @p0), @p1, @p2, @p3, @p4, uuid(), @p5, now(), 1)",
                         l_drw("numero"), l_drw("fecha"), f_int_idTercero(l_drw("cliente"), p_str_eid), l_drw("total"), p_str_eidDocumento, f_int_usuario)

@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/master/master/FormularioSinGrilla.master" Inherits="samm_web.interfaces_telrezo_inventario" %>
+<%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/master/master/FormularioSinGrilla.master" Inherits="samm_web.interfaces_telrezo_inventario" EnableEventValidation="false" %>
 <asp:Content ID="cnt_titulo" ContentPlaceHolderID="cph_tituloPagina" runat="server">
     <asp:Label ID="lbl_titulo" runat="server" CssClass="lbl_titulo" />
 </asp:Content>
