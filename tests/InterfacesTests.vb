@@ -52,6 +52,8 @@ Public Class InterfacesTests
             Assert.Contains("var globalLista=" & l_int_pla & ";var gToken='" & l_obj_nav.f_str_cookie("ASP.NET_SessionId") & "'", l_obj.a_str_html)
             Assert.Contains("menu([", l_obj.a_str_html)
             Assert.Contains("asignar([", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, "ctl00$cph_general$LinkButton1", f_dic_campos(l_obj.a_str_html, "hddIdAtributo", CStr(l_int_a2))))
+            Assert.Contains("document.getElementById('divAtributo_' + """ & l_int_a2 & """);div.setAttribute('style', 'display: block;')", l_obj.a_str_html)
         End Using
     End Sub
 

@@ -20,9 +20,9 @@ function menu(plantillas) {
         li.appendChild(a); ul.appendChild(li);
     }
 }
-// Abre o cierra las opciones de un atributo.
+// Abre las opciones de un atributo: la página vuelve a enlazar la plantilla (LinkButton1) y lo deja abierto.
 function s_abrirAtributo(id) {
-    var div = document.getElementById('divAtributo_' + id);
-    if (div) div.style.display = div.style.display == 'block' ? 'none' : 'block';
+    document.getElementById(gHddAtributo).value = id;
+    __doPostBack(gLinkAtributo, '');
     return false;
 }

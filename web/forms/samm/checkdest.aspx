@@ -3,7 +3,8 @@
     <asp:Label ID="lblTituloPlantilla" runat="server" CssClass="lbl_titulo" />
 </asp:Content>
 <asp:Content ID="cnt_general" ContentPlaceHolderID="cph_general" runat="server">
-    <script type="text/javascript" src="<%= ResolveUrl("~/js/checkdest.js") %>"></script>
+    <script type="text/javascript" src="../../js/checkdest.js"></script>
+    <script type="text/javascript">var gLinkAtributo = '<%= LinkButton1.UniqueID %>', gHddAtributo = '<%= hddIdAtributo.ClientID %>';</script>
     <div>Plantillas: <ul id="ul_plantillas"></ul></div>
     <div>Cliente: <select id="drp_clientes"></select></div>
     <asp:UpdatePanel ID="updPlantilla" runat="server">
