@@ -92,7 +92,7 @@ Partial Class interfaces_telrezo_invMina
         ' uses, and by its id, which local records use.
         Dim l_dtt_bodegas As DataTable = gen_bodega.f_dttgen_bodegas(, , "id,bodega,bodega_codigo", web.f_str_empresaActual("gen_bodega"))
         For Each l_drw_bodega As DataRow In l_dtt_bodegas.Rows
-            Me.s_sincronizarBodega(l_drw_bodega("bodega_codigo"), l_drw_bodega("id"))
+            Me.s_sincronizarBodega(Convert.ToString(l_drw_bodega("bodega_codigo")), l_drw_bodega("id"))
         Next
     End Sub
     ''' <summary>
