@@ -1,3 +1,4 @@
+Imports web = samm_web.web
 Imports samm_web.general
 Imports samcore.Aplicacion
 Imports capadatos.samm_datos

@@ -1,3 +1,4 @@
+Imports web = samm_web.web
 Imports samm_web.general
 Imports capadatos.samm_datos
 Imports samcore.Aplicacion

@@ -34,6 +34,11 @@ Namespace samm_logica
             Return GetType(Aplicacion).Assembly.GetName.Version.ToString(3)
         End Function
 
+        ''' <summary>Los caracteres que, además de los dígitos, admiten las cajas de números: el separador decimal de la cultura.</summary>
+        Public Shared Function f_str_validarCaracteres() As String
+            Return Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        End Function
+
         ''' <summary>Valor de gen_config para la clave y el módulo (de la empresa, si se da); "" si no está.</summary>
         Public Shared Function f_str_parametroGeneral(ByVal p_str_clave As String, ByVal p_str_modulo As String, ByVal p_str_eid As String) As String
             Dim l_dtt As DataTable = Idae.f_dtt_consultar("select valor from gen_config where config = @p0 and modulo = @p1 and active = 1 and (@p2 = '' or eid = @p2) order by id", p_str_clave, p_str_modulo, If(p_str_eid, ""))

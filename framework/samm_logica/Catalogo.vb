@@ -39,6 +39,30 @@ Namespace samm_logica
             Return l_obj.f_strInsertar(p_str_licencia, p_str_eid)
         End Function
 
+        ''' <summary>
+        ''' Tropicaliza las líneas activas del tempario: su cantidad tropicalizada es la duración estimada de la actividad
+        ''' aumentada en el porcentaje dado; devuelve "" o el error (porcentaje que no es número).
+        ''' </summary>
+        Public Shared Function f_str_tropicalizarPorPorcentaje(ByVal p_int_idTempario As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_porcentaje As String, ByVal p_str_eid As String) As String
+            Dim l_dbl_porcentaje As Double
+            If Not Double.TryParse(p_str_porcentaje, l_dbl_porcentaje) Then Return Resources.res_mensajes.valorNumerico
+            Return Idae.f_str_ejecutarComandoSQL("update cat_detalleTempario d left join [cat_catalogo.actividad] a on a.id = d.id_catalogo " &
+                "set d.cantidadTropicalizada = coalesce(a.duracionEstimada, 0) * (1 + @p1 / 100), d.id_usuario_modifico = @p2, d.fecha_modifico = now() " &
+                "where d.[id_catalogo.tempario] = @p0 and d.active = 1 and (@p3 = '' or d.eid = @p3)", p_int_idTempario, l_dbl_porcentaje, p_int_idUsuario, If(p_str_eid, ""))
+        End Function
+
+        ''' <summary>
+        ''' Tropicaliza las líneas activas del tempario con lo ejecutado: la cantidad promedio ejecutada de la actividad en los
+        ''' ítems de documentos creados entre las dos fechas (las líneas sin historia quedan igual); devuelve "" o el error.
+        ''' </summary>
+        Public Shared Function f_str_tropicalizarPorHistorico(ByVal p_int_idTempario As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eidItem As String, ByVal p_str_eidEstado As String, ByVal p_str_eid As String, ByVal p_dat_desde As Date, ByVal p_dat_hasta As Date) As String
+            If p_dat_hasta < p_dat_desde Then Return Resources.res_mensajes.rangoFechasInvalido
+            Return Idae.f_str_ejecutarComandoSQL("update cat_detalleTempario d join (select i.id_catalogo, avg(i.cantidadEjecutado) as promedio from doc_itemDocumento i " &
+                "where i.active = 1 and i.cantidadEjecutado > 0 and i.fecha_creo >= @p1 and i.fecha_creo < @p2 and (@p4 = '' or i.eid = @p4) group by i.id_catalogo) h on h.id_catalogo = d.id_catalogo " &
+                "set d.cantidadTropicalizada = h.promedio, d.id_usuario_modifico = @p3, d.fecha_modifico = now() " &
+                "where d.[id_catalogo.tempario] = @p0 and d.active = 1 and (@p5 = '' or d.eid = @p5)", p_int_idTempario, p_dat_desde.Date, p_dat_hasta.Date.AddDays(1), p_int_idUsuario, If(p_str_eidItem, ""), If(p_str_eid, ""))
+        End Function
+
         ''' <summary>Desactiva el registro origen de una unificación (p_str_tabla: la tabla con "_", como la clase de datos).</summary>
         Public Shared Sub s_eliminarOrigen(ByVal p_str_tabla As String, ByVal p_int_idOrigen As Integer, ByVal p_int_idUsuario As Integer)
             Dim l_str_tabla As String = samm_datos.tabla.f_str_nombreBD(p_str_tabla)

@@ -6,6 +6,12 @@ Namespace samm_logica
         Public Shared Function f_bol_esDBNULL(ByVal p_obj_valor As Object) As Boolean
             Return p_obj_valor Is Nothing OrElse IsDBNull(p_obj_valor) OrElse GetType(DBNull).Equals(p_obj_valor)
         End Function
+
+        ''' <summary>Los enteros de una lista separada por comas ("3,5,8"); lo que no es entero no entra.</summary>
+        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
+            Dim l_int As Integer
+            Return (If(p_str_lista, "")).Split(","c).Where(Function(s) Integer.TryParse(s.Trim, l_int)).Select(Function(s) CInt(s.Trim)).ToArray
+        End Function
     End Class
 
 End Namespace

@@ -8,6 +8,11 @@ Namespace samm_web
         Public Shared Function f_dtt_archivosXTabla(ByVal p_str_tabla As String, ByVal p_obj_id As Object) As DataTable
             Return Idae.f_dtt_consultar("select id, archivo, descripcion, fecha_creo as fecha from view_gen_archivo where active = 1 and tabla = @p0 and idObjeto = @p1 order by archivo", p_str_tabla, CInt(Val(Convert.ToString(p_obj_id))))
         End Function
+
+        ''' <summary>La de samm_logica.Miscelanea, para el código que la llama sin calificar con samm_web.web importado.</summary>
+        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
+            Return samm_logica.Miscelanea.f_intV_crearLista(p_str_lista)
+        End Function
     End Class
 
 End Namespace
