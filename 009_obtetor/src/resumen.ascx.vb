@@ -1,6 +1,6 @@
 Imports System.Web.UI
 
-Partial Class controles_cat_inc_resumen
+Partial Public Class controles_cat_inc_resumen
   Inherits Componente
 
   ''' <summary>

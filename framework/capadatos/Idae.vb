@@ -94,6 +94,8 @@ Namespace capadatos
             l_str = Regex.Replace(l_str, "\bas\s+n?varchar\s*(\(\s*\d+\s*\))?\s*\)", "as char$1)", l_str_i)
             l_str = Regex.Replace(l_str, "\bisnull\s*\(", "ifnull(", l_str_i)
             l_str = Regex.Replace(l_str, "\bgetdate\s*\(\s*\)", "now()", l_str_i)
+            ' Los sí/no de SQL Server escritos como texto ('true', 'false') son 1 y 0 en las columnas tinyint.
+            l_str = Regex.Replace(l_str, "=\s*'(true|false)'", Function(m) If(m.Groups(1).Value.ToLower = "true", "= 1", "= 0"), l_str_i)
             l_str = Regex.Replace(l_str, "\blen\s*\(", "char_length(", l_str_i)
             l_str = f_str_top(l_str)
             l_str = f_str_concatenar(l_str)

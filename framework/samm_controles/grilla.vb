@@ -184,7 +184,10 @@ Namespace samm_controles
                                               Dim l_chk As CheckBox = CType(sender, CheckBox)
                                               l_chk.ID = Convert.ToString(DataBinder.Eval(CType(l_chk.NamingContainer, IDataItemContainer).DataItem, "id")) & "-" & m_int_idColumna
                                           End Sub
-            container.Controls.Add(l_chb)
+            ' Dentro de un PlaceHolder: quien recorre las celdas lee la casilla como Controls(0).Controls(0).
+            Dim l_plh As New PlaceHolder
+            l_plh.Controls.Add(l_chb)
+            container.Controls.Add(l_plh)
         End Sub
     End Class
 

@@ -123,3 +123,22 @@ function s_marcarColumna(chk, n, soloHabilitadas) {
 }
 function s_checkTodoEnable(chk, n, columna) { s_marcarColumna(chk, n, true); }
 function s_dosCheckTodo(chk, n, columna) { s_marcarColumna(chk, n, false); }
+function s_checkTodo(chk, n, columna) { s_marcarColumna(chk, n, false); }
+
+// Tropicalizar (catálogo): muestra la tabla del modo elegido en la lista (0 porcentaje, 1 histórico).
+function mostrarTablaPorc(idLista, idPorc, idHistorico) {
+    var marcado = document.querySelector('#' + idLista + ' input:checked');
+    var historico = marcado && marcado.value === '1';
+    document.getElementById(idPorc).style.display = historico ? 'none' : '';
+    document.getElementById(idHistorico).style.display = historico ? '' : 'none';
+}
+
+// Componentes del modelo: sugiere el nombre de la posición con las dimensiones X, Y y Z elegidas.
+function sugerirNombrePosicion(idX, idY, idZ, idPosicion) {
+    var partes = [];
+    [idX, idY, idZ].forEach(function (id) {
+        var d = document.getElementById(id);
+        if (d && d.value !== '0') partes.push(d.options[d.selectedIndex].text);
+    });
+    document.getElementById(idPosicion).value = partes.join('-');
+}

@@ -1,0 +1,7 @@
+<%@ Control Language="VB" AutoEventWireup="false" Inherits="obtetor.controles_cat_inc_reemplazo" %>
+<%-- Reemplazos (tipo 1) del repuesto: nuevo, editar y eliminar. --%>
+<samtags:BotonImagen ID="bti_nuevo" runat="server" ImageUrl="~/img/ingresar.svg" AlternateText="Nuevo" ToolTip="Nuevo" CausesValidation="false" />
+<samtags:BotonImagen ID="bti_editar" runat="server" ImageUrl="~/img/ingresar.svg" AlternateText="Editar" ToolTip="Editar" CausesValidation="false" />
+<samtags:BotonImagen ID="bti_eliminar" runat="server" ImageUrl="~/img/ingresar.svg" AlternateText="Eliminar" ToolTip="Eliminar" CausesValidation="false" />
+<samtags:BotonImagen ID="bti_actualizar" runat="server" ImageUrl="~/img/ingresar.svg" AlternateText="Actualizar" ToolTip="Actualizar" CausesValidation="false" />
+<samtags:Grilla ID="gri_reemplazos" runat="server" />

@@ -1,0 +1,9 @@
+<%@ Control Language="VB" AutoEventWireup="false" Inherits="obtetor.controles_cat_inc_resumenRepuesto" %>
+<%-- Resumen del repuesto: cada fila, una descripción y su valor. --%>
+<asp:Label ID="lbl_mensaje" runat="server" CssClass="lbl_mensaje" />
+<asp:GridView ID="grd" runat="server" AutoGenerateColumns="false" CssClass="grilla" HeaderStyle-CssClass="grilla_titulo" ShowHeader="false">
+    <Columns>
+        <asp:TemplateField><ItemTemplate><asp:Label ID="lbl_descripcion" runat="server" Text='<%# Eval("descripcion") %>' /></ItemTemplate></asp:TemplateField>
+        <asp:BoundField DataField="valor" />
+    </Columns>
+</asp:GridView>
