@@ -1,0 +1,134 @@
+' El catálogo (009, 022, 024, 025, 053): las páginas de la tabla de cada tipo de elemento (forms/cat/<tabla>.aspx), sus
+' pestañas (controles/cat/) y las ventanas que abren su barra y sus botones, con los elementos sembrados aquí.
+Public Class CatalogoTests
+
+    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
+        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
+    End Function
+
+    ' Un elemento del catálogo del subtipo dado (repuesto, tempario, equipo, producto, otro, actividad); devuelve su id.
+    Private Shared Function f_int_elemento(p_str_subtipo As String, p_str_nombre As String, Optional p_int_tipo As Integer = 0, Optional p_dbl_precio As Double = 0) As Integer
+        Dim l_int = f_int_insertar("insert into cat_catalogo (catalogo, catalogo_codigo, codigoInventario, id_tipoCatalogo, precioVenta, eid, uid, id_usuario_creo, fecha_creo) values (@n, @n, @n, @t, @p, '01', uuid(), 1, now())",
+                                   "@n", p_str_nombre, "@t", p_int_tipo, "@p", p_dbl_precio)
+        f_int_ejecutar("insert into [cat_catalogo." & p_str_subtipo & "] (id, eid, uid) values (@i, '01', uuid())", "@i", l_int)
+        If p_str_subtipo = "repuesto" Then f_int_ejecutar("update [cat_catalogo.repuesto] set [catalogo.repuesto] = @n where id = @i", "@n", p_str_nombre, "@i", l_int)
+        Return l_int
+    End Function
+
+    Private Shared Function f_str_unico(p_str As String) As String
+        Return p_str & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
+        Assert.True(p_obj.a_int_estado = 200 AndAlso Not p_obj.a_str_html.Contains("Error no controlado"), p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
+        Return p_obj
+    End Function
+
+    ' Pulsa una imagen (BotonImagen) con campos dados por el final de su name o id.
+    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
+    End Function
+
+    ' Un postback de la lista o casilla cuyo name termina así, con su valor (las búsquedas avanzadas avisan al cambiar).
+    Private Shared Function f_obj_elegir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_final As String, p_str_valor As String) As Respuesta
+        Dim l_str = Navegador.f_str_nombre_o_id(p_obj.a_str_html, p_str_final)
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str, New Dictionary(Of String, String) From {{l_str, p_str_valor}}))
+    End Function
+
+    ' La casilla de la búsqueda múltiple (tras buscar) cuyo texto es el dado: la marca y avisa.
+    Private Shared Function f_obj_marcar(p_obj_nav As Navegador, p_obj As Respuesta, p_str_busqueda As String, p_str_texto As String) As Respuesta
+        p_obj = f_obj_clic(p_obj_nav, p_obj, p_str_busqueda & "_bti_busqueda", p_str_busqueda & "_txt_busqueda", p_str_texto)
+        Dim l_str_id = Regex.Match(p_obj.a_str_html, "id=""([^""]*" & p_str_busqueda & "_cbl_listado_\d+)""[^>]*>\s*<label[^>]*>" & Regex.Escape(p_str_texto)).Groups(1).Value
+        Assert.True(l_str_id <> "", "No está " & p_str_texto)
+        Return f_obj_elegir(p_obj_nav, p_obj, l_str_id, "on")
+    End Function
+
+    ' El name del campo de la fila p_int_fila (0, 1 …) de una grilla cuyo id termina así.
+    Private Shared Function f_str_campo(p_str_html As String, p_str_final As String, Optional p_int_fila As Integer = 0) As String
+        Return Regex.Matches(p_str_html, "name=""([^""]*\$" & p_str_final & ")""").Cast(Of Match).ElementAt(p_int_fila).Groups(1).Value
+    End Function
+
+    ' La página de la tabla con el registro elegido y su pestaña abierta.
+    Private Shared Function f_obj_pestana(p_obj_nav As Navegador, p_str_tabla As String, p_int_id As Integer, p_str_pestana As String) As Respuesta
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, "/forms/cat/" & p_str_tabla & ".aspx?id=" & p_int_id))
+        Return f_obj_ok(p_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_" & p_str_pestana))
+    End Function
+
+    ' La ventana que abre el botón de la barra (imb_<comando>) de la página con el registro elegido.
+    Private Shared Function f_obj_barra(p_obj_nav As Navegador, p_str_tabla As String, p_int_id As Integer, p_str_comando As String) As Respuesta
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, "/forms/cat/" & p_str_tabla & ".aspx?id=" & p_int_id))
+        Return f_obj_clic(p_obj_nav, l_obj, "imb_" & p_str_comando)
+    End Function
+
+    Private Shared Function f_int_bodega(p_str_nombre As String) As Integer
+        Return f_int_insertar("insert into gen_bodega (bodega, usaLocalizacion, eid, uid, id_usuario_creo, fecha_creo) values (@b, 1, '01', uuid(), 1, now())", "@b", p_str_nombre)
+    End Function
+
+    Private Shared Function f_int_existencia(p_int_catalogo As Integer, p_int_bodega As Integer, p_dbl_existencia As Double) As Integer
+        Return f_int_insertar("insert into cat_catalogo_bodega (id_catalogo, id_bodega, existencia, disponible, existenciaMinima, existenciaMaxima, costo, localizacion, eid, uid, id_usuario_creo, fecha_creo) " &
+                              "values (@c, @b, @e, @e, 2, 20, 1500, 'A-1', '01', uuid(), 1, now())", "@c", p_int_catalogo, "@b", p_int_bodega, "@e", p_dbl_existencia)
+    End Function
+
+    ' Las páginas del catálogo están en el menú del usuario de la semilla.
+    <Fact>
+    Public Sub paginas_EnElMenu()
+        Using l_obj_nav As New Navegador()
+            Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx")).a_str_html
+            For Each l_str In {"cat_catalogo_repuesto", "cat_catalogo_tempario", "cat_catalogo_equipo", "cat_catalogo_producto", "cat_catalogo_otro", "cat_catalogo_actividad", "cat_listaPrecio", "cat_atributo", "cat_pruebaCheckList", "cat_reemplazo"}
+                Assert.Contains("cat/" & l_str & ".aspx", l_str_html)
+            Next
+        End Using
+    End Sub
+
+    ' Resúmenes de cada tipo de elemento: existencias, documentos, listas, supercedidos, detalles; y el aviso sin datos.
+    <Fact>
+    Public Sub resumenes_MuestranLosConteosDelElemento()
+        Dim l_int_rep = f_int_elemento("repuesto", f_str_unico("Repuesto"))
+        f_int_existencia(l_int_rep, f_int_bodega(f_str_unico("Bodega")), 7)
+        Using l_obj_nav As New Navegador()
+            Dim l_str = Navegador.f_str_texto(f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_rep, "inc_resumenRepuesto").a_str_html, "grd")
+            Assert.Contains("Existencia", l_str)
+            Assert.Contains("Supercedidos", l_str)
+            Assert.Contains("7", l_str)
+            For Each l_par In {({"cat_catalogo_tempario", "tempario", "inc_resumenTempario"}), ({"cat_catalogo_producto", "producto", "inc_resumenProductos"}),
+                               ({"cat_catalogo_otro", "otro", "inc_resumenOtro"}), ({"cat_catalogo_actividad", "actividad", "inc_resumenActividad"})}
+                Assert.Contains("Documentos", Navegador.f_str_texto(f_obj_pestana(l_obj_nav, l_par(0), f_int_elemento(l_par(1), f_str_unico("Elemento")), l_par(2)).a_str_html, "grd"))
+            Next
+            Assert.Contains("No hay datos para mostrar.", Navegador.f_str_sin_etiquetas(f_obj_pestana(l_obj_nav, "cat_catalogo_actividad", f_int_elemento("actividad", f_str_unico("Actividad")), "inc_resumen").a_str_html))
+        End Using
+    End Sub
+
+    ' Componentes del repuesto: agregar uno (cantidad 1), cambiar la cantidad y quitarlo.
+    <Fact>
+    Public Sub detalle_AgregaCambiaCantidadYQuita()
+        Dim l_str_hijo = f_str_unico("Componente")
+        Dim l_int_kit = f_int_elemento("repuesto", f_str_unico("Kit")), l_int_hijo = f_int_elemento("repuesto", l_str_hijo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_kit, "inc_detalle")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_repuestos_bti_busqueda", "bus_repuestos_txt_busqueda", l_str_hijo)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_repuestos_drpListado", CStr(l_int_hijo))
+            Assert.Contains(l_str_hijo, Navegador.f_str_texto(l_obj.a_str_html, "gri_repuestos"))
+            Dim l_int_id = CInt(f_obj_escalar("select id from cat_detalleRepuesto where [id_catalogo.repuesto] = @k and [id_catalogo.repuesto_hijo] = @h and active = 1", "@k", l_int_kit, "@h", l_int_hijo))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_cantidad"), "3")
+            Assert.Equal(3D, CDec(f_obj_escalar("select cantidad from cat_detalleRepuesto where id = @i", "@i", l_int_id)))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_seleccionar_0"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_eliminar")
+            Assert.Equal(0, CInt(f_obj_escalar("select active from cat_detalleRepuesto where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' Un repuesto no se agrega a sí mismo ni a uno de sus componentes (ciclo): aviso y nada guardado.
+    <Fact>
+    Public Sub detalle_RechazaCiclos()
+        Dim l_str_kit = f_str_unico("Kit")
+        Dim l_int_kit = f_int_elemento("repuesto", l_str_kit), l_int_hijo = f_int_elemento("repuesto", f_str_unico("Componente"))
+        f_int_ejecutar("insert into cat_detalleRepuesto ([id_catalogo.repuesto], [id_catalogo.repuesto_hijo], cantidad, eid, uid) values (@k, @h, 1, '01', uuid())", "@k", l_int_kit, "@h", l_int_hijo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_hijo, "inc_detalle")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_repuestos_bti_busqueda", "bus_repuestos_txt_busqueda", l_str_kit)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_repuestos_drpListado", CStr(l_int_kit))
+            Assert.Equal("El repuesto no puede contenerse a sí mismo ni a uno que lo contiene.", Navegador.f_str_texto(l_obj.a_str_html, "inc_detalle_lbl_mensaje"))
+            Assert.Equal(0, CInt(f_obj_escalar("select count(*) from cat_detalleRepuesto where [id_catalogo.repuesto] = @h", "@h", l_int_hijo)))
+        End Using
+    End Sub
+End Class
