@@ -30,9 +30,11 @@ Public Class CatalogoTests
     End Function
 
     ' Un postback de la lista o casilla cuyo name termina así, con su valor (las búsquedas avanzadas avisan al cambiar).
-    Private Shared Function f_obj_elegir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_final As String, p_str_valor As String) As Respuesta
+    Private Shared Function f_obj_elegir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_final As String, p_str_valor As String, ParamArray p_str_pares As String()) As Respuesta
         Dim l_str = Navegador.f_str_nombre_o_id(p_obj.a_str_html, p_str_final)
-        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str, New Dictionary(Of String, String) From {{l_str, p_str_valor}}))
+        Dim l_dic = f_dic_campos(p_obj.a_str_html, p_str_pares)
+        l_dic(l_str) = p_str_valor
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str, l_dic))
     End Function
 
     ' La casilla de la búsqueda múltiple (tras buscar) cuyo texto es el dado: la marca y avisa.
@@ -46,6 +48,12 @@ Public Class CatalogoTests
     ' El name del campo de la fila p_int_fila (0, 1 …) de una grilla cuyo id termina así.
     Private Shared Function f_str_campo(p_str_html As String, p_str_final As String, Optional p_int_fila As Integer = 0) As String
         Return Regex.Matches(p_str_html, "name=""([^""]*\$" & p_str_final & ")""").Cast(Of Match).ElementAt(p_int_fila).Groups(1).Value
+    End Function
+
+    ' Elige la primera fila de una grilla compartida (samtags:Grilla) cuyo id termina así.
+    Private Shared Function f_obj_seleccionar(p_obj_nav As Navegador, p_obj As Respuesta, p_str_grilla As String) As Respuesta
+        Dim l_str = Regex.Match(WebUtility.HtmlDecode(p_obj.a_str_html), "__doPostBack\('([^']*" & p_str_grilla & "\$grvLista)','Select\$0'\)").Groups(1).Value
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str, p_str_event_argument:="Select$0"))
     End Function
 
     ' La página de la tabla con el registro elegido y su pestaña abierta.
@@ -129,6 +137,127 @@ Public Class CatalogoTests
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_repuestos_drpListado", CStr(l_int_kit))
             Assert.Equal("El repuesto no puede contenerse a sí mismo ni a uno que lo contiene.", Navegador.f_str_texto(l_obj.a_str_html, "inc_detalle_lbl_mensaje"))
             Assert.Equal(0, CInt(f_obj_escalar("select count(*) from cat_detalleRepuesto where [id_catalogo.repuesto] = @h", "@h", l_int_hijo)))
+        End Using
+    End Sub
+    ' Reemplazos del repuesto (tipo 1) y supercedidos (tipo 2, en sus dos sentidos); quitar un reemplazo lo desactiva.
+    <Fact>
+    Public Sub reemplazos_ListaSupercedidosYQuita()
+        Dim l_str_a = f_str_unico("Original"), l_str_b = f_str_unico("Alterno")
+        Dim l_int_a = f_int_elemento("repuesto", l_str_a), l_int_b = f_int_elemento("repuesto", l_str_b)
+        Dim l_int_r = f_int_insertar("insert into cat_reemplazo ([id_catalogo.repuesto], [id_catalogo.repuesto_1], id_tipoReemplazo, eid, uid, fecha_modifico) values (@a, @b, 1, '01', uuid(), now())", "@a", l_int_a, "@b", l_int_b)
+        f_int_ejecutar("insert into cat_reemplazo ([id_catalogo.repuesto], [id_catalogo.repuesto_1], id_tipoReemplazo, eid, uid, fecha_modifico) values (@b, @a, 2, '01', uuid(), now())", "@a", l_int_a, "@b", l_int_b)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_a, "inc_supercedido")
+            Assert.Contains(l_str_a, Navegador.f_str_texto(l_obj.a_str_html, "gri_supercede_grvLista"))
+            Assert.DoesNotContain(l_str_a, Navegador.f_str_texto(l_obj.a_str_html, "gri_supercedidos_grvLista"))
+            l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_a, "inc_reemplazo")
+            Assert.Contains(l_str_b, Navegador.f_str_texto(l_obj.a_str_html, "gri_reemplazos_grvLista"))
+            l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "gri_reemplazos")
+            Assert.Contains("cat_reemplazo.aspx?t=r&amp;id=" & l_int_r, l_obj.a_str_html)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_reemplazo_bti_eliminar")
+            Assert.Equal(0, CInt(f_obj_escalar("select active from cat_reemplazo where id = @i", "@i", l_int_r)))
+        End Using
+    End Sub
+    ' Tarifas del elemento: elegido el tipo, elegir la tarifa la enlaza; sin tipo, el aviso; eliminar quita el enlace.
+    <Fact>
+    Public Sub tarifas_EnlazaConTipoYQuita()
+        Dim l_str_tarifa = f_str_unico("Tarifa")
+        Dim l_int_rep = f_int_elemento("repuesto", f_str_unico("Repuesto")), l_int_tarifa = f_int_elemento("otro", l_str_tarifa, 5, 1234.5)
+        Dim l_str_tipo = CStr(f_obj_escalar("select min(id) from alq_tipotarifa where tipotarifa = 'Por día'"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_rep, "inc_tarifasRepuesto")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tarifa_bti_busqueda", "bus_tarifa_txt_busqueda", l_str_tarifa)
+            Dim l_obj_sinTipo = f_obj_elegir(l_obj_nav, l_obj, "bus_tarifa_drpListado", CStr(l_int_tarifa))
+            Assert.Equal("Seleccione el tipo de tarifa y la tarifa.", Navegador.f_str_texto(l_obj_sinTipo.a_str_html, "inc_tarifasRepuesto_lbl_mensaje"))
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_tarifa_drpListado", CStr(l_int_tarifa), "bus_tipotarifa_drpListado", l_str_tipo)
+            Dim l_str = Navegador.f_str_texto(l_obj.a_str_html, "grv_tarifas")
+            Assert.Contains(l_str_tarifa, l_str)
+            Assert.Contains("Por día", l_str)
+            Dim l_int_id = CInt(f_obj_escalar("select id from cat_tarifaCatalogo where id_catalogo_elemento = @e and active = 1", "@e", l_int_rep))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_eliminar_0"))
+            Assert.Equal(0, CInt(f_obj_escalar("select active from cat_tarifaCatalogo where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' Inventario del elemento (022, con el control de 053) y existencias por bodega: costo para el administrador y el mínimo
+    ' que se guarda.
+    <Fact>
+    Public Sub inventario_ListaExistenciasYGuardaMinimo()
+        Dim l_str = f_str_unico("Bodega")
+        Dim l_int_cat = f_int_elemento("repuesto", f_str_unico("Elemento"))
+        Dim l_int_exi = f_int_existencia(l_int_cat, f_int_bodega(l_str), 12.5)
+        Using l_obj_nav As New Navegador()
+            Dim l_str_html = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_cat, "cat_detalleExistencias").a_str_html
+            Assert.Contains(l_str, Navegador.f_str_texto(l_str_html, "grd_existencias"))
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_cat, "inc_inventario")
+            l_str_html = l_obj.a_str_html
+            Assert.Contains(l_str, l_str_html)
+            Assert.Contains("Existencia mínima", l_str_html)
+            Assert.Contains("12,50", l_str_html)
+            Assert.Contains("1.500,00", l_str_html)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", f_str_campo(l_str_html, "txt_existenciamin"), "3")
+            Assert.Equal(3D, CDec(f_obj_escalar("select existenciaMinima from cat_catalogo_bodega where id = @id", "@id", l_int_exi)))
+        End Using
+    End Sub
+
+    ' Desagrupar (barra del repuesto): elegida la bodega muestra el máximo; las unidades salen del kit y entran a sus
+    ' componentes (por su cantidad); más unidades que el máximo no cambian nada.
+    <Fact>
+    Public Sub desagrupar_MueveExistenciasYRechazaMasQueElMaximo()
+        Dim l_str_bodega = f_str_unico("Bodega")
+        Dim l_int_bodega = f_int_bodega(l_str_bodega)
+        Dim l_int_kit = f_int_elemento("repuesto", f_str_unico("Kit")), l_int_hijo = f_int_elemento("repuesto", f_str_unico("Componente"))
+        f_int_ejecutar("insert into cat_detalleRepuesto ([id_catalogo.repuesto], [id_catalogo.repuesto_hijo], cantidad, eid, uid) values (@k, @h, 2, '01', uuid())", "@k", l_int_kit, "@h", l_int_hijo)
+        Dim l_int_exiKit = f_int_existencia(l_int_kit, l_int_bodega, 5), l_int_exiHijo = f_int_existencia(l_int_hijo, l_int_bodega, 1)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_barra(l_obj_nav, "cat_catalogo_repuesto", l_int_kit, "desagrupar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_bodegaDestino_bti_busqueda", "bus_bodegaDestino_txt_busqueda", l_str_bodega)
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_bodegaDestino_drpListado", CStr(l_int_bodega))
+            Assert.Equal("Máximo de unidades: 5", Navegador.f_str_texto(l_obj.a_str_html, "lbl_maximo"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", "txt_cantidadConformar", "6")
+            Assert.Equal("No hay existencias suficientes para esa cantidad.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+            Assert.Equal(5D, CDec(f_obj_escalar("select existencia from cat_catalogo_bodega where id = @i", "@i", l_int_exiKit)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", "txt_cantidadConformar", "2")
+            Assert.Equal(3D, CDec(f_obj_escalar("select existencia from cat_catalogo_bodega where id = @i", "@i", l_int_exiKit)))
+            Assert.Equal(5D, CDec(f_obj_escalar("select existencia from cat_catalogo_bodega where id = @i", "@i", l_int_exiHijo)))
+        End Using
+    End Sub
+
+    ' Unificar (barra del repuesto, Aplicacion.f_bol_unificarRegistros): lo que apunta al origen pasa al destino y el origen
+    ' se desactiva; un elemento no se unifica consigo mismo.
+    <Fact>
+    Public Sub unificar_PasaAlDestinoYRechazaElMismo()
+        Dim l_str_origen = f_str_unico("Origen"), l_str_destino = f_str_unico("Destino")
+        Dim l_int_origen = f_int_elemento("repuesto", l_str_origen), l_int_destino = f_int_elemento("repuesto", l_str_destino)
+        Dim l_int_lista = f_int_insertar("insert into cat_catalogo_listaPrecio (id_catalogo, id_listaPrecio, precioVenta, eid, uid) values (@o, 0, 10, '01', uuid())", "@o", l_int_origen)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_barra(l_obj_nav, "cat_catalogo_repuesto", l_int_origen, "unificar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_Destino_bti_busqueda", "bus_Destino_txt_busqueda", l_str_origen)
+            Dim l_obj_mismo = f_obj_clic(l_obj_nav, l_obj, "uni_unificar_bti_aceptar", "bus_Destino_drpListado", CStr(l_int_origen))
+            Assert.StartsWith("El origen y el destino deben ser registros distintos.", Navegador.f_str_texto(l_obj_mismo.a_str_html, "lbl_respuesta"))
+            Assert.True(CBool(f_obj_escalar("select active from cat_catalogo where id = @i", "@i", l_int_origen)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_Destino_bti_busqueda", "bus_Destino_txt_busqueda", l_str_destino)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "uni_unificar_bti_aceptar", "bus_Destino_drpListado", CStr(l_int_destino), "chb_eliminarOrigen", "on")
+            Assert.Equal(l_int_destino, CInt(f_obj_escalar("select id_catalogo from cat_catalogo_listaPrecio where id = @i", "@i", l_int_lista)))
+            Assert.False(CBool(f_obj_escalar("select active from cat_catalogo where id = @i", "@i", l_int_origen)))
+        End Using
+    End Sub
+
+    ' Precios del elemento en las listas (barra): redondeados a los decimales del ajuste y guardados; un precio que no es
+    ' número no se guarda.
+    <Fact>
+    Public Sub precios_GuardaYRechazaNoNumerico()
+        Dim l_int_rep = f_int_elemento("repuesto", f_str_unico("Repuesto"))
+        Dim l_int_lista = f_int_insertar("insert into cat_listaPrecio (listaPrecio, eid, uid) values (@n, '01', uuid())", "@n", f_str_unico("Lista"))
+        Dim l_int_id = f_int_insertar("insert into cat_catalogo_listaPrecio (id_catalogo, id_listaPrecio, precioVenta, eid, uid) values (@c, @l, 12.3456, '01', uuid())", "@c", l_int_rep, "@l", l_int_lista)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_barra(l_obj_nav, "cat_catalogo_repuesto", l_int_rep, "precios")
+            Dim l_str = f_str_campo(l_obj.a_str_html, "txt_precio")
+            Assert.Equal("12.35", Navegador.f_str_valor(l_obj.a_str_html, l_str).Replace(",", "."))
+            Dim l_obj_mal = l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar", New Dictionary(Of String, String) From {{l_str, "doce"}})
+            Assert.Equal(12.3456D, CDec(f_obj_escalar("select precioVenta from cat_catalogo_listaPrecio where id = @i", "@i", l_int_id)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_aceptar", l_str, "15", f_str_campo(l_obj.a_str_html, "txt_descripcion"), "Precio especial")
+            Assert.Equal("15.0000|Precio especial", CStr(f_obj_escalar("select concat(precioVenta, '|', catalogo_listaPrecio) from cat_catalogo_listaPrecio where id = @i", "@i", l_int_id)))
         End Using
     End Sub
 End Class
