@@ -42,7 +42,8 @@ Public Class CatalogoTests
         p_obj = f_obj_clic(p_obj_nav, p_obj, p_str_busqueda & "_bti_busqueda", p_str_busqueda & "_txt_busqueda", p_str_texto)
         Dim l_str_id = Regex.Match(p_obj.a_str_html, "id=""([^""]*" & p_str_busqueda & "_cbl_listado_\d+)""[^>]*>\s*<label[^>]*>" & Regex.Escape(p_str_texto)).Groups(1).Value
         Assert.True(l_str_id <> "", "No está " & p_str_texto)
-        Return f_obj_elegir(p_obj_nav, p_obj, l_str_id, "on")
+        ' La casilla marcada envía su valor (Mono lo pone en value).
+        Return f_obj_elegir(p_obj_nav, p_obj, l_str_id, Navegador.f_dic_elemento(p_obj.a_str_html, l_str_id)("value"))
     End Function
 
     ' El name del campo de la fila p_int_fila (0, 1 …) de una grilla cuyo id termina así.
@@ -258,6 +259,56 @@ Public Class CatalogoTests
             Assert.Equal(12.3456D, CDec(f_obj_escalar("select precioVenta from cat_catalogo_listaPrecio where id = @i", "@i", l_int_id)))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_aceptar", l_str, "15", f_str_campo(l_obj.a_str_html, "txt_descripcion"), "Precio especial")
             Assert.Equal("15.0000|Precio especial", CStr(f_obj_escalar("select concat(precioVenta, '|', catalogo_listaPrecio) from cat_catalogo_listaPrecio where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+    ' Un tempario con una línea de la actividad dada (duración 2); devuelve el id de la línea.
+    Private Shared Function f_int_lineaTempario(p_int_tempario As Integer, p_int_actividad As Integer) As Integer
+        Return f_int_insertar("insert into cat_detalleTempario ([id_catalogo.tempario], id_catalogo, detalleTempario, eid, uid) values (@t, @a, 'Línea', '01', uuid())", "@t", p_int_tempario, "@a", p_int_actividad)
+    End Function
+
+    ' Tropicalizar (barra del tempario): por porcentaje sobre la duración de la actividad, y con el promedio ejecutado entre
+    ' las fechas.
+    <Fact>
+    Public Sub tropicalizar_PorPorcentajeYPorHistorico()
+        Dim l_int_tempario = f_int_elemento("tempario", f_str_unico("Tempario")), l_int_actividad = f_int_elemento("actividad", f_str_unico("Actividad"))
+        f_int_ejecutar("update [cat_catalogo.actividad] set duracionEstimada = 2 where id = @a", "@a", l_int_actividad)
+        Dim l_int_linea = f_int_lineaTempario(l_int_tempario, l_int_actividad)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_barra(l_obj_nav, "cat_catalogo_tempario", l_int_tempario, "ajustar")
+            f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", "txt_porcTropicalizacion", "10")
+            Assert.Equal(2.2D, CDec(f_obj_escalar("select cantidadTropicalizada from cat_detalleTempario where id = @i", "@i", l_int_linea)))
+            Assert.Equal(10D, CDec(f_obj_escalar("select porcTropicalizacion from [cat_catalogo.tempario] where id = @i", "@i", l_int_tempario)))
+            f_int_ejecutar("insert into doc_itemDocumento (id_catalogo, cantidadEjecutado, eid, uid, fecha_creo) values (@a, 3, '01', uuid(), now()), (@a, 5, '01', uuid(), now())", "@a", l_int_actividad)
+            l_obj = f_obj_barra(l_obj_nav, "cat_catalogo_tempario", l_int_tempario, "ajustar")
+            f_obj_clic(l_obj_nav, l_obj, "bti_aceptarH")
+            Assert.Equal(4D, CDec(f_obj_escalar("select cantidadTropicalizada from cat_detalleTempario where id = @i", "@i", l_int_linea)))
+        End Using
+    End Sub
+
+    ' Modelos del tempario (025): agregar un modelo crea la relación de cada línea con cada versión; configurar (popup) las
+    ' desmarca y quitar desactiva el enlace.
+    <Fact>
+    Public Sub modelosTempario_AgregaConfiguraYQuita()
+        Dim l_str_modelo = f_str_unico("Modelo")
+        Dim l_int_tempario = f_int_elemento("tempario", f_str_unico("Tempario")), l_int_modelo = f_int_elemento("equipo", l_str_modelo)
+        Dim l_int_linea = f_int_lineaTempario(l_int_tempario, 0)
+        Dim l_int_version = f_int_insertar("insert into cat_versionEquipo ([id_catalogo.equipo], versionequipo, eid, uid) values (@m, 'V1', '01', uuid())", "@m", l_int_modelo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_tempario", l_int_tempario, "inc_modelosTempario")
+            l_obj = f_obj_marcar(l_obj_nav, l_obj, "bum_modelos", l_str_modelo)
+            Assert.Contains(l_str_modelo, Navegador.f_str_texto(l_obj.a_str_html, "grd_modelo_grvLista"))
+            Dim l_int_enlace = CInt(f_obj_escalar("select id from [cat_catalogo.equipo_catalogo.tempario] where [id_catalogo.tempario] = @t and [id_catalogo.equipo] = @m and active = 1", "@t", l_int_tempario, "@m", l_int_modelo))
+            Dim l_str_rel = "select active from cat_versionEquipo_detalleTempario where id_detalleTempario = @l and id_versionEquipo = @v"
+            Assert.True(CBool(f_obj_escalar(l_str_rel, "@l", l_int_linea, "@v", l_int_version)))
+            l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "grd_modelo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_configurar")
+            Dim l_str_casilla = f_str_campo(l_obj.a_str_html, l_int_linea & "-" & l_int_version)
+            Assert.Matches(Regex.Escape(l_str_casilla) & """ checked", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "ctl_popup_btn_aceptar", New Dictionary(Of String, String) From {{l_str_casilla, Nothing}}))
+            Assert.False(CBool(f_obj_escalar(l_str_rel, "@l", l_int_linea, "@v", l_int_version)))
+            l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "grd_modelo")
+            f_obj_clic(l_obj_nav, l_obj, "btnEliminar")
+            Assert.False(CBool(f_obj_escalar("select active from [cat_catalogo.equipo_catalogo.tempario] where id = @i", "@i", l_int_enlace)))
         End Using
     End Sub
 End Class

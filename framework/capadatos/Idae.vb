@@ -255,6 +255,14 @@ Namespace capadatos
                 Using l_obj_lector As MySqlDataReader = f_obj_comando(l_obj_cnx, p_str_sql, p_objV_parametros).ExecuteReader()
                     l_dtt.Load(l_obj_lector)
                 End Using
+                ' Como la tabla que llena un adaptador: sin las restricciones del esquema (el código agrega filas propias).
+                l_dtt.PrimaryKey = Nothing
+                l_dtt.Constraints.Clear()
+                For Each l_col As DataColumn In l_dtt.Columns
+                    l_col.AllowDBNull = True
+                    l_col.ReadOnly = False
+                    l_col.AutoIncrement = False
+                Next
             End Using
             Return l_dtt
         End Function

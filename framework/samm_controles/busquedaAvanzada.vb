@@ -5,11 +5,13 @@ Namespace samm_controles
     ''' <summary>Consulta de las búsquedas avanzadas sobre view_&lt;tabla&gt;: id y texto (las columnas de a_str_campo).</summary>
     Public Class consultaBusqueda
 
-        ''' <summary>Columna que se muestra si no se pide otra: el nombre de la tabla sin prefijo (ter_tercero → tercero).</summary>
+        ''' <summary>Columna que se muestra si no se pide otra: el nombre de la tabla sin prefijo (ter_tercero → tercero), o el de su raíz.</summary>
         Public Shared Function f_str_campoDefecto(ByVal p_str_tabla As String, ByVal p_colV As DataColumnCollection) As String
             Dim l_str As String = p_str_tabla.Split("."c)(0)
             l_str = l_str.Substring(l_str.IndexOf("_"c) + 1)
             If p_colV.Contains(l_str) Then Return l_str
+            ' Un subtipo (cat_catalogo_equipo) se nombra con la columna de su tabla raíz (catalogo).
+            If p_colV.Contains(l_str.Split("_"c)(0)) Then Return l_str.Split("_"c)(0)
             For Each l_col As DataColumn In p_colV
                 If l_col.DataType Is GetType(String) AndAlso Not {"eid", "uid"}.Contains(l_col.ColumnName.ToLower) Then Return l_col.ColumnName
             Next
