@@ -57,6 +57,13 @@ Public Class CatalogoTests
         Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str, p_str_event_argument:="Select$0"))
     End Function
 
+    ' Marcadas todas las casillas de las hojas de la rama del árbol cuyo texto es p_str_rama (el TreeView de Mono las
+    ' nombra <id del árbol>_cs_<rama>_<hoja>).
+    Private Shared Function f_dic_casillas(p_str_html As String, p_str_arbol As String, p_str_rama As String) As Dictionary(Of String, String)
+        Dim l_str = Regex.Match(p_str_html, p_str_arbol & "&#39;,&#39;sel\|(\d+)&#39;\)"">" & Regex.Escape(p_str_rama) & "<").Groups(1).Value
+        Return Regex.Matches(p_str_html, "name=""([^""]*" & p_str_arbol & "_cs_" & l_str & "_\d+)"" type=""checkbox""").Cast(Of Match).ToDictionary(Function(m) m.Groups(1).Value, Function(m) "on")
+    End Function
+
     ' La página de la tabla con el registro elegido y su pestaña abierta.
     Private Shared Function f_obj_pestana(p_obj_nav As Navegador, p_str_tabla As String, p_int_id As Integer, p_str_pestana As String) As Respuesta
         Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, "/forms/cat/" & p_str_tabla & ".aspx?id=" & p_int_id))
@@ -309,6 +316,122 @@ Public Class CatalogoTests
             l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "grd_modelo")
             f_obj_clic(l_obj_nav, l_obj, "btnEliminar")
             Assert.False(CBool(f_obj_escalar("select active from [cat_catalogo.equipo_catalogo.tempario] where id = @i", "@i", l_int_enlace)))
+        End Using
+    End Sub
+    ' Plan de mantenimiento del modelo (009): enlazar temparios con la búsqueda múltiple y quitar el elegido.
+    <Fact>
+    Public Sub planMantenimiento_EnlazaYQuitaTemparios()
+        Dim l_str_tempario = f_str_unico("Tempario")
+        Dim l_int_modelo = f_int_elemento("equipo", f_str_unico("Modelo")), l_int_tempario = f_int_elemento("tempario", l_str_tempario)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_planMantenimiento")
+            l_obj = f_obj_marcar(l_obj_nav, l_obj, "bumTemparios", l_str_tempario)
+            Assert.Contains(l_str_tempario, Navegador.f_str_texto(l_obj.a_str_html, "gri_temparios_grvLista"))
+            Dim l_int_id = CInt(f_obj_escalar("select id from [cat_catalogo.equipo_catalogo.tempario] where [id_catalogo.equipo] = @m and [id_catalogo.tempario] = @t and active = 1", "@m", l_int_modelo, "@t", l_int_tempario))
+            l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "gri_temparios")
+            Assert.Contains("cat_catalogo_tempario.aspx?id=" & l_int_tempario, l_obj.a_str_html)
+            f_obj_clic(l_obj_nav, l_obj, "inc_planMantenimiento_bti_eliminar")
+            Assert.False(CBool(f_obj_escalar("select active from [cat_catalogo.equipo_catalogo.tempario] where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' Sistemas del modelo: agregar un sistema y marcar a qué versiones aplica.
+    <Fact>
+    Public Sub sistemas_AgregaYGuardaVersiones()
+        Dim l_str_sistema = f_str_unico("Hidráulico")
+        Dim l_int_modelo = f_int_elemento("equipo", f_str_unico("Modelo"))
+        Dim l_int_sistema = f_int_insertar("insert into cat_sistema (sistema, eid, uid) values (@s, '01', uuid())", "@s", l_str_sistema)
+        Dim l_int_version = f_int_insertar("insert into cat_versionEquipo ([id_catalogo.equipo], versionequipo, eid, uid) values (@m, 'V1', '01', uuid())", "@m", l_int_modelo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_sistemaEquipo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_sistema_bti_busqueda", "bus_sistema_txt_busqueda", l_str_sistema)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_sistema_drpListado", CStr(l_int_sistema))
+            Assert.Contains(l_str_sistema, Navegador.f_str_texto(l_obj.a_str_html, "grd_sistemas"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_sistemaEquipo_bti_aceptar", f_str_campo(l_obj.a_str_html, l_int_sistema & "-" & l_int_version), "on")
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from [cat_sistema_catalogo.equipo] where [id_catalogo.equipo] = @m and id_sistema = @s and id_versionEquipo = @v and active = 1", "@m", l_int_modelo, "@s", l_int_sistema, "@v", l_int_version)))
+        End Using
+    End Sub
+
+    ' Atributos del modelo: marcar un atributo en el árbol lo enlaza; la configuración (popup) guarda mínimo, máximo y
+    ' bloqueo del cierre de los variables; los valores por defecto (popup) guardan el de los demás.
+    <Fact>
+    Public Sub atributosModelo_EnlazaConfiguraYValoresPorDefecto()
+        Dim l_str = f_str_unico("Sección")
+        Dim l_int_modelo = f_int_elemento("equipo", f_str_unico("Modelo"))
+        Dim l_int_seccion = f_int_insertar("insert into cat_seccionAtributo (seccionAtributo, id_usoSeccionAtributo, eid, uid) values (@s, 1, '01', uuid())", "@s", l_str)
+        Dim l_int_variable = f_int_insertar("insert into cat_atributo (atributo, id_seccionAtributo, id_tipoAtributo, esVariable, eid, uid) values ('Presión', @s, 7, 1, '01', uuid())", "@s", l_int_seccion)
+        Dim l_int_texto = f_int_insertar("insert into cat_atributo (atributo, id_seccionAtributo, id_tipoAtributo, esVariable, eid, uid) values ('Color', @s, 1, 0, '01', uuid())", "@s", l_int_seccion)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_atributosModelo")
+            Assert.Contains("Presión (Variable)", l_obj.a_str_html)
+            Dim l_dic = f_dic_casillas(l_obj.a_str_html, "trv_atributos", l_str)
+            Assert.Equal(2, l_dic.Count)
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bti_configurarAtributos", l_dic))
+            Assert.Equal(2, CInt(f_obj_escalar("select count(*) from [cat_catalogo.equipo_atributo] where [id_catalogo.equipo] = @m and active = 1", "@m", l_int_modelo)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_valorMinimo"), "1", f_str_campo(l_obj.a_str_html, "txt_valorMaximo"), "9", f_str_campo(l_obj.a_str_html, "chb_cierreot"), "on")
+            Assert.Equal("1.0000|9.0000|1", CStr(f_obj_escalar("select concat(valorMinimo, '|', valorMaximo, '|', bloquearCierreOT) from [cat_catalogo.equipo_atributo] where [id_catalogo.equipo] = @m and id_atributo = @a", "@m", l_int_modelo, "@a", l_int_variable)))
+            l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_atributosModelo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_valoresDefecto")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_valorDefecto"), "Rojo")
+            Assert.Equal("Rojo", CStr(f_obj_escalar("select [catalogo.equipo_atributo] from [cat_catalogo.equipo_atributo] where [id_catalogo.equipo] = @m and id_atributo = @a", "@m", l_int_modelo, "@a", l_int_texto)))
+        End Using
+    End Sub
+
+    ' Listas de chequeo sugeridas del modelo: marcar una en el árbol y guardar.
+    <Fact>
+    Public Sub checkList_GuardaLasMarcadas()
+        Dim l_str_lista = f_str_unico("Lista")
+        Dim l_int_modelo = f_int_elemento("equipo", f_str_unico("Modelo"))
+        Dim l_int_lista = f_int_insertar("insert into cat_pruebaCheckList (pruebaCheckList, eid, uid) values (@l, '01', uuid())", "@l", l_str_lista)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_checkList")
+            Dim l_str = Regex.Match(l_obj.a_str_html, "name=""([^""]*trv_listas_cs_[\d_]+)"" type=""checkbox"" /><span[^>]*>" & Regex.Escape(l_str_lista) & "<").Groups(1).Value
+            f_obj_clic(l_obj_nav, l_obj, "inc_checkList_bti_aceptar", l_str, "on")
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from [cat_catalogo.equipo_pruebaCheckList] where [id_catalogo.equipo] = @m and id_pruebaCheckList = @l and active = 1", "@m", l_int_modelo, "@l", l_int_lista)))
+        End Using
+    End Sub
+
+    ' Versiones del modelo: la lista, su editar en formNuevo, sus equipos y eliminar la elegida.
+    <Fact>
+    Public Sub versiones_ListaYElimina()
+        Dim l_int_modelo = f_int_elemento("equipo", f_str_unico("Modelo"))
+        Dim l_int_version = f_int_insertar("insert into cat_versionEquipo ([id_catalogo.equipo], versionequipo, eid, uid) values (@m, 'Versión 2', '01', uuid())", "@m", l_int_modelo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_versiones")
+            Assert.Contains("Versión 2", Navegador.f_str_texto(l_obj.a_str_html, "grd_version_grvLista"))
+            l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "grd_version")
+            Assert.Contains("equ_equipo.aspx?v=" & l_int_version, l_obj.a_str_html)
+            f_obj_ok(l_obj_nav.f_get("/forms/equ/equ_equipo.aspx?v=" & l_int_version))
+            f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=cat_versionEquipo&id=" & l_int_version & "&ce=" & l_int_modelo))
+            f_obj_clic(l_obj_nav, l_obj, "btnEliminar")
+            Assert.False(CBool(f_obj_escalar("select active from cat_versionEquipo where id = @i", "@i", l_int_version)))
+        End Using
+    End Sub
+
+    ' Componentes del modelo (cat_posicion): agregar otro modelo como componente, nombrar su posición y eliminarlo.
+    <Fact>
+    Public Sub componentes_AgregaNombraYElimina()
+        Dim l_str_comp = f_str_unico("Motor")
+        Dim l_int_modelo = f_int_elemento("equipo", f_str_unico("Modelo")), l_int_comp = f_int_elemento("equipo", l_str_comp)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_componente")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_componentes_bti_busqueda", "bus_componentes_txt_busqueda", l_str_comp)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_agregar", "bus_componentes_drpListado", CStr(l_int_comp))
+            Assert.Contains(l_str_comp, Navegador.f_str_texto(l_obj.a_str_html, "grd_componente"))
+            Dim l_int_id = CInt(f_obj_escalar("select id from cat_posicion where [id_catalogo.equipo_equipo] = @m and [id_catalogo.equipo_componente] = @c", "@m", l_int_modelo, "@c", l_int_comp))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_actualizar", f_str_campo(l_obj.a_str_html, "txt_posicion"), "Delantera")
+            Assert.Equal("Delantera", CStr(f_obj_escalar("select posicion from cat_posicion where id = @i", "@i", l_int_id)))
+            f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_eliminar_0"))
+            Assert.False(CBool(f_obj_escalar("select active from cat_posicion where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' Archivos del modelo: la pestaña muestra el control de archivos del registro.
+    <Fact>
+    Public Sub archivos_MuestraElControlDelModelo()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", f_int_elemento("equipo", f_str_unico("Modelo")), "inc_archivos")
+            Assert.NotNull(Navegador.f_dic_elemento(l_obj.a_str_html, "arc_modelos_grd_archivos"))
         End Using
     End Sub
 End Class
