@@ -434,4 +434,98 @@ Public Class CatalogoTests
             Assert.NotNull(Navegador.f_dic_elemento(l_obj.a_str_html, "arc_modelos_grd_archivos"))
         End Using
     End Sub
+    ' Descuentos de la lista de precios por tipo de catálogo: la primera vez crea una fila por tipo (vacío: inactiva),
+    ' luego actualiza.
+    <Fact>
+    Public Sub descuentos_CreaYActualizaPorTipo()
+        Dim l_int_lista = f_int_insertar("insert into cat_listaPrecio (listaPrecio, eid, uid) values (@n, '01', uuid())", "@n", f_str_unico("Lista"))
+        Dim l_str_sql = "select concat(porcentaje, '|', active) from cat_tipoCatalogo_listaPrecio where id_listaPrecio = @l and id_tipoCatalogo = (select min(id) from cat_tipoCatalogo where tipocatalogo = @t)"
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_listaPrecio", l_int_lista, "inc_descuento")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_descuento_bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_porcentaje", 0), "5")
+            Assert.Equal(6, CInt(f_obj_escalar("select count(*) from cat_tipoCatalogo_listaPrecio where id_listaPrecio = @l", "@l", l_int_lista)))
+            Assert.Equal("5.0000|1", CStr(f_obj_escalar(l_str_sql, "@l", l_int_lista, "@t", "Repuesto")))
+            Assert.Equal("0.0000|0", CStr(f_obj_escalar(l_str_sql, "@l", l_int_lista, "@t", "Tempario")))
+            l_obj = f_obj_pestana(l_obj_nav, "cat_listaPrecio", l_int_lista, "inc_descuento")
+            f_obj_clic(l_obj_nav, l_obj, "inc_descuento_bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_porcentaje", 0), "7", f_str_campo(l_obj.a_str_html, "txt_porcentaje", 1), "")
+            Assert.Equal("7.0000|1", CStr(f_obj_escalar(l_str_sql, "@l", l_int_lista, "@t", "Repuesto")))
+        End Using
+    End Sub
+
+    ' Excepciones de la lista de precios: agregar elementos (precio 0), guardar precio, descripción y descuento, y quitar
+    ' el elegido.
+    <Fact>
+    Public Sub excepciones_AgregaGuardaYQuita()
+        Dim l_str_elem = f_str_unico("Producto")
+        Dim l_int_lista = f_int_insertar("insert into cat_listaPrecio (listaPrecio, eid, uid) values (@n, '01', uuid())", "@n", f_str_unico("Lista"))
+        Dim l_int_elem = f_int_elemento("producto", l_str_elem)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_listaPrecio", l_int_lista, "inc_excepciones")
+            l_obj = f_obj_marcar(l_obj_nav, l_obj, "bus_catalogo", l_str_elem)
+            Dim l_int_id = CInt(f_obj_escalar("select id from cat_catalogo_listaPrecio where id_listaPrecio = @l and id_catalogo = @c and active = 1", "@l", l_int_lista, "@c", l_int_elem))
+            Assert.Contains(l_str_elem, Navegador.f_str_texto(l_obj.a_str_html, "grd_catalogo"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_excepciones_btn_aceptar", f_str_campo(l_obj.a_str_html, "txt_precio"), "2500", f_str_campo(l_obj.a_str_html, "txt_descripcion"), "Especial", f_str_campo(l_obj.a_str_html, "txt_porcDto"), "10")
+            Assert.Equal("2500.0000|Especial|10.0000", CStr(f_obj_escalar("select concat(precioVenta, '|', catalogo_listaPrecio, '|', porcDto) from cat_catalogo_listaPrecio where id = @i", "@i", l_int_id)))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_seleccionar_0"))
+            f_obj_clic(l_obj_nav, l_obj, "inc_excepciones_bti_eliminar")
+            Assert.False(CBool(f_obj_escalar("select active from cat_catalogo_listaPrecio where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' Modelos del atributo: elegida la familia, marcar modelos con su orden y guardar; aplicar a todos (popup) lo enlaza
+    ' con todos los modelos activos.
+    <Fact>
+    Public Sub modelosAtributo_GuardaYAplicaATodos()
+        Dim l_str_familia = f_str_unico("Familia")
+        Dim l_int_familia = f_int_insertar("insert into gen_familia (familia, eid, uid) values (@f, '01', uuid())", "@f", l_str_familia)
+        Dim l_int_modelo = f_int_elemento("equipo", f_str_unico("Modelo"))
+        f_int_ejecutar("update [cat_catalogo.equipo] set id_familia = @f where id = @m", "@f", l_int_familia, "@m", l_int_modelo)
+        Dim l_int_seccion = f_int_insertar("insert into cat_seccionAtributo (seccionAtributo, id_usoSeccionAtributo, eid, uid) values ('Equipo', 1, '01', uuid())")
+        Dim l_int_atributo = f_int_insertar("insert into cat_atributo (atributo, id_seccionAtributo, id_tipoAtributo, eid, uid) values (@a, @s, 1, '01', uuid())", "@a", f_str_unico("Atributo"), "@s", l_int_seccion)
+        Dim l_str_sql = "select count(*) from [cat_catalogo.equipo_atributo] where id_atributo = @a and active = 1"
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_atributo", l_int_atributo, "inc_modelosEquipo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_familia_bti_busqueda", "bus_familia_txt_busqueda", l_str_familia)
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_familia_drpListado", CStr(l_int_familia))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardarModelos", f_str_campo(l_obj.a_str_html, "chb_seleccionar", 1), "on", f_str_campo(l_obj.a_str_html, "txt_orden"), "4")
+            Assert.Equal("4", CStr(f_obj_escalar("select orden from [cat_catalogo.equipo_atributo] where id_atributo = @a and [id_catalogo.equipo] = @m and active = 1", "@a", l_int_atributo, "@m", l_int_modelo)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_aplicarTodaFamilia")
+            f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar")
+            Assert.Equal(CInt(f_obj_escalar("select count(*) from view_cat_catalogo_equipo where active = 1")), CInt(f_obj_escalar(l_str_sql, "@a", l_int_atributo)))
+        End Using
+    End Sub
+
+    ' Subtipos de documento del atributo (sección de documentos): elegir tipo y subtipo los enlaza; quitarlos los desactiva.
+    <Fact>
+    Public Sub subtiposAtributo_EnlazaYQuita()
+        Dim l_str_subtipo = f_str_unico("Subtipo")
+        Dim l_int_tipo = f_int_insertar("insert into doc_tipoDocumento (tipoDocumento, eid, uid) values (@t, '01', uuid())", "@t", f_str_unico("Tipo"))
+        Dim l_int_subtipo = f_int_insertar("insert into doc_subtipoDocumento (subtipoDocumento, id_tipoDocumento, eid, uid) values (@s, @t, '01', uuid())", "@s", l_str_subtipo, "@t", l_int_tipo)
+        Dim l_int_seccion = f_int_insertar("insert into cat_seccionAtributo (seccionAtributo, id_usoSeccionAtributo, eid, uid) values ('Documento', 2, '01', uuid())")
+        Dim l_int_atributo = f_int_insertar("insert into cat_atributo (atributo, id_seccionAtributo, id_tipoAtributo, eid, uid) values (@a, @s, 1, '01', uuid())", "@a", f_str_unico("Atributo"), "@s", l_int_seccion)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_atributo", l_int_atributo, "inc_modelosEquipo")
+            l_obj = f_obj_marcar(l_obj_nav, l_obj, "bum_subtipoDocumento", l_str_subtipo)
+            Assert.Contains(l_str_subtipo, Navegador.f_str_texto(l_obj.a_str_html, "grd_subtipos"))
+            Dim l_int_id = CInt(f_obj_escalar("select id from doc_subtipoDocumento_atributo where id_atributo = @a and id_subtipoDocumento = @s and active = 1", "@a", l_int_atributo, "@s", l_int_subtipo))
+            f_obj_clic(l_obj_nav, l_obj, "bti_elimiar_subtipodocumentoAtributo")
+            Assert.False(CBool(f_obj_escalar("select active from doc_subtipoDocumento_atributo where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' Opciones del atributo de lista: la lista, editar (formNuevo) y eliminar la elegida.
+    <Fact>
+    Public Sub opciones_ListaYElimina()
+        Dim l_int_atributo = f_int_insertar("insert into cat_atributo (atributo, id_tipoAtributo, eid, uid) values (@a, 4, '01', uuid())", "@a", f_str_unico("Color"))
+        Dim l_int_opcion = f_int_insertar("insert into equ_opcionAtributo (opcionatributo, id_atributo, eid, uid, fecha_modifico) values ('Azul', @a, '01', uuid(), now())", "@a", l_int_atributo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_atributo", l_int_atributo, "inc_opciones")
+            Assert.Contains("Azul", Navegador.f_str_texto(l_obj.a_str_html, "gri_opcionAtributo_grvLista"))
+            l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "gri_opcionAtributo")
+            Assert.Contains("&amp;id=" & l_int_opcion & "&amp;atr=" & l_int_atributo, l_obj.a_str_html)
+            f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=equ_opcionAtributo&id=" & l_int_opcion & "&atr=" & l_int_atributo))
+            f_obj_clic(l_obj_nav, l_obj, "inc_opciones_bti_eliminar")
+            Assert.False(CBool(f_obj_escalar("select active from equ_opcionAtributo where id = @i", "@i", l_int_opcion)))
+        End Using
+    End Sub
 End Class
