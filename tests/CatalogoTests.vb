@@ -528,4 +528,64 @@ Public Class CatalogoTests
             Assert.False(CBool(f_obj_escalar("select active from equ_opcionAtributo where id = @i", "@i", l_int_opcion)))
         End Using
     End Sub
+    ' Atributos de la lista de chequeo: agregar los de una sección (bajo su título), guardar el orden y quitar los marcados.
+    <Fact>
+    Public Sub atributosLista_AgregaOrdenaYQuita()
+        Dim l_str_seccion = f_str_unico("Sección"), l_str_atributo = f_str_unico("Nivel")
+        Dim l_int_lista = f_int_insertar("insert into cat_pruebaCheckList (pruebaCheckList, eid, uid) values (@l, '01', uuid())", "@l", f_str_unico("Lista"))
+        Dim l_int_seccion = f_int_insertar("insert into cat_seccionAtributo (seccionAtributo, id_usoSeccionAtributo, eid, uid) values (@s, 1, '01', uuid())", "@s", l_str_seccion)
+        Dim l_int_atributo = f_int_insertar("insert into cat_atributo (atributo, id_seccionAtributo, id_tipoAtributo, eid, uid) values (@a, @s, 1, '01', uuid())", "@a", l_str_atributo, "@s", l_int_seccion)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_pruebaCheckList", l_int_lista, "inc_atributosListas")
+            l_obj = f_obj_marcar(l_obj_nav, l_obj, "bus_atributo", l_str_atributo)
+            Dim l_str = Navegador.f_str_texto(l_obj.a_str_html, "gri_atributos")
+            Assert.True(l_str.IndexOf(l_str_seccion) >= 0 AndAlso l_str.IndexOf(l_str_seccion) < l_str.IndexOf(l_str_atributo), l_str)
+            Dim l_int_id = CInt(f_obj_escalar("select id from cat_pruebaCheckList_atributo where id_pruebaCheckList = @l and id_atributo = @a and active = 1", "@l", l_int_lista, "@a", l_int_atributo))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_atributosListas_bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_OrdenAtributo"), "3")
+            Assert.Equal(3, CInt(f_obj_escalar("select orden from cat_pruebaCheckList_atributo where id = @i", "@i", l_int_id)))
+            f_obj_clic(l_obj_nav, l_obj, "imb_eliminarAtributo", f_str_campo(l_obj.a_str_html, "chb_seleccionar", 1), "on")
+            Assert.False(CBool(f_obj_escalar("select active from cat_pruebaCheckList_atributo where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' Modelos del reemplazo: agregar un modelo (raíz del árbol) y marcar la versión a que aplica.
+    <Fact>
+    Public Sub modelosReemplazo_AgregaYGuardaVersiones()
+        Dim l_str_modelo = f_str_unico("Modelo")
+        Dim l_int_modelo = f_int_elemento("equipo", l_str_modelo)
+        Dim l_int_version = f_int_insertar("insert into cat_versionEquipo ([id_catalogo.equipo], versionequipo, eid, uid) values (@m, 'V3', '01', uuid())", "@m", l_int_modelo)
+        Dim l_int_reemplazo = f_int_insertar("insert into cat_reemplazo ([id_catalogo.repuesto], [id_catalogo.repuesto_1], id_tipoReemplazo, eid, uid) values (@a, @b, 1, '01', uuid())",
+                                             "@a", f_int_elemento("repuesto", f_str_unico("A")), "@b", f_int_elemento("repuesto", f_str_unico("B")))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_reemplazo", l_int_reemplazo, "inc_modelosReemplazo")
+            l_obj = f_obj_marcar(l_obj_nav, l_obj, "bus_multiple", l_str_modelo)
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from [cat_reemplazo_catalogo.equipo] where id_reemplazo = @r and [id_catalogo.equipo] = @m and active = 1", "@r", l_int_reemplazo, "@m", l_int_modelo)))
+            Dim l_dic = f_dic_casillas(l_obj.a_str_html, "trv_equipos", l_str_modelo)
+            Assert.Single(l_dic)
+            f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "inc_modelosReemplazo_bti_aceptar", l_dic))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from [cat_reemplazo_catalogo.equipo] where id_reemplazo = @r and id_versionEquipo = @v and active = 1", "@r", l_int_reemplazo, "@v", l_int_version)))
+        End Using
+    End Sub
+
+    ' Rangos de la tarifa: uno nuevo, guardar sin cruces, rechazar rangos cruzados y eliminar el elegido tras confirmar.
+    <Fact>
+    Public Sub rangosTarifa_GuardaRechazaCrucesYElimina()
+        Dim l_int_tarifa = f_int_elemento("otro", f_str_unico("Tarifa"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_otro", l_int_tarifa, "inc_tarifasRango")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_nuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_nuevo")
+            Dim l_str_sql = "select group_concat(concat(round(rangoInicio), '-', round(rangoFin), ':', round(precio)) order by id) from cat_tarifaRango where id_tarifa = @t and active = 1"
+            Dim l_fun = Function(p_str As String(), p_int As Integer) {f_str_campo(l_obj.a_str_html, "txt_rangoInicio", p_int), p_str(0), f_str_campo(l_obj.a_str_html, "txt_rangoFin", p_int), p_str(1), f_str_campo(l_obj.a_str_html, "txt_precio", p_int), p_str(2)}
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_tarifasRango_bti_aceptar", l_fun({"0", "10", "5"}, 0).Concat(l_fun({"5", "20", "4"}, 1)).ToArray)
+            Assert.Equal("Los rangos se cruzan o el inicio es mayor que el fin.", Navegador.f_str_texto(l_obj.a_str_html, "inc_tarifasRango_lbl_mensaje"))
+            Assert.Equal("0-0:0,0-0:0", CStr(f_obj_escalar(l_str_sql, "@t", l_int_tarifa)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_tarifasRango_bti_aceptar", l_fun({"0", "10", "5"}, 0).Concat(l_fun({"10", "20", "4"}, 1)).ToArray)
+            Assert.Equal("0-10:5,10-20:4", CStr(f_obj_escalar(l_str_sql, "@t", l_int_tarifa)))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_seleccionar_1"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_tarifasRango_bti_eliminar")
+            f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar"))
+            Assert.Equal("0-10:5", CStr(f_obj_escalar(l_str_sql, "@t", l_int_tarifa)))
+        End Using
+    End Sub
 End Class
