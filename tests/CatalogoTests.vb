@@ -96,6 +96,17 @@ Public Class CatalogoTests
         End Using
     End Sub
 
+    ' Un repuesto nuevo desde su página (formulario genérico de la raíz y el subtipo: cat_catalogo y cat_catalogo.repuesto).
+    <Fact>
+    Public Sub repuestos_NuevoDesdeLaPagina()
+        Dim l_str = f_str_unico("Bujía")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/cat/cat_catalogo_repuesto.aspx")), "imbNuevo")
+            f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_catalogo", l_str, "fld_catalogo_repuesto", l_str, "fld_codigoInventario", "BJ-1")
+            Assert.Equal(l_str & "|BJ-1", CStr(f_obj_escalar("select concat(r.[catalogo.repuesto], '|', c.codigoInventario) from cat_catalogo c join [cat_catalogo.repuesto] r on r.id = c.id where c.catalogo = @n", "@n", l_str)))
+        End Using
+    End Sub
+
     ' Resúmenes de cada tipo de elemento: existencias, documentos, listas, supercedidos, detalles; y el aviso sin datos.
     <Fact>
     Public Sub resumenes_MuestranLosConteosDelElemento()

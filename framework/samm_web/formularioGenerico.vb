@@ -46,7 +46,14 @@ Namespace samm_web
         ''' <summary>Los campos se crean en cada petición, antes de que se lean sus valores.</summary>
         Protected Overrides Sub OnInit(ByVal e As EventArgs)
             MyBase.OnInit(e)
-            Dim l_hst_columnas As HashSet(Of String) = samm_datos.tabla.f_hst_columnas(samm_datos.tabla.f_str_nombreBD(a_tip_clase.Name))
+            ' Las columnas de las tablas de la clase (la raíz y el subtipo: cat_catalogo y cat_catalogo.repuesto), con "_" por "."
+            ' como en el nombre de su propiedad.
+            Dim l_hst_columnas As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+            Dim l_tip As Type = a_tip_clase
+            While l_tip IsNot GetType(samm_datos.tabla)
+                l_hst_columnas.UnionWith(samm_datos.tabla.f_hst_columnas(samm_datos.tabla.f_str_nombreBD(l_tip.Name)).Select(Function(c) c.Replace(".", "_")))
+                l_tip = l_tip.BaseType
+            End While
             Dim l_tbl As New Table With {.CssClass = "tbl_formulario"}
             For Each l_pri As PropertyInfo In a_tip_clase.GetProperties(BindingFlags.Public Or BindingFlags.Instance)
                 If Not Regex.IsMatch(l_pri.Name, "^a_(str|int|lng|dbl|dec|bol|dat)_") OrElse Not l_pri.CanWrite OrElse Not l_hst_columnas.Contains(f_str_columna(l_pri)) OrElse l_pri.Name = "a_int_id" OrElse l_pri.Name = "a_bol_active" Then Continue For
