@@ -158,7 +158,8 @@ Public Class CatalogoTests
             Assert.Equal(0, CInt(f_obj_escalar("select count(*) from cat_detalleRepuesto where [id_catalogo.repuesto] = @h", "@h", l_int_hijo)))
         End Using
     End Sub
-    ' Reemplazos del repuesto (tipo 1) y supercedidos (tipo 2, en sus dos sentidos); quitar un reemplazo lo desactiva.
+    ' Reemplazos del repuesto (tipo 1) y supercedidos (tipo 2, en sus dos sentidos); editar abre su página, quitar lo
+    ' desactiva y nuevo abre su formulario en formNuevo.
     <Fact>
     Public Sub reemplazos_ListaSupercedidosYQuita()
         Dim l_str_a = f_str_unico("Original"), l_str_b = f_str_unico("Alterno")
@@ -173,8 +174,13 @@ Public Class CatalogoTests
             Assert.Contains(l_str_b, Navegador.f_str_texto(l_obj.a_str_html, "gri_reemplazos_grvLista"))
             l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "gri_reemplazos")
             Assert.Contains("cat_reemplazo.aspx?t=r&amp;id=" & l_int_r, l_obj.a_str_html)
+            f_obj_ok(l_obj_nav.f_get("/forms/cat/cat_reemplazo.aspx?t=r&id=" & l_int_r))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_reemplazo_bti_eliminar")
             Assert.Equal(0, CInt(f_obj_escalar("select active from cat_reemplazo where id = @i", "@i", l_int_r)))
+            Assert.Contains("popup_ventanaNuevo(&#39;cat_reemplazo&#39;,&#39;&#39; ,&#39;&#39; ,&#39;&#39; ,&#39;&amp;t=r&amp;repO=" & l_int_a, l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=cat_reemplazo&t=r&repO=" & l_int_a))
+            f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_id_catalogo_repuesto", CStr(l_int_a), "fld_id_catalogo_repuesto_1", CStr(l_int_b), "fld_id_tipoReemplazo", "1")
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from cat_reemplazo where [id_catalogo.repuesto] = @a and [id_catalogo.repuesto_1] = @b and id_tipoReemplazo = 1 and active = 1", "@a", l_int_a, "@b", l_int_b)))
         End Using
     End Sub
     ' Tarifas del elemento: elegido el tipo, elegir la tarifa la enlaza; sin tipo, el aviso; eliminar quita el enlace.

@@ -663,6 +663,30 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_int_id_catalogo_repuesto As Integer
+            Get
+                Return f_int("id_catalogo.repuesto")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_catalogo.repuesto", value)
+            End Set
+        End Property
+        Public Property a_int_id_catalogo_repuesto_1 As Integer
+            Get
+                Return f_int("id_catalogo.repuesto_1")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_catalogo.repuesto_1", value)
+            End Set
+        End Property
+        Public Property a_int_id_tipoReemplazo As Integer
+            Get
+                Return f_int("id_tipoReemplazo")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_tipoReemplazo", value)
+            End Set
+        End Property
         Public Shared Function f_dttcat_reemplazos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("cat_reemplazo", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
@@ -988,6 +1012,22 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_int_id_catalogo_equipo As Integer
+            Get
+                Return f_int("id_catalogo.equipo")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_catalogo.equipo", value)
+            End Set
+        End Property
+        Public Property a_str_versionequipo As String
+            Get
+                Return f_str("versionequipo")
+            End Get
+            Set(ByVal value As String)
+                s_valor("versionequipo", value)
+            End Set
+        End Property
         Public Shared Function f_dttcat_versionEquipos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("cat_versionEquipo", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function

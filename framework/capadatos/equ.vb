@@ -503,6 +503,30 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_int_id_atributo As Integer
+            Get
+                Return f_int("id_atributo")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_atributo", value)
+            End Set
+        End Property
+        Public Property a_str_opcionatributo As String
+            Get
+                Return f_str("opcionatributo")
+            End Get
+            Set(ByVal value As String)
+                s_valor("opcionatributo", value)
+            End Set
+        End Property
+        Public Property a_int_orden As Integer
+            Get
+                Return f_int("orden")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("orden", value)
+            End Set
+        End Property
         Public Shared Function f_dttequ_opcionAtributos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("equ_opcionAtributo", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
