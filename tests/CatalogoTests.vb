@@ -37,9 +37,14 @@ Public Class CatalogoTests
         Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str, l_dic))
     End Function
 
+    ' Busca el texto en la búsqueda avanzada cuyo id termina así (su botón).
+    Private Shared Function f_obj_buscar(p_obj_nav As Navegador, p_obj As Respuesta, p_str_busqueda As String, p_str_texto As String) As Respuesta
+        Return f_obj_clic(p_obj_nav, p_obj, p_str_busqueda & "_bti_busqueda", p_str_busqueda & "_txt_busqueda", p_str_texto)
+    End Function
+
     ' La casilla de la búsqueda múltiple (tras buscar) cuyo texto es el dado: la marca y avisa.
     Private Shared Function f_obj_marcar(p_obj_nav As Navegador, p_obj As Respuesta, p_str_busqueda As String, p_str_texto As String) As Respuesta
-        p_obj = f_obj_clic(p_obj_nav, p_obj, p_str_busqueda & "_bti_busqueda", p_str_busqueda & "_txt_busqueda", p_str_texto)
+        p_obj = f_obj_buscar(p_obj_nav, p_obj, p_str_busqueda, p_str_texto)
         Dim l_str_id = Regex.Match(p_obj.a_str_html, "id=""([^""]*" & p_str_busqueda & "_cbl_listado_\d+)""[^>]*>\s*<label[^>]*>" & Regex.Escape(p_str_texto)).Groups(1).Value
         Assert.True(l_str_id <> "", "No está " & p_str_texto)
         ' La casilla marcada envía su valor (Mono lo pone en value).
@@ -132,7 +137,7 @@ Public Class CatalogoTests
         Dim l_int_kit = f_int_elemento("repuesto", f_str_unico("Kit")), l_int_hijo = f_int_elemento("repuesto", l_str_hijo)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_kit, "inc_detalle")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_repuestos_bti_busqueda", "bus_repuestos_txt_busqueda", l_str_hijo)
+            l_obj = f_obj_buscar(l_obj_nav, l_obj, "bus_repuestos", l_str_hijo)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_repuestos_drpListado", CStr(l_int_hijo))
             Assert.Contains(l_str_hijo, Navegador.f_str_texto(l_obj.a_str_html, "gri_repuestos"))
             Dim l_int_id = CInt(f_obj_escalar("select id from cat_detalleRepuesto where [id_catalogo.repuesto] = @k and [id_catalogo.repuesto_hijo] = @h and active = 1", "@k", l_int_kit, "@h", l_int_hijo))
@@ -152,7 +157,7 @@ Public Class CatalogoTests
         f_int_ejecutar("insert into cat_detalleRepuesto ([id_catalogo.repuesto], [id_catalogo.repuesto_hijo], cantidad, eid, uid) values (@k, @h, 1, '01', uuid())", "@k", l_int_kit, "@h", l_int_hijo)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_hijo, "inc_detalle")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_repuestos_bti_busqueda", "bus_repuestos_txt_busqueda", l_str_kit)
+            l_obj = f_obj_buscar(l_obj_nav, l_obj, "bus_repuestos", l_str_kit)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_repuestos_drpListado", CStr(l_int_kit))
             Assert.Equal("El repuesto no puede contenerse a sí mismo ni a uno que lo contiene.", Navegador.f_str_texto(l_obj.a_str_html, "inc_detalle_lbl_mensaje"))
             Assert.Equal(0, CInt(f_obj_escalar("select count(*) from cat_detalleRepuesto where [id_catalogo.repuesto] = @h", "@h", l_int_hijo)))
@@ -191,7 +196,7 @@ Public Class CatalogoTests
         Dim l_str_tipo = CStr(f_obj_escalar("select min(id) from alq_tipotarifa where tipotarifa = 'Por día'"))
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_repuesto", l_int_rep, "inc_tarifasRepuesto")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tarifa_bti_busqueda", "bus_tarifa_txt_busqueda", l_str_tarifa)
+            l_obj = f_obj_buscar(l_obj_nav, l_obj, "bus_tarifa", l_str_tarifa)
             Dim l_obj_sinTipo = f_obj_elegir(l_obj_nav, l_obj, "bus_tarifa_drpListado", CStr(l_int_tarifa))
             Assert.Equal("Seleccione el tipo de tarifa y la tarifa.", Navegador.f_str_texto(l_obj_sinTipo.a_str_html, "inc_tarifasRepuesto_lbl_mensaje"))
             l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_tarifa_drpListado", CStr(l_int_tarifa), "bus_tipotarifa_drpListado", l_str_tipo)
@@ -236,7 +241,7 @@ Public Class CatalogoTests
         Dim l_int_exiKit = f_int_existencia(l_int_kit, l_int_bodega, 5), l_int_exiHijo = f_int_existencia(l_int_hijo, l_int_bodega, 1)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_barra(l_obj_nav, "cat_catalogo_repuesto", l_int_kit, "desagrupar")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_bodegaDestino_bti_busqueda", "bus_bodegaDestino_txt_busqueda", l_str_bodega)
+            l_obj = f_obj_buscar(l_obj_nav, l_obj, "bus_bodegaDestino", l_str_bodega)
             l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_bodegaDestino_drpListado", CStr(l_int_bodega))
             Assert.Equal("Máximo de unidades: 5", Navegador.f_str_texto(l_obj.a_str_html, "lbl_maximo"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", "txt_cantidadConformar", "6")
@@ -257,11 +262,11 @@ Public Class CatalogoTests
         Dim l_int_lista = f_int_insertar("insert into cat_catalogo_listaPrecio (id_catalogo, id_listaPrecio, precioVenta, eid, uid) values (@o, 0, 10, '01', uuid())", "@o", l_int_origen)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_barra(l_obj_nav, "cat_catalogo_repuesto", l_int_origen, "unificar")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_Destino_bti_busqueda", "bus_Destino_txt_busqueda", l_str_origen)
+            l_obj = f_obj_buscar(l_obj_nav, l_obj, "bus_Destino", l_str_origen)
             Dim l_obj_mismo = f_obj_clic(l_obj_nav, l_obj, "uni_unificar_bti_aceptar", "bus_Destino_drpListado", CStr(l_int_origen))
             Assert.StartsWith("El origen y el destino deben ser registros distintos.", Navegador.f_str_texto(l_obj_mismo.a_str_html, "lbl_respuesta"))
             Assert.True(CBool(f_obj_escalar("select active from cat_catalogo where id = @i", "@i", l_int_origen)))
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_Destino_bti_busqueda", "bus_Destino_txt_busqueda", l_str_destino)
+            l_obj = f_obj_buscar(l_obj_nav, l_obj, "bus_Destino", l_str_destino)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "uni_unificar_bti_aceptar", "bus_Destino_drpListado", CStr(l_int_destino), "chb_eliminarOrigen", "on")
             Assert.Equal(l_int_destino, CInt(f_obj_escalar("select id_catalogo from cat_catalogo_listaPrecio where id = @i", "@i", l_int_lista)))
             Assert.False(CBool(f_obj_escalar("select active from cat_catalogo where id = @i", "@i", l_int_origen)))
@@ -361,7 +366,7 @@ Public Class CatalogoTests
         Dim l_int_version = f_int_insertar("insert into cat_versionEquipo ([id_catalogo.equipo], versionequipo, eid, uid) values (@m, 'V1', '01', uuid())", "@m", l_int_modelo)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_sistemaEquipo")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_sistema_bti_busqueda", "bus_sistema_txt_busqueda", l_str_sistema)
+            l_obj = f_obj_buscar(l_obj_nav, l_obj, "bus_sistema", l_str_sistema)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_sistema_drpListado", CStr(l_int_sistema))
             Assert.Contains(l_str_sistema, Navegador.f_str_texto(l_obj.a_str_html, "grd_sistemas"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_sistemaEquipo_bti_aceptar", f_str_campo(l_obj.a_str_html, l_int_sistema & "-" & l_int_version), "on")
@@ -432,7 +437,7 @@ Public Class CatalogoTests
         Dim l_int_modelo = f_int_elemento("equipo", f_str_unico("Modelo")), l_int_comp = f_int_elemento("equipo", l_str_comp)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_componente")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_componentes_bti_busqueda", "bus_componentes_txt_busqueda", l_str_comp)
+            l_obj = f_obj_buscar(l_obj_nav, l_obj, "bus_componentes", l_str_comp)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_agregar", "bus_componentes_drpListado", CStr(l_int_comp))
             Assert.Contains(l_str_comp, Navegador.f_str_texto(l_obj.a_str_html, "grd_componente"))
             Dim l_int_id = CInt(f_obj_escalar("select id from cat_posicion where [id_catalogo.equipo_equipo] = @m and [id_catalogo.equipo_componente] = @c", "@m", l_int_modelo, "@c", l_int_comp))
@@ -502,7 +507,7 @@ Public Class CatalogoTests
         Dim l_str_sql = "select count(*) from [cat_catalogo.equipo_atributo] where id_atributo = @a and active = 1"
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, "cat_atributo", l_int_atributo, "inc_modelosEquipo")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_familia_bti_busqueda", "bus_familia_txt_busqueda", l_str_familia)
+            l_obj = f_obj_buscar(l_obj_nav, l_obj, "bus_familia", l_str_familia)
             l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_familia_drpListado", CStr(l_int_familia))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardarModelos", f_str_campo(l_obj.a_str_html, "chb_seleccionar", 1), "on", f_str_campo(l_obj.a_str_html, "txt_orden"), "4")
             Assert.Equal("4", CStr(f_obj_escalar("select orden from [cat_catalogo.equipo_atributo] where id_atributo = @a and [id_catalogo.equipo] = @m and active = 1", "@a", l_int_atributo, "@m", l_int_modelo)))
