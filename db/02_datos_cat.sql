@@ -84,13 +84,14 @@ select b.nombre, b.control, '', 'ingresar.svg', '', '', 2, c.id, b.comando, b.or
 join gui_funcionalidad c on c.nombreControl = b.pagina and c.id_tipoFuncionalidad = 3
 where not exists (select 1 from gui_funcionalidad g where g.id_padre = c.id and g.nombreControl = b.control);
 
--- Ventanas de formNuevo que abren las pestañas (nc=<tabla>) y el permiso de quitar temparios del plan, que el código
+-- Ventanas de formNuevo que abren las pestañas (nc=<tabla>; importar con t=com pide el permiso compartir) y el permiso de quitar temparios del plan, que el código
 -- pide con el nombre de la tabla de la base.
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
 select v.nombre, v.control, '', 5, 0, v.control, 0, '01', uuid(), 1, now() from (
   select 'Opciones de atributo' as nombre, 'equ_opcionAtributo' as control
   union all select 'Versiones de modelo', 'cat_versionEquipo'
-  union all select 'Temparios del plan de mantenimiento', 'cat_catalogo.tempario') v
+  union all select 'Temparios del plan de mantenimiento', 'cat_catalogo.tempario'
+  union all select 'Modelos de los temparios', 'cat_catalogo_equipo_catalogo_tempario') v
 where not exists (select 1 from gui_funcionalidad g where g.nombreControl = v.control);
 
 insert into cat_tipoCatalogo (tipocatalogo, afectaInventario, eid, uid, id_usuario_creo, fecha_creo)

@@ -315,7 +315,7 @@ Public Class CatalogoTests
     End Sub
 
     ' Modelos del tempario (025): agregar un modelo crea la relación de cada línea con cada versión; configurar (popup) las
-    ' desmarca y quitar desactiva el enlace.
+    ' desmarca, quitar desactiva el enlace e importar abre el cargue de la tabla de enlaces.
     <Fact>
     Public Sub modelosTempario_AgregaConfiguraYQuita()
         Dim l_str_modelo = f_str_unico("Modelo")
@@ -337,6 +337,7 @@ Public Class CatalogoTests
             Assert.False(CBool(f_obj_escalar(l_str_rel, "@l", l_int_linea, "@v", l_int_version)))
             l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "grd_modelo")
             f_obj_clic(l_obj_nav, l_obj, "btnEliminar")
+            Assert.Contains("Columnas del archivo", f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=cat_catalogo_equipo_catalogo_tempario&t=com")).a_str_html)
             Assert.False(CBool(f_obj_escalar("select active from [cat_catalogo.equipo_catalogo.tempario] where id = @i", "@i", l_int_enlace)))
         End Using
     End Sub
@@ -413,7 +414,7 @@ Public Class CatalogoTests
         End Using
     End Sub
 
-    ' Versiones del modelo: la lista, su editar en formNuevo, sus equipos y eliminar la elegida.
+    ' Versiones del modelo: la lista, su editar en formNuevo, compartir (cargue), sus equipos y eliminar la elegida.
     <Fact>
     Public Sub versiones_ListaYElimina()
         Dim l_int_modelo = f_int_elemento("equipo", f_str_unico("Modelo"))
@@ -425,6 +426,7 @@ Public Class CatalogoTests
             Assert.Contains("equ_equipo.aspx?v=" & l_int_version, l_obj.a_str_html)
             f_obj_ok(l_obj_nav.f_get("/forms/equ/equ_equipo.aspx?v=" & l_int_version))
             f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=cat_versionEquipo&id=" & l_int_version & "&ce=" & l_int_modelo))
+            Assert.Contains("Columnas del archivo", f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=cat_versionEquipo&t=com")).a_str_html)
             f_obj_clic(l_obj_nav, l_obj, "btnEliminar")
             Assert.False(CBool(f_obj_escalar("select active from cat_versionEquipo where id = @i", "@i", l_int_version)))
         End Using
