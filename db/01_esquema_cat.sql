@@ -25,3 +25,25 @@ create or replace view view_cat_tarifaCatalogo as
   left join [cat_catalogo] j1 on j1.id = t.[id_catalogo_elemento]
   left join [cat_catalogo] j2 on j2.id = t.[id_catalogo_tarifa]
   left join [alq_tipotarifa] j3 on j3.id = t.[id_tipotarifa];
+
+-- Opciones dependientes de las opciones de un atributo (las importa la pestaña de opciones por formNuevo t=com): cada
+-- opción con la opción de la que depende.
+create table if not exists [equ_opcionAtributoDependiente] (
+  [id] int auto_increment primary key,
+  [id_opcionAtributo] int not null default 0,
+  [id_opcionAtributo_padre] int not null default 0,
+  [eid] varchar(10),
+  [uid] varchar(64),
+  [id_usuario_creo] int,
+  [fecha_creo] datetime,
+  [id_usuario_modifico] int,
+  [fecha_modifico] datetime,
+  [active] tinyint(1) not null default 1,
+  [fechaCreacion] datetime as (fecha_creo) virtual,
+  [fechaModificacion] datetime as (fecha_modifico) virtual
+);
+create or replace view view_equ_opcionAtributoDependiente as
+  select t.*, j1.[opcionatributo] as [equ_opcionAtributo_opcionatributo], j2.[opcionatributo] as [equ_opcionAtributo_padre_opcionatributo]
+  from [equ_opcionAtributoDependiente] t
+  left join [equ_opcionAtributo] j1 on j1.id = t.[id_opcionAtributo]
+  left join [equ_opcionAtributo] j2 on j2.id = t.[id_opcionAtributo_padre];

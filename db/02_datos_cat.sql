@@ -91,7 +91,8 @@ select v.nombre, v.control, '', 5, 0, v.control, 0, '01', uuid(), 1, now() from 
   select 'Opciones de atributo' as nombre, 'equ_opcionAtributo' as control
   union all select 'Versiones de modelo', 'cat_versionEquipo'
   union all select 'Temparios del plan de mantenimiento', 'cat_catalogo.tempario'
-  union all select 'Modelos de los temparios', 'cat_catalogo_equipo_catalogo_tempario') v
+  union all select 'Modelos de los temparios', 'cat_catalogo_equipo_catalogo_tempario'
+  union all select 'Opciones dependientes', 'equ_opcionAtributoDependiente') v
 where not exists (select 1 from gui_funcionalidad g where g.nombreControl = v.control);
 
 insert into cat_tipoCatalogo (tipocatalogo, afectaInventario, eid, uid, id_usuario_creo, fecha_creo)

@@ -537,7 +537,7 @@ Public Class CatalogoTests
         End Using
     End Sub
 
-    ' Opciones del atributo de lista: la lista, editar (formNuevo) y eliminar la elegida.
+    ' Opciones del atributo de lista: la lista, editar (formNuevo), importar las dependientes y eliminar la elegida.
     <Fact>
     Public Sub opciones_ListaYElimina()
         Dim l_int_atributo = f_int_insertar("insert into cat_atributo (atributo, id_tipoAtributo, eid, uid) values (@a, 4, '01', uuid())", "@a", f_str_unico("Color"))
@@ -548,6 +548,7 @@ Public Class CatalogoTests
             l_obj = f_obj_seleccionar(l_obj_nav, l_obj, "gri_opcionAtributo")
             Assert.Contains("&amp;id=" & l_int_opcion & "&amp;atr=" & l_int_atributo, l_obj.a_str_html)
             f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=equ_opcionAtributo&id=" & l_int_opcion & "&atr=" & l_int_atributo))
+            Assert.Contains("Columnas del archivo", f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=equ_opcionAtributoDependiente&t=com")).a_str_html)
             f_obj_clic(l_obj_nav, l_obj, "inc_opciones_bti_eliminar")
             Assert.False(CBool(f_obj_escalar("select active from equ_opcionAtributo where id = @i", "@i", l_int_opcion)))
         End Using

@@ -531,6 +531,35 @@ Namespace capadatos.samm_datos
             Return f_dtt_leer("equ_opcionAtributo", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
     End Class
+    ''' <summary>Opción de atributo que depende de otra (equ_opcionAtributoDependiente).</summary>
+    Public Class equ_opcionAtributoDependiente
+        Inherits tabla
+        Public Sub New(ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
+        Public Property a_int_id_opcionAtributo As Integer
+            Get
+                Return f_int("id_opcionAtributo")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_opcionAtributo", value)
+            End Set
+        End Property
+        Public Property a_int_id_opcionAtributo_padre As Integer
+            Get
+                Return f_int("id_opcionAtributo_padre")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_opcionAtributo_padre", value)
+            End Set
+        End Property
+        Public Shared Function f_dttequ_opcionAtributoDependientes(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+            Return f_dtt_leer("equ_opcionAtributoDependiente", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+    End Class
 
     <Serializable()>
     Public Class equ_pagoAlquiler
