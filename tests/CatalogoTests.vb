@@ -467,7 +467,7 @@ Public Class CatalogoTests
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, "cat_listaPrecio", l_int_lista, "inc_descuento")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_descuento_bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_porcentaje", 0), "5")
-            Assert.Equal(6, CInt(f_obj_escalar("select count(*) from cat_tipoCatalogo_listaPrecio where id_listaPrecio = @l", "@l", l_int_lista)))
+            Assert.Equal(CInt(f_obj_escalar("select count(*) from cat_tipoCatalogo where eid = '01'")), CInt(f_obj_escalar("select count(*) from cat_tipoCatalogo_listaPrecio where id_listaPrecio = @l", "@l", l_int_lista)))
             Assert.Equal("5.0000|1", CStr(f_obj_escalar(l_str_sql, "@l", l_int_lista, "@t", "Repuesto")))
             Assert.Equal("0.0000|0", CStr(f_obj_escalar(l_str_sql, "@l", l_int_lista, "@t", "Tempario")))
             l_obj = f_obj_pestana(l_obj_nav, "cat_listaPrecio", l_int_lista, "inc_descuento")
