@@ -161,7 +161,7 @@ srv_iniciar_mariadb() {
     mariadbd --no-defaults --user=root --datadir="$SRV_DATOS" --socket="$SRV_SOCKET" --port="$SRV_PUERTO_DB" \
         --bind-address=127.0.0.1 --sql-mode=MSSQL --character-set-server=utf8mb4 --collation-server=utf8mb4_general_ci \
         --skip-log-bin --log-bin-trust-function-creators=1 --lower-case-table-names=1 \
-        --innodb-flush-log-at-trx-commit=2 --pid-file="$SRV_RUN/mariadbd.pidfile" --log-error="$SRV_RUN/mariadb.log" \
+        --innodb-flush-log-at-trx-commit=2 --pid-file="$SRV_RUN/mariadbd.pidfile" --log-error="$SRV_RUN/mariadb.log" --tmpdir="$SRV_RUN" \
         >>"$SRV_RUN/mariadb.log" 2>&1 </dev/null &
     echo $! >"$SRV_RUN/mariadb.pid"
     local i
