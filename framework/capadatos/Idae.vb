@@ -94,6 +94,8 @@ Namespace capadatos
             l_str = Regex.Replace(l_str, "\bas\s+n?varchar\s*(\(\s*\d+\s*\))?\s*\)", "as char$1)", l_str_i)
             l_str = Regex.Replace(l_str, "\bisnull\s*\(", "ifnull(", l_str_i)
             l_str = Regex.Replace(l_str, "\bgetdate\s*\(\s*\)", "now()", l_str_i)
+            ' Los sí/no de SQL Server escritos como texto ('true', 'false') son 1 y 0 en las columnas tinyint.
+            l_str = Regex.Replace(l_str, "=\s*'(true|false)'", Function(m) If(m.Groups(1).Value.ToLower = "true", "= 1", "= 0"), l_str_i)
             l_str = Regex.Replace(l_str, "\blen\s*\(", "char_length(", l_str_i)
             l_str = f_str_top(l_str)
             l_str = f_str_concatenar(l_str)
@@ -253,6 +255,14 @@ Namespace capadatos
                 Using l_obj_lector As MySqlDataReader = f_obj_comando(l_obj_cnx, p_str_sql, p_objV_parametros).ExecuteReader()
                     l_dtt.Load(l_obj_lector)
                 End Using
+                ' Como la tabla que llena un adaptador: sin las restricciones del esquema (el código agrega filas propias).
+                l_dtt.PrimaryKey = Nothing
+                l_dtt.Constraints.Clear()
+                For Each l_col As DataColumn In l_dtt.Columns
+                    l_col.AllowDBNull = True
+                    l_col.ReadOnly = False
+                    l_col.AutoIncrement = False
+                Next
             End Using
             ' El largo que Load toma del esquema (0 para un literal '') no deja a las páginas llenar esas columnas.
             For Each l_col As DataColumn In l_dtt.Columns
