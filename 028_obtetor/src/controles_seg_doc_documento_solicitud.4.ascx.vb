@@ -3,6 +3,7 @@ Imports System.Web.UI.WebControls
 Imports capadatos.samm_datos
 Imports samm_web
 Imports samm_logica
+Imports samm_logica.Miscelanea
 
 Partial Public Class controles_seg_doc_documento_solicitud
 

@@ -5,6 +5,7 @@ Imports System.Web.UI.WebControls
 Imports capadatos.samm_datos
 Imports samm_logica
 Imports samcore
+Imports Aplicacion = samm_logica.Aplicacion
 Imports samm_web
 Partial Public Class controles_seg_ter_sucursal
     Inherits samm_web.formularioASCX

@@ -12,7 +12,7 @@ Partial Public Class controles_seg_doc_documento_ot
     ''' show stored auxiliary texts.
     ''' </summary>
     Dim m_bol_registroEditable As Boolean
-    Private m_int_idContrato As Integer
+    ' Private m_int_idContrato As Integer (la propiedad de ViewState de la pieza .2 guarda el contrato)
 
     Protected WithEvents txt_prefijo As Global.System.Web.UI.WebControls.TextBox
 
@@ -429,7 +429,7 @@ Partial Public Class controles_seg_doc_documento_ot
         End If
         'Taxonomía
         If resultado = "" And tr_taxonomia.Visible = True Then
-            Dim objTaxonomia As New Taxonomia
+            Dim objTaxonomia As New samm_logica.Taxonomia
             resultado = objTaxonomia.f_str_guardarTaxonomia(tax_taxonomia.a_str_idRegistroSeleccionadoTaxonomia, "doc_documento.ot", objDocumento_ot.a_int_id, web.f_int_usuarioActual, web.f_str_licencia(True), web.f_str_empresaActual)
         End If
         ' Traceability is written only after every earlier step succeeded and the equipment id

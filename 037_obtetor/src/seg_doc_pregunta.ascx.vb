@@ -305,7 +305,7 @@ Partial Public Class controles_seg_doc_pregunta
         ' matches no rows, so bad input gives an empty result rather than an error. For example, "
         ' 12 " gives "12", and "1,5" gives "NULL". The invariant culture keeps the digits free of
         ' group separators.
-        If Long.TryParse(Trim(p_str_valor), lng_valor) Then Return lng_valor.ToString(Globalization.CultureInfo.InvariantCulture)
+        If Long.TryParse(Trim(p_str_valor), lng_valor) Then Return lng_valor.ToString(System.Globalization.CultureInfo.InvariantCulture)
         Return "NULL"
     End Function
 

@@ -3,6 +3,8 @@ Imports samm_controles
 Imports samm_logica
 Imports capadatos
 
+Namespace Global.samm_web
+
 ''' <summary>
 ''' Página genérica de una tabla (forms/&lt;módulo&gt;/&lt;tabla&gt;.aspx) para los módulos sin página propia, como la de
 ''' terceros (030): la tabla sale de la dirección; la grilla de view_&lt;tabla&gt; con su búsqueda y el filtro qry; los
@@ -387,3 +389,5 @@ Public Class frm_tabla
         End If
     End Sub
 End Class
+
+End Namespace

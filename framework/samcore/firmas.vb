@@ -6,6 +6,8 @@ Namespace samcore
     Public Enum respuesta
         exitoso
         fallido
+        ok
+        [error]
     End Enum
 
     ''' <summary>El contacto de tercero (ter_contacto) de un usuario.</summary>

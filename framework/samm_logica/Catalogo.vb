@@ -5,6 +5,17 @@ Namespace samm_logica
     ''' <summary>Existencias de los elementos del catálogo por bodega (cat_catalogo_bodega) y unificación de elementos.</summary>
     Partial Public Class Catalogo
 
+        ''' <summary>
+        ''' Descuento de compra del elemento: el de la lista de compra del proveedor del documento (ter_tercero_listaprecio)
+        ''' en la moneda del documento; "" si no hay.
+        ''' </summary>
+        Public Shared Function dtt_preciosCompraXCatalogoDTO(ByVal p_int_idDocumento As Integer, ByVal p_int_idCatalogo As Integer, ByVal p_int_idMoneda As Integer) As String
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select c.porcDto from doc_documento d join ter_tercero_listaprecio t on t.id_tercero = d.id_tercero_proveedor and t.active = 1 " &
+                "join cat_listaPrecio l on l.id = t.id_listaprecio and l.paraCompra = 1 and l.id_moneda = @p2 and l.active = 1 " &
+                "join cat_catalogo_listaPrecio c on c.id_listaPrecio = l.id and c.id_catalogo = @p1 and c.active = 1 where d.id = @p0 limit 1", p_int_idDocumento, p_int_idCatalogo, p_int_idMoneda)
+            Return If(l_dtt.Rows.Count = 0, "", Convert.ToString(l_dtt.Rows(0)(0)))
+        End Function
+
         ''' <summary>Existencias activas del elemento en cada bodega: id, id_bodega, existencia, reservado, disponible, costo.</summary>
         Public Shared Function f_dtt_cargarDatosCatalogos(ByVal p_int_idCatalogo As Integer, ByVal p_str_eid As String) As DataTable
             Return Idae.f_dtt_consultar("select id, id_bodega, existencia, reservado, disponible, costo from cat_catalogo_bodega " &

@@ -13,7 +13,64 @@ Namespace samm_logica
         salida = 7
         documentoAdjunto = 8
         requisicion = 9
+        ' Los nombres con que los formularios de documentos nombran los tipos.
+        Servicio = 1
+        gen_solicitud = 1
+        gen_ot = 2
+        gen_cotizacion = 3
+        gen_entregavehiculos = 10
+        gen_reportes = 11
+        gen_compromiso = 12
+        gen_nota = 13
+        gen_fse = 14
     End Enum
+
+    ''' <summary>Los tipos de documento con que los formularios de órdenes filtran subtipos y estados.</summary>
+    Public Enum enu_documentoTipo
+        solicitud = 1
+        ot = 2
+        cotizacion = 3
+    End Enum
+
+    ''' <summary>
+    ''' Resultado de buscar el flujo (doc_flujoDocumento) del documento de origen al subtipo nuevo: Ninguno y
+    ''' noExiste (el mismo valor) dicen que el flujo no lo permite; todos, que se crea y se copian los ítems del origen.
+    ''' </summary>
+    Public Enum enu_replicarItems
+        Ninguno = 0
+        noExiste = 0
+        todos = 1
+    End Enum
+
+    ''' <summary>Formas de cobro de un subtipo de documento (doc_subtipoDocumento.tipoCobro).</summary>
+    Public Enum enu_tipoCobro
+        contado = 0
+        credito = 1
+    End Enum
+
+    ''' <summary>Procedimientos que arman el nombre de un documento.</summary>
+    Public Enum enu_cmm_procedimiento
+        Documentocmm
+    End Enum
+
+    ''' <summary>Campos de la solicitud que el parámetro CamposSolicitud (lista de códigos) muestra; 12 es el horómetro.</summary>
+    Public Enum enu_camposSOLN
+        zona = 1
+        medio = 2
+        usuarioRegistra = 3
+        fechasugerida = 4
+        documento_codigo = 5
+        contacto = 6
+        cargo = 7
+        direccion = 8
+        telefono = 9
+        fax = 10
+        email = 11
+        horometro = 12
+        departamento = 13
+        proveedor = 14
+    End Enum
+
 
     ''' <summary>Subtipos de documento (doc_subtipoDocumento.id) que el código nombra.</summary>
     Public Enum enu_subTipoDocumento
@@ -48,6 +105,108 @@ Namespace samm_logica
             If l_dtt.Rows.Count = 0 OrElse IsDBNull(l_dtt.Rows(0)(0)) Then Return p_dat_fecha
             Return p_dat_fecha.AddHours(CDbl(l_dtt.Rows(0)(0)))
         End Function
+
+        ''' <summary>El subtipo pide atributos obligatorios (doc_subtipoDocumento_atributo) que el formulario no captura: no se guarda.</summary>
+        Public Shared Function f_bol_documentoConAtributosObligatorios(ByVal p_int_idSubtipo As Integer, ByVal p_str_eid As String) As Boolean
+            Return Idae.f_dtt_consultar("select id from doc_subtipoDocumento_atributo where id_subtipoDocumento = @p0 and obligatorio = 1 and active = 1", p_int_idSubtipo).Rows.Count > 0
+        End Function
+
+        ''' <summary>
+        ''' El flujo del documento de origen (su subtipo y estado) al subtipo nuevo: sin origen se crea sin copiar; con
+        ''' origen debe haber una fila activa de doc_flujoDocumento de ese subtipo y estado (o estado 0) a ese destino.
+        ''' </summary>
+        Public Shared Function f_int_validaReplicarItemsEnFlujoDocumento(ByVal p_int_idSubtipoOrigen As Integer, ByVal p_int_idEstadoOrigen As Integer, ByVal p_int_idSubtipoDestino As Integer, ByVal p_str_eid As String) As enu_replicarItems
+            If p_int_idSubtipoOrigen <= 0 Then Return enu_replicarItems.todos
+            Return If(Idae.f_dtt_consultar("select id from doc_flujoDocumento where id_subtipoDocumento_origen = @p0 and id_estadotipoDocumento_origen in (0, @p1) and id_subtipoDocumento_destino = @p2 and active = 1",
+                                           p_int_idSubtipoOrigen, p_int_idEstadoOrigen, p_int_idSubtipoDestino).Rows.Count > 0, enu_replicarItems.todos, enu_replicarItems.noExiste)
+        End Function
+
+        ''' <summary>
+        ''' Número del documento nuevo por su prefijo: el siguiente al mayor de los documentos de la empresa con ese
+        ''' prefijo, y no menos que el consecutivo de su subtipo. Lo deja en documento_numero y arma el nombre.
+        ''' </summary>
+        Public Shared Function f_str_numerarDocumento(ByVal p_int_idDocumento As Integer, ByRef p_int_numero As Integer, ByVal p_str_eid As String) As String
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select d.prefijo, coalesce(s.consecutivo, 0) as consecutivo, " &
+                "(select coalesce(max(o.documento_numero), 0) from doc_documento o where o.prefijo = d.prefijo and o.eid = d.eid and o.id <> d.id and o.active = 1) as ultimo " &
+                "from doc_documento d left join doc_subtipoDocumento s on s.id = d.id_subtipoDocumento where d.id = @p0", p_int_idDocumento)
+            If l_dtt.Rows.Count = 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "errorGuardar")
+            p_int_numero = Math.Max(CInt(l_dtt.Rows(0)("ultimo")) + 1, CInt(l_dtt.Rows(0)("consecutivo")))
+            Return Idae.f_str_ejecutarComandoSQL("update doc_documento set documento_numero = @p1, documento = coalesce(nullif(documento, ''), concat(prefijo, '-', @p1)) where id = @p0", p_int_idDocumento, p_int_numero)
+        End Function
+
+        ''' <summary>Copia al documento nuevo los ítems activos del documento de origen (los hijos quedan bajo su padre copiado).</summary>
+        Public Shared Function f_str_copiarItems(ByVal p_int_idOrigen As Integer, ByVal p_int_idDestino As Integer, ByVal p_int_idUsuario As Integer) As String
+            Dim l_dic As New Dictionary(Of Integer, Integer)
+            For Each l_row As DataRow In Idae.f_dtt_consultar("select id from doc_itemDocumento where id_documento = @p0 and active = 1 order by id_itemDocumento_superior, id", p_int_idOrigen).Rows
+                Dim l_obj As New samm_datos.doc_itemDocumento(CInt(l_row("id")), p_int_idUsuario)
+                l_obj.a_int_id_documento = p_int_idDestino
+                If l_dic.ContainsKey(l_obj.a_int_id_itemDocumento_superior) Then l_obj.a_int_id_itemDocumento_superior = l_dic(l_obj.a_int_id_itemDocumento_superior)
+                l_obj.a_int_id = 0
+                Dim l_str As String = l_obj.f_strInsertar("", Convert.ToString(Idae.f_dtt_consultar("select eid from doc_documento where id = @p0", p_int_idDestino).Rows(0)(0)))
+                If l_str <> "" Then Return l_str
+                l_dic(CInt(l_row("id"))) = l_obj.a_int_id
+            Next
+            Return ""
+        End Function
+
+        ''' <summary>Guarda el ítem de un documento (nuevo si su id es 0); devuelve su id, o el error.</summary>
+        Public Shared Function f_str_guardarItemDocumento(ByVal p_obj_item As samm_datos.doc_itemDocumento, ByVal p_bol_nuevo As Boolean, ByVal p_str_licencia As String, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer,
+                                                          ByVal p_bol_validar As Boolean, ByVal p_int_idPadre As Integer, ByVal p_str_opciones As String) As String
+            If p_obj_item.a_int_id_documento <= 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "errorGuardar")
+            If p_int_idPadre > 0 Then p_obj_item.a_int_id_itemDocumento_superior = p_int_idPadre
+            Dim l_str As String = If(p_bol_nuevo OrElse p_obj_item.a_int_id = 0, p_obj_item.f_strInsertar(p_str_licencia, p_str_eid), p_obj_item.f_strActualizar())
+            Return If(l_str = "", CStr(p_obj_item.a_int_id), l_str)
+        End Function
+
+        ''' <summary>El nombre del documento: prefijo-número, con el cliente y el equipo si los tiene.</summary>
+        Public Shared Function f_str_CMM(ByVal p_int_idDocumento As Integer, ByVal p_str_procedimiento As String) As String
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select concat_ws(' - ', nullif(concat(coalesce(d.prefijo, ''), '-', d.documento_numero), '-0'), nullif(t.tercero, ''), nullif(e.equipo, '')) " &
+                "from doc_documento d left join ter_tercero t on t.id = d.id_tercero_cliente left join equ_equipo e on e.id = d.id_equipo where d.id = @p0", p_int_idDocumento)
+            Return If(l_dtt.Rows.Count = 0, "", Convert.ToString(l_dtt.Rows(0)(0)))
+        End Function
+
+        ''' <summary>Los datos del usuario (nombre, seg_cargo_cargo, email) como solicitante de un documento nuevo cuyo subtipo lo pide (cargarSolicitante).</summary>
+        Public Shared Function f_str_cargarSolicitante(ByVal p_int_idDocumento As Integer, ByVal p_int_idSubtipo As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String) As DataTable
+            If p_int_idDocumento > 0 OrElse Idae.f_dtt_consultar("select id from doc_subtipoDocumento where id = @p0 and cargarSolicitante = 1", p_int_idSubtipo).Rows.Count = 0 Then Return Nothing
+            Return Idae.f_dtt_consultar("select coalesce(u.nombre, '') as nombre, coalesce(c.cargo, '') as seg_cargo_cargo, coalesce(u.email, '') as email from seg_usuario u left join seg_cargo c on c.id = u.id_cargo where u.id = @p0", p_int_idUsuario)
+        End Function
+
+        ''' <summary>Ya hay documentos del subtipo (su prefijo no se cambia).</summary>
+        Public Shared Function f_bln_existeDocumentoXsubtipoDoc(ByVal p_int_idSubtipo As Integer, ByVal p_str_eid As String) As Boolean
+            Return Idae.f_dtt_consultar("select id from doc_documento where id_subtipoDocumento = @p0 and active = 1 limit 1", p_int_idSubtipo).Rows.Count > 0
+        End Function
+
+        ''' <summary>El consecutivo del subtipo no repite números: debe ser mayor que el último documento de la empresa con su prefijo.</summary>
+        Public Shared Function f_bol_consecutivoValido(ByVal p_obj_subtipo As samm_datos.doc_subtipoDocumento, ByVal p_str_eid As String) As Boolean
+            If p_obj_subtipo.a_int_consecutivo <= 0 Then Return True
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select coalesce(max(documento_numero), 0) from doc_documento where prefijo = @p0 and eid = @p1 and active = 1", If(p_obj_subtipo.a_str_prefijo, ""), If(p_str_eid, ""))
+            Return p_obj_subtipo.a_int_consecutivo > CInt(l_dtt.Rows(0)(0))
+        End Function
+
+        ''' <summary>Un estado nuevo en la posición de su orden: los del mismo tipo desde ese orden bajan uno.</summary>
+        Public Shared Function f_str_establecerOrdenIns(ByVal p_obj_estado As samm_datos.doc_estadoTipoDocumento, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer) As String
+            Return Idae.f_str_ejecutarComandoSQL("update doc_estadoTipoDocumento set orden = orden + 1 where id_tipoDocumento = @p0 and orden >= @p1 and id <> @p2 and active = 1",
+                                                 p_obj_estado.a_int_id_tipoDocumento, p_obj_estado.a_int_orden, p_obj_estado.a_int_id)
+        End Function
+
+        ''' <summary>Un estado que pasa del orden anterior al nuevo: los que quedan entre los dos se corren un puesto.</summary>
+        Public Shared Function f_str_establecerOrdenUpd(ByVal p_obj_estado As samm_datos.doc_estadoTipoDocumento, ByVal p_int_ordenAnterior As Integer, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer) As String
+            If p_obj_estado.a_int_orden = p_int_ordenAnterior Then Return ""
+            Dim l_int_paso As Integer = If(p_obj_estado.a_int_orden < p_int_ordenAnterior, 1, -1)
+            Return Idae.f_str_ejecutarComandoSQL("update doc_estadoTipoDocumento set orden = orden + @p3 where id_tipoDocumento = @p0 and id <> @p1 and active = 1 and orden between least(@p2, @p4) and greatest(@p2, @p4)",
+                                                 p_obj_estado.a_int_id_tipoDocumento, p_obj_estado.a_int_id, p_obj_estado.a_int_orden, l_int_paso, p_int_ordenAnterior - l_int_paso)
+        End Function
+
+        ''' <summary>
+        ''' Un estado nuevo toma las reglas de flujo del estado que le precede en su tipo (p_str_modo "CUR": las que salen
+        ''' de él), para que los documentos en el estado nuevo sigan los mismos caminos.
+        ''' </summary>
+        Public Shared Sub s_copiarReglasDeFlujoDocumento(ByVal p_obj_estado As samm_datos.doc_estadoTipoDocumento, ByVal p_str_modo As String, ByVal p_int_idUsuario As Integer)
+            Idae.f_str_ejecutarComandoSQL("insert into doc_flujoDocumento (id_subtipoDocumento_origen, id_estadotipoDocumento_origen, id_subtipoDocumento_destino, flujoDocumento_codigo, eid, uid, id_usuario_creo, fecha_creo, active) " &
+                "select f.id_subtipoDocumento_origen, @p0, f.id_subtipoDocumento_destino, f.flujoDocumento_codigo, f.eid, uuid(), @p1, now(), 1 from doc_flujoDocumento f " &
+                "where f.active = 1 and f.id_estadotipoDocumento_origen = (select a.id from doc_estadoTipoDocumento a where a.id_tipoDocumento = @p2 and a.orden < @p3 and a.active = 1 order by a.orden desc limit 1)",
+                p_obj_estado.a_int_id, p_int_idUsuario, p_obj_estado.a_int_id_tipoDocumento, p_obj_estado.a_int_orden)
+        End Sub
 
         ''' <summary>Estado con que nace un documento del subtipo: el primero (por orden) de su tipo de documento; 0 si no hay.</summary>
         Public Shared Function f_int_estadoInicial(ByVal p_enu_subtipo As enu_subTipoDocumento, ByVal p_str_eid As String) As Integer

@@ -5,6 +5,55 @@ Namespace samm_logica
     ''' <summary>Reglas de los equipos.</summary>
     Partial Public Class Equipo
 
+        ''' <summary>El equipo del modelo (cat_catalogo.equipo) lleva horómetro.</summary>
+        Public Shared Function f_bol_manejaHorometro(ByVal p_int_idCatalogoEquipo As Integer) As Boolean
+            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select manejaHorometro from [cat_catalogo.equipo] where id = @p0", p_int_idCatalogoEquipo)
+            Return l_dtt.Rows.Count > 0 AndAlso CBool(l_dtt.Rows(0)(0))
+        End Function
+
+        ''' <summary>La lectura es válida ("") si no baja de la última del equipo ni es posterior a hoy; si no, el motivo.</summary>
+        Public Shared Function f_str_horometroValido(ByVal p_dbl_horometro As Double, ByVal p_int_idEquipo As Integer, ByVal p_dat_fecha As Date) As String
+            Dim l_obj As New equ_equipo(p_int_idEquipo, -1)
+            If p_dbl_horometro < l_obj.a_dbl_horometroActual Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "horometroInvalido")
+            If p_dat_fecha.Date > Now.Date Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "fechaInvalida")
+            Return ""
+        End Function
+
+        ''' <summary>Pone la lectura y su fecha en el equipo y la deja en su trazabilidad con el documento que la tomó; "" o el error.</summary>
+        Public Shared Function f_str_actualizarHorometro(ByVal p_int_idEquipo As Integer, ByVal p_int_idReporte As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, ByVal p_int_idDocumento As Integer) As String
+            Dim l_obj As New equ_equipo(p_int_idEquipo, p_int_idUsuario)
+            l_obj.a_dbl_horometroActual = p_dbl_horometro
+            l_obj.a_dat_ultimaLectura_fh = p_dat_fecha
+            Dim l_str As String = l_obj.f_strActualizar()
+            If l_str <> "" Then Return l_str
+            Return f_str_insertarTrazabilidad(l_obj, p_int_idDocumento, p_int_idReporte, p_dbl_horometro, p_dat_fecha, l_obj.a_int_id_sucursal, "", "", p_int_idUsuario)
+        End Function
+
+        ''' <summary>El documento pasa a usar el equipo: queda en la trazabilidad del equipo con la sucursal del documento; "" o el error.</summary>
+        Public Shared Function f_str_actualizarTrazabilidadDocumento(ByVal p_int_idDocumento As Integer, ByVal p_int_idEquipo As Integer, ByVal p_int_idSucursal As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer) As String
+            If p_int_idEquipo <= 0 Then Return ""
+            Dim l_obj As New equ_equipo(p_int_idEquipo, p_int_idUsuario)
+            Return f_str_insertarTrazabilidad(l_obj, p_int_idDocumento, 0, l_obj.a_dbl_horometroActual, Now, p_int_idSucursal, p_str_eid, p_str_licencia, p_int_idUsuario)
+        End Function
+
+        Private Shared Function f_str_insertarTrazabilidad(ByVal p_obj_equipo As equ_equipo, ByVal p_int_idDocumento As Integer, ByVal p_int_idReporte As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date,
+                                                           ByVal p_int_idSucursal As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer) As String
+            Dim l_obj_traza As New equ_trazabilidad(p_int_idUsuario)
+            l_obj_traza.a_int_id_equipo = p_obj_equipo.a_int_id
+            l_obj_traza.a_int_id_documento = p_int_idDocumento
+            l_obj_traza.a_int_id_reporteTecnico = p_int_idReporte
+            l_obj_traza.a_dbl_horometro = p_dbl_horometro
+            l_obj_traza.a_dat_fecha_ff = p_dat_fecha
+            l_obj_traza.a_int_id_sucursal = p_int_idSucursal
+            l_obj_traza.a_int_id_tercero = p_obj_equipo.a_int_id_tercero
+            Return l_obj_traza.f_strInsertar(p_str_licencia, If(p_str_eid = "", samm_web.web.f_str_empresaActual(), p_str_eid))
+        End Function
+
+        ''' <summary>El tercero que presta el servicio del equipo: el dueño del equipo (0 si no tiene).</summary>
+        Public Shared Function f_int_terceroServicio(ByVal p_obj_equipo As equ_equipo) As Integer
+            Return p_obj_equipo.a_int_id_tercero
+        End Function
+
         ''' <summary>
         ''' Cargue masivo de horómetros (columnas serial, horometro y fecha): por cada fila pone la lectura y su fecha
         ''' en el equipo de ese serial y la deja en su trazabilidad. Devuelve el registro del cargue (actualizados,

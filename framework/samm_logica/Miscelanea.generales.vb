@@ -13,6 +13,21 @@ Namespace samm_logica
             Return String.Join(p_str_separador, p_dtt.Rows.Cast(Of DataRow).Where(Function(r) Not IsDBNull(r(p_str_columna)) AndAlso CStr(r(p_str_columna)) <> "").Select(Function(r) CStr(r(p_str_columna))))
         End Function
 
+        ''' <summary>El texto es un número.</summary>
+        Public Shared Function EsNumero(ByVal p_str_texto As String) As Boolean
+            Return IsNumeric(p_str_texto)
+        End Function
+
+        ''' <summary>Los enteros de una lista "1,2,3" (se saltan los vacíos y los que no son números).</summary>
+        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
+            Return If(p_str_lista, "").Split(","c).Where(Function(s) IsNumeric(s)).Select(Function(s) CInt(Val(s))).ToArray
+        End Function
+
+        ''' <summary>p_int_cantidad espacios de HTML (la sangría de los árboles en las grillas).</summary>
+        Public Shared Function f_str_espacios(ByVal p_int_cantidad As Integer) As String
+            Return String.Concat(Enumerable.Repeat("&nbsp;", Math.Max(p_int_cantidad, 0)))
+        End Function
+
         ''' <summary>El texto cortado a p_int_largo caracteres, con "..." si se cortó.</summary>
         Public Shared Function f_str_textoLargoCompleto(ByVal p_str_texto As String, ByVal p_int_largo As Integer) As String
             Dim l_str As String = If(p_str_texto, "")

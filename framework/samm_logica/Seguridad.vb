@@ -18,6 +18,22 @@ Namespace samm_logica
             Return False
         End Function
 
+        ''' <summary>
+        ''' Permiso sobre los ítems de un tipo de documento (verValores, verCosto …): el perfil 1 los tiene; los demás, la
+        ''' acción sobre la página del tipo (nombreControl = doc_tipoDocumento.tipoDocumento_codigo).
+        ''' </summary>
+        Public Function f_bol_tienePermisoItemDocumento(ByVal p_int_idTipoDocumento As Integer, ByVal p_str_accion As String) As Boolean
+            If a_int_idPerfil = 0 Then s_setPermisos(samm_web.web.f_str_rolActual())
+            If a_int_idPerfil = 1 Then Return True
+            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select tipoDocumento_codigo from doc_tipoDocumento where id = @p0", p_int_idTipoDocumento)
+            Return l_dtt.Rows.Count > 0 AndAlso f_bln_tienePermiso(Convert.ToString(l_dtt.Rows(0)(0)), p_str_accion)
+        End Function
+
+        ''' <summary>La página especial (ítems de documento …) del tipo de documento: la misma regla que los permisos de ítems.</summary>
+        Public Function f_bol_permisoPaginaEspecial(ByVal p_int_idTipoDocumento As Integer, ByVal p_str_pagina As String) As Boolean
+            Return f_bol_tienePermisoItemDocumento(p_int_idTipoDocumento, p_str_pagina)
+        End Function
+
         ''' <summary>Escapa comillas y barras para que el texto no cambie la instrucción SQL en que se pega.</summary>
         Public Shared Function f_str_AsegurarSQL(ByVal p_str_texto As String, ByVal p_bln_esClave As Boolean, ByVal p_enu_tipo As enu_tipoConsulta) As String
             Return If(p_str_texto, "").Replace("\", "\\").Replace("'", "''")
