@@ -1,0 +1,66 @@
+-- Documentos: tipos, subtipos (prefijo y consecutivo), estados, prioridades, medios, flujo solicitud → orden,
+-- parámetros de los formularios y las pantallas del menú con sus pestañas.
+insert into doc_tipoDocumento (id, tipoDocumento, tipoDocumento_codigo, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Solicitud de servicio', 'doc_documento_solicitud', '01', uuid(), 1, now()),
+(2, 'Orden de trabajo', 'doc_documento_ot', '01', uuid(), 1, now()),
+(3, 'Cotización', 'doc_documento_cotizacion', '01', uuid(), 1, now()),
+(7, 'Salida', 'doc_documento_salida', '01', uuid(), 1, now());
+insert into doc_subtipoDocumento (id, subtipoDocumento, subtipoDocumento_codigo, id_tipoDocumento, prefijo, consecutivo, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Solicitud de servicio', 'SOL', 1, 'SOL', 1, '01', uuid(), 1, now()),
+(2, 'Orden correctiva', 'OTC', 2, 'OT', 1, '01', uuid(), 1, now()),
+(3, 'Salida de almacén', 'SAL', 7, 'SAL', 1, '01', uuid(), 1, now());
+insert into doc_estadoTipoDocumento (id, estadoTipoDocumento, estadoTipoDocumento_codigo, id_tipoDocumento, orden, editaDocumento, puedeRegresar, color, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Abierta', 'SOL_ABI', 1, 1, 1, 0, '#3366cc', '01', uuid(), 1, now()),
+(2, 'Atendida', 'SOL_ATE', 1, 2, 0, 0, '#339933', '01', uuid(), 1, now()),
+(3, 'Abierta', 'OT_ABI', 2, 1, 1, 0, '#3366cc', '01', uuid(), 1, now()),
+(4, 'En ejecución', 'OT_EJE', 2, 2, 1, 1, '#ff9900', '01', uuid(), 1, now()),
+(5, 'Cerrada', 'OT_CER', 2, 3, 0, 0, '#339933', '01', uuid(), 1, now()),
+(6, 'Abierta', 'SAL_ABI', 7, 1, 1, 0, '#3366cc', '01', uuid(), 1, now());
+insert into doc_estrategiaPrioridad (id, estrategiaPrioridad, estrategiaPrioridad_codigo, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Horas calendario', 'HC', '01', uuid(), 1, now());
+insert into doc_prioridadDocumento (id, prioridadDocumento, prioridadDocumento_codigo, id_tipoDocumento, id_estrategiaPrioridad, orden, tiempoRespuesta, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Alta', 'ALTA', 1, 1, 1, 4, '01', uuid(), 1, now()),
+(2, 'Normal', 'NORMAL', 1, 1, 2, 24, '01', uuid(), 1, now()),
+(3, 'Alta', 'ALTA', 2, 1, 1, 4, '01', uuid(), 1, now()),
+(4, 'Normal', 'NORMAL', 2, 1, 2, 24, '01', uuid(), 1, now());
+insert into doc_medioSolicitud (id, medioSolicitud, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Teléfono', '01', uuid(), 1, now()), (2, 'Correo', '01', uuid(), 1, now());
+insert into gen_tipoServicio (id, tipoServicio, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Correctivo', '01', uuid(), 1, now()), (2, 'Preventivo', '01', uuid(), 1, now());
+insert into ort_departamentoSolicitud (id, departamentoSolicitud, departamentoSolicitud_codigo, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Mantenimiento', 'MAN', '01', uuid(), 1, now());
+insert into doc_evaluacion (id, evaluacion, evaluacion_codigo, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Satisfacción del servicio', 'SAT', '01', uuid(), 1, now());
+insert into cat_usoSeccionAtributo (id, usoSeccionAtributo, usoSeccionAtributo_codigo, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Documentos', 'DOC', '01', uuid(), 1, now()), (2, 'Equipos', 'EQU', '01', uuid(), 1, now());
+-- De una solicitud (en cualquier estado) nace una orden de trabajo con sus ítems.
+insert into doc_flujoDocumento (id_subtipoDocumento_origen, id_estadotipoDocumento_origen, id_subtipoDocumento_destino, flujoDocumento_codigo, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 0, 2, 'SOL_OT', '01', uuid(), 1, now());
+
+-- CamposSolicitud / CamposOT: los códigos de los campos que muestran (12 en la solicitud: el horómetro, que se exige).
+insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo) values
+('CamposSolicitud', 'param', '1,2,3,4,5,6,7,8,9,10,11,13,14', 'Campos que muestra la solicitud (12: horómetro obligatorio)', '01', uuid(), 1, now()),
+('CamposOT', 'param', '1,2,3,4,5,6,7,8,9,10,11,12,13,14,15,16,17,18,19', 'Campos que muestra la orden de trabajo', '01', uuid(), 1, now()),
+('OcultarCamposSolicitud', 'param', '', 'Filas de la solicitud que se ocultan', '01', uuid(), 1, now()),
+('PermitirServicioProspecto', 'documentos', 'True', 'Los documentos aceptan prospectos como clientes', '01', uuid(), 1, now()),
+('cantidadRegistros', 'documentos', '10', 'Líneas de documentos anteriores que muestra la consulta de catálogos', '01', uuid(), 1, now());
+
+-- Pantallas de documentos (FormularioDocumento) y de su configuración (página de tablas), con la pestaña del formulario y,
+-- en las órdenes y solicitudes, la de ítems (controles/doc/inc_detalle.ascx).
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
+('Órdenes de trabajo', 'doc_documento_ot', '~/forms/doc/doc_documento_ot.aspx', 1, 20, '01', uuid(), 1, now()),
+('Solicitudes de servicio', 'doc_documento_solicitud', '~/forms/doc/doc_documento_solicitud.aspx', 1, 21, '01', uuid(), 1, now()),
+('Documentos', 'doc_documento', '~/forms/doc/doc_documento.aspx', 1, 22, '01', uuid(), 1, now()),
+('Salidas', 'doc_documento_salida', '~/forms/doc/doc_documento_salida.aspx', 1, 23, '01', uuid(), 1, now()),
+('Estados de documentos', 'doc_estadoTipoDocumento', '~/forms/doc/doc_estadoTipoDocumento.aspx', 1, 24, '01', uuid(), 1, now()),
+('Prioridades de documentos', 'doc_prioridadDocumento', '~/forms/doc/doc_prioridadDocumento.aspx', 1, 25, '01', uuid(), 1, now()),
+('Subtipos de documentos', 'doc_subtipoDocumento', '~/forms/doc/doc_subtipoDocumento.aspx', 1, 26, '01', uuid(), 1, now()),
+('Preguntas de evaluación', 'doc_pregunta', '~/forms/doc/doc_pregunta.aspx', 1, 27, '01', uuid(), 1, now()),
+('Secciones de atributos', 'cat_seccionAtributo', '~/forms/cat/cat_seccionAtributo.aspx', 1, 28, '01', uuid(), 1, now());
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, orden, eid, uid, id_usuario_creo, fecha_creo)
+select t.nombre, t.control, null, 1, p.id, t.orden, '01', uuid(), 1, now() from (
+  select 'doc_documento_ot' as pagina, 'Orden' as nombre, 'doc_documento_ot' as control, 1 as orden
+  union all select 'doc_documento_ot', 'Ítems', 'inc_detalle', 2
+  union all select 'doc_documento_solicitud', 'Solicitud', 'doc_documento_solicitud', 1
+  union all select 'doc_documento_solicitud', 'Ítems', 'inc_detalle', 2) t
+join gui_funcionalidad p on p.nombreControl = t.pagina and p.id_tipoFuncionalidad = 1 and p.url is not null;
