@@ -64,3 +64,6 @@ select t.nombre, t.control, null, 1, p.id, t.orden, '01', uuid(), 1, now() from 
   union all select 'doc_documento_solicitud', 'Solicitud', 'doc_documento_solicitud', 1
   union all select 'doc_documento_solicitud', 'Ítems', 'inc_detalle', 2) t
 join gui_funcionalidad p on p.nombreControl = t.pagina and p.id_tipoFuncionalidad = 1 and p.url is not null;
+
+-- Estado de equipo activo (las búsquedas de equipos de los documentos muestran sólo los de estado activo).
+insert into equ_estadoEquipo (estadoequipo, activo, eid, uid, id_usuario_creo, fecha_creo) values ('Operativo', 1, '01', uuid(), 1, now());

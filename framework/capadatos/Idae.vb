@@ -81,7 +81,7 @@ Namespace capadatos
         ''' <summary>
         ''' Lleva a MariaDB las formas de SQL Server de los fragmentos del código (único lugar donde se traducen):
         ''' dbo., exec, convert, cast a varchar, dateadd, datediff, datepart, isnull, getdate, len, top n, el +
-        ''' entre textos, el número pegado a and/or, fecha = 0 (fecha vacía) y los nombres de más de 64 caracteres (ver f_str_nombreCorto).
+        ''' entre textos, el número pegado a and/or, bit = 'True', fecha = 0 (fecha vacía) y los nombres de más de 64 caracteres (ver f_str_nombreCorto).
         ''' </summary>
         Public Shared Function f_str_traducirSQL(ByVal p_str_sql As String) As String
             Const l_str_i As RegexOptions = RegexOptions.IgnoreCase
@@ -95,6 +95,8 @@ Namespace capadatos
             l_str = Regex.Replace(l_str, "\bisnull\s*\(", "ifnull(", l_str_i)
             ' SQL Server separa un número pegado a and/or ("eid=01and config=…"); MariaDB lo leería como un nombre.
             l_str = Regex.Replace(l_str, "([=<>]\s*\d+)(and|or)\b", "$1 $2", l_str_i)
+            ' Un bit de SQL Server se compara con 'True'/'False'; en MariaDB vale tanto para los sí/no (1/0) como para textos.
+            l_str = Regex.Replace(l_str, "(\[[^\]]+\]|\b[A-Za-z_][\w.]*)\s*=\s*'(true|false)'", Function(m) "cast(" & m.Groups(1).Value & " as char) in ('" & If(m.Groups(2).Value.ToLower = "true", "1", "0") & "', '" & m.Groups(2).Value & "')", l_str_i)
             l_str = Regex.Replace(l_str, "\bgetdate\s*\(\s*\)", "now()", l_str_i)
             l_str = Regex.Replace(l_str, "\blen\s*\(", "char_length(", l_str_i)
             l_str = f_str_top(l_str)
