@@ -35,7 +35,7 @@ insert into cat_usoSeccionAtributo (id, usoSeccionAtributo, usoSeccionAtributo_c
 (1, 'Documentos', 'DOC', '01', uuid(), 1, now()), (2, 'Equipos', 'EQU', '01', uuid(), 1, now());
 -- De una solicitud (en cualquier estado) nace una orden de trabajo con sus ítems.
 insert into doc_flujoDocumento (id_subtipoDocumento_origen, id_estadotipoDocumento_origen, id_subtipoDocumento_destino, flujoDocumento_codigo, eid, uid, id_usuario_creo, fecha_creo) values
-(1, 0, 2, 'SOL_OT', '01', uuid(), 1, now());
+(1, 0, 2, 'gen_ot', '01', uuid(), 1, now());
 
 -- CamposSolicitud / CamposOT: los códigos de los campos que muestran (12 en la solicitud: el horómetro, que se exige).
 insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo) values
@@ -67,3 +67,10 @@ join gui_funcionalidad p on p.nombreControl = t.pagina and p.id_tipoFuncionalida
 
 -- Estado de equipo activo (las búsquedas de equipos de los documentos muestran sólo los de estado activo).
 insert into equ_estadoEquipo (estadoequipo, activo, eid, uid, id_usuario_creo, fecha_creo) values ('Operativo', 1, '01', uuid(), 1, now());
+
+-- Barras de las páginas de órdenes y solicitudes: cambiar el estado del documento elegido (popup controles/doc/pop_cambiarEstado.ascx).
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select concat('Barra de ', p.pagina), p.pagina, '', 3, 0, '', 0, '01', uuid(), 1, now() from (select 'doc_documento_ot' as pagina union all select 'doc_documento_solicitud') p;
+insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormulario, funcionalidad_codigo, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select 'Cambiar estado', 'pop_cambiarEstado', '', 'estado.png', '', '', 2, c.id, 'cambiarEstado', 1, '01', uuid(), 1, now()
+from gui_funcionalidad c where c.nombreControl in ('doc_documento_ot', 'doc_documento_solicitud') and c.id_tipoFuncionalidad = 3;

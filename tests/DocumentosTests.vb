@@ -1,5 +1,5 @@
 ' Documentos: la página de órdenes de trabajo y la de solicitudes de servicio (samm_web.FormularioDocumento con los
-' formularios de 037 y 028), sus ítems (001), los formularios de su configuración y la solicitud impresa (015).
+' formularios de 037 y 028), sus ítems (001), el cambio de estado y los formularios de su configuración.
 
 Public Class DocumentosTests
 
@@ -12,42 +12,89 @@ Public Class DocumentosTests
         Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
     End Function
 
-    ' Elige un valor en la lista de una búsqueda avanzada que vuelve al servidor (su evento seleccionar).
-    Private Shared Function f_obj_elegir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_busqueda As String, p_obj_valor As Object) As Respuesta
+    ' Elige un valor en la lista de una búsqueda avanzada (su evento seleccionar); con p_bol_buscar antes pulsa su lupa.
+    Private Shared Function f_obj_elegir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_busqueda As String, p_obj_valor As Object, Optional p_bol_buscar As Boolean = False) As Respuesta
+        If p_bol_buscar Then p_obj = f_obj_clic(p_obj_nav, p_obj, p_str_busqueda & "_bti_busqueda")
         Dim l_str_nombre = Navegador.f_str_nombre(p_obj.a_str_html, p_str_busqueda & "_drpListado")
         Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_nombre, New Dictionary(Of String, String) From {{l_str_nombre, CStr(p_obj_valor)}}))
     End Function
 
-    ' Un cliente con sucursal y un equipo suyo (los datos que eligen los documentos).
-    Private Shared Function f_int_equipo(p_str_nombre As String) As Integer
-        f_int_ejecutar("insert into ter_tercero (tercero, tercero_codigo, eid, uid, active) values (@t, @t, '01', uuid(), 1)", "@t", p_str_nombre)
+    ' Un cliente con sucursal y un equipo activo suyo: {tercero, sucursal, equipo}.
+    Private Shared Function f_intV_equipo(p_str_nombre As String) As Integer()
+        f_int_ejecutar("insert into ter_tercero (tercero, tercero_codigo, esCliente, eid, uid, active) values (@t, @t, 1, '01', uuid(), 1)", "@t", "Cliente " & p_str_nombre)
         Dim l_int_tercero = CInt(f_obj_escalar("select max(id) from ter_tercero"))
         f_int_ejecutar("insert into ter_sucursal (sucursal, sucursal_codigo, id_tercero, eid, uid, active) values (@s, @s, @t, '01', uuid(), 1)", "@s", "Sede " & p_str_nombre, "@t", l_int_tercero)
-        f_int_ejecutar("insert into equ_equipo (equipo, equipo_serial, id_tercero, id_sucursal, id_estadoEquipo, eid, uid, active) values (@e, @e, @t, (select max(id) from ter_sucursal), (select min(id) from equ_estadoEquipo where activo = 1), '01', uuid(), 1)", "@e", "Equipo " & p_str_nombre, "@t", l_int_tercero)
-        Return CInt(f_obj_escalar("select max(id) from equ_equipo"))
+        Dim l_int_sucursal = CInt(f_obj_escalar("select max(id) from ter_sucursal"))
+        f_int_ejecutar("insert into equ_equipo (equipo, equipo_serial, id_tercero, id_sucursal, id_estadoEquipo, eid, uid, active) values (@e, @e, @t, @s, (select min(id) from equ_estadoEquipo where activo = 1), '01', uuid(), 1)",
+                       "@e", "Equipo " & p_str_nombre, "@t", l_int_tercero, "@s", l_int_sucursal)
+        Return {l_int_tercero, l_int_sucursal, CInt(f_obj_escalar("select max(id) from equ_equipo"))}
+    End Function
+
+    ' Nueva orden de trabajo desde la página (subtipo 2, prefijo OT) para el equipo; devuelve la respuesta al guardar.
+    Private Shared Function f_obj_nuevaOT(p_obj_nav As Navegador, p_intV As Integer(), p_str_trabajo As String, Optional p_str_url As String = "/forms/doc/doc_documento_ot.aspx") As Respuesta
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, p_str_url))
+        If Not p_str_url.Contains("src=") Then l_obj = f_obj_clic(p_obj_nav, l_obj, "imbNuevo")
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_subtipoDocumento", 2)
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_prioridadDocumento", 3)
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_tercero_cliente", p_intV(0), True)
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_sucursal", p_intV(1))
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_equipo", p_intV(2), True)
+        Return f_obj_clic(p_obj_nav, l_obj, "imbGuardar", "txt_documento_ot", p_str_trabajo, "txt_contacto", "Ana", "txt_telefono", "555", "rbl_enTaller_1", "0",
+                          "bus_tipoServicio_drpListado", "1", "bus_departamentoSolicitud_drpListado", "1", "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")),
+                          "fec_fechaSugerida_fh_txt_fecha", Now.AddDays(1).ToString("dd/MM/yyyy"))
     End Function
 
     ' Solicitud desde el menú: nueva, con subtipo (su prefijo), prioridad (fecha límite), cliente, sucursal y equipo; nace
-    ' numerada por su prefijo, en el primer estado de su tipo, con la historia de estados y la trazabilidad del equipo.
+    ' numerada por su prefijo, en el primer estado de su tipo, con su historia de estados y la trazabilidad del equipo.
     <Fact>
     Public Sub solicitud_CreaNumeradaPorPrefijo()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
-        Dim l_int_equipo = f_int_equipo(l_str)
+        Dim l_intV = f_intV_equipo(l_str)
+        Dim l_int_ultimo = CInt(f_obj_escalar("select coalesce(max(documento_numero), 0) from doc_documento where prefijo = 'SOL'"))
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
             Assert.Contains("doc/doc_documento_solicitud.aspx", l_obj.a_str_html)
-            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_solicitud.aspx"))
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbNuevo")
-            Dim l_dtr = f_dtt_consulta("select id_tercero, id_sucursal from equ_equipo where id = @e", "@e", l_int_equipo).Rows(0)
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_solicitud.aspx")), "imbNuevo")
             l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_subtipoDocumento", 1)
             Assert.Equal("SOL", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txt_prefijo")))
             l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_prioridadDocumento", 1)
-            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_tercero_cliente", l_dtr("id_tercero"))
-            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_sucursal", l_dtr("id_sucursal"))
-            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_equipo", l_int_equipo)
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_tercero_cliente", l_intV(0))
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_sucursal", l_intV(1))
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_equipo", l_intV(2))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "bus_medioSolicitud_drpListado", "1", "fec_fechasugerida_ff_txt_fecha", Now.AddDays(1).ToString("dd/MM/yyyy"),
                                "txt_solicitante", "Ana " & l_str, "txt_telefono", "555", "txt_notas_txt_texto", "No enciende")
-            IO.File.WriteAllText("/tmp/h10/t1.html", l_obj.a_str_html)
+            Dim l_dtt = f_dtt_consulta("select id, prefijo, documento_numero, id_tipodocumento, id_estadoTipoDocumento, timestampdiff(hour, fecha_fh, fechaLimite_fh) as horas from doc_documento where solicitante = @s", "@s", "Ana " & l_str)
+            Assert.Equal(1, l_dtt.Rows.Count)
+            Dim l_int_id = CInt(l_dtt.Rows(0)("id"))
+            Assert.Equal({"SOL", CStr(l_int_ultimo + 1), "1", "1", "4"}, {CStr(l_dtt.Rows(0)("prefijo")), CStr(l_dtt.Rows(0)("documento_numero")), CStr(l_dtt.Rows(0)("id_tipodocumento")), CStr(l_dtt.Rows(0)("id_estadoTipoDocumento")), CStr(l_dtt.Rows(0)("horas"))})
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_documento_estadoTipoDocumento where id_documento = @i and id_estadoTipoDocumento = 1", "@i", l_int_id)))
+            Assert.Equal(l_intV(2), CInt(f_obj_escalar("select id_equipo from equ_trazabilidad where id_documento = @i", "@i", l_int_id)))
+            Assert.Equal(l_intV(2), CInt(f_obj_escalar("select id_equipo from doc_documento where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' Orden de trabajo desde el menú: nueva (numerada OT-n), luego editada desde su enlace ?id= y buscada por su número.
+    <Fact>
+    Public Sub ordenTrabajo_CreaEditaYBusca()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_nuevaOT(l_obj_nav, l_intV, "Revisar " & l_str)
+            Dim l_dtr = f_dtt_consulta("select d.id, d.prefijo, d.documento_numero, d.id_estadoTipoDocumento, o.id_equipo from doc_documento d join [doc_documento.ot] o on o.id = d.id where d.id_equipo = @e", "@e", l_intV(2)).Rows(0)
+            Assert.Equal({"OT", "3", CStr(l_intV(2))}, {CStr(l_dtr("prefijo")), CStr(l_dtr("id_estadoTipoDocumento")), CStr(l_dtr("id_equipo"))})
+            Dim l_int_id = CInt(l_dtr("id"))
+
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_id))
+            Assert.Equal("Ana", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txt_contacto")))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_contacto", "Luis " & l_str)
+            Assert.Equal("Luis " & l_str, CStr(f_obj_escalar("select contacto from doc_documento where id = @i", "@i", l_int_id)))
+
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar", "txt_documento_numero", CStr(l_dtr("documento_numero")), "txt_documento_numero_bus", CStr(l_dtr("documento_numero")), "txt_contacto", "Luis " & l_str)
+            Assert.Contains("Luis " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvLista"))
+            ' Con una sola fila la página la elige: buscar otra vez pasa a la búsqueda.
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbBuscar"), "imbBuscar", "txt_contacto", "nadie " & l_str)
+            Assert.DoesNotContain(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvLista"))
         End Using
     End Sub
 

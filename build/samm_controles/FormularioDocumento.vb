@@ -20,6 +20,14 @@ Namespace Global.samm_web
             End Get
         End Property
 
+        ''' <summary>La barra de herramientas muestra la historia de estados del documento elegido y su botón de cambiar estado.</summary>
+        Protected Sub Page_PreRender(ByVal sender As Object, ByVal e As EventArgs) Handles Me.PreRender
+            If barraHerramientas.a_int_idDocumento <> a_int_idRegistroSeleccionado Then
+                barraHerramientas.a_int_idDocumento = a_int_idRegistroSeleccionado
+                barraHerramientas.s_enlazar(True)
+            End If
+        End Sub
+
         ''' <summary>
         ''' Pone en la caja el prefijo del subtipo elegido. p_bol_conservar deja el que ya tiene la caja (un documento
         ''' guardado conserva el suyo); p_bol_bloquear no deja cambiarlo.

@@ -8,6 +8,17 @@ Namespace samm_controles
         Protected WithEvents rfv_texto As RequiredFieldValidator
         Protected WithEvents drp_textos As DropDownList
 
+        ''' <summary>
+        ''' Sin sangría: Mono escribe la sangría del marcado dentro del textarea (tras su salto de línea inicial) y el
+        ''' navegador la devolvía como texto, que crecía en cada ida y vuelta.
+        ''' </summary>
+        Protected Overrides Sub Render(ByVal writer As HtmlTextWriter)
+            Using l_sw As New IO.StringWriter
+                MyBase.Render(New HtmlTextWriter(l_sw, String.Empty))
+                writer.Write(l_sw.ToString)
+            End Using
+        End Sub
+
         Public Property Texto As String
             Get
                 Return txt_texto.Text

@@ -123,7 +123,7 @@ Namespace samm_logica
 
         ''' <summary>
         ''' Número del documento nuevo por su prefijo: el siguiente al mayor de los documentos de la empresa con ese
-        ''' prefijo, y no menos que el consecutivo de su subtipo. Lo deja en documento_numero y arma el nombre.
+        ''' prefijo, y no menos que el consecutivo de su subtipo. Lo deja en documento_numero, arma el nombre y pone el tipo del subtipo.
         ''' </summary>
         Public Shared Function f_str_numerarDocumento(ByVal p_int_idDocumento As Integer, ByRef p_int_numero As Integer, ByVal p_str_eid As String) As String
             Dim l_dtt As DataTable = Idae.f_dtt_consultar("select d.prefijo, coalesce(s.consecutivo, 0) as consecutivo, " &
@@ -131,7 +131,8 @@ Namespace samm_logica
                 "from doc_documento d left join doc_subtipoDocumento s on s.id = d.id_subtipoDocumento where d.id = @p0", p_int_idDocumento)
             If l_dtt.Rows.Count = 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "errorGuardar")
             p_int_numero = Math.Max(CInt(l_dtt.Rows(0)("ultimo")) + 1, CInt(l_dtt.Rows(0)("consecutivo")))
-            Return Idae.f_str_ejecutarComandoSQL("update doc_documento set documento_numero = @p1, documento = coalesce(nullif(documento, ''), concat(prefijo, '-', @p1)) where id = @p0", p_int_idDocumento, p_int_numero)
+            Return Idae.f_str_ejecutarComandoSQL("update doc_documento set documento_numero = @p1, documento = coalesce(nullif(documento, ''), concat(prefijo, '-', @p1)), " &
+                "id_tipodocumento = coalesce((select s.id_tipoDocumento from doc_subtipoDocumento s where s.id = id_subtipoDocumento), id_tipodocumento) where id = @p0", p_int_idDocumento, p_int_numero)
         End Function
 
         ''' <summary>Copia al documento nuevo los ítems activos del documento de origen (los hijos quedan bajo su padre copiado).</summary>
