@@ -36,6 +36,11 @@ create or replace view view_equ_equipo as
   left join [cat_versionEquipo] j7 on j7.id = t.[id_versionEquipo]
   left join [gen_zona] j8 on j8.id = t.[id_zona];
 
+-- Los montos de los ítems y el documento padre del ítem son números (la grilla de ítems los da en moneda y compara el padre).
+alter table [doc_itemDocumento] modify [IVAplaneado] decimal(18,4) not null default 0, modify [dtoplaneado] decimal(18,4) not null default 0,
+  modify [dtoEjecutado] decimal(18,4) not null default 0, modify [ivaEjecutado] decimal(18,4) not null default 0,
+  modify [doc_itemDocumento_padre_id_documento] int not null default 0, modify [cantAuxiliar] decimal(18,4) not null default 0;
+
 -- Taxonomía (control de taxonomía de las solicitudes y órdenes): el árbol y la ruta guardada de cada objeto.
 create table [gen_taxonomia] (
   [id] int auto_increment primary key,
