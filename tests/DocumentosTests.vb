@@ -19,6 +19,13 @@ Public Class DocumentosTests
         Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_nombre, New Dictionary(Of String, String) From {{l_str_nombre, CStr(p_obj_valor)}}))
     End Function
 
+    ' Los valores de las opciones de una lista (el select cuyo id termina en p_str_id) y el elegido al final si lo hay.
+    Private Shared Function f_strV_opciones(p_str_html As String, p_str_id As String) As String()
+        Dim l_str = Regex.Match(p_str_html, "<select[^>]*id=""[^""]*" & p_str_id & """[^>]*>(.*?)</select>", RegexOptions.Singleline).Groups(1).Value
+        Return Regex.Matches(l_str, "value=""([^""]*)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value).
+            Concat(Regex.Matches(l_str, "selected=""selected"" value=""([^""]*)""").Cast(Of Match).Select(Function(m) "*" & m.Groups(1).Value)).ToArray
+    End Function
+
     ' Un cliente con sucursal y un equipo activo suyo: {tercero, sucursal, equipo}.
     Private Shared Function f_intV_equipo(p_str_nombre As String) As Integer()
         f_int_ejecutar("insert into ter_tercero (tercero, tercero_codigo, esCliente, eid, uid, active) values (@t, @t, 1, '01', uuid(), 1)", "@t", "Cliente " & p_str_nombre)
@@ -96,6 +103,63 @@ Public Class DocumentosTests
             l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbBuscar"), "imbBuscar", "txt_contacto", "nadie " & l_str)
             Assert.DoesNotContain(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvLista"))
         End Using
+    End Sub
+
+    ' Orden de trabajo desde una solicitud (?src=, el enlace de generar la orden): nace hija de la solicitud con sus ítems
+    ' (el flujo solicitud → orden los replica, cada hijo bajo su padre), que la pestaña Ítems muestra sangrados con el
+    ' total del documento al pie.
+    <Fact>
+    Public Sub ordenTrabajo_DesdeSolicitudConSusItems()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("insert into doc_documento (prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, id_equipo, eid, uid, active) values ('SOL', 0, 1, 1, 1, @t, @s, @e, '01', uuid(), 1)",
+                       "@t", l_intV(0), "@s", l_intV(1), "@e", l_intV(2))
+        Dim l_int_sol = CInt(f_obj_escalar("select max(id) from doc_documento"))
+        f_int_ejecutar("insert into [doc_documento.solicitud] (id, eid, uid, active) values (@i, '01', uuid(), 1)", "@i", l_int_sol)
+        f_int_ejecutar("insert into doc_itemDocumento (id_documento, itemDocumento, cantidadPlaneado, totalPlaneado, eid, uid, active) values (@d, @n, 2, 50000, '01', uuid(), 1)", "@d", l_int_sol, "@n", "Filtro " & l_str)
+        f_int_ejecutar("insert into doc_itemDocumento (id_documento, itemDocumento, id_itemDocumento_superior, cantidadPlaneado, eid, uid, active) values (@d, @n, (select max(id) from doc_itemDocumento x), 1, '01', uuid(), 1)", "@d", l_int_sol, "@n", "Empaque " & l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_ot.aspx?nuevo=1&src=" & l_int_sol))
+            Assert.Contains("*" & l_intV(2), f_strV_opciones(l_obj.a_str_html, "bus_equipo_drpListado"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "bus_subtipoDocumento_drpListado", "2", "bus_prioridadDocumento_drpListado", "3", "txt_documento_ot", "Desde solicitud", "txt_contacto", "Ana", "txt_telefono", "555", "rbl_enTaller_1", "0",
+                               "bus_tipoServicio_drpListado", "1", "bus_departamentoSolicitud_drpListado", "1", "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")),
+                               "fec_fechaSugerida_fh_txt_fecha", Now.AddDays(1).ToString("dd/MM/yyyy"))
+            Dim l_int_ot = CInt(f_obj_escalar("select id from doc_documento where id_documento = @s", "@s", l_int_sol))
+            Assert.Equal(2, CInt(f_obj_escalar("select count(*) from doc_itemDocumento i join doc_itemDocumento p on p.id = i.id_itemDocumento_superior where i.id_documento = @o and p.id_documento = @o", "@o", l_int_ot)) + 1)
+            f_int_ejecutar("update doc_documento set totalPlaneado = 50000 where id = @o", "@o", l_int_ot)
+
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_ot))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_inc_detalle"))
+            Dim l_str_items = Navegador.f_str_texto(l_obj.a_str_html, "grd_items")
+            Assert.Contains("Filtro " & l_str, l_str_items)
+            Assert.Contains("&nbsp;&nbsp;&nbsp;Empaque " & l_str, l_obj.a_str_html)
+            Assert.Matches("lbl_TOTTotalPlaneado[^>]*>\s*50[.,]000", l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' Cambiar estado desde la barra de la orden: la lista trae los estados que se pueden dar desde el actual; el cierre, que
+    ' pide observaciones, no se da sin ellas; con ellas queda en el documento y en su historia, y ya no vuelve a Abierta (sólo En ejecución puede regresar).
+    <Fact>
+    Public Sub ordenTrabajo_CambiaEstadoSegunSusReglas()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("update doc_estadoTipoDocumento set observacionesObligatorio = 1 where id = 5")
+        Using l_obj_nav As New Navegador()
+            f_obj_nuevaOT(l_obj_nav, l_intV, "Cerrar " & l_str)
+            Dim l_int_id = CInt(f_obj_escalar("select max(id) from doc_documento where id_equipo = @e", "@e", l_intV(2)))
+            Dim l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_id))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_cambiarEstado")
+            Assert.Equal({"3", "4", "5", "*3"}, f_strV_opciones(l_obj.a_str_html, "drp_estado"))
+            Dim l_obj_sin = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar", f_dic_campos(l_obj.a_str_html, "drp_estado", "5")))
+            Assert.Contains("El estado pide observaciones.", l_obj_sin.a_str_html)
+            Assert.Equal(3, CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @i", "@i", l_int_id)))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj_sin.a_str_html, l_obj_sin.a_str_url, "btn_aceptar", f_dic_campos(l_obj_sin.a_str_html, "drp_estado", "5", "txt_observaciones", "Terminada")))
+            Assert.Equal(5, CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @i", "@i", l_int_id)))
+            Assert.Equal("3,5", CStr(f_obj_escalar("select group_concat(id_estadoTipoDocumento order by id) from doc_documento_estadoTipoDocumento where id_documento = @i", "@i", l_int_id)))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_id)), "imb_cambiarEstado")
+            Assert.Equal({"4", "5", "*5"}, f_strV_opciones(l_obj.a_str_html, "drp_estado"))
+        End Using
+        f_int_ejecutar("update doc_estadoTipoDocumento set observacionesObligatorio = 0 where id = 5")
     End Sub
 
 End Class
