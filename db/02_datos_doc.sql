@@ -74,3 +74,8 @@ select concat('Barra de ', p.pagina), p.pagina, '', 3, 0, '', 0, '01', uuid(), 1
 insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormulario, funcionalidad_codigo, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
 select 'Cambiar estado', 'pop_cambiarEstado', '', 'estado.png', '', '', 2, c.id, 'cambiarEstado', 1, '01', uuid(), 1, now()
 from gui_funcionalidad c where c.nombreControl in ('doc_documento_ot', 'doc_documento_solicitud') and c.id_tipoFuncionalidad = 3;
+
+-- Sucursales: el formulario de una sucursal nueva (formNuevo.aspx?nc=ter_sucursal, desde las búsquedas de sucursales)
+-- necesita el permiso de crear sobre ter_sucursal; su página es la de terceros.
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
+('Sucursales', 'ter_sucursal', null, 1, 29, '01', uuid(), 1, now());

@@ -24,6 +24,8 @@ Namespace samm_web
                 Return CType(f_obj_estado("a_enu_estadoFormulario", enu_estadoFormulario.edicion), enu_estadoFormulario)
             End Get
             Set(ByVal value As enu_estadoFormulario)
+                ' formNuevo abre el formulario en sinregistro: es el formulario de un registro nuevo (si el perfil puede crear).
+                If value = enu_estadoFormulario.sinregistro AndAlso a_bln_puedeCrear Then value = enu_estadoFormulario.creacion
                 ViewState("a_enu_estadoFormulario") = value
                 s_cambiarEstadoControles()
             End Set
