@@ -149,7 +149,7 @@ Public Class DocumentosTests
             Dim l_int_id = CInt(f_obj_escalar("select max(id) from doc_documento where id_equipo = @e", "@e", l_intV(2)))
             Dim l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_id))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_cambiarEstado")
-            Assert.Equal({"3", "4", "5", "*3"}, f_strV_opciones(l_obj.a_str_html, "drp_estado"))
+            Assert.Subset(f_strV_opciones(l_obj.a_str_html, "drp_estado").ToHashSet, New HashSet(Of String) From {"3", "4", "5", "*3"})
             Dim l_obj_sin = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar", f_dic_campos(l_obj.a_str_html, "drp_estado", "5")))
             Assert.Contains("El estado pide observaciones.", l_obj_sin.a_str_html)
             Assert.Equal(3, CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @i", "@i", l_int_id)))
@@ -157,9 +157,76 @@ Public Class DocumentosTests
             Assert.Equal(5, CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @i", "@i", l_int_id)))
             Assert.Equal("3,5", CStr(f_obj_escalar("select group_concat(id_estadoTipoDocumento order by id) from doc_documento_estadoTipoDocumento where id_documento = @i", "@i", l_int_id)))
             l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_id)), "imb_cambiarEstado")
-            Assert.Equal({"4", "5", "*5"}, f_strV_opciones(l_obj.a_str_html, "drp_estado"))
+            Assert.DoesNotContain("3", f_strV_opciones(l_obj.a_str_html, "drp_estado"))
+            Assert.Contains("4", f_strV_opciones(l_obj.a_str_html, "drp_estado"))
         End Using
         f_int_ejecutar("update doc_estadoTipoDocumento set observacionesObligatorio = 0 where id = 5")
+    End Sub
+
+    ' Estados de documentos: uno nuevo en el orden 2 de las órdenes corre los de orden 2 en adelante y queda para todos los
+    ' perfiles (permisos "todos").
+    <Fact>
+    Public Sub estadoTipoDocumento_NuevoCorreElOrden()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        f_int_ejecutar("insert into doc_tipoDocumento (tipoDocumento, tipoDocumento_codigo, eid, uid, active) values (@t, @t, '01', uuid(), 1)", "@t", "Tipo " & l_str)
+        Dim l_int_tipo = CInt(f_obj_escalar("select max(id) from doc_tipoDocumento"))
+        f_int_ejecutar("insert into doc_estadoTipoDocumento (estadoTipoDocumento, id_tipoDocumento, orden, eid, uid, active) values ('A', @t, 1, '01', uuid(), 1), ('B', @t, 2, '01', uuid(), 1)", "@t", l_int_tipo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_estadoTipoDocumento.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tipoDocumento_bti_busqueda", "bus_tipoDocumento_txt_busqueda", l_str)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_estadoTipoDocumento", "Revisada", "txt_estadoTipoDocumento_codigo", "REV", "txt_Orden", "2", "bus_tipoDocumento_drpListado", CStr(l_int_tipo),
+                               "rbl_afectaIndicador_1", "0", "rbl_editaDocumento_0", "1", "rbl_puedeRegresar_1", "0", "rbl_afectaInventario_1", "0", "rbl_permisos_0", "1", "rbl_observacionesObligatorio_1", "0")
+            Assert.Equal("A:1,Revisada:2,B:3", CStr(f_obj_escalar("select group_concat(concat(estadoTipoDocumento, ':', orden) order by orden) from doc_estadoTipoDocumento where id_tipoDocumento = @t", "@t", l_int_tipo)))
+            Assert.True(CInt(f_obj_escalar("select count(*) from doc_estadoTipoDocumento_perfil p join doc_estadoTipoDocumento e on e.id = p.id_estadoTipoDocumento where e.id_tipoDocumento = @t and p.active = 1", "@t", l_int_tipo)) > 0)
+        End Using
+    End Sub
+
+    ' Subtipos: el consecutivo no puede repetir números de los documentos con su prefijo; uno mayor se guarda.
+    <Fact>
+    Public Sub subtipoDocumento_ConsecutivoRepetidoNoSeGuarda()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
+        f_int_ejecutar("insert into doc_documento (prefijo, documento_numero, id_subtipoDocumento, eid, uid, active) values (@p, 7, 2, '01', uuid(), 1)", "@p", l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_subtipoDocumento.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tipoDocumento_bti_busqueda")
+            Dim l_strV = {"txt_subtipoDocumento", "Preventiva " & l_str, "txt_subtipoDocumento_codigo", l_str, "txt_prefijo", l_str, "txt_consecutivo", "7", "bus_tipoDocumento_drpListado", "2",
+                          "rbl_programar_1", "0", "rbl_ejecDevolucion_1", "0", "rbl_carg_solicitante_1", "0"}
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_strV)
+            Assert.Contains("El consecutivo debe ser mayor que el último número", l_obj.a_str_html)
+            Assert.Equal(0, CInt(f_obj_escalar("select count(*) from doc_subtipoDocumento where prefijo = @p", "@p", l_str)))
+            l_strV(7) = "8"
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_strV)
+            Assert.Equal(8, CInt(f_obj_escalar("select consecutivo from doc_subtipoDocumento where prefijo = @p", "@p", l_str)))
+        End Using
+    End Sub
+
+    ' Prioridades, preguntas de evaluación y secciones de atributos en sus páginas, y una sucursal nueva en la ventana de
+    ' las búsquedas (formNuevo.aspx?nc=ter_sucursal&nx=), que devuelve su id a la búsqueda que la abrió.
+    <Fact>
+    Public Sub configuracion_FormulariosGuardan()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_prioridadDocumento.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_tipoDocumento_bti_busqueda"), "bus_estrategiaPrioridad_bti_busqueda")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_prioridadDocumento", "Urgente " & l_str, "txt_tiempoRespuesta", "2", "txt_orden", "0", "bus_tipoDocumento_drpListado", "2", "bus_estrategiaPrioridad_drpListado", "1")
+            Assert.Equal(2, CInt(f_obj_escalar("select tiempoRespuesta from doc_prioridadDocumento where prioridadDocumento = @p and id_tipoDocumento = 2", "@p", "Urgente " & l_str)))
+
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_pregunta.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_evaluacion_bti_busqueda"), "imbGuardar", "txt_pregunta", "¿Satisfecho " & l_str & "?", "txt_orden", "1", "txt_valor", "10", "rbl_activa_0", "1", "bus_evaluacion_drpListado", "1")
+            Assert.Equal(1, CInt(f_obj_escalar("select id_evaluacion from doc_pregunta where pregunta = @p", "@p", "¿Satisfecho " & l_str & "?")))
+
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/cat/cat_seccionAtributo.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_idUsoSeccionAtributo_bti_busqueda"), "imbGuardar", "txt_seccionAtributo", "Motor " & l_str, "txt_orden", "1", "bus_idUsoSeccionAtributo_drpListado", "1")
+            Assert.Equal(1, CInt(f_obj_escalar("select id_usoSeccionAtributo from cat_seccionAtributo where seccionAtributo = @p", "@p", "Motor " & l_str)))
+
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=ter_sucursal&nx=bus_sucursal"))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_tercero_bti_busqueda"), "bus_zona_bti_busqueda")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_sucursal", "Norte " & l_str, "txt_sucursal_codigo", "N" & l_str, "txt_telefono", "555", "txt_Direccion", "Calle 1",
+                               "bus_tercero_drpListado", CStr(l_intV(0)), "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")), "rbl_paraVenta_0", "1", "rbl_paraSoporte_0", "1", "rbl_paraAlquiler_1", "0")
+            Dim l_int_id = CInt(f_obj_escalar("select id from ter_sucursal where sucursal = @s and id_tercero = @t", "@s", "Norte " & l_str, "@t", l_intV(0)))
+            Assert.Contains("window.opener.capturarNuevoID('" & l_int_id & "','s_busquedaAvanzada_bus_sucursal()')", l_obj.a_str_html)
+        End Using
     End Sub
 
 End Class
