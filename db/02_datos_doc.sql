@@ -79,3 +79,8 @@ from gui_funcionalidad c where c.nombreControl in ('doc_documento_ot', 'doc_docu
 -- necesita el permiso de crear sobre ter_sucursal; su página es la de terceros.
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
 ('Sucursales', 'ter_sucursal', null, 1, 29, '01', uuid(), 1, now());
+
+-- La solicitud impresa (controles/formsImp/doc_documento_solicitud.ascx): botón de la barra de las solicitudes.
+insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormulario, funcionalidad_codigo, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select 'Imprimir solicitud', '../formsImp/doc_documento_solicitud', '', 'imprimir.png', '', '', 2, c.id, 'imprimirSolicitud', 2, '01', uuid(), 1, now()
+from gui_funcionalidad c where c.nombreControl = 'doc_documento_solicitud' and c.id_tipoFuncionalidad = 3;

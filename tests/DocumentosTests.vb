@@ -1,5 +1,6 @@
 ' Documentos: la página de órdenes de trabajo y la de solicitudes de servicio (samm_web.FormularioDocumento con los
-' formularios de 037 y 028), sus ítems (001), el cambio de estado y los formularios de su configuración.
+' formularios de 037 y 028), sus ítems (001), el cambio de estado, la solicitud impresa (015) y los formularios de su
+' configuración.
 
 Public Class DocumentosTests
 
@@ -226,6 +227,20 @@ Public Class DocumentosTests
                                "bus_tercero_drpListado", CStr(l_intV(0)), "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")), "rbl_paraVenta_0", "1", "rbl_paraSoporte_0", "1", "rbl_paraAlquiler_1", "0")
             Dim l_int_id = CInt(f_obj_escalar("select id from ter_sucursal where sucursal = @s and id_tercero = @t", "@s", "Norte " & l_str, "@t", l_intV(0)))
             Assert.Contains("window.opener.capturarNuevoID('" & l_int_id & "','s_busquedaAvanzada_bus_sucursal()')", l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' La solicitud impresa: el botón de la barra de una solicitud abre su formato (015) con el visor del informe.
+    <Fact>
+    Public Sub solicitud_ImprimeDesdeLaBarra()
+        f_int_ejecutar("insert into doc_documento (prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, eid, uid, active) values ('SOL', 0, 1, 1, 1, '01', uuid(), 1)")
+        Dim l_int_id = CInt(f_obj_escalar("select max(id) from doc_documento"))
+        f_int_ejecutar("insert into [doc_documento.solicitud] (id, eid, uid, active) values (@i, '01', uuid(), 1)", "@i", l_int_id)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_solicitud.aspx?id=" & l_int_id))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_imprimirSolicitud")
+            Assert.NotNull(Navegador.f_str_nombre(l_obj.a_str_html, "ctl_popup_fecDesde_txt_fecha"))
+            Assert.Contains("ctl_popup_rpvReporte", l_obj.a_str_html)
         End Using
     End Sub
 
