@@ -192,8 +192,8 @@ Public Class DocumentosTests
         End Using
     End Sub
 
-    ' Prioridades, preguntas de evaluación y secciones de atributos en sus páginas, y una sucursal nueva en la ventana de
-    ' las búsquedas (formNuevo.aspx?nc=ter_sucursal&nx=), que devuelve su id a la búsqueda que la abrió.
+    ' Prioridades, preguntas de evaluación y secciones de atributos en sus páginas, y una sucursal nueva en la ventana que
+    ' abre la búsqueda de sucursales de la orden (formNuevo.aspx?nc=ter_sucursal&nx=), que le devuelve su id elegido.
     <Fact>
     Public Sub configuracion_FormulariosGuardan()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
@@ -212,12 +212,19 @@ Public Class DocumentosTests
             l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_idUsoSeccionAtributo_bti_busqueda"), "imbGuardar", "txt_seccionAtributo", "Motor " & l_str, "txt_orden", "1", "bus_idUsoSeccionAtributo_drpListado", "1")
             Assert.Equal(1, CInt(f_obj_escalar("select id_usoSeccionAtributo from cat_seccionAtributo where seccionAtributo = @p", "@p", "Motor " & l_str)))
 
-            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=ter_sucursal&nx=bus_sucursal"))
+            ' En la orden, el "+" de la búsqueda de sucursales abre su ventana; la sucursal guardada vuelve elegida.
+            Dim l_obj_ot = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx")), "imbNuevo")
+            l_obj_ot = f_obj_elegir(l_obj_nav, l_obj_ot, "bus_tercero_cliente", l_intV(0), True)
+            Dim l_str_nx = Regex.Match(l_obj_ot.a_str_html, "popup_ventanaNuevo\(&#39;ter_sucursal&#39;,null,null,null,&#39;&amp;nx=(\w+)").Groups(1).Value
+            Assert.EndsWith("bus_sucursal", l_str_nx)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=ter_sucursal&nx=" & l_str_nx))
             l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_tercero_bti_busqueda"), "bus_zona_bti_busqueda")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_sucursal", "Norte " & l_str, "txt_sucursal_codigo", "N" & l_str, "txt_telefono", "555", "txt_Direccion", "Calle 1",
                                "bus_tercero_drpListado", CStr(l_intV(0)), "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")), "rbl_paraVenta_0", "1", "rbl_paraSoporte_0", "1", "rbl_paraAlquiler_1", "0")
             Dim l_int_id = CInt(f_obj_escalar("select id from ter_sucursal where sucursal = @s and id_tercero = @t", "@s", "Norte " & l_str, "@t", l_intV(0)))
-            Assert.Contains("window.opener.capturarNuevoID('" & l_int_id & "','s_busquedaAvanzada_bus_sucursal()')", l_obj.a_str_html)
+            Assert.Contains("window.opener.capturarNuevoID('" & l_int_id & "','s_busquedaAvanzada_" & l_str_nx & "()')", l_obj.a_str_html)
+            l_obj_ot = f_obj_clic(l_obj_nav, l_obj_ot, "bus_sucursal_bti_busqueda", "bus_sucursal_hdd_nuevo", CStr(l_int_id))
+            Assert.Contains("*" & l_int_id, f_strV_opciones(l_obj_ot.a_str_html, "bus_sucursal_drpListado"))
         End Using
     End Sub
 

@@ -48,6 +48,8 @@ Namespace samm_controles
         Protected WithEvents drpListado As DropDownList
         Protected WithEvents rfv_listado As RequiredFieldValidator
         Protected WithEvents lbl_mensaje As Label
+        Protected WithEvents hpl_nuevo As HyperLink
+        Protected WithEvents hdd_nuevo As HiddenField
 
         Public Event seleccionar(ByVal sender As Object, ByVal e As EventArgs)
 
@@ -390,6 +392,12 @@ Namespace samm_controles
 
         Private Sub bti_busqueda_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles bti_busqueda.Click
             s_enlazar()
+            ' El id que devolvió la ventana de un registro nuevo (capturarNuevoID) queda elegido.
+            If hdd_nuevo IsNot Nothing AndAlso IsNumeric(hdd_nuevo.Value) Then
+                ValorSeleccionado = CInt(hdd_nuevo.Value)
+                hdd_nuevo.Value = ""
+                RaiseEvent seleccionar(Me, e)
+            End If
         End Sub
 
         Private Sub drpListado_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles drpListado.SelectedIndexChanged
@@ -414,6 +422,22 @@ Namespace samm_controles
             End If
             If a_str_onClientDropChange <> "" Then l_lst.Attributes("onchange") = a_str_onClientDropChange & If(a_bol_postBack, ";" & Page.ClientScript.GetPostBackEventReference(l_lst, ""), "")
             If textoBocadillo <> "" Then l_lst.Attributes("onmouseover") = "s_mostrarBocadillo(event, '" & HttpUtility.JavaScriptStringEncode(textoBocadillo) & "')"
+            s_nuevo()
+        End Sub
+
+        ''' <summary>
+        ''' El enlace "+" abre el formulario de un registro nuevo de la tabla (formNuevo.aspx?nc=&lt;tabla&gt;&amp;nx=&lt;id&gt;)
+        ''' si tiene formulario y el perfil puede crear; al guardar, la ventana llama capturarNuevoID, que deja el id en
+        ''' hdd_nuevo y vuelve a buscar con él elegido.
+        ''' </summary>
+        Private Sub s_nuevo()
+            If hpl_nuevo Is Nothing Then Return
+            Dim l_obj_seg As New samm_logica.Seguridad
+            l_obj_seg.s_setPermisos(samm_web.web.f_str_rolActual())
+            hpl_nuevo.Visible = Not a_bol_deshabilitar AndAlso a_str_tabla <> "" AndAlso IO.File.Exists(Server.MapPath("~/controles/formsN/" & a_str_tabla & ".ascx")) AndAlso l_obj_seg.f_bln_tienePermiso(a_str_tabla, "crear")
+            If Not hpl_nuevo.Visible Then Return
+            hpl_nuevo.NavigateUrl = "javascript:popup_ventanaNuevo('" & a_str_tabla & "',null,null,null,'&nx=" & ClientID & HttpUtility.JavaScriptStringEncode(a_str_parametros) & "');"
+            ScriptManager.RegisterStartupScript(Me, GetType(busquedaAvanzada), "nuevo_" & ClientID, "window.s_busquedaAvanzada_" & ClientID & " = function () { document.getElementById('" & hdd_nuevo.ClientID & "').value = window.ultimoNuevoID; document.getElementById('" & bti_busqueda.ClientID & "').click(); };", True)
         End Sub
     End Class
 

@@ -123,3 +123,11 @@ function s_marcarColumna(chk, n, soloHabilitadas) {
 }
 function s_checkTodoEnable(chk, n, columna) { s_marcarColumna(chk, n, true); }
 function s_dosCheckTodo(chk, n, columna) { s_marcarColumna(chk, n, false); }
+
+// La ventana de un registro nuevo devuelve su id a la búsqueda que la abrió: lo guarda y llama su función
+// (s_busquedaAvanzada_<id de la búsqueda>()), que vuelve a buscar con él elegido.
+function capturarNuevoID(id, funcion) {
+    window.ultimoNuevoID = id;
+    var f = window[String(funcion).replace(/\(\)$/, '')];
+    if (typeof f === 'function') f();
+}
