@@ -242,4 +242,37 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' Campos que pide gen_config CamposSolicitud: con el 12, el horómetro de un equipo que lo maneja es obligatorio; sin él
+    ' no se guarda la solicitud, con él queda como lectura del equipo.
+    <Fact>
+    Public Sub solicitud_HorometroObligatorioPorConfiguracion()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        Dim l_int_modelo = 900000 + l_intV(2)
+        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, manejaHorometro, eid, uid, active) values (@m, 1, '01', uuid(), 1)", "@m", l_int_modelo)
+        f_int_ejecutar("update equ_equipo set [id_catalogo.equipo] = @m, horometroActual = 100 where id = @e", "@m", l_int_modelo, "@e", l_intV(2))
+        Dim l_str_campos = CStr(f_obj_escalar("select valor from gen_config where config = 'CamposSolicitud'"))
+        f_int_ejecutar("update gen_config set valor = concat(valor, ',12') where config = 'CamposSolicitud'")
+        Try
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_solicitud.aspx")), "imbNuevo")
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_subtipoDocumento", 1)
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_prioridadDocumento", 1)
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_tercero_cliente", l_intV(0))
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_sucursal", l_intV(1))
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_equipo", l_intV(2))
+                Dim l_strV = {"bus_medioSolicitud_drpListado", "1", "fec_fechasugerida_ff_txt_fecha", Now.AddDays(1).ToString("dd/MM/yyyy"), "txt_solicitante", "Eva " & l_str, "txt_telefono", "555", "txt_horometro", ""}
+                Dim l_obj_sin = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_strV)
+                Assert.Contains("Falta la lectura del horómetro.", l_obj_sin.a_str_html)
+                Assert.Equal(0, CInt(f_obj_escalar("select count(*) from doc_documento where solicitante = @s", "@s", "Eva " & l_str)))
+                l_strV(9) = "150"
+                f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_strV)
+                Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_documento where solicitante = @s", "@s", "Eva " & l_str)))
+                Assert.Equal(150, CInt(f_obj_escalar("select horometroActual from equ_equipo where id = @e", "@e", l_intV(2))))
+            End Using
+        Finally
+            f_int_ejecutar("update gen_config set valor = @v where config = 'CamposSolicitud'", "@v", l_str_campos)
+        End Try
+    End Sub
+
 End Class
