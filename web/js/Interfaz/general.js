@@ -142,3 +142,11 @@ function sugerirNombrePosicion(idX, idY, idZ, idPosicion) {
     });
     document.getElementById(idPosicion).value = partes.join('-');
 }
+
+// La ventana de un registro nuevo devuelve su id a la búsqueda que la abrió: lo guarda y llama su función
+// (s_busquedaAvanzada_<id de la búsqueda>()), que vuelve a buscar con él elegido.
+function capturarNuevoID(id, funcion) {
+    window.ultimoNuevoID = id;
+    var f = window[String(funcion).replace(/\(\)$/, '')];
+    if (typeof f === 'function') f();
+}

@@ -1,0 +1,278 @@
+' Documentos: la página de órdenes de trabajo y la de solicitudes de servicio (samm_web.FormularioDocumento con los
+' formularios de 037 y 028), sus ítems (001), el cambio de estado, la solicitud impresa (015) y los formularios de su
+' configuración.
+
+Public Class DocumentosTests
+
+    ' Elige un valor en la lista de una búsqueda avanzada (su evento seleccionar); con p_bol_buscar antes pulsa su lupa.
+    Private Shared Function f_obj_elegir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_busqueda As String, p_obj_valor As Object, Optional p_bol_buscar As Boolean = False) As Respuesta
+        If p_bol_buscar Then p_obj = f_obj_clic(p_obj_nav, p_obj, p_str_busqueda & "_bti_busqueda")
+        Dim l_str_nombre = Navegador.f_str_nombre(p_obj.a_str_html, p_str_busqueda & "_drpListado")
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_nombre, New Dictionary(Of String, String) From {{l_str_nombre, CStr(p_obj_valor)}}))
+    End Function
+
+    ' Los valores de las opciones de una lista (el select cuyo id termina en p_str_id) y el elegido al final si lo hay.
+    Private Shared Function f_strV_opciones(p_str_html As String, p_str_id As String) As String()
+        Dim l_str = Regex.Match(p_str_html, "<select[^>]*id=""[^""]*" & p_str_id & """[^>]*>(.*?)</select>", RegexOptions.Singleline).Groups(1).Value
+        Return Regex.Matches(l_str, "value=""([^""]*)""").Cast(Of Match).Select(Function(m) m.Groups(1).Value).
+            Concat(Regex.Matches(l_str, "selected=""selected"" value=""([^""]*)""").Cast(Of Match).Select(Function(m) "*" & m.Groups(1).Value)).ToArray
+    End Function
+
+    ' Un cliente con sucursal y un equipo activo suyo: {tercero, sucursal, equipo}.
+    Private Shared Function f_intV_equipo(p_str_nombre As String) As Integer()
+        f_int_ejecutar("insert into ter_tercero (tercero, tercero_codigo, esCliente, eid, uid, active) values (@t, @t, 1, '01', uuid(), 1)", "@t", "Cliente " & p_str_nombre)
+        Dim l_int_tercero = CInt(f_obj_escalar("select max(id) from ter_tercero"))
+        f_int_ejecutar("insert into ter_sucursal (sucursal, sucursal_codigo, id_tercero, eid, uid, active) values (@s, @s, @t, '01', uuid(), 1)", "@s", "Sede " & p_str_nombre, "@t", l_int_tercero)
+        Dim l_int_sucursal = CInt(f_obj_escalar("select max(id) from ter_sucursal"))
+        f_int_ejecutar("insert into equ_equipo (equipo, equipo_serial, id_tercero, id_sucursal, id_estadoEquipo, eid, uid, active) values (@e, @e, @t, @s, (select min(id) from equ_estadoEquipo where activo = 1), '01', uuid(), 1)",
+                       "@e", "Equipo " & p_str_nombre, "@t", l_int_tercero, "@s", l_int_sucursal)
+        Return {l_int_tercero, l_int_sucursal, CInt(f_obj_escalar("select max(id) from equ_equipo"))}
+    End Function
+
+    ' Nueva orden de trabajo desde la página (subtipo 2, prefijo OT) para el equipo; devuelve la respuesta al guardar.
+    Private Shared Function f_obj_nuevaOT(p_obj_nav As Navegador, p_intV As Integer(), p_str_trabajo As String, Optional p_str_url As String = "/forms/doc/doc_documento_ot.aspx") As Respuesta
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, p_str_url))
+        If Not p_str_url.Contains("src=") Then l_obj = f_obj_clic(p_obj_nav, l_obj, "imbNuevo")
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_subtipoDocumento", 2)
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_prioridadDocumento", 3)
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_tercero_cliente", p_intV(0), True)
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_sucursal", p_intV(1))
+        l_obj = f_obj_elegir(p_obj_nav, l_obj, "bus_equipo", p_intV(2), True)
+        Return f_obj_clic(p_obj_nav, l_obj, "imbGuardar", "txt_documento_ot", p_str_trabajo, "txt_contacto", "Ana", "txt_telefono", "555", "rbl_enTaller_1", "0",
+                          "bus_tipoServicio_drpListado", "1", "bus_departamentoSolicitud_drpListado", "1", "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")),
+                          "fec_fechaSugerida_fh_txt_fecha", Now.AddDays(1).ToString("dd/MM/yyyy"))
+    End Function
+
+    ' Solicitud desde el menú: nueva, con subtipo (su prefijo), prioridad (fecha límite), cliente, sucursal y equipo; nace
+    ' numerada por su prefijo, en el primer estado de su tipo, con su historia de estados y la trazabilidad del equipo.
+    <Fact>
+    Public Sub solicitud_CreaNumeradaPorPrefijo()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        Dim l_int_ultimo = CInt(f_obj_escalar("select coalesce(max(documento_numero), 0) from doc_documento where prefijo = 'SOL'"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("doc/doc_documento_solicitud.aspx", l_obj.a_str_html)
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_solicitud.aspx")), "imbNuevo")
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_subtipoDocumento", 1)
+            Assert.Equal("SOL", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txt_prefijo")))
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_prioridadDocumento", 1)
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_tercero_cliente", l_intV(0))
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_sucursal", l_intV(1))
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_equipo", l_intV(2))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "bus_medioSolicitud_drpListado", "1", "fec_fechasugerida_ff_txt_fecha", Now.AddDays(1).ToString("dd/MM/yyyy"),
+                               "txt_solicitante", "Ana " & l_str, "txt_telefono", "555", "txt_notas_txt_texto", "No enciende")
+            Dim l_dtt = f_dtt_consulta("select id, prefijo, documento_numero, id_tipodocumento, id_estadoTipoDocumento, timestampdiff(hour, fecha_fh, fechaLimite_fh) as horas from doc_documento where solicitante = @s", "@s", "Ana " & l_str)
+            Assert.Equal(1, l_dtt.Rows.Count)
+            Dim l_int_id = CInt(l_dtt.Rows(0)("id"))
+            Assert.Equal({"SOL", CStr(l_int_ultimo + 1), "1", "1", "4"}, {CStr(l_dtt.Rows(0)("prefijo")), CStr(l_dtt.Rows(0)("documento_numero")), CStr(l_dtt.Rows(0)("id_tipodocumento")), CStr(l_dtt.Rows(0)("id_estadoTipoDocumento")), CStr(l_dtt.Rows(0)("horas"))})
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_documento_estadoTipoDocumento where id_documento = @i and id_estadoTipoDocumento = 1", "@i", l_int_id)))
+            Assert.Equal(l_intV(2), CInt(f_obj_escalar("select id_equipo from equ_trazabilidad where id_documento = @i", "@i", l_int_id)))
+            Assert.Equal(l_intV(2), CInt(f_obj_escalar("select id_equipo from doc_documento where id = @i", "@i", l_int_id)))
+        End Using
+    End Sub
+
+    ' Orden de trabajo desde el menú: nueva (numerada OT-n), luego editada desde su enlace ?id= y buscada por su número.
+    <Fact>
+    Public Sub ordenTrabajo_CreaEditaYBusca()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_nuevaOT(l_obj_nav, l_intV, "Revisar " & l_str)
+            Dim l_dtr = f_dtt_consulta("select d.id, d.prefijo, d.documento_numero, d.id_estadoTipoDocumento, o.id_equipo from doc_documento d join [doc_documento.ot] o on o.id = d.id where d.id_equipo = @e", "@e", l_intV(2)).Rows(0)
+            Assert.Equal({"OT", "3", CStr(l_intV(2))}, {CStr(l_dtr("prefijo")), CStr(l_dtr("id_estadoTipoDocumento")), CStr(l_dtr("id_equipo"))})
+            Dim l_int_id = CInt(l_dtr("id"))
+
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_id))
+            Assert.Equal("Ana", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txt_contacto")))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_contacto", "Luis " & l_str)
+            Assert.Equal("Luis " & l_str, CStr(f_obj_escalar("select contacto from doc_documento where id = @i", "@i", l_int_id)))
+
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar", "txt_documento_numero", CStr(l_dtr("documento_numero")), "txt_documento_numero_bus", CStr(l_dtr("documento_numero")), "txt_contacto", "Luis " & l_str)
+            Assert.Contains("Luis " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvLista"))
+            ' Con una sola fila la página la elige: buscar otra vez pasa a la búsqueda.
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbBuscar"), "imbBuscar", "txt_contacto", "nadie " & l_str)
+            Assert.DoesNotContain(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvLista"))
+        End Using
+    End Sub
+
+    ' Orden de trabajo desde una solicitud (?src=, el enlace de generar la orden): nace hija de la solicitud con sus ítems
+    ' (el flujo solicitud → orden los replica, cada hijo bajo su padre), que la pestaña Ítems muestra sangrados con el
+    ' total del documento al pie.
+    <Fact>
+    Public Sub ordenTrabajo_DesdeSolicitudConSusItems()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("insert into doc_documento (prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, id_equipo, eid, uid, active) values ('SOL', 0, 1, 1, 1, @t, @s, @e, '01', uuid(), 1)",
+                       "@t", l_intV(0), "@s", l_intV(1), "@e", l_intV(2))
+        Dim l_int_sol = CInt(f_obj_escalar("select max(id) from doc_documento"))
+        f_int_ejecutar("insert into [doc_documento.solicitud] (id, eid, uid, active) values (@i, '01', uuid(), 1)", "@i", l_int_sol)
+        f_int_ejecutar("insert into doc_itemDocumento (id_documento, itemDocumento, cantidadPlaneado, totalPlaneado, eid, uid, active) values (@d, @n, 2, 50000, '01', uuid(), 1)", "@d", l_int_sol, "@n", "Filtro " & l_str)
+        f_int_ejecutar("insert into doc_itemDocumento (id_documento, itemDocumento, id_itemDocumento_superior, cantidadPlaneado, eid, uid, active) values (@d, @n, (select max(id) from doc_itemDocumento x), 1, '01', uuid(), 1)", "@d", l_int_sol, "@n", "Empaque " & l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_ot.aspx?nuevo=1&src=" & l_int_sol))
+            Assert.Contains("*" & l_intV(2), f_strV_opciones(l_obj.a_str_html, "bus_equipo_drpListado"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "bus_subtipoDocumento_drpListado", "2", "bus_prioridadDocumento_drpListado", "3", "txt_documento_ot", "Desde solicitud", "txt_contacto", "Ana", "txt_telefono", "555", "rbl_enTaller_1", "0",
+                               "bus_tipoServicio_drpListado", "1", "bus_departamentoSolicitud_drpListado", "1", "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")),
+                               "fec_fechaSugerida_fh_txt_fecha", Now.AddDays(1).ToString("dd/MM/yyyy"))
+            Dim l_int_ot = CInt(f_obj_escalar("select id from doc_documento where id_documento = @s", "@s", l_int_sol))
+            Assert.Equal(2, CInt(f_obj_escalar("select count(*) from doc_itemDocumento i join doc_itemDocumento p on p.id = i.id_itemDocumento_superior where i.id_documento = @o and p.id_documento = @o", "@o", l_int_ot)) + 1)
+            f_int_ejecutar("update doc_documento set totalPlaneado = 50000 where id = @o", "@o", l_int_ot)
+
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_ot))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_inc_detalle"))
+            Dim l_str_items = Navegador.f_str_texto(l_obj.a_str_html, "grd_items")
+            Assert.Contains("Filtro " & l_str, l_str_items)
+            Assert.Contains("&nbsp;&nbsp;&nbsp;Empaque " & l_str, l_obj.a_str_html)
+            Assert.Matches("lbl_TOTTotalPlaneado[^>]*>\s*50[.,]000", l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' Cambiar estado desde la barra de la orden: la lista trae los estados que se pueden dar desde el actual; el cierre, que
+    ' pide observaciones, no se da sin ellas; con ellas queda en el documento y en su historia, y ya no vuelve a Abierta (sólo En ejecución puede regresar).
+    <Fact>
+    Public Sub ordenTrabajo_CambiaEstadoSegunSusReglas()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("update doc_estadoTipoDocumento set observacionesObligatorio = 1 where id = 5")
+        Using l_obj_nav As New Navegador()
+            f_obj_nuevaOT(l_obj_nav, l_intV, "Cerrar " & l_str)
+            Dim l_int_id = CInt(f_obj_escalar("select max(id) from doc_documento where id_equipo = @e", "@e", l_intV(2)))
+            Dim l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_id))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_cambiarEstado")
+            Assert.Subset(f_strV_opciones(l_obj.a_str_html, "drp_estado").ToHashSet, New HashSet(Of String) From {"3", "4", "5", "*3"})
+            Dim l_obj_sin = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar", f_dic_campos(l_obj.a_str_html, "drp_estado", "5")))
+            Assert.Contains("El estado pide observaciones.", l_obj_sin.a_str_html)
+            Assert.Equal(3, CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @i", "@i", l_int_id)))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj_sin.a_str_html, l_obj_sin.a_str_url, "btn_aceptar", f_dic_campos(l_obj_sin.a_str_html, "drp_estado", "5", "txt_observaciones", "Terminada")))
+            Assert.Equal(5, CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @i", "@i", l_int_id)))
+            Assert.Equal("3,5", CStr(f_obj_escalar("select group_concat(id_estadoTipoDocumento order by id) from doc_documento_estadoTipoDocumento where id_documento = @i", "@i", l_int_id)))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_id)), "imb_cambiarEstado")
+            Assert.DoesNotContain("3", f_strV_opciones(l_obj.a_str_html, "drp_estado"))
+            Assert.Contains("4", f_strV_opciones(l_obj.a_str_html, "drp_estado"))
+        End Using
+        f_int_ejecutar("update doc_estadoTipoDocumento set observacionesObligatorio = 0 where id = 5")
+    End Sub
+
+    ' Estados de documentos: uno nuevo en el orden 2 de las órdenes corre los de orden 2 en adelante y queda para todos los
+    ' perfiles (permisos "todos").
+    <Fact>
+    Public Sub estadoTipoDocumento_NuevoCorreElOrden()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        f_int_ejecutar("insert into doc_tipoDocumento (tipoDocumento, tipoDocumento_codigo, eid, uid, active) values (@t, @t, '01', uuid(), 1)", "@t", "Tipo " & l_str)
+        Dim l_int_tipo = CInt(f_obj_escalar("select max(id) from doc_tipoDocumento"))
+        f_int_ejecutar("insert into doc_estadoTipoDocumento (estadoTipoDocumento, id_tipoDocumento, orden, eid, uid, active) values ('A', @t, 1, '01', uuid(), 1), ('B', @t, 2, '01', uuid(), 1)", "@t", l_int_tipo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_estadoTipoDocumento.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tipoDocumento_bti_busqueda", "bus_tipoDocumento_txt_busqueda", l_str)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_estadoTipoDocumento", "Revisada", "txt_estadoTipoDocumento_codigo", "REV", "txt_Orden", "2", "bus_tipoDocumento_drpListado", CStr(l_int_tipo),
+                               "rbl_afectaIndicador_1", "0", "rbl_editaDocumento_0", "1", "rbl_puedeRegresar_1", "0", "rbl_afectaInventario_1", "0", "rbl_permisos_0", "1", "rbl_observacionesObligatorio_1", "0")
+            Assert.Equal("A:1,Revisada:2,B:3", CStr(f_obj_escalar("select group_concat(concat(estadoTipoDocumento, ':', orden) order by orden) from doc_estadoTipoDocumento where id_tipoDocumento = @t", "@t", l_int_tipo)))
+            Assert.True(CInt(f_obj_escalar("select count(*) from doc_estadoTipoDocumento_perfil p join doc_estadoTipoDocumento e on e.id = p.id_estadoTipoDocumento where e.id_tipoDocumento = @t and p.active = 1", "@t", l_int_tipo)) > 0)
+        End Using
+    End Sub
+
+    ' Subtipos: el consecutivo no puede repetir números de los documentos con su prefijo; uno mayor se guarda.
+    <Fact>
+    Public Sub subtipoDocumento_ConsecutivoRepetidoNoSeGuarda()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
+        f_int_ejecutar("insert into doc_documento (prefijo, documento_numero, id_subtipoDocumento, eid, uid, active) values (@p, 7, 2, '01', uuid(), 1)", "@p", l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_subtipoDocumento.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tipoDocumento_bti_busqueda")
+            Dim l_strV = {"txt_subtipoDocumento", "Preventiva " & l_str, "txt_subtipoDocumento_codigo", l_str, "txt_prefijo", l_str, "txt_consecutivo", "7", "bus_tipoDocumento_drpListado", "2",
+                          "rbl_programar_1", "0", "rbl_ejecDevolucion_1", "0", "rbl_carg_solicitante_1", "0"}
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_strV)
+            Assert.Contains("El consecutivo debe ser mayor que el último número", l_obj.a_str_html)
+            Assert.Equal(0, CInt(f_obj_escalar("select count(*) from doc_subtipoDocumento where prefijo = @p", "@p", l_str)))
+            l_strV(7) = "8"
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_strV)
+            Assert.Equal(8, CInt(f_obj_escalar("select consecutivo from doc_subtipoDocumento where prefijo = @p", "@p", l_str)))
+        End Using
+    End Sub
+
+    ' Prioridades, preguntas de evaluación y secciones de atributos en sus páginas, y una sucursal nueva en la ventana que
+    ' abre la búsqueda de sucursales de la orden (formNuevo.aspx?nc=ter_sucursal&nx=), que le devuelve su id elegido.
+    <Fact>
+    Public Sub configuracion_FormulariosGuardan()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_prioridadDocumento.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_tipoDocumento_bti_busqueda"), "bus_estrategiaPrioridad_bti_busqueda")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_prioridadDocumento", "Urgente " & l_str, "txt_tiempoRespuesta", "2", "txt_orden", "0", "bus_tipoDocumento_drpListado", "2", "bus_estrategiaPrioridad_drpListado", "1")
+            Assert.Equal(2, CInt(f_obj_escalar("select tiempoRespuesta from doc_prioridadDocumento where prioridadDocumento = @p and id_tipoDocumento = 2", "@p", "Urgente " & l_str)))
+
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_pregunta.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_evaluacion_bti_busqueda"), "imbGuardar", "txt_pregunta", "¿Satisfecho " & l_str & "?", "txt_orden", "1", "txt_valor", "10", "rbl_activa_0", "1", "bus_evaluacion_drpListado", "1")
+            Assert.Equal(1, CInt(f_obj_escalar("select id_evaluacion from doc_pregunta where pregunta = @p", "@p", "¿Satisfecho " & l_str & "?")))
+
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/cat/cat_seccionAtributo.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_idUsoSeccionAtributo_bti_busqueda"), "imbGuardar", "txt_seccionAtributo", "Motor " & l_str, "txt_orden", "1", "bus_idUsoSeccionAtributo_drpListado", "1")
+            Assert.Equal(1, CInt(f_obj_escalar("select id_usoSeccionAtributo from cat_seccionAtributo where seccionAtributo = @p", "@p", "Motor " & l_str)))
+
+            ' En la orden, el "+" de la búsqueda de sucursales abre su ventana; la sucursal guardada vuelve elegida.
+            Dim l_obj_ot = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx")), "imbNuevo")
+            l_obj_ot = f_obj_elegir(l_obj_nav, l_obj_ot, "bus_tercero_cliente", l_intV(0), True)
+            Dim l_str_nx = Regex.Match(l_obj_ot.a_str_html, "popup_ventanaNuevo\(&#39;ter_sucursal&#39;,null,null,null,&#39;&amp;nx=(\w+)").Groups(1).Value
+            Assert.EndsWith("bus_sucursal", l_str_nx)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=ter_sucursal&nx=" & l_str_nx))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_tercero_bti_busqueda"), "bus_zona_bti_busqueda")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_sucursal", "Norte " & l_str, "txt_sucursal_codigo", "N" & l_str, "txt_telefono", "555", "txt_Direccion", "Calle 1",
+                               "bus_tercero_drpListado", CStr(l_intV(0)), "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")), "rbl_paraVenta_0", "1", "rbl_paraSoporte_0", "1", "rbl_paraAlquiler_1", "0")
+            Dim l_int_id = CInt(f_obj_escalar("select id from ter_sucursal where sucursal = @s and id_tercero = @t", "@s", "Norte " & l_str, "@t", l_intV(0)))
+            Assert.Contains("window.opener.capturarNuevoID('" & l_int_id & "','s_busquedaAvanzada_" & l_str_nx & "()')", l_obj.a_str_html)
+            l_obj_ot = f_obj_clic(l_obj_nav, l_obj_ot, "bus_sucursal_bti_busqueda", "bus_sucursal_hdd_nuevo", CStr(l_int_id))
+            Assert.Contains("*" & l_int_id, f_strV_opciones(l_obj_ot.a_str_html, "bus_sucursal_drpListado"))
+        End Using
+    End Sub
+
+    ' La solicitud impresa: el botón de la barra de una solicitud abre su formato (015) con el visor del informe.
+    <Fact>
+    Public Sub solicitud_ImprimeDesdeLaBarra()
+        f_int_ejecutar("insert into doc_documento (prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, eid, uid, active) values ('SOL', 0, 1, 1, 1, '01', uuid(), 1)")
+        Dim l_int_id = CInt(f_obj_escalar("select max(id) from doc_documento"))
+        f_int_ejecutar("insert into [doc_documento.solicitud] (id, eid, uid, active) values (@i, '01', uuid(), 1)", "@i", l_int_id)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_solicitud.aspx?id=" & l_int_id))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_imprimirSolicitud")
+            Assert.NotNull(Navegador.f_str_nombre(l_obj.a_str_html, "ctl_popup_fecDesde_txt_fecha"))
+            Assert.Contains("ctl_popup_rpvReporte", l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' Campos que pide gen_config CamposSolicitud: con el 12, el horómetro de un equipo que lo maneja es obligatorio; sin él
+    ' no se guarda la solicitud, con él queda como lectura del equipo.
+    <Fact>
+    Public Sub solicitud_HorometroObligatorioPorConfiguracion()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        Dim l_int_modelo = 900000 + l_intV(2)
+        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, manejaHorometro, eid, uid, active) values (@m, 1, '01', uuid(), 1)", "@m", l_int_modelo)
+        f_int_ejecutar("update equ_equipo set [id_catalogo.equipo] = @m, horometroActual = 100 where id = @e", "@m", l_int_modelo, "@e", l_intV(2))
+        Dim l_str_campos = CStr(f_obj_escalar("select valor from gen_config where config = 'CamposSolicitud'"))
+        f_int_ejecutar("update gen_config set valor = concat(valor, ',12') where config = 'CamposSolicitud'")
+        Try
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_solicitud.aspx")), "imbNuevo")
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_subtipoDocumento", 1)
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_prioridadDocumento", 1)
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_tercero_cliente", l_intV(0))
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_sucursal", l_intV(1))
+                l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_equipo", l_intV(2))
+                Dim l_strV = {"bus_medioSolicitud_drpListado", "1", "fec_fechasugerida_ff_txt_fecha", Now.AddDays(1).ToString("dd/MM/yyyy"), "txt_solicitante", "Eva " & l_str, "txt_telefono", "555", "txt_horometro", ""}
+                Dim l_obj_sin = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_strV)
+                Assert.Contains("Falta la lectura del horómetro.", l_obj_sin.a_str_html)
+                Assert.Equal(0, CInt(f_obj_escalar("select count(*) from doc_documento where solicitante = @s", "@s", "Eva " & l_str)))
+                l_strV(9) = "150"
+                f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_strV)
+                Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_documento where solicitante = @s", "@s", "Eva " & l_str)))
+                Assert.Equal(150, CInt(f_obj_escalar("select horometroActual from equ_equipo where id = @e", "@e", l_intV(2))))
+            End Using
+        Finally
+            f_int_ejecutar("update gen_config set valor = @v where config = 'CamposSolicitud'", "@v", l_str_campos)
+        End Try
+    End Sub
+
+End Class
