@@ -13,17 +13,17 @@ insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad,
 select t.nombre, t.control, '', 5, 0, '01', uuid(), 1, now() from (
   select 'Órdenes de trabajo' as nombre, 'doc_documento_ot' as control union all select 'Reportes técnicos', 'ort_reporteTecnico'
   union all select 'Programación', 'ort_programacion' union all select 'Equipos', 'equ_equipo'
-  union all select 'Cotizaciones', 'doc_documento_cotizacion' union all select 'Ítems de documentos', 'itemDocumento') t
+  union all select 'Cotizaciones', 'doc_documento_cotizacion') t
 where not exists (select 1 from gui_funcionalidad f where f.nombreControl = t.control);
 insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
 select 2, f.id, '', 'buscar,crear,editar,firmar,insertarCategoria,borrarLinea', '01', uuid(), 1, now() from gui_funcionalidad f
-where f.nombreControl in ('mob_app_menu', 'doc_documento_ot', 'ort_reporteTecnico', 'ort_programacion', 'equ_equipo', 'doc_documento_cotizacion', 'itemDocumento')
+where f.nombreControl in ('mob_app_menu', 'doc_documento_ot', 'ort_reporteTecnico', 'ort_programacion', 'equ_equipo', 'doc_documento_cotizacion')
 and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 2 and p.id_funcionalidad = f.id);
 
 insert into doc_tipoDocumento (id, tipoDocumento, tipoDocumento_codigo, eid, uid, id_usuario_creo, fecha_creo)
 select t.id, t.nombre, t.codigo, '01', uuid(), 1, now() from (
-  select 1 as id, 'Solicitud de servicio' as nombre, 'SOL' as codigo union all select 2, 'Orden de trabajo', 'OT'
-  union all select 4, 'Cotización', 'COT' union all select 6, 'Entrada', 'ENT' union all select 9, 'Requisición', 'REQ') t
+  select 1 as id, 'Solicitud de servicio' as nombre, 'doc_documento_solicitud' as codigo union all select 2, 'Orden de trabajo', 'doc_documento_ot'
+  union all select 4, 'Cotización', 'doc_documento_cotizacion' union all select 6, 'Entrada', 'doc_documento_entrada' union all select 9, 'Requisición', 'doc_documento_requisicion') t
 where not exists (select 1 from doc_tipoDocumento d where d.id = t.id);
 
 insert into doc_subtipoDocumento (subtipoDocumento, subtipoDocumento_codigo, prefijo, id_tipoDocumento, eid, uid, id_usuario_creo, fecha_creo)

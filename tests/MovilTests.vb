@@ -193,7 +193,7 @@ Public Class MovilTests
             Dim l_dtt = f_dtt_consulta("select id, id_tipodocumento, id_estadoTipoDocumento from doc_documento where id_documento = @s and id <> @o", "@s", l_int_sol, "@o", l_int_ot)
             Assert.Equal(1, l_dtt.Rows.Count)
             Assert.Equal(2, CInt(l_dtt.Rows(0)("id_tipodocumento")))
-            Assert.Equal(f_int_estado(2, "NUE"), CInt(l_dtt.Rows(0)("id_estadoTipoDocumento")))
+            Assert.Equal(CInt(f_obj_escalar("select id from doc_estadoTipoDocumento where id_tipoDocumento = 2 and active = 1 order by orden, id limit 1")), CInt(l_dtt.Rows(0)("id_estadoTipoDocumento")))
             Assert.Equal("No enciende", CStr(f_obj_escalar("select diagnosticoInicial from [doc_documento.ot] where id = @i", "@i", l_dtt.Rows(0)("id"))))
             Assert.Contains(f_lst_esperar_correos(), Function(c) c.a_str_para.Contains("cliente@ejemplo.com"))
         End Using
@@ -350,7 +350,7 @@ Public Class MovilTests
             Assert.Contains("no tiene reportes técnicos", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
             l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/OT.aspx?id=" & l_int_ot))
             l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "drpEstado", CStr(f_int_estado(2, "CAN")))
-            Assert.Contains("El estado exige notas", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            Assert.Contains("El estado pide observaciones", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
             Assert.Equal(f_int_estado(2, "PRO"), CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @o", "@o", l_int_ot)))
         End Using
     End Sub

@@ -8,6 +8,8 @@ Namespace samcore
         fallido
         afirmacion
         negacion
+        ok
+        [error]
     End Enum
 
     ''' <summary>El contacto de tercero (ter_contacto) de un usuario.</summary>

@@ -5,11 +5,13 @@ Namespace samm_controles
     ''' <summary>Consulta de las búsquedas avanzadas sobre view_&lt;tabla&gt;: id y texto (las columnas de a_str_campo).</summary>
     Public Class consultaBusqueda
 
-        ''' <summary>Columna que se muestra si no se pide otra: el nombre de la tabla sin prefijo (ter_tercero → tercero).</summary>
+        ''' <summary>Columna que se muestra si no se pide otra: el nombre de la tabla sin prefijo (ter_tercero → tercero), o el de su raíz.</summary>
         Public Shared Function f_str_campoDefecto(ByVal p_str_tabla As String, ByVal p_colV As DataColumnCollection) As String
             Dim l_str As String = p_str_tabla.Split("."c)(0)
             l_str = l_str.Substring(l_str.IndexOf("_"c) + 1)
             If p_colV.Contains(l_str) Then Return l_str
+            ' Un subtipo (cat_catalogo_equipo) se nombra con la columna de su tabla raíz (catalogo).
+            If p_colV.Contains(l_str.Split("_"c)(0)) Then Return l_str.Split("_"c)(0)
             For Each l_col As DataColumn In p_colV
                 If l_col.DataType Is GetType(String) AndAlso Not {"eid", "uid"}.Contains(l_col.ColumnName.ToLower) Then Return l_col.ColumnName
             Next
@@ -48,6 +50,8 @@ Namespace samm_controles
         Protected WithEvents drpListado As DropDownList
         Protected WithEvents rfv_listado As RequiredFieldValidator
         Protected WithEvents lbl_mensaje As Label
+        Protected WithEvents hpl_nuevo As HyperLink
+        Protected WithEvents hdd_nuevo As HiddenField
 
         Public Event seleccionar(ByVal sender As Object, ByVal e As EventArgs)
 
@@ -390,6 +394,12 @@ Namespace samm_controles
 
         Private Sub bti_busqueda_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles bti_busqueda.Click
             s_enlazar()
+            ' El id que devolvió la ventana de un registro nuevo (capturarNuevoID) queda elegido.
+            If hdd_nuevo IsNot Nothing AndAlso IsNumeric(hdd_nuevo.Value) Then
+                ValorSeleccionado = CInt(hdd_nuevo.Value)
+                hdd_nuevo.Value = ""
+                RaiseEvent seleccionar(Me, e)
+            End If
         End Sub
 
         Private Sub drpListado_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles drpListado.SelectedIndexChanged
@@ -414,6 +424,22 @@ Namespace samm_controles
             End If
             If a_str_onClientDropChange <> "" Then l_lst.Attributes("onchange") = a_str_onClientDropChange & If(a_bol_postBack, ";" & Page.ClientScript.GetPostBackEventReference(l_lst, ""), "")
             If textoBocadillo <> "" Then l_lst.Attributes("onmouseover") = "s_mostrarBocadillo(event, '" & HttpUtility.JavaScriptStringEncode(textoBocadillo) & "')"
+            s_nuevo()
+        End Sub
+
+        ''' <summary>
+        ''' El enlace "+" abre el formulario de un registro nuevo de la tabla (formNuevo.aspx?nc=&lt;tabla&gt;&amp;nx=&lt;id&gt;)
+        ''' si tiene formulario y el perfil puede crear; al guardar, la ventana llama capturarNuevoID, que deja el id en
+        ''' hdd_nuevo y vuelve a buscar con él elegido.
+        ''' </summary>
+        Private Sub s_nuevo()
+            If hpl_nuevo Is Nothing Then Return
+            Dim l_obj_seg As New samm_logica.Seguridad
+            l_obj_seg.s_setPermisos(samm_web.web.f_str_rolActual())
+            hpl_nuevo.Visible = Not a_bol_deshabilitar AndAlso a_str_tabla <> "" AndAlso IO.File.Exists(Server.MapPath("~/controles/formsN/" & a_str_tabla & ".ascx")) AndAlso l_obj_seg.f_bln_tienePermiso(a_str_tabla, "crear")
+            If Not hpl_nuevo.Visible Then Return
+            hpl_nuevo.NavigateUrl = "javascript:popup_ventanaNuevo('" & a_str_tabla & "',null,null,null,'&nx=" & ClientID & HttpUtility.JavaScriptStringEncode(a_str_parametros) & "');"
+            ScriptManager.RegisterStartupScript(Me, GetType(busquedaAvanzada), "nuevo_" & ClientID, "window.s_busquedaAvanzada_" & ClientID & " = function () { document.getElementById('" & hdd_nuevo.ClientID & "').value = window.ultimoNuevoID; document.getElementById('" & bti_busqueda.ClientID & "').click(); };", True)
         End Sub
     End Class
 

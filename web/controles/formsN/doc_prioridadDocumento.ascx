@@ -1,0 +1,3 @@
+<%@ Control Language="VB" AutoEventWireup="false" Inherits="obtetor.controles_seg_doc_prioridadDocumento" %>
+<%@ Register Src="~/controles/general/bocadillo.ascx" TagName="bocadillo" TagPrefix="uc1" %>
+<!-- #include file="../formularios/doc_prioridadDocumento.inc" -->
