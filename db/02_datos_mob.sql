@@ -17,7 +17,7 @@ select t.nombre, t.control, '', 5, 0, '01', uuid(), 1, now() from (
 where not exists (select 1 from gui_funcionalidad f where f.nombreControl = t.control);
 insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
 select 2, f.id, '', 'buscar,crear,editar,firmar,insertarCategoria,borrarLinea', '01', uuid(), 1, now() from gui_funcionalidad f
-where f.nombreControl in ('mob_app_menu', 'doc_documento_ot', 'ort_reporteTecnico', 'ort_programacion', 'equ_equipo', 'doc_documento_cotizacion')
+where f.nombreControl in ('mob_app_menu', 'doc_documento_solicitud', 'doc_documento_ot', 'ort_reporteTecnico', 'ort_programacion', 'equ_equipo', 'doc_documento_cotizacion')
 and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 2 and p.id_funcionalidad = f.id);
 
 insert into doc_tipoDocumento (id, tipoDocumento, tipoDocumento_codigo, eid, uid, id_usuario_creo, fecha_creo)

@@ -74,7 +74,8 @@ Public Class MovilTests
         Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str, New Dictionary(Of String, String) From {{l_str, p_str_valor}}))
     End Function
 
-    ' El menú móvil abre desde la entrada de prueba y lleva a la programación, las solicitudes, las OT y el menú comercial.
+    ' El menú móvil abre desde la entrada de prueba y lleva a la programación, las solicitudes (abiertas y la nueva), las OT, las
+    ' requisiciones y el menú comercial con la cotización, mis cotizaciones y los clientes.
     <Fact>
     Public Sub menu_LlevaALasPaginas()
         Using l_obj_nav As New Navegador()
@@ -83,6 +84,9 @@ Public Class MovilTests
                 Assert.Contains("href=""" & l_str & """", l_obj.a_str_html)
                 f_obj_ok(l_obj_nav.f_get("/mob/app/" & l_str))
             Next
+            ' La solicitud nueva se crea en la página de solicitudes (documentos), donde el técnico tiene el botón de nuevo.
+            Assert.Contains("href=""../../forms/doc/doc_documento_solicitud.aspx""", l_obj.a_str_html)
+            Assert.Contains("imbNuevo", f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_solicitud.aspx")).a_str_html)
             l_obj = f_obj_ok(l_obj_nav.f_get("/mob/app/menuComercial.aspx"))
             For Each l_str In {"../com/nuevaCotizacion.aspx", "../com/misCots.aspx", "../com/cliente.aspx"}
                 Assert.Contains("href=""" & l_str & """", l_obj.a_str_html)
