@@ -227,6 +227,26 @@ Public Class MovilTests
         End Using
     End Sub
 
+    ' Editar una programación del día la mueve de hora con su comentario y rehace su cita en archivos/temp.
+    <Fact>
+    Public Sub programacion_Editar()
+        Dim l_int_ot = f_int_ot(False)
+        Dim l_dat = Date.Today.AddDays(3)
+        Dim l_int_prog = f_int_insertar("insert into ort_programacion ([id_documento.ot], id_usuario, id_tipoProgramacion, desde_fh, duracion, eid, uid, id_usuario_creo, fecha_creo, active) values (@o, @u, 1, @d, 1, '01', uuid(), 1, now(), 1)",
+                                        "@o", l_int_ot, "@u", INT_TECNICO, "@d", l_dat.AddHours(7))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/programacionID.aspx?id=" & l_int_prog, INT_TECNICO))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar", "drpDia", CStr(l_dat.Day), "drpMes", CStr(l_dat.Month), "drpAno", CStr(l_dat.Year), "drpHora", "14", "drpMinuto", "0",
+                                "drpHora2", "16", "drpMinuto2", "30", "txt_comentario", "Cliente pide la tarde")
+            s_en(l_obj, "/mob/srv/programacion.aspx")
+            Dim l_dtt = f_dtt_consulta("select desde_fh, duracion, comentario from ort_programacion where id = @p", "@p", l_int_prog)
+            Assert.Equal(l_dat.AddHours(14), CDate(l_dtt.Rows(0)("desde_fh")))
+            Assert.Equal(2.5D, CDec(l_dtt.Rows(0)("duracion")))
+            Assert.Equal("Cliente pide la tarde", CStr(l_dtt.Rows(0)("comentario")))
+            Assert.True(File.Exists(Path.Combine(a_str_sitio, "archivos", "temp", "programacion_" & l_int_prog & ".ics")))
+        End Using
+    End Sub
+
     ' Reportar una OT sin técnico programado no crea el reporte y lo dice.
     <Fact>
     Public Sub reporte_SinTecnico()
