@@ -117,7 +117,7 @@ Public Class controles_lic_pop_GenerarSerial
         dtt_retorno.Columns.Add("v")
         dtt_retorno.Columns.Add("sentencia")
 
-        Dim enu_key As enu_claveConfiguracion
+        Dim enu_key As samcore.enu_claveConfiguracion
         For Each enu_key In [Enum].GetValues(enu_key.GetType)
             dtrw_valor = dtt_ids.Select("lic_parametro_parametro_codigo='" & enu_key.ToString & "'")
 

@@ -42,7 +42,7 @@ Partial Class controles_seg_inc_estadosPerfil
     End Sub
 
     Private Sub s_propiedadesPopup()
-        Dim objPopUp As samm_controles.popup
+        Dim objPopUp As samm_controles.controles_general_popup
 
         ' The popup comes from the page, so this control only works on a FormularioASPX page.
         a_obj_pop = CType(Page, FormularioASPX).popup

@@ -71,13 +71,13 @@ Partial Class controles_seg_inc_usuarioGenerarClave
         Dim objUsuario As New seg_usuario(a_int_idRegistro, web.f_int_usuarioActual)
 
         p_str_msgError = Resources.res_mensajes.contraseñaMalConstruida & "<br />"
-        If Aplicacion.f_str_parametroGeneral("claveExigeMayusculas", "seguridad", objUsuario.f_str_getEid) > "0" Then
+        If samm_logica.Aplicacion.f_str_parametroGeneral("claveExigeMayusculas", "seguridad", objUsuario.f_str_getEid) > "0" Then
             p_str_msgError = p_str_msgError & Resources.res_mensajes.contraseñaMayuscula & "<br />"
         End If
-        If Aplicacion.f_str_parametroGeneral("claveExigeNumeros", "seguridad", objUsuario.f_str_getEid) > "0" Then
+        If samm_logica.Aplicacion.f_str_parametroGeneral("claveExigeNumeros", "seguridad", objUsuario.f_str_getEid) > "0" Then
             p_str_msgError = p_str_msgError & Resources.res_mensajes.contraseñaNumeros & "<br />"
         End If
-        If Aplicacion.f_str_parametroGeneral("claveExigeSimbolos", "seguridad", objUsuario.f_str_getEid) > "0" Then
+        If samm_logica.Aplicacion.f_str_parametroGeneral("claveExigeSimbolos", "seguridad", objUsuario.f_str_getEid) > "0" Then
             p_str_msgError = p_str_msgError & Resources.res_mensajes.contraseñaSimbolos
         End If
 

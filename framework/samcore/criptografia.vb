@@ -15,6 +15,7 @@ Namespace samcore
         Function f_str_crearHASH(ByVal p_str_texto As String) As String
         Function f_bol_esIgualTextoHASH(ByVal p_str_texto As String, ByVal p_str_hash As String) As Boolean
         Function f_str_encriptar(ByVal p_str_texto As String, ByVal p_str_clave As String) As String
+        Function f_str_encriptarSerial(ByVal p_str_serial As String, ByVal p_str_clave As String) As String
         Function f_str_decriptar(ByVal p_str_texto As String, ByVal p_str_clave As String) As String
         Function f_str_encriptarAutenticacion(ByVal p_str_usuario As String, ByVal p_str_clave As String, ByVal p_str_token As String, ByVal p_str_licencia As String) As String
         Function f_bol_existeArchivoEncripcionLogin() As Boolean
@@ -49,6 +50,11 @@ Namespace samcore
             Using l_obj_sha As SHA256 = SHA256.Create()
                 Return l_obj_sha.ComputeHash(Encoding.UTF8.GetBytes(If(p_str_clave, "")))
             End Using
+        End Function
+
+        ''' <summary>El serial de una licencia cifrado con su clave (el mismo cifrado de f_str_encriptar).</summary>
+        Public Function f_str_encriptarSerial(ByVal p_str_serial As String, ByVal p_str_clave As String) As String Implements ICriptografia.f_str_encriptarSerial
+            Return f_str_encriptar(p_str_serial, p_str_clave)
         End Function
 
         ''' <summary>AES con llave derivada de la clave; el resultado va en hexadecimal para poder viajar en una URL.</summary>

@@ -32,6 +32,17 @@ Namespace samm_logica
             End Using
             Return New String(l_byteV.Select(Function(b) l_str_caracteres(b Mod l_str_caracteres.Length)).ToArray)
         End Function
+
+        ''' <summary>
+        ''' Valor de la configuración de la instalación que da la licencia (número de empresas, funcionalidades): el cliente de
+        ''' licencias pregunta al servidor de licencias; si la rechaza, la licencia no concede nada y el valor es "0".
+        ''' </summary>
+        Public Function f_str_valorConfiguracion(ByVal p_enu_clave As enu_claveConfiguracion, ByVal p_str_licencia As String) As String
+            Dim l_obj_licencia As samcore.ILicencia = samcore.FabricaLicencia.f_obj_obtenerLicencia
+            If Not l_obj_licencia.f_bln_validarLicencia("") Then Return "0"
+            Dim l_str_valor As String = l_obj_licencia.f_str_obtenerValorConfiguracion(CType(p_enu_clave, samcore.enu_claveConfiguracion))
+            Return If(l_str_valor = "", "0", l_str_valor)
+        End Function
     End Class
 
     Public Class MiscelaneaBD

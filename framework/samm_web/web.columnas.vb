@@ -36,6 +36,15 @@ Namespace samm_web
             If p_bln_conFechas Then l_lst.AddRange({"fechaCreacion", "fechaModificacion"})
             Return String.Join(", ", l_lst.Select(Function(c) "[" & c & "]"))
         End Function
+
+        ''' <summary>Pone a cada columna (&lt;tabla&gt;_&lt;campo&gt; de la vista) el nombre de su campo de res_metadata, si lo tiene, para los encabezados de la grilla.</summary>
+        Public Shared Function f_colV_nombreColumnas(ByVal p_colV As DataColumnCollection, ByVal p_str_tabla As String) As DataColumnCollection
+            For Each l_col As DataColumn In p_colV
+                Dim l_str As String = f_str_textoDesdeArchivoRecurso("res_metadata", l_col.ColumnName)
+                If l_str <> l_col.ColumnName AndAlso l_str <> "" AndAlso Not p_colV.Contains(l_str) Then l_col.ColumnName = l_str
+            Next
+            Return p_colV
+        End Function
     End Class
 
 End Namespace
