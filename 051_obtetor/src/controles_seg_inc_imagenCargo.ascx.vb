@@ -40,7 +40,7 @@ Partial Class controles_seg_inc_imagenCargo
             Dim l_dtr_fila As Data.DataRow = l_dtt_tabla.NewRow
             Dim l_imagenTmp As String() = imagen.Split(ChrW(46))
             If l_imagenTmp(imagen.Split(ChrW(46)).Length() - 1) = "jpg" Then
-                imagen = imagen.Split(ChrW(92))(imagen.Split(ChrW(92)).Length - 1)
+                imagen = Path.GetFileName(imagen)
                 l_dtr_fila("imagen") = imagen
                 l_dtt_tabla.Rows.Add(l_dtr_fila)
             End If
@@ -81,7 +81,7 @@ Partial Class controles_seg_inc_imagenCargo
         For Each file As String In Directory.GetFiles(Server.MapPath("../../plantillas/cargos"))
             '1_1329195516816.jpg
             If file.Split(ChrW(46))(file.Split(ChrW(46)).Length() - 1) = "jpg" Then
-                file = file.Split(ChrW(92))(file.Split(ChrW(92)).Length - 1)
+                file = Path.GetFileName(file)
                 If file.Split(ChrW(95))(0) = a_int_idRegistro Then
                     ' Everything after the first "_" is kept, so picture names that contain "_"
                     ' still match.

@@ -449,8 +449,16 @@ Namespace capadatos.samm_datos
         End Property
 
         ''' <summary>Pasa el usuario a la empresa dada; devuelve "" o el error.</summary>
+        ''' <summary>Pasa el usuario a la empresa; si es el usuario de la sesión, la sesión pasa también a esa empresa.</summary>
         Public Function f_str_actualizarEID(ByVal p_str_eid As String, Optional ByVal p_obj_tx As DbTransaction = Nothing) As String
-            Return Idae.f_str_ejecutar(p_obj_tx, "update seg_usuario set eid = @p0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p2", p_str_eid, m_int_idUsuario, a_int_id)
+            Dim l_str As String = Idae.f_str_ejecutar(p_obj_tx, "update seg_usuario set eid = @p0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p2", p_str_eid, m_int_idUsuario, a_int_id)
+            Dim l_obj_ctx As System.Web.HttpContext = System.Web.HttpContext.Current
+            If l_str = "" AndAlso l_obj_ctx IsNot Nothing AndAlso l_obj_ctx.Session IsNot Nothing AndAlso Convert.ToString(l_obj_ctx.Session("samm_idUsuario")) = CStr(a_int_id) Then
+                l_obj_ctx.Session("samm_eid") = p_str_eid
+                l_obj_ctx.Session("samm_eidUsuario") = p_str_eid
+                l_obj_ctx.Session("samm_nodoHoja") = samm_logica.Aplicacion.f_bol_esEmpresaHoja(p_str_eid)
+            End If
+            Return l_str
         End Function
     End Class
 

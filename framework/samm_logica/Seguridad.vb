@@ -43,6 +43,24 @@ Namespace samm_logica
             Dim l_str_valor As String = l_obj_licencia.f_str_obtenerValorConfiguracion(CType(p_enu_clave, samcore.enu_claveConfiguracion))
             Return If(l_str_valor = "", "0", l_str_valor)
         End Function
+
+        ''' <summary>Los estados del tipo de documento, con "asignado" = 1 en los que el perfil puede usar (doc_estadoTipoDocumento_perfil activo).</summary>
+        Public Shared Function f_dtt_estadosPerfil(ByVal p_int_idPerfil As Integer, ByVal p_int_idTipoDocumento As Integer) As DataTable
+            Return capadatos.Idae.f_dtt_consultar("select e.id, e.estadoTipoDocumento, exists (select 1 from doc_estadoTipoDocumento_perfil p where p.id_estadoTipoDocumento = e.id and p.id_perfil = @p0 and p.active = 1) as asignado from doc_estadoTipoDocumento e where e.id_tipoDocumento = @p1 and e.active = 1 order by e.orden, e.id", p_int_idPerfil, p_int_idTipoDocumento)
+        End Function
+
+        ''' <summary>Deja al perfil, de los estados del tipo de documento, exactamente los dados: activa o agrega esos y desactiva los demás. Devuelve "" o el error.</summary>
+        Public Shared Function f_str_guardarEstadosPerfil(ByVal p_int_idPerfil As Integer, ByVal p_int_idTipoDocumento As Integer, ByVal p_intV_estados As IEnumerable(Of Integer), ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String) As String
+            Dim l_str As String = ""
+            For Each l_row As DataRow In f_dtt_estadosPerfil(p_int_idPerfil, p_int_idTipoDocumento).Rows
+                Dim l_int_estado As Integer = CInt(l_row("id"))
+                Dim l_bln_asignar As Boolean = p_intV_estados.Contains(l_int_estado)
+                l_str = capadatos.Idae.f_str_ejecutarComandoSQL("update doc_estadoTipoDocumento_perfil set active = @p2, id_usuario_modifico = @p3, fecha_modifico = now() where id_perfil = @p0 and id_estadoTipoDocumento = @p1", p_int_idPerfil, l_int_estado, If(l_bln_asignar, 1, 0), p_int_idUsuario)
+                If l_str = "" AndAlso l_bln_asignar Then l_str = capadatos.Idae.f_str_ejecutarComandoSQL("insert into doc_estadoTipoDocumento_perfil (id_perfil, id_estadoTipoDocumento, eid, uid, id_usuario_creo, fecha_creo, active) select @p0, @p1, @p2, uuid(), @p3, now(), 1 from dual where not exists (select 1 from doc_estadoTipoDocumento_perfil where id_perfil = @p0 and id_estadoTipoDocumento = @p1)", p_int_idPerfil, l_int_estado, p_str_eid, p_int_idUsuario)
+                If l_str <> "" Then Return l_str
+            Next
+            Return ""
+        End Function
     End Class
 
     Public Class MiscelaneaBD

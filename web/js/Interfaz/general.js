@@ -123,3 +123,22 @@ function s_marcarColumna(chk, n, soloHabilitadas) {
 }
 function s_checkTodoEnable(chk, n, columna) { s_marcarColumna(chk, n, true); }
 function s_dosCheckTodo(chk, n, columna) { s_marcarColumna(chk, n, false); }
+
+// Competencias (051): la casilla del título de una columna marca o desmarca las casillas de esa columna en la grilla.
+function cambiarEstadoChecksXColumna(idTitulo, idGrilla) {
+    var titulo = document.getElementById(idTitulo), grilla = document.getElementById(idGrilla);
+    if (!titulo || !grilla) return;
+    var columna = titulo.parentNode.cellIndex;
+    for (var i = 1; i < grilla.rows.length; i++) {
+        var celda = grilla.rows[i].cells[columna];
+        var casilla = celda ? celda.querySelector("input[type=checkbox]") : null;
+        if (casilla) casilla.checked = titulo.checked;
+    }
+}
+
+// Localizaciones (013): suma las cajas nombradas y deja el total en la etiqueta.
+function s_sumarCantidades(ids, idTotal) {
+    var total = 0;
+    for (var i = 0; i < ids.length; i++) { var v = parseFloat(document.getElementById(ids[i]).value); if (!isNaN(v)) total += v; }
+    document.getElementById(idTotal).innerHTML = total;
+}
