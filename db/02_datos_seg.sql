@@ -35,7 +35,6 @@ select t.nombre, t.control, '', 1, f.id, t.orden, '01', uuid(), 1, now() from (
   union all select 'seg_usuario', 'Bodegas', 'inc_usuariosBodega', 4
   union all select 'gen_empresa', 'Empresa', 'gen_empresa', 1
   union all select 'gen_empresa', 'Árbol de empresas', 'inc_empresa', 2
-  union all select 'gen_zona', 'Zona', 'gen_zona', 1
   union all select 'gen_zona', 'Árbol de zonas', 'inc_zona', 2
   union all select 'gen_familia', 'Familia', 'gen_familia', 1
   union all select 'gen_familia', 'Árbol de familias', 'inc_familia', 2

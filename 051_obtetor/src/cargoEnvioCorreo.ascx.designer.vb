@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-Partial Class controles_seg_inc_cargoEnvioCorreo
+Partial Public Class controles_seg_inc_cargoEnvioCorreo
 
     '''<summary>
     '''Control cbl_correo.

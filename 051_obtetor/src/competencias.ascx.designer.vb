@@ -1,7 +1,7 @@
 Option Strict On
 Option Explicit On
 
-Partial Class controles_seguridad_inc_competencias
+Partial Public Class controles_seguridad_inc_competencias
 
     '''<summary>
     '''Control bus_familia.

@@ -1,4 +1,4 @@
-Partial Class controles_seg_inc_menu
+Partial Public Class controles_seg_inc_menu
 
     '''<summary>
     '''Control lbl_esMvc.

@@ -425,9 +425,9 @@ Namespace capadatos.samm_datos
         Public Shared Function f_dttgen_tipoServicios(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("gen_tipoServicio", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
-        ''' <summary>Los tipos de servicio activos de la empresa.</summary>
+        ''' <summary>Los tipos de servicio activos: id y su nombre como gen_tiposervicio, como los leen las grillas de competencias.</summary>
         Public Shared Function f_dttListagen_tipoServicios(ByVal p_str_eid As String) As DataTable
-            Return f_dttgen_tipoServicios("active = 1", "tipoServicio", "", p_str_eid)
+            Return f_dttgen_tipoServicios("active = 1", "tipoServicio", "id, tipoServicio as gen_tiposervicio", p_str_eid)
         End Function
     End Class
 

@@ -3,7 +3,7 @@
 <samtags:BotonImagen ID="btn_agregar" runat="server" ImageUrl="~/img/ingresar.svg" AlternateText="Agregar" CausesValidation="false" />
 <samtags:BotonImagen ID="btn_eliminar" runat="server" ImageUrl="~/img/ingresar.svg" AlternateText="Eliminar" CausesValidation="false" />
 <asp:Label ID="lbl_numEmpresas" runat="server" CssClass="vld" />
-<asp:TreeView ID="trv" runat="server" ShowLines="true" />
+<samtags:ArbolSeleccion ID="trv" runat="server" ShowLines="true" />
 <asp:Panel ID="pan_formulario" runat="server">
     <asp:Label ID="lblEstado" runat="server" CssClass="lbl_nota" />
     <table class="tbl_general">

@@ -6,7 +6,7 @@
         <asp:ListItem Value="0" Text="No" />
         <asp:ListItem Value="1" Text="Sí" />
     </asp:RadioButtonList>
-    <asp:TreeView ID="trv_funcionalidad" runat="server" ShowCheckBoxes="All" PopulateNodesFromClient="false" ShowLines="true" />
+    <samtags:ArbolSeleccion ID="trv_funcionalidad" runat="server" ShowCheckBoxes="All" PopulateNodesFromClient="false" ShowLines="true" />
     <asp:ValidationSummary ID="vlsFormulario" runat="server" />
 </asp:Panel>
 <samtags:BotonImagen ID="btn_aceptar" runat="server" ImageUrl="~/img/ingresar.svg" AlternateText="Guardar" Width="24px" />
