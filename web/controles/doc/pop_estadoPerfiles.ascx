@@ -13,11 +13,13 @@
     End Sub
 
     Private Function f_int_parte(ByVal p_int_indice As Integer) As Integer
-        Return CInt(Val(CStr(If(ViewState("parametro"), "0|0")).Split("|"c)(p_int_indice)))
+        Dim l_int As Integer
+        Integer.TryParse(CStr(If(ViewState("parametro"), "0|0")).Split("|"c)(p_int_indice), l_int)
+        Return l_int
     End Function
 
     Protected Sub bti_aceptar_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs)
-        Dim l_lst As New List(Of Integer)
+        Dim l_lst As New System.Collections.Generic.List(Of Integer)
         For Each l_itm As ListItem In cbl_estados.Items
             If l_itm.Selected Then l_lst.Add(CInt(l_itm.Value))
         Next

@@ -1,0 +1,109 @@
+' Seguridad y empresa (013, 023, 051): las pestañas y ventanas de cargos, perfiles, grupos, usuarios, empresas, zonas,
+' familias, bodegas, tipos de servicio, días festivos y licencias, en la página genérica de cada tabla y desde el menú.
+
+Public Class SeguridadTests
+
+    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
+        Assert.True(p_obj.a_int_estado = 200 AndAlso Not p_obj.a_str_html.Contains("Error no controlado"), p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
+        Return p_obj
+    End Function
+
+    ' Pulsa un botón de imagen con los campos dados (final del id o name, valor; Nothing quita el campo).
+    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
+    End Function
+
+    ' Postback de un control (lista con AutoPostBack, árbol, grilla) con los campos dados.
+    Private Shared Function f_obj_postback(p_obj_nav As Navegador, p_obj As Respuesta, p_str_destino As String, p_str_argumento As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, p_str_destino, f_dic_campos(p_obj.a_str_html, p_str_pares), p_str_argumento))
+    End Function
+
+    ' Entra como admin (o el usuario dado), abre la página de la tabla con el registro elegido y pulsa la pestaña o el botón
+    ' de la barra (lnk_<nombre>).
+    Private Shared Function f_obj_abrir(p_obj_nav As Navegador, p_str_pagina As String, p_int_id As Integer, p_str_enlace As String, Optional p_int_usuario As Integer = 1) As Respuesta
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, "/forms/" & p_str_pagina & ".aspx?id=" & p_int_id, p_int_usuario))
+        Return f_obj_ok(p_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_" & p_str_enlace))
+    End Function
+
+    ' Inserta una fila y devuelve su id.
+    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
+        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
+    End Function
+
+    Private Shared Function f_str_unico(p_str_prefijo As String) As String
+        Return p_str_prefijo & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    ' Un perfil propio con Inicio y Cambiar contraseña, y un usuario suyo; devuelve (perfil, usuario).
+    Private Shared Function f_intV_perfilConUsuario() As Integer()
+        Dim l_int_perfil = f_int_insertar("insert into seg_perfil (perfil, eid, uid, id_usuario_creo, fecha_creo) values (@n, '01', uuid(), 1, now())", "@n", f_str_unico("Perfil"))
+        f_int_ejecutar("insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo) " &
+                       "select @p, id, '', 'buscar', '01', uuid(), 1, now() from gui_funcionalidad where id in (2, 3)", "@p", l_int_perfil)
+        Dim l_int_usuario = f_int_insertar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, habilitado, cambiarClave, eid, uid, id_usuario_creo, fecha_creo) " &
+                                           "values (@u, '', 'Usuario del perfil', '', @p, 1, 0, '01', uuid(), 1, now())", "@u", f_str_unico("perfil").Replace(" ", "_"), "@p", l_int_perfil)
+        Return {l_int_perfil, l_int_usuario}
+    End Function
+
+    ' La casilla de un nodo del árbol por su texto ("Inicio (  ) ").
+    Private Shared Function f_str_casillaArbol(p_str_html As String, p_str_texto As String) As String
+        Return Regex.Match(p_str_html, "name=""([^""]*_cs_\d+)"" type=""checkbox""[^>]*/><span[^>]*>" & Regex.Escape(p_str_texto) & " \(").Groups(1).Value
+    End Function
+
+    ' Las casillas de una lista de casillas por el texto de su etiqueta, marcadas: (name, value) de cada una (el CheckBoxList
+    ' de Mono marca la casilla cuyo valor llega, no "on").
+    Private Shared Function f_strV_marcar(p_str_html As String, ParamArray p_str_textos As String()) As String()
+        Return p_str_textos.SelectMany(Function(t) Regex.Match(p_str_html, "type=""checkbox"" name=""([^""]*)""[^>]*value=""([^""]*)""[^>]*/><label[^>]*>" & Regex.Escape(t) & "</label>").Groups.Cast(Of Group).Skip(1).Select(Function(g) WebUtility.HtmlDecode(g.Value))).ToArray
+    End Function
+
+    ' ---------------------------------------------------------------- perfiles
+
+    ' La pestaña de menú del perfil quita Inicio y da Cargos: el usuario de ese perfil ve el cambio en su menú.
+    <Fact>
+    Public Sub perfil_MenuDaYQuitaPantallas()
+        Dim l_intV = f_intV_perfilConUsuario()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_perfil", l_intV(0), "inc_menu")
+            Dim l_str_inicio = f_str_casillaArbol(l_obj.a_str_html, "Inicio")
+            Assert.Contains("checked", Regex.Match(l_obj.a_str_html, "name=""" & l_str_inicio & """[^>]*>").Value)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_aceptar", l_str_inicio, Nothing, f_str_casillaArbol(l_obj.a_str_html, "Cargos"), "on")
+        End Using
+        Assert.Equal("2:0|3:1|cargos:1", CStr(f_obj_escalar("select group_concat(concat(if(f.nombreControl = 'seg_cargo', 'cargos', f.id), ':', p.active) order by f.id separator '|') from seg_perfil_funcionalidad p join gui_funcionalidad f on f.id = p.id_funcionalidad where p.id_perfil = @p", "@p", l_intV(0))))
+        Using l_obj_nav As New Navegador()
+            Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/cambiarClave.aspx", l_intV(1))).a_str_html
+            Assert.Contains("seg/seg_cargo.aspx", l_str_html)
+            Assert.DoesNotContain("href=""inicio.aspx""", l_str_html)
+        End Using
+    End Sub
+
+    ' La pestaña de bloques de inicio del perfil agrega Recordatorios: la página de inicio del usuario lo muestra.
+    <Fact>
+    Public Sub perfil_BloquesDeInicio()
+        Dim l_intV = f_intV_perfilConUsuario()
+        f_int_ejecutar("insert into seg_perfil_bloqueHome (id_perfil, id_bloqueHome, eid, uid, id_usuario_creo, fecha_creo) values (@p, 1, '01', uuid(), 1, now())", "@p", l_intV(0))
+        Using l_obj_nav As New Navegador()
+            Assert.DoesNotContain("Recordatorios", f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx", l_intV(1))).a_str_html)
+            Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_perfil", l_intV(0), "inc_bloqueHome")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_acepta", f_strV_marcar(l_obj.a_str_html, "Recordatorios"))
+            Assert.Contains("Recordatorios", f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx", l_intV(1))).a_str_html)
+        End Using
+    End Sub
+
+    ' La pestaña de estados del perfil: elegido un tipo de documento, el botón abre sus estados y se guardan los marcados.
+    <Fact>
+    Public Sub perfil_EstadosPorTipoDeDocumento()
+        Dim l_intV = f_intV_perfilConUsuario()
+        Dim l_str_tipo = f_str_unico("Tipo")
+        Dim l_int_tipo = f_int_insertar("insert into doc_tipoDocumento (tipoDocumento, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", l_str_tipo)
+        Dim l_int_estado = f_int_insertar("insert into doc_estadoTipoDocumento (estadoTipoDocumento, id_tipoDocumento, orden, eid, uid, id_usuario_creo, fecha_creo) values ('Abierto', @t, 1, '01', uuid(), 1, now())", "@t", l_int_tipo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_perfil", l_intV(0), "inc_estadosPerfil")
+            Dim l_str_fila = Regex.Matches(l_obj.a_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains(l_str_tipo)).Value
+            l_obj = f_obj_postback(l_obj_nav, l_obj, "ctl00$cph_general$inc_estadosPerfil$gri_tipoDocumento$grvLista", Regex.Match(l_str_fila, "Select\$\d+").Value)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_perfiles")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", f_strV_marcar(l_obj.a_str_html, "Abierto"))
+            Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+        End Using
+        Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_estadoTipoDocumento_perfil where id_perfil = @p and id_estadoTipoDocumento = @e and active = 1", "@p", l_intV(0), "@e", l_int_estado)))
+    End Sub
+
+End Class
