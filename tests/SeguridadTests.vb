@@ -55,6 +55,11 @@ Public Class SeguridadTests
         Return p_str_textos.SelectMany(Function(t) Regex.Match(p_str_html, "type=""checkbox"" name=""([^""]*)""[^>]*value=""([^""]*)""[^>]*/><label[^>]*>" & Regex.Escape(t) & "</label>").Groups.Cast(Of Group).Skip(1).Select(Function(g) WebUtility.HtmlDecode(g.Value))).ToArray
     End Function
 
+    ' La fila (tr) de una grilla que tiene el texto.
+    Private Shared Function f_str_fila(p_str_html As String, p_str_texto As String) As String
+        Return Regex.Matches(p_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains(p_str_texto)).Value
+    End Function
+
     ' ---------------------------------------------------------------- perfiles
 
     ' La pestaña de menú del perfil quita Inicio y da Cargos: el usuario de ese perfil ve el cambio en su menú.
@@ -97,13 +102,62 @@ Public Class SeguridadTests
         Dim l_int_estado = f_int_insertar("insert into doc_estadoTipoDocumento (estadoTipoDocumento, id_tipoDocumento, orden, eid, uid, id_usuario_creo, fecha_creo) values ('Abierto', @t, 1, '01', uuid(), 1, now())", "@t", l_int_tipo)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_perfil", l_intV(0), "inc_estadosPerfil")
-            Dim l_str_fila = Regex.Matches(l_obj.a_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains(l_str_tipo)).Value
-            l_obj = f_obj_postback(l_obj_nav, l_obj, "ctl00$cph_general$inc_estadosPerfil$gri_tipoDocumento$grvLista", Regex.Match(l_str_fila, "Select\$\d+").Value)
+            l_obj = f_obj_postback(l_obj_nav, l_obj, "ctl00$cph_general$inc_estadosPerfil$gri_tipoDocumento$grvLista", Regex.Match(f_str_fila(l_obj.a_str_html, l_str_tipo), "Select\$\d+").Value)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_perfiles")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", f_strV_marcar(l_obj.a_str_html, "Abierto"))
             Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
         End Using
         Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_estadoTipoDocumento_perfil where id_perfil = @p and id_estadoTipoDocumento = @e and active = 1", "@p", l_intV(0), "@e", l_int_estado)))
+    End Sub
+
+    ' ---------------------------------------------------------------- cargos y grupos
+
+    Private Shared Function f_int_cargo(p_bln_tecnico As Boolean) As Integer
+        Return f_int_insertar("insert into seg_cargo (cargo, esTecnico, escoordinador, eid, uid, id_usuario_creo, fecha_creo) values (@c, @t, '0', '01', uuid(), 1, now())", "@c", f_str_unico("Cargo"), "@t", p_bln_tecnico)
+    End Function
+
+    ' La imagen del cargo: la elegida de images/personajes se copia a plantillas/cargos/<cargo>_<imagen>.
+    <Fact>
+    Public Sub cargo_ImagenSeCopia()
+        Dim l_int_cargo = f_int_cargo(False)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_cargo", l_int_cargo, "inc_imagenCargo")
+            Dim l_str_radio = WebUtility.HtmlDecode(Regex.Match(l_obj.a_str_html, "name=""([^""]*)"" value=""rdb_cargo""[^>]*/><label[^>]*>coordinador.jpg").Groups(1).Value)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_aceptar", l_str_radio, "rdb_cargo")
+        End Using
+        Assert.True(File.Exists(Path.Combine(a_str_sitio, "plantillas", "cargos", l_int_cargo & "_coordinador.jpg")))
+    End Sub
+
+    ' Los descuentos del cargo por subtipo de catálogo y los correos que recibe quedan guardados.
+    <Fact>
+    Public Sub cargo_DescuentosYCorreos()
+        Dim l_int_cargo = f_int_cargo(False)
+        Dim l_str_subtipo = f_str_unico("Subtipo")
+        Dim l_int_subtipo = f_int_insertar("insert into cat_subtipoCatalogo (subtipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@s, '01', uuid(), 1, now())", "@s", l_str_subtipo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_cargo", l_int_cargo, "inc_descuentos")
+            Dim l_str_fila = Regex.Match(f_str_fila(l_obj.a_str_html, l_str_subtipo), "name=""([^""]*\$)txt_minimo""").Groups(1).Value
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", l_str_fila & "txt_minimo", "5", l_str_fila & "txt_maximo", "20")
+            Assert.Equal("5.0000|20.0000", CStr(f_obj_escalar("select concat(descuentoMinimo, '|', descuentoMaximo) from com_comision where id_cargo = @c and id_subTipoCatalogo = @s and active = 1", "@c", l_int_cargo, "@s", l_int_subtipo)))
+
+            l_obj = f_obj_abrir(l_obj_nav, "seg/seg_cargo", l_int_cargo, "inc_cargoEnvioCorreo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_aceptar", f_strV_marcar(l_obj.a_str_html, "Documento aprobado"))
+        End Using
+        Assert.Equal("Documento aprobado", CStr(f_obj_escalar("select group_concat(e.envioCorreo) from seg_cargo_envioCorreo c join gen_envioCorreo e on e.id = c.id_envioCorreo where c.id_cargo = @c and c.active = 1", "@c", l_int_cargo)))
+    End Sub
+
+    ' Los usuarios del grupo: entre los de cargos técnicos con acceso activo, los marcados quedan en el grupo.
+    <Fact>
+    Public Sub grupo_UsuariosDelGrupo()
+        Dim l_int_grupo = f_int_insertar("insert into seg_grupo (grupo, eid, uid, id_usuario_creo, fecha_creo) values (@g, '01', uuid(), 1, now())", "@g", f_str_unico("Grupo"))
+        Dim l_str_nombre = f_str_unico("Técnico")
+        Dim l_int_usuario = f_int_insertar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, id_cargo, accesoActivo, habilitado, eid, uid, id_usuario_creo, fecha_creo) " &
+                                           "values (@u, '', @n, '', 2, @c, 1, 1, '01', uuid(), 1, now())", "@u", l_str_nombre.Replace(" ", "_"), "@n", l_str_nombre, "@c", f_int_cargo(True))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_grupo", l_int_grupo, "inc_usuariosGrupo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_guardar", f_strV_marcar(l_obj.a_str_html, l_str_nombre & " - " & CStr(f_obj_escalar("select c.cargo from seg_cargo c join seg_usuario u on u.id_cargo = c.id where u.id = @u", "@u", l_int_usuario))))
+        End Using
+        Assert.Equal(l_int_grupo, CInt(f_obj_escalar("select id_grupo from seg_usuario where id = @u", "@u", l_int_usuario)))
     End Sub
 
 End Class
