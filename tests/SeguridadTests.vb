@@ -160,4 +160,113 @@ Public Class SeguridadTests
         Assert.Equal(l_int_grupo, CInt(f_obj_escalar("select id_grupo from seg_usuario where id = @u", "@u", l_int_usuario)))
     End Sub
 
+    ' ---------------------------------------------------------------- usuarios
+
+    ' Un usuario propio del perfil dado (habilitado, empresa 01); devuelve su id.
+    Private Shared Function f_int_usuario(p_int_perfil As Integer, p_str_email As String, Optional p_str_nombre As String = "Usuario de prueba") As Integer
+        Return f_int_insertar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, habilitado, cambiarClave, eid, uid, id_usuario_creo, fecha_creo) " &
+                              "values (@u, '', @n, @e, @p, 1, 0, '01', uuid(), 1, now())", "@u", f_str_unico("u").Replace(" ", "_"), "@n", p_str_nombre, "@e", p_str_email, "@p", p_int_perfil)
+    End Function
+
+    ' Generar contraseña: se guarda su hash, se muestra y se envía al correo del usuario; sin correo, el envío falla con su
+    ' mensaje y la contraseña no se muestra.
+    <Fact>
+    Public Sub usuario_GenerarClave()
+        Dim l_int_usuario = f_int_usuario(2, "clave@samm.local")
+        s_borrar_correos()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_abrir(l_obj_nav, "seg/seg_usuario", l_int_usuario, "inc_usuarioGenerarClave"), "btn_contraseñaAleatoria")
+            Dim l_str_clave = Regex.Match(Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"), ": (\w{7})$").Groups(1).Value
+            Assert.Equal(f_str_hash(l_str_clave), CStr(f_obj_escalar("select clave from seg_usuario where id = @u", "@u", l_int_usuario)))
+            Dim l_obj_correo = f_lst_esperar_correos().Single
+            Assert.Contains("clave@samm.local", l_obj_correo.a_str_para)
+            Assert.Contains(l_str_clave, l_obj_correo.a_str_cuerpo)
+
+            s_borrar_correos()
+            l_int_usuario = f_int_usuario(2, "")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_abrir(l_obj_nav, "seg/seg_usuario", l_int_usuario, "inc_usuarioGenerarClave"), "btn_contraseñaAleatoria")
+            Assert.DoesNotContain("Contraseña:", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
+            Assert.NotEqual("", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
+            Assert.Empty(f_lst_esperar_correos(1, 2))
+        End Using
+    End Sub
+
+    ' Bodegas del usuario: la marcada se asigna y luego queda como la sugerida.
+    <Fact>
+    Public Sub usuario_BodegasYSugerida()
+        Dim l_int_usuario = f_int_usuario(2, "")
+        Dim l_str_bodega = f_str_unico("Bodega")
+        Dim l_int_bodega = f_int_insertar("insert into gen_bodega (bodega, eid, uid, id_usuario_creo, fecha_creo) values (@b, '01', uuid(), 1, now())", "@b", l_str_bodega)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_usuario", l_int_usuario, "inc_usuariosBodega")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_aceptar", Regex.Match(f_str_fila(l_obj.a_str_html, l_str_bodega), "name=""([^""]*chk_asignada)""").Groups(1).Value, "on")
+            Assert.Equal("1|0", CStr(f_obj_escalar("select concat(active, '|', sugerir) from gen_bodega_usuario where id_usuario = @u and id_bodega = @b", "@u", l_int_usuario, "@b", l_int_bodega)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, WebUtility.HtmlDecode(Regex.Match(f_str_fila(l_obj.a_str_html, l_str_bodega), "name=""([^""]*imb_sugerir)""").Groups(1).Value))
+        End Using
+        Assert.Equal("1|1", CStr(f_obj_escalar("select concat(active, '|', sugerir) from gen_bodega_usuario where id_usuario = @u and id_bodega = @b", "@u", l_int_usuario, "@b", l_int_bodega)))
+    End Sub
+
+    ' Competencias: elegida la familia, se marcan modelo y tipo de servicio del usuario.
+    <Fact>
+    Public Sub usuario_Competencias()
+        Dim l_int_usuario = f_int_usuario(2, "")
+        Dim l_int_familia = f_int_insertar("insert into gen_familia (familia, eid, uid, id_usuario_creo, fecha_creo) values (@f, '01', uuid(), 1, now())", "@f", f_str_unico("Familia"))
+        Dim l_int_modelo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Bomba X', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, id_familia, eid, uid, id_usuario_creo, fecha_creo) values (@m, @f, '01', uuid(), 1, now())", "@m", l_int_modelo, "@f", l_int_familia)
+        Dim l_int_servicio = f_int_insertar("insert into gen_tipoServicio (tipoServicio, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", f_str_unico("Servicio").Replace(" ", "_"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_usuario", l_int_usuario, "inc_competencias")
+            l_obj = f_obj_postback(l_obj_nav, l_obj, "ctl00$cph_general$inc_competencias$bus_familia$drpListado", "", "bus_familia_drpListado", CStr(l_int_familia))
+            Dim l_str_casilla = WebUtility.HtmlDecode(Regex.Match(l_obj.a_str_html, "name=""([^""]*\$" & l_int_modelo & "-" & l_int_servicio & ")""").Groups(1).Value)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_competencias_btn_aceptar", l_str_casilla, "on")
+        End Using
+        Assert.Equal(1, CInt(f_obj_escalar("select count(*) from [seg_usuario_catalogo.equipo] where id_usuario = @u and [id_catalogo.equipo] = @m and id_tipoServicio = @t and active = 1", "@u", l_int_usuario, "@m", l_int_modelo, "@t", l_int_servicio)))
+    End Sub
+
+    ' Cambiar de empresa (barra de usuarios): el usuario de la sesión pasa a otra empresa y la sesión con él.
+    <Fact>
+    Public Sub usuario_CambiarEmpresaCambiaLaDeLaSesion()
+        Dim l_int_usuario = f_int_usuario(1, "")
+        Dim l_str_codigo = "01" & (10 + New Random().Next(89))
+        ' La empresa hija se desactiva al final: con ella la 01 deja de ser hoja.
+        Dim l_int_empresa = f_int_insertar("insert into gen_empresa (codigo, empresa, id_empresa, eid, uid, id_usuario_creo, fecha_creo) values (@c, @c, 1, '01', uuid(), 1, now())", "@c", l_str_codigo)
+        Try
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_usuario", l_int_usuario, "cambiarEmpresa", l_int_usuario)
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", "bus_empresa_drpListado", CStr(l_int_empresa))
+                Assert.Equal(l_str_codigo, CStr(f_obj_escalar("select eid from seg_usuario where id = @u", "@u", l_int_usuario)))
+                Assert.Equal(l_str_codigo, Navegador.f_str_texto(f_obj_ok(l_obj_nav.f_get("/forms/general/cambiarClave.aspx")).a_str_html, "Cabecera1_lbl_empresa"))
+            End Using
+        Finally
+            f_int_ejecutar("update gen_empresa set active = 0 where id = @e", "@e", l_int_empresa)
+        End Try
+    End Sub
+
+    ' Pasar los clientes (barra de usuarios): los contactos del usuario pasan a otro usuario con sus datos.
+    <Fact>
+    Public Sub usuario_PasarClientes()
+        Dim l_int_usuario = f_int_usuario(2, "")
+        Dim l_int_destino = f_int_usuario(2, "destino@samm.local", "Destino")
+        Dim l_int_tercero = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", f_str_unico("Cliente"))
+        Dim l_int_contacto = f_int_insertar("insert into ter_contacto (contacto, Fax, id_tercero, id_usuario, eid, uid, id_usuario_creo, fecha_creo) values ('Viejo', '', @t, @u, '01', uuid(), 1, now())", "@t", l_int_tercero, "@u", l_int_usuario)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "seg/seg_usuario", l_int_usuario, "cambiarClientes")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_btiAceptar", "bus_usuario_drpListado", CStr(l_int_destino))
+            Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "lblMensajeAct"))
+        End Using
+        Assert.Equal(0, CInt(f_obj_escalar("select active from ter_contacto where id = @c", "@c", l_int_contacto)))
+        Assert.Equal("Destino|destino@samm.local", CStr(f_obj_escalar("select concat(contacto, '|', Email) from ter_contacto where id_tercero = @t and id_usuario = @u and active = 1", "@t", l_int_tercero, "@u", l_int_destino)))
+    End Sub
+
+    ' Eliminar preferencias (barra de usuarios): las preferencias del usuario quedan vacías.
+    <Fact>
+    Public Sub usuario_EliminarPreferencias()
+        Dim l_int_usuario = f_int_usuario(2, "")
+        f_int_ejecutar("insert into seg_preferencia (preferencia, valor, eid, uid, id_usuario_creo, fecha_creo) values ('samm_orden(gen_zona)', 'zona', '01', uuid(), @u, now())", "@u", l_int_usuario)
+        Using l_obj_nav As New Navegador()
+            f_obj_clic(l_obj_nav, f_obj_abrir(l_obj_nav, "seg/seg_usuario", l_int_usuario, "eliminarPreferencia"), "ctl_popup_bti_aceptar")
+        End Using
+        Assert.Equal("", CStr(f_obj_escalar("select valor from seg_preferencia where id_usuario_creo = @u and preferencia = 'samm_orden(gen_zona)'", "@u", l_int_usuario)))
+    End Sub
+
 End Class

@@ -95,6 +95,8 @@ Namespace capadatos
             l_str = Regex.Replace(l_str, "\bisnull\s*\(", "ifnull(", l_str_i)
             l_str = Regex.Replace(l_str, "\bgetdate\s*\(\s*\)", "now()", l_str_i)
             l_str = Regex.Replace(l_str, "\blen\s*\(", "char_length(", l_str_i)
+            ' SQL Server separa un número pegado a and/or ("id = 21and ..."); MariaDB no.
+            l_str = Regex.Replace(l_str, "(?<=[\s=(,<>])(\d+)(and|or)\b", "$1 $2", l_str_i)
             l_str = f_str_top(l_str)
             l_str = f_str_concatenar(l_str)
             l_str = Regex.Replace(l_str, "((?:\[[^\]]*|\b[\w.]*)_f[fh]\]?)\s*=\s*0\b", "ifnull($1, 0) = 0", l_str_i)

@@ -188,7 +188,8 @@ Namespace samm_controles
         End Sub
     End Class
 
-    ''' <summary>Plantilla de encabezado: una casilla "chb_seleccionar_&lt;nombre&gt;" con el nombre como texto.</summary>
+    ''' <summary>Plantilla de encabezado: una casilla "chb_seleccionar_&lt;nombre&gt;" con el nombre como texto, dentro de un span (las grillas
+    ''' llegan a la celda del encabezado por Parent.Parent de la casilla).</summary>
     Public Class checkboxTituloGrilla
         Implements ITemplate
         Private ReadOnly m_str_nombre As String
@@ -198,7 +199,9 @@ Namespace samm_controles
         End Sub
 
         Public Sub InstantiateIn(ByVal container As Control) Implements ITemplate.InstantiateIn
-            container.Controls.Add(New CheckBox With {.ID = "chb_seleccionar_" & m_str_nombre, .Text = m_str_nombre})
+            Dim l_spn As New WebControl(HtmlTextWriterTag.Span)
+            l_spn.Controls.Add(New CheckBox With {.ID = "chb_seleccionar_" & m_str_nombre, .Text = m_str_nombre})
+            container.Controls.Add(l_spn)
         End Sub
     End Class
 
