@@ -269,4 +269,71 @@ Public Class SeguridadTests
         Assert.Equal("", CStr(f_obj_escalar("select valor from seg_preferencia where id_usuario_creo = @u and preferencia = 'samm_orden(gen_zona)'", "@u", l_int_usuario)))
     End Sub
 
+    ' ---------------------------------------------------------------- empresa, zonas, familias
+
+    ' El árbol de empresas agrega una empresa hija con código generado y elimina una hoja pasando sus registros a la elegida.
+    ' La licencia (el sustituto la rechaza) no concede empresas: se muestra el aviso del código.
+    <Fact>
+    Public Sub empresa_ArbolAgregaYElimina()
+        Dim l_str_empresa = f_str_unico("Sucursal")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "gen/gen_empresa", 1, "inc_empresa")
+            Assert.Equal("Se alcanzó el número de empresas que permite la licencia.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_numEmpresas"))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "btn_agregar"), "btn_aceptar", "txt_empresa", l_str_empresa)
+            Dim l_dtt = f_dtt_consulta("select id, codigo from gen_empresa where empresa = @e and id_empresa = 1 and active = 1", "@e", l_str_empresa)
+            Assert.Matches("^01\d\d$", CStr(l_dtt.Rows(0)("codigo")))
+            Dim l_int_id = CInt(l_dtt.Rows(0)("id"))
+            Dim l_int_zona = f_int_insertar("insert into gen_zona (zona, eid, uid, id_usuario_creo, fecha_creo) values ('De la sucursal', @c, uuid(), 1, now())", "@c", CStr(l_dtt.Rows(0)("codigo")))
+
+            Dim l_str_nodo = Regex.Match(l_obj.a_str_html, "&#39;(sel\|[\d_]+)&#39;\)""[^>]*>" & Regex.Escape(l_str_empresa) & "<").Groups(1).Value
+            l_obj = f_obj_postback(l_obj_nav, l_obj, "ctl00$cph_general$inc_empresa$trv", l_str_nodo)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_eliminar")
+            ' Recibe los registros una hermana (o la madre si no tiene hermanas).
+            Dim l_str_recibe = Regex.Match(l_obj.a_str_html, "bus_hermano\$drpListado"".*?<option value=""(\d+)""", RegexOptions.Singleline).Groups(1).Value
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_aceptar", "bus_hermano_drpListado", l_str_recibe)
+            Assert.Equal(0, CInt(f_obj_escalar("select active from gen_empresa where id = @i", "@i", l_int_id)))
+            Assert.Equal(CStr(f_obj_escalar("select codigo from gen_empresa where id = @i", "@i", CInt(l_str_recibe))), CStr(f_obj_escalar("select eid from gen_zona where id = @z", "@z", l_int_zona)))
+        End Using
+    End Sub
+
+    ' Unificar zonas (barra de zonas): una zona en sí misma no se unifica; en otra, lo que apuntaba a la primera pasa a la
+    ' segunda y la primera se elimina. El árbol de zonas muestra la que queda.
+    <Fact>
+    Public Sub zona_UnificarYArbol()
+        Dim l_strV = {f_str_unico("Origen"), f_str_unico("Destino")}
+        Dim l_intV = l_strV.Select(Function(z) f_int_insertar("insert into gen_zona (zona, eid, uid, id_usuario_creo, fecha_creo) values (@z, '01', uuid(), 1, now())", "@z", z)).ToArray
+        Dim l_int_usuario = f_int_usuario(2, "")
+        f_int_ejecutar("update seg_usuario set id_zona = @z where id = @u", "@z", l_intV(0), "@u", l_int_usuario)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "gen/gen_zona", l_intV(0), "unificarZona")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "uni_unificar_bti_aceptar", "bus_Destino_drpListado", CStr(l_intV(0)))
+            Assert.StartsWith("El origen y el destino deben ser registros distintos.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_respuesta"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "uni_unificar_bti_aceptar", "bus_Destino_drpListado", CStr(l_intV(1)), "chb_eliminarOrigen", "on")
+            Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_respuesta"))
+            Assert.Equal(l_intV(1), CInt(f_obj_escalar("select id_zona from seg_usuario where id = @u", "@u", l_int_usuario)))
+            Assert.Equal(0, CInt(f_obj_escalar("select active from gen_zona where id = @z", "@z", l_intV(0))))
+            Assert.Contains(l_strV(1), Navegador.f_str_texto(f_obj_abrir(l_obj_nav, "gen/gen_zona", l_intV(1), "inc_zona").a_str_html, "inc_zona_trv"))
+        End Using
+    End Sub
+
+    ' Familias: el árbol, las fallas configuradas y las variables de la familia; unificar una familia en otra pasa sus equipos.
+    <Fact>
+    Public Sub familia_PestanasYUnificar()
+        Dim l_strV = {f_str_unico("Familia"), f_str_unico("Familia")}
+        Dim l_intV = l_strV.Select(Function(f) f_int_insertar("insert into gen_familia (familia, familia_codigo, eid, uid, id_usuario_creo, fecha_creo) values (@f, 'F', '01', uuid(), 1, now())", "@f", f)).ToArray
+        Dim l_int_falla = f_int_insertar("insert into equ_falla (falla, falla_codigo, eid, uid, id_usuario_creo, fecha_creo) values ('Fuga', 'F1', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into equ_familia_falla (id_familia, id_falla, eid, uid, id_usuario_creo, fecha_creo) values (@f, @x, '01', uuid(), 1, now())", "@f", l_intV(0), "@x", l_int_falla)
+        Dim l_int_modelo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Modelo', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, id_familia, eid, uid, id_usuario_creo, fecha_creo) values (@m, @f, '01', uuid(), 1, now())", "@m", l_int_modelo, "@f", l_intV(0))
+        Using l_obj_nav As New Navegador()
+            Assert.Contains(l_strV(0), Navegador.f_str_texto(f_obj_abrir(l_obj_nav, "gen/gen_familia", l_intV(0), "inc_familia").a_str_html, "inc_familia_trv"))
+            Assert.Contains("Fuga", Navegador.f_str_texto(f_obj_abrir(l_obj_nav, "gen/gen_familia", l_intV(0), "inc_fallasConfiguradas").a_str_html, "grd_fallas"))
+            Assert.Equal("s_enlazar: " & l_intV(0), Navegador.f_str_texto(f_obj_abrir(l_obj_nav, "gen/gen_familia", l_intV(0), "inc_variablesConfiguradas").a_str_html, "Label1"))
+            Dim l_obj = f_obj_abrir(l_obj_nav, "gen/gen_familia", l_intV(0), "unificarFamilia")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "uni_unificar_bti_aceptar", "bus_Destino_drpListado", CStr(l_intV(1)))
+            Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_respuesta"))
+        End Using
+        Assert.Equal(l_intV(1), CInt(f_obj_escalar("select id_familia from [cat_catalogo.equipo] where id = @m", "@m", l_int_modelo)))
+    End Sub
+
 End Class

@@ -120,7 +120,7 @@ Partial Class controles_gen_inc_familia
             If (dww_vista(i)("gen_familia_padre_familia_codigo").ToString() <> "") And (dww_vista(i)("gen_familia_padre_familia_codigo").ToString().Length < dww_vista(i)("familia_codigo").ToString().Length) Then
                 cod = dww_vista(i)("familia_codigo").ToString().Substring(dww_vista(i)("gen_familia_padre_familia_codigo").ToString().Length + 1)
             Else
-                cod = CStr(dww_vista(i)("familia_codigo"))
+                cod = dww_vista(i)("familia_codigo").ToString()
             End If
             ' The text is HTML-encoded before any "<b>" is added, so only the tags added below
             ' render as markup. Hyphens are dropped from the code: "01-03" shows as "0103".
