@@ -328,12 +328,102 @@ Public Class SeguridadTests
         Using l_obj_nav As New Navegador()
             Assert.Contains(l_strV(0), Navegador.f_str_texto(f_obj_abrir(l_obj_nav, "gen/gen_familia", l_intV(0), "inc_familia").a_str_html, "inc_familia_trv"))
             Assert.Contains("Fuga", Navegador.f_str_texto(f_obj_abrir(l_obj_nav, "gen/gen_familia", l_intV(0), "inc_fallasConfiguradas").a_str_html, "grd_fallas"))
+            Assert.Matches("^\D*1\s*0\s*1$", Navegador.f_str_texto(f_obj_abrir(l_obj_nav, "gen/gen_familia", l_intV(0), "inc_resumenCatalogo").a_str_html, "GridView1"))
             Assert.Equal("s_enlazar: " & l_intV(0), Navegador.f_str_texto(f_obj_abrir(l_obj_nav, "gen/gen_familia", l_intV(0), "inc_variablesConfiguradas").a_str_html, "Label1"))
             Dim l_obj = f_obj_abrir(l_obj_nav, "gen/gen_familia", l_intV(0), "unificarFamilia")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "uni_unificar_bti_aceptar", "bus_Destino_drpListado", CStr(l_intV(1)))
             Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_respuesta"))
         End Using
         Assert.Equal(l_intV(1), CInt(f_obj_escalar("select id_familia from [cat_catalogo.equipo] where id = @m", "@m", l_int_modelo)))
+    End Sub
+
+    ' ---------------------------------------------------------------- bodegas, tipos de servicio, festivos y licencias
+
+    ' Bodegas: una localización nueva por el popup (no se repite el nombre) que luego se renombra en la grilla; un usuario se
+    ' asigna a la bodega y se quita.
+    <Fact>
+    Public Sub bodega_LocalizacionesYUsuarios()
+        Dim l_int_bodega = f_int_insertar("insert into gen_bodega (bodega, usaLocalizacion, eid, uid, id_usuario_creo, fecha_creo) values (@b, 1, '01', uuid(), 1, now())", "@b", f_str_unico("Bodega"))
+        Dim l_int_item = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", f_str_unico("Ítem"))
+        Dim l_int_usuario = f_int_usuario(2, "", f_str_unico("Bodeguero"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_abrir(l_obj_nav, "gen/gen_bodega", l_int_bodega, "inc_localizacion"), "bti_nuevo")
+            Dim l_strV_campos = {"ctl_popup_txt_localizacion", "A-01", "bus_catalgo_drpListado", CStr(l_int_item), "txt_existenciaMax", "7"}
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_btnAceptar", l_strV_campos)
+            Dim l_str_sql = "select group_concat(concat(l.localizacion, '|', l.existenciaMaxima)) from gen_localizacion l join cat_catalogo_bodega c on c.id = l.id_catalogo_bodega where c.id_bodega = @b and l.active = 1"
+            Assert.Equal("A-01|7", CStr(f_obj_escalar(l_str_sql, "@b", l_int_bodega)))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, f_obj_abrir(l_obj_nav, "gen/gen_bodega", l_int_bodega, "inc_localizacion"), "bti_nuevo"), "ctl_popup_btnAceptar", l_strV_campos)
+            Assert.Equal("Ya existe una localización con ese nombre para el ítem en la bodega.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+            l_obj = f_obj_abrir(l_obj_nav, "gen/gen_bodega", l_int_bodega, "inc_localizacion")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_localizacion_btnAceptar", WebUtility.HtmlDecode(Regex.Match(l_obj.a_str_html, "name=""([^""]*txt_localizacion)""").Groups(1).Value), "B-02")
+            Assert.Equal("B-02|7", CStr(f_obj_escalar(l_str_sql, "@b", l_int_bodega)))
+
+            l_obj = f_obj_abrir(l_obj_nav, "gen/gen_bodega", l_int_bodega, "inc_usuariosBodega")
+            l_obj = f_obj_postback(l_obj_nav, l_obj, "ctl00$cph_general$inc_usuariosBodega$bus_usuario$drpListado", "", "bus_usuario_drpListado", CStr(l_int_usuario))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from gen_bodega_usuario where id_bodega = @b and id_usuario = @u and active = 1", "@b", l_int_bodega, "@u", l_int_usuario)))
+            f_obj_postback(l_obj_nav, l_obj, Regex.Match(l_obj.a_str_html, "__doPostBack\(&#39;([^&]*lnk_quitar)&#39;").Groups(1).Value, "")
+        End Using
+        Assert.Equal(0, CInt(f_obj_escalar("select count(*) from gen_bodega_usuario where id_bodega = @b and active = 1", "@b", l_int_bodega)))
+    End Sub
+
+    ' Actividades del tipo de servicio: elegido el tercero, la actividad marcada queda configurada para él.
+    <Fact>
+    Public Sub tipoServicio_ActividadesDelTercero()
+        Dim l_int_servicio = f_int_insertar("insert into gen_tipoServicio (tipoServicio, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", f_str_unico("Servicio"))
+        Dim l_str_actividad = f_str_unico("Revision")
+        Dim l_int_actividad = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@a, '01', uuid(), 1, now())", "@a", l_str_actividad)
+        f_int_ejecutar("insert into [cat_catalogo.actividad] (id, eid, uid, id_usuario_creo, fecha_creo) values (@a, '01', uuid(), 1, now())", "@a", l_int_actividad)
+        Dim l_int_tercero = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", f_str_unico("Cliente"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "gen/gen_tipoServicio", l_int_servicio, "inc_actividades")
+            l_obj = f_obj_postback(l_obj_nav, l_obj, "ctl00$cph_general$inc_actividades$bus_tercero$drpListado", "", "bus_tercero_drpListado", CStr(l_int_tercero))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_actividades_bti_aceptar", Regex.Match(f_str_fila(l_obj.a_str_html, l_str_actividad), "name=""([^""]*chb_seleccionar)""").Groups(1).Value, "on")
+        End Using
+        Assert.Equal(1, CInt(f_obj_escalar("select count(*) from gen_configuracionServicio where id_tipoServicio = @s and id_tercero = @t and id_catalogo = @a and active = 1", "@s", l_int_servicio, "@t", l_int_tercero, "@a", l_int_actividad)))
+    End Sub
+
+    ' El motivo del festivo (barra de días festivos) se abre con el registro y vuelve a la página al aceptar.
+    <Fact>
+    Public Sub festivo_Motivo()
+        Dim l_int_dia = f_int_insertar("insert into gen_diaFestivo (diaFestivo, eid, uid, id_usuario_creo, fecha_creo) values (@d, '01', uuid(), 1, now())", "@d", f_str_unico("Festivo"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "gen/gen_diaFestivo", l_int_dia, "motivoFestivo")
+            Assert.Equal(CStr(l_int_dia), Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txt_motivoFestivo")))
+            f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", "txt_motivoFestivo", "Fiesta")
+        End Using
+    End Sub
+
+    ' Parámetros de la licencia: un valor más corto que la longitud del código numérico se completa con ceros. El serial se
+    ' genera con los parámetros que son parte del serial y muestra, sin ejecutarlas, las sentencias de las claves; la licencia
+    ' de la instalación no cambia (el servidor de licencias sigue rechazando).
+    <Fact>
+    Public Sub licencia_ParametrosYSerial()
+        Dim l_int_catalogo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Licencia', '01', uuid(), 1, now())")
+        Dim l_int_licencia = f_int_insertar("insert into lic_licencia (clave, id_catalogo, serial, eid, uid, id_usuario_creo, fecha_creo) values ('', @c, '', '01', uuid(), 1, now())", "@c", l_int_catalogo)
+        For Each l_strV In {({"Empresas", "6"}), ({"Número de empresas", "numeroEmpresas"})}
+            Dim l_int_parametro = f_int_insertar("insert into lic_parametro (parametro, parametro_codigo, eid, uid, id_usuario_creo, fecha_creo) values (@p, @c, '01', uuid(), 1, now())", "@p", l_strV(0), "@c", l_strV(1))
+            f_int_ejecutar("insert into lic_catalogo_parametro (id_catalogo, id_parametro, eid, uid, id_usuario_creo, fecha_creo) values (@c, @p, '01', uuid(), 1, now())", "@c", l_int_catalogo, "@p", l_int_parametro)
+        Next
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_abrir(l_obj_nav, "lic/lic_licencia", l_int_licencia, "inc_parametros")
+            Dim l_str_empresas = f_str_fila(l_obj.a_str_html, "<td>Empresas</td>")
+            Dim l_str_numero = f_str_fila(l_obj.a_str_html, "<td>Número de empresas</td>")
+            Dim l_fun_campo As Func(Of String, String, String) = Function(f, c) WebUtility.HtmlDecode(Regex.Match(f, "name=""([^""]*" & c & ")""").Groups(1).Value)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_parametros_bti_aceptar", l_fun_campo(l_str_empresas, "txtValor"), "42", l_fun_campo(l_str_empresas, "chk_esParteSerial"), "on", l_fun_campo(l_str_numero, "txtValor"), "3")
+            Assert.Equal("000042|1,3|0", CStr(f_obj_escalar("select group_concat(concat(valor, '|', esParteSerial) order by id) from lic_licencia_parametro where id_licencia = @l", "@l", l_int_licencia)))
+
+            l_obj = f_obj_abrir(l_obj_nav, "lic/lic_licencia", l_int_licencia, "generarSerial")
+            Assert.Contains("update _idae set", l_obj.a_str_html)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar")
+            Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+            Assert.Equal(10, CStr(f_obj_escalar("select clave from lic_licencia where id = @l", "@l", l_int_licencia)).Length)
+            Assert.NotEqual("", CStr(f_obj_escalar("select serial from lic_licencia where id = @l", "@l", l_int_licencia)))
+        End Using
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(l_obj_nav.f_get("/forms/publica/login.aspx"))
+            l_obj = l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "btnIngresar", f_dic_campos(l_obj.a_str_html, "txtUsuario", STR_ADMIN, "txtContrasenia", STR_ADMIN_CLAVE))
+            Assert.Equal(STR_LICENCIA_RECHAZADA, Navegador.f_str_texto(l_obj.a_str_html, "lblMensajeLogin"))
+        End Using
     End Sub
 
 End Class

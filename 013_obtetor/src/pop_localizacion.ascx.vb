@@ -138,7 +138,7 @@ Partial Class controles_gen_pop_localizacion : Inherits Componente
         ' Only active locations with the same name for this catalog item and warehouse count as a
         ' duplicate. Quotes are doubled to keep the name inside the SQL literal.
         dtt_registro = capadatos.samm_datos.gen_localizacion.f_dttgen_localizaciones( _
-                            "active=1 and id_catalogo_bodega in (select id from cat_catalogo_bodega where id_catalogo=" & CInt(bus_catalgo.ValorSeleccionado).ToString() & " and id_bodega=" & CInt(a_obj_pop.a_str_parametro.Split("|")(1)).ToString() & ") and localizacion='" & txt_localizacion.Text.Replace("'", "''") & "'", "", "", f_str_empresaActual)
+                            "active=1 and id_catalogo_bodega in (select id from cat_catalogo_bodega where id_catalogo=" & CInt(bus_catalgo.ValorSeleccionado).ToString() & " and id_bodega=" & CInt(a_obj_pop.a_str_parametro.Split("|")(0)).ToString() & ") and localizacion='" & txt_localizacion.Text.Replace("'", "''") & "'", "", "", f_str_empresaActual)
 
         dtt_catalogoBodega = Nothing
 
