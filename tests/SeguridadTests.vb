@@ -36,7 +36,7 @@ Public Class SeguridadTests
 
     ' Un perfil propio con Inicio y Cambiar contraseña, y un usuario suyo; devuelve (perfil, usuario).
     Private Shared Function f_intV_perfilConUsuario() As Integer()
-        Dim l_int_perfil = f_int_insertar("insert into seg_perfil (perfil, eid, uid, id_usuario_creo, fecha_creo) values (@n, '01', uuid(), 1, now())", "@n", f_str_unico("Perfil"))
+        Dim l_int_perfil = f_int_insertar("insert into seg_perfil (perfil, eid, uid, id_usuario_creo, fecha_creo) values (@n, '01', uuid(), 1, now())", "@n", f_str_unico("Vendedor"))
         f_int_ejecutar("insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo) " &
                        "select @p, id, '', 'buscar', '01', uuid(), 1, now() from gui_funcionalidad where id in (2, 3)", "@p", l_int_perfil)
         Dim l_int_usuario = f_int_insertar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, habilitado, cambiarClave, eid, uid, id_usuario_creo, fecha_creo) " &
