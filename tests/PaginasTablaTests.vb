@@ -91,7 +91,7 @@ Public Class PaginasTablaTests
             l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_pruebaPestana"))
             Assert.Equal("Registro " & l_int_id, Navegador.f_str_texto(l_obj.a_str_html, "lbl_registro"))
         End Using
-        f_int_ejecutar("delete from gui_funcionalidad where url = '' and nombreControl in ('gen_zona', 'pruebaPestana')")
+        f_int_ejecutar("delete from gui_funcionalidad where url = '' and id_tipoFuncionalidad = 1 and nombreControl in ('gen_zona', 'pruebaPestana')")
     End Sub
 
     Private Const STR_USUARIOS As String = "/forms/seg/seg_usuario.aspx"
