@@ -56,7 +56,8 @@ Namespace samm_logica
         End Function
 
         Public Shared Function f_dtt_listadoEmpresas(ByVal p_str_filtro As String) As DataView
-            Return gen_empresa.f_dttgen_empresas(p_str_filtro, "id", "codigo, empresa", "").DefaultView
+            ' Sólo las empresas vigentes: una eliminada (árbol de empresas) ya no se ofrece al ingresar.
+            Return gen_empresa.f_dttgen_empresas("active = 1" & If(p_str_filtro = "", "", " and (" & p_str_filtro & ")"), "id", "codigo, empresa", "").DefaultView
         End Function
 
         Public Shared Function f_str_sitioWeb() As String
