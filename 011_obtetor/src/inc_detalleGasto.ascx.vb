@@ -54,7 +54,7 @@ Partial Class controles_gas_inc_detalleGasto
 
 #End Region
 
-    Public Overrides Sub s_enlazar(Optional ByVal p_id As Integer = -1)
+    Public Overrides Sub s_enlazar(ByVal p_id As Integer)
         MyBase.s_enlazar(p_id)
 
         Me.a_int_idDetalle = 0
@@ -139,7 +139,7 @@ Partial Class controles_gas_inc_detalleGasto
         For Each row As GridViewRow In gri_detall.Rows
 
             ' Cell index 9 depends on the grid's column order. Moving columns moves the tooltip.
-            row.Cells(9).ToolTip = str_equipoNombre
+            row.Cells(row.Cells.Count - 1).ToolTip = str_equipoNombre
 
         Next
 
