@@ -6,9 +6,11 @@ Namespace samm_logica
         Public Shared Function f_bol_esDBNULL(ByVal p_obj_valor As Object) As Boolean
             Return p_obj_valor Is Nothing OrElse IsDBNull(p_obj_valor) OrElse GetType(DBNull).Equals(p_obj_valor)
         End Function
-        ''' <summary>Una lista de ids separados por comas como enteros (sin los vacíos).</summary>
+
+        ''' <summary>Los enteros de una lista separada por comas ("3,5,8"); lo que no es entero no entra.</summary>
         Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
-            Return If(p_str_lista, "").Split(","c).Where(Function(s) s.Trim <> "").Select(Function(s) CInt(s.Trim)).ToArray
+            Dim l_int As Integer
+            Return (If(p_str_lista, "")).Split(","c).Where(Function(s) Integer.TryParse(s.Trim, l_int)).Select(Function(s) CInt(s.Trim)).ToArray
         End Function
 
         ''' <summary>p_int_cantidad espacios de HTML.</summary>

@@ -123,17 +123,29 @@ function s_marcarColumna(chk, n, soloHabilitadas) {
 }
 function s_checkTodoEnable(chk, n, columna) { s_marcarColumna(chk, n, true); }
 function s_dosCheckTodo(chk, n, columna) { s_marcarColumna(chk, n, false); }
+function s_checkTodo(chk, n, columna) { s_marcarColumna(chk, n, false); }
+
+// Tropicalizar (catálogo): muestra la tabla del modo elegido en la lista (0 porcentaje, 1 histórico).
+function mostrarTablaPorc(idLista, idPorc, idHistorico) {
+    var marcado = document.querySelector('#' + idLista + ' input:checked');
+    var historico = marcado && marcado.value === '1';
+    document.getElementById(idPorc).style.display = historico ? 'none' : '';
+    document.getElementById(idHistorico).style.display = historico ? '' : 'none';
+}
+
+// Componentes del modelo: sugiere el nombre de la posición con las dimensiones X, Y y Z elegidas.
+function sugerirNombrePosicion(idX, idY, idZ, idPosicion) {
+    var partes = [];
+    [idX, idY, idZ].forEach(function (id) {
+        var d = document.getElementById(id);
+        if (d && d.value !== '0') partes.push(d.options[d.selectedIndex].text);
+    });
+    document.getElementById(idPosicion).value = partes.join('-');
+}
 
 // Competencias (051): la casilla del título de una columna marca o desmarca las casillas de esa columna en la grilla.
 function cambiarEstadoChecksXColumna(idTitulo, idGrilla) {
-    var titulo = document.getElementById(idTitulo), grilla = document.getElementById(idGrilla);
-    if (!titulo || !grilla) return;
-    var columna = titulo.parentNode.cellIndex;
-    for (var i = 1; i < grilla.rows.length; i++) {
-        var celda = grilla.rows[i].cells[columna];
-        var casilla = celda ? celda.querySelector("input[type=checkbox]") : null;
-        if (casilla) casilla.checked = titulo.checked;
-    }
+    s_marcarColumna(document.getElementById(idTitulo), document.getElementById(idGrilla).rows.length, false);
 }
 
 // Localizaciones (013): suma las cajas nombradas y deja el total en la etiqueta.
