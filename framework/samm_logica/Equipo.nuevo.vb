@@ -5,6 +5,23 @@ Namespace samm_logica
     ''' <summary>Reglas de los equipos.</summary>
     Partial Public Class Equipo
 
+        ''' <summary>La forma con el reporte técnico (órdenes y solicitudes): la misma lectura, con el documento que la tomó.</summary>
+        Public Shared Function f_str_actualizarHorometro(ByVal p_int_idEquipo As Integer, ByVal p_int_idReporte As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, ByVal p_int_idDocumento As Integer) As String
+            Return f_str_actualizarHorometro(p_int_idEquipo, p_dbl_horometro, p_dat_fecha, p_int_idUsuario, p_int_idDocumento)
+        End Function
+
+        ''' <summary>El documento pasa a usar el equipo: queda en la trazabilidad del equipo (tipo lectura, con su horómetro actual); "" o el error.</summary>
+        Public Shared Function f_str_actualizarTrazabilidadDocumento(ByVal p_int_idDocumento As Integer, ByVal p_int_idEquipo As Integer, ByVal p_int_idSucursal As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer) As String
+            If p_int_idEquipo <= 0 Then Return ""
+            Dim l_obj As New equ_equipo(p_int_idEquipo, p_int_idUsuario)
+            Return f_str_trazar(l_obj, m_int_trazaLectura, 0, p_int_idDocumento, Now, "", l_obj.a_dbl_horometroActual, p_int_idUsuario)
+        End Function
+
+        ''' <summary>El tercero que presta el servicio del equipo: el dueño del equipo (0 si no tiene).</summary>
+        Public Shared Function f_int_terceroServicio(ByVal p_obj_equipo As equ_equipo) As Integer
+            Return p_obj_equipo.a_int_id_tercero
+        End Function
+
         ''' <summary>
         ''' Cargue masivo de horómetros (columnas serial, horometro y fecha): por cada fila pone la lectura y su fecha
         ''' en el equipo de ese serial y la deja en su trazabilidad. Devuelve el registro del cargue (actualizados,
