@@ -313,7 +313,7 @@ Partial Class frm_ort_reporteTecnico
     Public Sub s_inicializarControles()
         s_crearViews()
         s_llenarInformacion()
-        CType(Page.Master.FindControl("form1").FindControl("cph_general"), System.Web.UI.ContentPlaceHolder).Controls.Add(m_mvw)
+        CType(Page.Master.FindControl("form1").FindControl("cph_general"), System.Web.UI.WebControls.ContentPlaceHolder).Controls.Add(m_mvw)
         Tabs.s_enlazar()
         barraHerramientas.s_enlazar(False)
 

@@ -89,12 +89,12 @@ Partial Class controles_ort_ort_actividadesProgramadas
 
     Public Overrides Sub s_enlazar(ByVal p_id As Integer)
         s_inicializarcontroles()
-        Dim var_idTercero = CType(samm_logica.Perfil.f_int_terceroAutenticado(samm_web.f_int_usuarioActual(), samm_web.f_str_empresaActual()), Integer)
+        Dim var_idTercero = CType(samm_logica.Perfil.f_int_terceroAutenticado(samm_web.web.f_int_usuarioActual(), samm_web.web.f_str_empresaActual()), Integer)
         MyBase.s_enlazar(p_id)
         trv_items.Nodes.Clear()
         ' Suppliers see the activities only of orders whose supplier is their own third party;
         ' otherwise the tree stays empty after the Clear above.
-        If samm_logica.Perfil.f_bool_esProveedor(CType(samm_web.f_str_rolActual(), Integer), samm_web.f_str_empresaActual()) Then
+        If samm_logica.Perfil.f_bool_esProveedor(CType(samm_web.web.f_str_rolActual(), Integer), samm_web.web.f_str_empresaActual()) Then
             If m_obj_ot Is Nothing Then
                 m_obj_ot = New samm_datos.doc_documento_ot(a_int_idOt, -1)
             End If
@@ -117,13 +117,13 @@ Partial Class controles_ort_ort_actividadesProgramadas
         Dim tablaFiltrada As DataTable = Nothing
         ' Val reads only the leading number of the node value, so a non-numeric value filters on
         ' tempario 0 rather than throwing.
-        tablaFiltrada = samm_datos.cat_detalleTempario.f_dttcat_detalleTemparios("[cat_catalogo_id_subTipoCatalogo] in (select id from cat_subtipoCatalogo where id_tipoCatalogo=" & 3 & ") and id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & CInt(Val(p_node.Value)), "id_Sistema", "Distinct id_Sistema", samm_web.f_str_empresaActual("cat_detalleTempario"))
+        tablaFiltrada = samm_datos.cat_detalleTempario.f_dttcat_detalleTemparios("[cat_catalogo_id_subTipoCatalogo] in (select id from cat_subtipoCatalogo where id_tipoCatalogo=" & 3 & ") and id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & CInt(Val(p_node.Value)), "id_Sistema", "Distinct id_Sistema", samm_web.web.f_str_empresaActual("cat_detalleTempario"))
         For Each var_actividades As DataRow In tablaFiltrada.Rows
             Dim node As New TreeNode(HttpUtility.HtmlEncode(New samm_datos.cat_sistema(CType(var_actividades("id_Sistema"), Integer), -1).a_str_sistema), var_actividades("id_Sistema"))
             ' An empty system name stays empty after HtmlEncode, so such a system shows the
             ' "noSistema" label.
             If node.Text = "" Then
-                node.Text = samm_web.f_str_textoDesdeArchivoRecurso("res_etiquetas_cat", "noSistema")
+                node.Text = samm_web.web.f_str_textoDesdeArchivoRecurso("res_etiquetas_cat", "noSistema")
             ElseIf node.Text.Length > 53 Then
                 node.ToolTip = HttpUtility.HtmlDecode(node.Text)
                 node.Text = Left(node.Text, 53)
@@ -146,14 +146,14 @@ Partial Class controles_ort_ort_actividadesProgramadas
         ' For document type 2 whose equipment has a version, only activities linked to that
         ' version and active are listed; otherwise the list is not narrowed by version.
         If CType(m_obj_ot, samm_datos.doc_documento).a_int_id_tipodocumento() = 2 Then
-            m_obj_equipo = New samm_datos.equ_equipo(m_obj_ot.a_int_id_equipo, samm_web.f_int_usuarioActual())
+            m_obj_equipo = New samm_datos.equ_equipo(m_obj_ot.a_int_id_equipo, samm_web.web.f_int_usuarioActual())
             If m_obj_equipo.a_int_id_versionEquipo <> 0 Then
-                tablafiltrada = samm_datos.cat_detalleTempario.f_dttcat_detalleTemparios("id_Sistema=" & CInt(Val(p_node.Value)) & "and [cat_catalogo_id_subTipoCatalogo] in (select id from cat_subtipoCatalogo where id_tipoCatalogo=3) and id in(select id_detalleTempario from cat_versionEquipo_detalleTempario where active=1 and id_versionEquipo=" & m_obj_equipo.a_int_id_versionEquipo & ") and id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & m_int_idTempario, "", "id_catalogo as id,cantidadTropicalizada as duracion", samm_web.f_str_empresaActual("cat_detalleTempario"))
+                tablafiltrada = samm_datos.cat_detalleTempario.f_dttcat_detalleTemparios("id_Sistema=" & CInt(Val(p_node.Value)) & "and [cat_catalogo_id_subTipoCatalogo] in (select id from cat_subtipoCatalogo where id_tipoCatalogo=3) and id in(select id_detalleTempario from cat_versionEquipo_detalleTempario where active=1 and id_versionEquipo=" & m_obj_equipo.a_int_id_versionEquipo & ") and id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & m_int_idTempario, "", "id_catalogo as id,cantidadTropicalizada as duracion", samm_web.web.f_str_empresaActual("cat_detalleTempario"))
             Else
-                tablafiltrada = samm_datos.cat_detalleTempario.f_dttcat_detalleTemparios("id_Sistema=" & CInt(Val(p_node.Value)) & "and [cat_catalogo_id_subTipoCatalogo] in (select id from cat_subtipoCatalogo where id_tipoCatalogo=3) and id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & m_int_idTempario, "", "id_catalogo as id,cantidadTropicalizada as duracion", samm_web.f_str_empresaActual("cat_detalleTempario"))
+                tablafiltrada = samm_datos.cat_detalleTempario.f_dttcat_detalleTemparios("id_Sistema=" & CInt(Val(p_node.Value)) & "and [cat_catalogo_id_subTipoCatalogo] in (select id from cat_subtipoCatalogo where id_tipoCatalogo=3) and id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & m_int_idTempario, "", "id_catalogo as id,cantidadTropicalizada as duracion", samm_web.web.f_str_empresaActual("cat_detalleTempario"))
             End If
         Else
-            tablafiltrada = samm_datos.cat_detalleTempario.f_dttcat_detalleTemparios("id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & m_int_idTempario, "", "id_catalogo as id,cantidadTropicalizada as duracion", samm_web.f_str_empresaActual("cat_detalleTempario"))
+            tablafiltrada = samm_datos.cat_detalleTempario.f_dttcat_detalleTemparios("id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & m_int_idTempario, "", "id_catalogo as id,cantidadTropicalizada as duracion", samm_web.web.f_str_empresaActual("cat_detalleTempario"))
         End If
         For Each fila As DataRow In tablafiltrada.Rows
             ' The value packs "catalog id@duration", the same shape f_str_duracionActividades
@@ -262,9 +262,9 @@ Partial Class controles_ort_ort_actividadesProgramadas
         Dim dtt_ItemsPlaneadas As New DataTable
         ' Comma list of the subtypes of catalog type 3; an item counts as an activity only if its
         ' subtype, as a string, is found here.
-        Dim p_str_idSubtipoCatalogoActividad As String = samm_logica.Miscelanea.f_str_campoToComas(samm_datos.cat_subtipoCatalogo.f_dttcat_subtipoCatalogos("id_tipoCatalogo=" & 3, "", "id", samm_web.f_str_empresaActual("cat_subtipoCatalogo")), "id", ",")
+        Dim p_str_idSubtipoCatalogoActividad As String = samm_logica.Miscelanea.f_str_campoToComas(samm_datos.cat_subtipoCatalogo.f_dttcat_subtipoCatalogos("id_tipoCatalogo=" & 3, "", "id", samm_web.web.f_str_empresaActual("cat_subtipoCatalogo")), "id", ",")
         Dim var_Arraytemp As String() = p_str_idSubtipoCatalogoActividad.Split(",")
-        Dim dtt_itemsActividades As DataTable = samm_datos.doc_itemDocumento.f_dttdoc_itemDocumentos("id>0 and id_documento=" & CType(m_obj_ot, samm_datos.doc_documento).a_int_id, "", "id,itemdocumento as item,id_itemDocumento_superior as id_superior,id_catalogo,cantidadEjecutado,cantidadPlaneado,cat_catalogo_id_subtipocatalogo as id_subtipoCatalogo,esUrgente", samm_web.f_str_empresaActual("doc_itemdocumento"))
+        Dim dtt_itemsActividades As DataTable = samm_datos.doc_itemDocumento.f_dttdoc_itemDocumentos("id>0 and id_documento=" & CType(m_obj_ot, samm_datos.doc_documento).a_int_id, "", "id,itemdocumento as item,id_itemDocumento_superior as id_superior,id_catalogo,cantidadEjecutado,cantidadPlaneado,cat_catalogo_id_subtipocatalogo as id_subtipoCatalogo,esUrgente", samm_web.web.f_str_empresaActual("doc_itemdocumento"))
         Dim dwr_filaDestino As DataRow
         Dim dwr_filaOrgen As DataRow
         Dim arrayIds As New ArrayList
@@ -323,7 +323,7 @@ Partial Class controles_ort_ort_actividadesProgramadas
     End Function
 
     Private Sub s_mostrarPlaneadas()
-        Dim var_idTercero = CType(samm_logica.Perfil.f_int_terceroAutenticado(samm_web.f_int_usuarioActual(), samm_web.f_str_empresaActual()), Integer)
+        Dim var_idTercero = CType(samm_logica.Perfil.f_int_terceroAutenticado(samm_web.web.f_int_usuarioActual(), samm_web.web.f_str_empresaActual()), Integer)
         ' Client-side checkbox handling relies on a HandleCheckbox script being present on the
         ' page.
         trv_items.Attributes("onclick") = "javascript:HandleCheckbox(event)"
@@ -336,9 +336,9 @@ Partial Class controles_ort_ort_actividadesProgramadas
         If trv_items.Nodes.Count = 0 Then
             ' Value "00" holds no "/", so checking the root never adds anything to
             ' valorSeleccionado.
-            trv_items.Nodes.Add(New TreeNode(samm_web.f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "actTodas"), "00"))
+            trv_items.Nodes.Add(New TreeNode(samm_web.web.f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "actTodas"), "00"))
             ' A supplier gets the item table only for an order assigned to it.
-            If samm_logica.Perfil.f_bool_esProveedor(CType(samm_web.f_str_rolActual(), Integer), samm_web.f_str_empresaActual()) Then
+            If samm_logica.Perfil.f_bool_esProveedor(CType(samm_web.web.f_str_rolActual(), Integer), samm_web.web.f_str_empresaActual()) Then
                 If m_obj_ot IsNot Nothing AndAlso var_idTercero = m_obj_ot.a_int_id_tercero_proveedor Then
                     m_dtt_itemsDocumento = f_dtt_crearDatatableEstructuraActividadesenItem()
                 End If
@@ -350,8 +350,8 @@ Partial Class controles_ort_ort_actividadesProgramadas
             m_dtt_itemsProgramacion = f_dtt_obtenerProgramadas()
             s_crearArbolItems(trv_items.Nodes(0).ChildNodes, 0)
         Else
-            trv_items.Nodes.Add(New TreeNode(samm_web.f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "actTodas"), "00"))
-            If samm_logica.Perfil.f_bool_esProveedor(CType(samm_web.f_str_rolActual(), Integer), samm_web.f_str_empresaActual()) Then
+            trv_items.Nodes.Add(New TreeNode(samm_web.web.f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "actTodas"), "00"))
+            If samm_logica.Perfil.f_bool_esProveedor(CType(samm_web.web.f_str_rolActual(), Integer), samm_web.web.f_str_empresaActual()) Then
                 If m_obj_ot IsNot Nothing AndAlso var_idTercero = m_obj_ot.a_int_id_tercero_proveedor Then
                     m_dtt_itemsDocumento = f_dtt_crearDatatableEstructuraActividadesenItem()
                 End If
@@ -364,8 +364,8 @@ Partial Class controles_ort_ort_actividadesProgramadas
         End If
         lbl_actividadDefecto.Visible = False
         trv_items.ExpandAll()
-        bti_actualizar.Text = samm_web.f_str_textoDesdeArchivoRecurso("res_controles", "actualizar")
-        lbl_nueActividad.Text = "<a class='lnk' target='_blank' href='../doc/itemDocumento.aspx?d=" & CType(m_obj_ot, samm_datos.doc_documento).a_int_id & "'>" & samm_web.f_str_textoDesdeArchivoRecurso("res_etiquetas", "planearNueva") & "</a>"
+        bti_actualizar.Text = samm_web.web.f_str_textoDesdeArchivoRecurso("res_controles", "actualizar")
+        lbl_nueActividad.Text = "<a class='lnk' target='_blank' href='../doc/itemDocumento.aspx?d=" & CType(m_obj_ot, samm_datos.doc_documento).a_int_id & "'>" & samm_web.web.f_str_textoDesdeArchivoRecurso("res_etiquetas", "planearNueva") & "</a>"
         lbl_nueActividad.Visible = True
     End Sub
 
@@ -385,7 +385,7 @@ Partial Class controles_ort_ort_actividadesProgramadas
             dtt_ItemProgramados = samm_datos.ort_programacion.f_dttort_programaciones("id=" & a_int_idProgramacion & " or id_programacion=" & a_int_idProgramacion & " )" &
                                                                                       "group by ([id_catalogo.actividad])," &
                                                                                       "([cat_catalogo.actividad_catalogo.actividad])," &
-                                 "  (duracion),(id ", "", " distinct [id_catalogo.actividad] as 'id_catalogo' ,duracion,id, [cat_catalogo.actividad_catalogo.actividad] as 'item', 0 as cantidadPlaneado ", samm_web.f_str_empresaActual())
+                                 "  (duracion),(id ", "", " distinct [id_catalogo.actividad] as 'id_catalogo' ,duracion,id, [cat_catalogo.actividad_catalogo.actividad] as 'item', 0 as cantidadPlaneado ", samm_web.web.f_str_empresaActual())
 
         End If
         Return dtt_ItemProgramados

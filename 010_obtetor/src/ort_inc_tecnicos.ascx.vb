@@ -39,7 +39,7 @@ Partial Class controles_ort_inc_tecnicos
     Protected Sub bti_agregar_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bti_agregar.Click
         Dim m_int_respuesta As String
         If (m_obj_reporte Is Nothing) Then
-            m_obj_reporte = New ort_reporteTecnico(Me.a_int_idReporte)
+            m_obj_reporte = New ort_reporteTecnico(Me.a_int_idReporte, f_int_usuarioActual)
         End If
         ' An empty answer means success. A numeric answer is a code for a scheduling clash and is
         ' turned into a message; any other text is shown as is.
@@ -61,7 +61,7 @@ Partial Class controles_ort_inc_tecnicos
         Dim m_str_respuesta As String
 
         If (m_obj_reporte Is Nothing) Then
-            m_obj_reporte = New ort_reporteTecnico(Me.a_int_idReporte)
+            m_obj_reporte = New ort_reporteTecnico(Me.a_int_idReporte, f_int_usuarioActual)
         End If
         ' Nothing is removed unless a grid row is selected; a value of 0 means no selection.
         If (Me.gri_tecnicos.a_int_valorSeleccionado > 0) Then

@@ -212,7 +212,7 @@ Partial Class controles_ort_ort_variables
                 Me.lbl_horometro.Visible = True
                 'se crearon bocadillos que muestran la fecha y el horómetro último informado
 
-                Me.txt_horometro.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,false,false,'" & Globalization.CultureInfo.CurrentCulture.NumberFormat().CurrencyDecimalSeparator & "');"
+                Me.txt_horometro.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,false,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat().CurrencyDecimalSeparator & "');"
                 Me.txt_horometro.Attributes.Add("onmouseover", "javascript:s_mostrarBocadillo(event,'<strong>" & v_str_ultimaHora & ": </strong>" & v_int_ultimahora & "<br /><strong>" & v_str_fechaHora & ": </strong>" & v_str_fechaUltimaLectura & "'); document.getElementById('tbl_bocadillo').style.position='absolute'; document.getElementById('tbl_bocadillo').style.zIndex='100000';")
                 Me.txt_horometro.Attributes.Add("onmouseout", "javascript:document.getElementById('tbl_bocadillo').style.display='none';")
 
@@ -336,7 +336,7 @@ Partial Class controles_ort_ort_variables
             'Agregando la capacidad para que acepte los atributos que tienen valor Mínimo y Máximo.
             If Not v_str_idAtributo.Value = "-1" Then
                 v_txt_valor = CType(v_fri_Fila.FindControl("txt_valor"), TextBox)
-                v_txt_valor.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,true,false,'" & Globalization.CultureInfo.CurrentCulture.NumberFormat().CurrencyDecimalSeparator & "');"
+                v_txt_valor.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,true,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat().CurrencyDecimalSeparator & "');"
                 Dim v_dbl_maximo As Double = 0
                 Dim v_dbl_minimo As Double = 0
 

@@ -19,7 +19,7 @@ Partial Public Class controles_ort_inc_tiempos
     '''<summary>
     '''Control Ort_actividades2.
     '''</summary>
-    Protected WithEvents Ort_actividades2 As Global.controles_ort_ort_actividades
+    Protected WithEvents Ort_actividades2 As Global.obtetor.controles_ort_ort_actividades
 
     '''<summary>
     '''Control chb_agregarTiempo.

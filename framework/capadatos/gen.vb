@@ -44,11 +44,11 @@ Namespace capadatos.samm_datos
                 s_valor("archivo_codigo", value)
             End Set
         End Property
-        Public Property a_str_archivoBinario As String
+        Public Property a_str_archivoBinario As Object
             Get
-                Return f_str("archivoBinario")
+                Return f_obj_valor("archivoBinario")
             End Get
-            Set(ByVal value As String)
+            Set(ByVal value As Object)
                 s_valor("archivoBinario", value)
             End Set
         End Property

@@ -25,6 +25,13 @@ Namespace reportes.samm_logica
             Dim l_dtt As DataTable = Idae.f_dtt_consultar("select p.acciones from seg_perfil_funcionalidad p join gui_funcionalidad f on f.id = p.id_funcionalidad and f.active = 1 where p.id_perfil = @p0 and p.active = 1 and f.nombreControl = @p1", If(p_str_perfil, ""), If(String.IsNullOrEmpty(p_str_tabla), "rep_indicador", p_str_tabla))
             Return l_dtt.Rows.Cast(Of DataRow).Any(Function(r) CStr(r(0)).Split(","c).Any(Function(a) a.Trim.Equals("exportar", StringComparison.OrdinalIgnoreCase)))
         End Function
+
+        Public Sub New()
+        End Sub
+
+        ''' <summary>Las reglas para un reporte (ort_firmarReporte las crea con el suyo).</summary>
+        Public Sub New(ByVal p_obj_reporte As samm_datos.rep_reporte)
+        End Sub
     End Class
 
 End Namespace

@@ -48,6 +48,12 @@ Namespace samm_logica
                 Idae.f_str_ejecutarComandoSQL("update [" & l_str.Replace("]", "") & "] set active = 0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p0", p_int_idOrigen, p_int_idUsuario)
             Next
         End Sub
+
+        ''' <summary>Horas del tempario para la actividad (cat_detalleTempario.cantidadTropicalizada); 0 si no está.</summary>
+        Public Shared Function f_dbl_tiempoTropicalizado(ByVal p_int_idActividad As Integer, ByVal p_str_eid As String) As Double
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select max(cantidadTropicalizada) from cat_detalleTempario where id_catalogo = @p0 and active = 1", p_int_idActividad)
+            Return If(l_dtt.Rows.Count = 0 OrElse IsDBNull(l_dtt.Rows(0)(0)), 0, CDbl(l_dtt.Rows(0)(0)))
+        End Function
     End Class
 
 End Namespace

@@ -55,6 +55,31 @@ Namespace samm_logica.samm_notificacion
                 Return ex.Message
             End Try
         End Function
+
+        ''' <summary>
+        ''' Envía el reporte técnico firmado de la programación a los correos de la tabla (columna email), con los archivos
+        ''' adjuntos que existan; "" o el error (sin destinatarios, el mensaje sinDestinatarios).
+        ''' </summary>
+        Public Function f_str_envioCorreoReporteTecnicoFirmado(ByVal p_int_idProgramacion As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_strV_adjuntos() As String, ByVal p_dtt_correos As DataTable) As String
+            Dim l_obj As New capadatos.samm_datos.ort_programacion(p_int_idProgramacion, p_int_idUsuario)
+            Return f_str_envioFirmado(Aplicacion.f_str_textoRecurso("res_etiquetas_ort", "reporteTecnico") & " " & New capadatos.samm_datos.ort_reporteTecnico(l_obj.a_int_id_reporteTecnico, p_int_idUsuario).a_str_numero, p_strV_adjuntos, p_dtt_correos, p_int_idUsuario)
+        End Function
+
+        ''' <summary>Envía el documento firmado (la misma regla que el reporte técnico).</summary>
+        Public Function f_str_envioCorreoDocumentoFirmado(ByVal p_int_idDocumento As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_strV_adjuntos() As String, ByVal p_dtt_correos As DataTable, ByVal p_int_idSubtipo As Integer) As String
+            Dim l_obj As New capadatos.samm_datos.doc_documento(p_int_idDocumento, p_int_idUsuario)
+            Return f_str_envioFirmado(l_obj.a_str_prefijo & " - " & l_obj.a_int_documento_numero, p_strV_adjuntos, p_dtt_correos, p_int_idUsuario)
+        End Function
+
+        Private Function f_str_envioFirmado(ByVal p_str_asunto As String, ByVal p_strV_adjuntos() As String, ByVal p_dtt_correos As DataTable, ByVal p_int_idUsuario As Integer) As String
+            Dim l_obj As New CorreoModel With {.m_msg_mail = New MailMessage With {.Subject = p_str_asunto, .Body = p_str_asunto}}
+            If p_dtt_correos IsNot Nothing Then l_obj.m_strV_destinatarios.AddRange(p_dtt_correos.Rows.Cast(Of DataRow).Select(Function(r) Convert.ToString(r("email")).Trim).Where(Function(c) c <> "").Distinct)
+            If l_obj.m_strV_destinatarios.Count = 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "sinDestinatarios")
+            For Each l_str As String In If(p_strV_adjuntos, {}).Where(Function(a) Not String.IsNullOrEmpty(a) AndAlso IO.File.Exists(a))
+                l_obj.m_msg_mail.Attachments.Add(New Attachment(l_str))
+            Next
+            Return f_str_enviarEMail(l_obj, p_str_asunto, {}, p_int_idUsuario)
+        End Function
     End Class
 
 End Namespace

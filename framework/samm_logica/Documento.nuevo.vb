@@ -27,6 +27,37 @@ Namespace samm_logica
             Return Idae.f_str_ejecutarComandoSQL("insert into doc_documento_estadoTipoDocumento (id_documento, id_estadoTipoDocumento, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p2, uuid(), @p3, now(), 1)",
                                                  p_obj_documento.a_int_id, p_int_idEstado, p_str_eid, p_int_idUsuario)
         End Function
+
+        ''' <summary>
+        ''' La forma de 15 argumentos (010 correoReporte): la misma regla; los demás (notificar, motivo, fecha, adjuntos …)
+        ''' no cambian el estado.
+        ''' </summary>
+        Public Function f_str_cambiarEstadoDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String, ByVal p_bol_validar As Boolean, ByVal p_str_motivo As String, ByVal p_dat_fecha As Date, ByVal p_bol_notificar As Boolean, ByVal p_obj_1 As Object, ByVal p_obj_2 As Object, ByVal p_strV_adjuntos() As String, ByVal p_bol_enviar As Boolean) As String
+            Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado)
+        End Function
+
+        ''' <summary>Id del estado con ese código (doc_estadoTipoDocumento) para el tipo de documento (0: cualquiera); 0 si no hay.</summary>
+        Public Shared Function f_int_estadoDocumento(ByVal p_str_codigo As String, ByVal p_int_idTipoDocumento As Integer, ByVal p_str_eid As String) As Integer
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = @p0 and (@p1 = 0 or id_tipoDocumento = @p1) and active = 1 order by id limit 1", p_str_codigo, p_int_idTipoDocumento)
+            Return If(l_dtt.Rows.Count = 0, 0, CInt(l_dtt.Rows(0)(0)))
+        End Function
+
+        ''' <summary>
+        ''' Crea una OT (copia de cliente, sucursal y zona de p_obj_ot) para el equipo y el servicio, en estado NUE; el id
+        ''' de la nueva o 0 con el error en p_str_mensaje.
+        ''' </summary>
+        Public Shared Function f_int_crearOT(ByVal p_obj_ot As samm_datos.doc_documento_ot, ByVal p_int_idSubtipo As Integer, ByVal p_int_idEquipo As Integer, ByVal p_int_idServicio As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByRef p_str_mensaje As String) As Integer
+            Try
+                Dim l_lng As Long = Idae.f_lng_ejecutar(Nothing, "insert into doc_documento (documento, documento_numero, fecha_fh, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, id_zona, prefijo, id_equipo, eid, uid, id_usuario_creo, fecha_creo, active) " &
+                    "select @p1, ifnull(max(documento_numero), 0) + 1, now(), 2, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, uuid(), @p0, now(), 1 from doc_documento where id_tipodocumento = 2",
+                    p_int_idUsuario, p_obj_ot.a_str_documento_ot, p_int_idSubtipo, f_int_estadoDocumento("NUE", 2, p_str_eid), p_obj_ot.a_int_id_tercero_cliente, p_obj_ot.a_int_id_sucursal, p_obj_ot.a_int_id_zona, p_obj_ot.a_str_prefijo, p_int_idEquipo, p_str_eid)
+                p_str_mensaje = Idae.f_str_ejecutarComandoSQL("insert into [doc_documento.ot] (id, id_equipo, id_tipoServicio) values (@p0, @p1, @p2)", l_lng, p_int_idEquipo, p_int_idServicio)
+                Return If(p_str_mensaje = "", CInt(l_lng), 0)
+            Catch ex As Exception
+                p_str_mensaje = ex.Message
+                Return 0
+            End Try
+        End Function
     End Class
 
 End Namespace

@@ -6,6 +6,29 @@ Namespace samm_logica
         Public Shared Function f_bol_esDBNULL(ByVal p_obj_valor As Object) As Boolean
             Return p_obj_valor Is Nothing OrElse IsDBNull(p_obj_valor) OrElse GetType(DBNull).Equals(p_obj_valor)
         End Function
+
+        ''' <summary>Tipo del catálogo (cat_subtipoCatalogo.id_tipoCatalogo).</summary>
+        Public Enum TipoCatalogo
+            Tempario = 3
+            Otro = 6
+        End Enum
+
+        ''' <summary>El texto es un número.</summary>
+        Public Shared Function EsNumero(ByVal p_str_valor As String) As Boolean
+            Return IsNumeric(p_str_valor)
+        End Function
+
+        ''' <summary>Los enteros de una lista "1,2,3" (se omiten los vacíos).</summary>
+        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
+            Return If(p_str_lista, "").Split(","c).Where(Function(s) IsNumeric(s)).Select(Function(s) CInt(s)).ToArray
+        End Function
+
+        ''' <summary>El número de un texto con punto decimal; 0 si no lo es.</summary>
+        Public Shared Function f_dbl_stringADouble(ByVal p_str_valor As String) As Double
+            Dim l_dbl As Double = 0
+            Double.TryParse(If(p_str_valor, "").Replace(",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, l_dbl)
+            Return l_dbl
+        End Function
     End Class
 
 End Namespace

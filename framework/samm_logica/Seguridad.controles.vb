@@ -17,6 +17,16 @@ Namespace samm_logica
         Public Function f_bol_tienePermisoEnBarraHerramientas(ByVal p_str_perfil As String, ByVal p_str_tabla As String, ByVal p_str_accion As String) As Boolean
             Return capadatos.Idae.f_dtt_consultar("select b.id from gui_funcionalidad c join gui_funcionalidad b on b.id_funcionalidad = c.id and b.active = 1 join seg_perfil_funcionalidad p on p.id_funcionalidad = b.id and p.id_perfil = @p0 and p.active = 1 where c.id_tipoFuncionalidad = @p1 and c.nombreControl = @p2 and b.nombreComando = @p3 and c.active = 1", p_str_perfil, CInt(enu_tipoFuncionalidad.Comando), p_str_tabla, p_str_accion).Rows.Count > 0
         End Function
+
+        ''' <summary>La pestaña de equipo (gui_funcionalidad p_int_idFuncionalidad) si el perfil la tiene: id, nombreControl.</summary>
+        Public Function f_dtt_permisoTabEquipos(ByVal p_int_perfil As Integer, ByVal p_int_idFuncionalidad As Integer) As DataTable
+            Return capadatos.Idae.f_dtt_consultar("select f.id, f.nombreControl from gui_funcionalidad f join seg_perfil_funcionalidad p on p.id_funcionalidad = f.id and p.id_perfil = @p0 and p.active = 1 where f.id = @p1 and f.active = 1", p_int_perfil, p_int_idFuncionalidad)
+        End Function
+
+        ''' <summary>El perfil tiene la acción de archivos p_str_accion en la barra de la página (la misma regla que los botones).</summary>
+        Public Function f_bol_tienePermisoArchivosDeBarraHerramientas(ByVal p_str_perfil As String, ByVal p_str_pagina As String, ByVal p_str_accion As String) As Boolean
+            Return f_bol_tienePermisoEnBarraHerramientas(p_str_perfil, p_str_pagina, p_str_accion)
+        End Function
     End Class
 
 End Namespace

@@ -10,6 +10,7 @@ Namespace samm_logica
         R_indicador = 1
         R_informeVacio = 2
         R_reporte = 3
+        rfi = 4
     End Enum
 
     ''' <summary>

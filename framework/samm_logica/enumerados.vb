@@ -82,4 +82,41 @@ Namespace samm_logica
         unicoValor
     End Enum
 
+    ''' <summary>Tipo de una fila de trazabilidad del equipo (equ_trazabilidad.id_tipoTrazabilidad).</summary>
+    Public Enum enu_tipoTraza
+        Normal = 1
+        CambioContador = 2
+        MovimientoOT = 3
+    End Enum
+
+    ''' <summary>Pestaña que abre el reporte técnico al llegar desde otro módulo (parámetro n).</summary>
+    Public Enum enu_nivelOrigen
+        PDV_GOT = 1
+    End Enum
+
+    ''' <summary>Código de archivo (gen_archivo.archivo_codigo) de la firma dibujada de un documento.</summary>
+    Public Enum enu_firma
+        ud
+    End Enum
+
+    ''' <summary>Código numérico del origen de datos de un reporte (rep_origenDato.origenDato_codigo) que da los registros.</summary>
+    Public Enum enu_claveOrigenDato
+        registros = 1
+    End Enum
+
+    ''' <summary>Pestaña que abre el reporte técnico después de guardar (preferencia tabLuegoGuardar).</summary>
+    Public Enum enu_tabsReporte
+        reportar = 0
+        equipo = 1
+        pendientes = 4
+        gasto = 5
+        tecnico = 6
+    End Enum
+
+    ''' <summary>Prefijo del código de las estrategias de correo (gen_envioCorreo.envioCorreo_codigo "&lt;n&gt;_…").</summary>
+    Public Enum enu_estrategias
+        recordatorio = 4
+        firma = 5
+    End Enum
+
 End Namespace
