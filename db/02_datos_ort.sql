@@ -1,0 +1,43 @@
+-- Órdenes de trabajo: las pantallas del módulo en el menú (reporte técnico, motivos de cancelación y departamentos de
+-- solicitud), sus pestañas (hijas de la fila de comandos de la página, tipo 3), las pestañas de la de equipos
+-- (hijas de la fila inc_equipo), los botones de la barra del reporte que abren las búsquedas de OT, y los estados de
+-- las OT (tipo de documento 2) y de los gastos que las reglas de reporte leen por código.
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
+('Reportes técnicos', 'ort_reporteTecnico', '~/forms/ort/ort_reporteTecnico.aspx', 1, 20, '01', uuid(), 1, now()),
+('Motivos de cancelación', 'ort_motivoCancelacion', '~/forms/ort/ort_motivoCancelacion.aspx', 1, 21, '01', uuid(), 1, now()),
+('Departamentos de solicitud', 'ort_departamentoSolicitud', '~/forms/ort/ort_departamentoSolicitud.aspx', 1, 22, '01', uuid(), 1, now());
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select 'Barra de ort_departamentoSolicitud', 'ort_departamentoSolicitud', '', 3, 0, '', 0, '01', uuid(), 1, now() from dual
+where not exists (select 1 from gui_funcionalidad where nombreControl = 'ort_departamentoSolicitud' and id_tipoFuncionalidad = 3);
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, orden, eid, uid, id_usuario_creo, fecha_creo)
+select t.nombre, t.control, null, 1, c.id, t.orden, '01', uuid(), 1, now() from (
+  select 'ort_reporteTecnico' as pagina, 'Reporte' as nombre, 'ort_reporteTecnico' as control, 1 as orden
+  union all select 'ort_reporteTecnico', 'Equipos', 'inc_equipo', 2
+  union all select 'ort_reporteTecnico', 'Técnicos', 'inc_tecnicos', 3
+  union all select 'ort_reporteTecnico', 'Gastos', 'inc_gastos', 4
+  union all select 'ort_motivoCancelacion', 'Motivo', 'ort_motivoCancelacion', 1
+  union all select 'ort_departamentoSolicitud', 'Departamento', 'ort_departamentoSolicitud', 1) t
+join gui_funcionalidad c on c.nombreControl = t.pagina and c.id_tipoFuncionalidad = 3;
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, orden, eid, uid, id_usuario_creo, fecha_creo)
+select t.nombre, t.control, null, 1, e.id, t.orden, '01', uuid(), 1, now() from (
+  select 'Tiempos' as nombre, 'inc_tiempos' as control, 1 as orden
+  union all select 'Observaciones', 'inc_observaciones', 2
+  union all select 'Variables', 'ort_variables', 3
+  union all select 'Pendientes', 'inc_pendientes', 4
+  union all select 'Fallas', 'inc_fallas', 5) t
+join gui_funcionalidad e on e.nombreControl = 'inc_equipo' and e.id_tipoFuncionalidad = 1;
+insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select b.nombre, b.control, '', b.imagen, 2, c.id, b.comando, b.orden, '01', uuid(), 1, now() from (
+  select 'Buscar OT a reportar' as nombre, 'pop_busquedaOtReportar' as control, 'buscar.gif' as imagen, 'busquedaOtReportar' as comando, 5 as orden
+  union all select 'Seleccionar OT', 'pop_busquedaOT', 'buscar.gif', 'busquedaOT', 6) b
+join gui_funcionalidad c on c.nombreControl = 'ort_reporteTecnico' and c.id_tipoFuncionalidad = 3;
+
+insert into doc_estadoTipoDocumento (estadoTipoDocumento, estadoTipoDocumento_codigo, id_tipoDocumento, orden, editaDocumento, puedeRegresar, eid, uid, id_usuario_creo, fecha_creo)
+select e.nombre, e.codigo, e.tipo, e.orden, e.edita, 0, '01', uuid(), 1, now() from (
+  select 'Nueva' as nombre, 'NUE' as codigo, 2 as tipo, 1 as orden, 1 as edita
+  union all select 'Programada', 'PRO', 2, 2, 1
+  union all select 'En curso', 'CUR', 2, 3, 1
+  union all select 'Cerrada', 'CER', 2, 4, 0
+  union all select 'Cancelada', 'CAN', 2, 5, 0
+  union all select 'Legalizado', 'LEG', 0, 6, 0) e
+where not exists (select 1 from doc_estadoTipoDocumento d where d.estadoTipoDocumento_codigo = e.codigo and d.id_tipoDocumento = e.tipo);
