@@ -1,6 +1,7 @@
 -- Órdenes de trabajo: las pantallas del módulo en el menú (reporte técnico, motivos de cancelación y departamentos de
--- solicitud), sus pestañas (hijas de la fila de comandos de la página, tipo 3), las pestañas de la de equipos
--- (hijas de la fila inc_equipo), los botones de la barra del reporte que abren las búsquedas de OT, y los estados de
+-- solicitud), sus pestañas (las páginas de 006 cargan sus vistas de las hijas de la fila de comandos de la página,
+-- tipo 3; el control de pestañas muestra los enlaces de las hijas de la pantalla, tipo 1: van en las dos), las
+-- pestañas de la de equipos (hijas de la primera fila inc_equipo), los botones de la barra del reporte que abren las búsquedas de OT, y los estados de
 -- las OT (tipo de documento 2) y de los gastos que las reglas de reporte leen por código.
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
 ('Reportes técnicos', 'ort_reporteTecnico', '~/forms/ort/ort_reporteTecnico.aspx', 1, 20, '01', uuid(), 1, now()),
@@ -17,7 +18,7 @@ select t.nombre, t.control, null, 1, c.id, t.orden, '01', uuid(), 1, now() from 
   union all select 'ort_reporteTecnico', 'Gastos', 'inc_gastos', 4
   union all select 'ort_motivoCancelacion', 'Motivo', 'ort_motivoCancelacion', 1
   union all select 'ort_departamentoSolicitud', 'Departamento', 'ort_departamentoSolicitud', 1) t
-join gui_funcionalidad c on c.nombreControl = t.pagina and c.id_tipoFuncionalidad = 3;
+join gui_funcionalidad c on c.nombreControl = t.pagina and (c.id_tipoFuncionalidad = 3 or (c.id_tipoFuncionalidad = 1 and c.url like '~/forms/ort/%'));
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, orden, eid, uid, id_usuario_creo, fecha_creo)
 select t.nombre, t.control, null, 1, e.id, t.orden, '01', uuid(), 1, now() from (
   select 'Tiempos' as nombre, 'inc_tiempos' as control, 1 as orden
@@ -25,7 +26,7 @@ select t.nombre, t.control, null, 1, e.id, t.orden, '01', uuid(), 1, now() from 
   union all select 'Variables', 'ort_variables', 3
   union all select 'Pendientes', 'inc_pendientes', 4
   union all select 'Fallas', 'inc_fallas', 5) t
-join gui_funcionalidad e on e.nombreControl = 'inc_equipo' and e.id_tipoFuncionalidad = 1;
+join (select min(id) as id from gui_funcionalidad where nombreControl = 'inc_equipo' and id_tipoFuncionalidad = 1) e;
 insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
 select b.nombre, b.control, '', b.imagen, 2, c.id, b.comando, b.orden, '01', uuid(), 1, now() from (
   select 'Buscar OT a reportar' as nombre, 'pop_busquedaOtReportar' as control, 'buscar.gif' as imagen, 'busquedaOtReportar' as comando, 5 as orden

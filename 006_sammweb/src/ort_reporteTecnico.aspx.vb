@@ -359,7 +359,7 @@ Partial Class frm_ort_reporteTecnico
             dtt_programaciones = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_usuario = (select max(id_usuario) from ort_programacion where id_reportetecnico=" & a_int_idRegistroSeleccionado & " and active=1) and id_reporteTecnico=" & a_int_idRegistroSeleccionado, "1", "sum(duracion) as duracion, (select min(desde_fh) from ort_programacion where id_reporteTecnico=" & a_int_idRegistroSeleccionado & ") as fecha, (select min([doc_documento_ot_id_tercero_cliente]) from view_ort_programacion where id_reporteTecnico=" & a_int_idRegistroSeleccionado & ") as tercero", web.f_str_empresaActual)
             dtt_ots = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_reporteTecnico=" & m_objReporteTecnico.a_int_id & " and id_tipoProgramacion=" & 6 & ") group by ([id_documento.ot]),([doc_documento_ot_documento_numero]),([doc_documento_ot_prefijo]", "[id_documento.ot]", "[id_documento.ot],[doc_documento_ot_documento_numero],[doc_documento_ot_prefijo]", web.f_str_empresaActual)
             m_dtt_empleados = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_reporteTecnico=" & a_int_idRegistroSeleccionado, "", "distinct id_usuario as id,seg_usuario_usuario,seg_usuario_nombre", web.f_str_empresaActual("ort_programacion"))
-            m_dtt_ubicacion = capadatos.samm_datos.geo_ubicacion.f_dttgeo_ubicaciones("idobjeto=" & a_int_idRegistroSeleccionado & "and tabla='ort_reportetecnico'", "", "id", "")
+            m_dtt_ubicacion = capadatos.samm_datos.geo_ubicacion.f_dttgeo_ubicaciones("idobjeto=" & a_int_idRegistroSeleccionado & " and tabla='ort_reportetecnico'", "", "id", "")
             'Empieza Row1
             m_tbc = New TableCell
             m_lbl_titulo = New Label
@@ -534,7 +534,7 @@ Partial Class frm_ort_reporteTecnico
             dtt_ots = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_reporteTecnico=" & m_obj_reporteTecnico.a_int_id & " and id_tipoProgramacion=" & 6 & ") group by ([id_documento.ot]),([doc_documento_ot_documento_numero]),([doc_documento_ot_prefijo]", "[id_documento.ot]", "[id_documento.ot],[doc_documento_ot_documento_numero],[doc_documento_ot_prefijo]", web.f_str_empresaActual)
 
             m_dtt_empleados = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_reporteTecnico=" & a_int_idRegistroSeleccionado, "", "distinct id_usuario as id,seg_usuario_usuario,seg_usuario_nombre", web.f_str_empresaActual("ort_programacion"))
-            m_dtt_ubicacion = capadatos.samm_datos.geo_ubicacion.f_dttgeo_ubicaciones("idobjeto=" & a_int_idRegistroSeleccionado & "and tabla='ort_reportetecnico'", "", "id", "")
+            m_dtt_ubicacion = capadatos.samm_datos.geo_ubicacion.f_dttgeo_ubicaciones("idobjeto=" & a_int_idRegistroSeleccionado & " and tabla='ort_reportetecnico'", "", "id", "")
             m_tbl.Controls.Add(f_str_crearEtiqueta(web.f_str_textoDesdeArchivoRecurso("res_metadata", "ort_reportetecnico_reportetecnico"), m_obj_reporteTecnico.a_str_reporteTecnico))
             m_tbl.Controls.Add(f_str_crearEtiqueta(web.f_str_textoDesdeArchivoRecurso("res_metadata", "ort_reportetecnico_numero") & ": ", m_obj_reporteTecnico.a_str_reporteTecnico_codigo))
             If CInt(dtt_programaciones.Rows(0)("tercero")) > 0 Then

@@ -15,7 +15,7 @@
     <samtags:BotonImagen ID="imbAyuda" runat="server" ImageUrl="~/images/botones/ayuda.gif" CausesValidation="false" ToolTip="Ayuda" />
 </asp:Content>
 <asp:Content ID="cnt_grilla" ContentPlaceHolderID="cph_grilla" runat="server">
-    <samtags:Grilla ID="griPrincipal" runat="server" />
+    <samtags:Grilla ID="griPrincipal" runat="server" OnSeleccionar="s_seleccionarItemGrilla" />
 </asp:Content>
 <asp:Content ID="cnt_barra" ContentPlaceHolderID="cph_barraHerramientas" runat="server">
     <samtags:BarraHerramientas ID="barraHerramientas" runat="server" />
@@ -24,6 +24,6 @@
     <samtags:Informacion ID="infPrincipal" runat="server" />
 </asp:Content>
 <asp:Content ID="cnt_general" ContentPlaceHolderID="cph_general" runat="server">
-    <samtags:Tabs ID="Tabs" runat="server" />
+    <samtags:Tabs ID="Tabs" runat="server" OnTab="s_mostrarTab" />
     <samtags:Popup ID="popupInterno" runat="server" />
 </asp:Content>

@@ -1,0 +1,69 @@
+' Órdenes de trabajo: la página del reporte técnico (forms/ort/ort_reporteTecnico.aspx) con su grilla, barra, formulario,
+' pestañas (equipos con tiempos, variables y fallas; técnicos; gastos) y búsquedas de OT; las páginas de motivos de
+' cancelación y departamentos de solicitud, y la firma del reporte (forms/ort/rep_indicador.aspx).
+
+Public Class OrdenesTrabajoTests
+
+    Private Const STR_PAGINA As String = "/forms/ort/ort_reporteTecnico.aspx"
+
+    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
+        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
+        Return p_obj
+    End Function
+
+    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
+    End Function
+
+    Private Shared Function f_obj_enlace(p_obj_nav As Navegador, p_obj As Respuesta, p_str_enlace As String) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, p_str_enlace))
+    End Function
+
+    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
+        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
+    End Function
+
+    ' Un reporte técnico propio de la prueba: equipo, OT en curso con ese equipo, una actividad y el reporte con una fila
+    ' de tiempo (2 h desde el 1/12/2026 8:00) del administrador. Devuelve (reporte, OT, equipo, actividad, fila).
+    Private Shared Function f_intV_reporte() As Integer()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values (@e, @e, '01', uuid(), 1, now())", "@e", "Equipo " & l_str)
+        Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, id_tipodocumento, id_estadoTipoDocumento, id_equipo, id_tercero_cliente, eid, uid, id_usuario_creo, fecha_creo) " &
+                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = 'CUR'), @e, 0, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo)
+        f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@o, @e, '01', uuid(), 1, now())", "@o", l_int_ot, "@e", l_int_equipo)
+        Dim l_int_act = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", "Actividad " & l_str)
+        f_int_ejecutar("insert into [cat_catalogo.actividad] (id, duracionEstimada, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, '01', uuid(), 1, now())", "@a", l_int_act)
+        Dim l_int_rep = f_int_insertar("insert into ort_reporteTecnico (reporteTecnico, numero, trabajos, eid, uid, id_usuario_creo, fecha_creo) values (@r, '7', 'Revisión', '01', uuid(), 1, now())", "@r", "Reporte " & l_str)
+        Dim l_int_fila = f_int_insertar("insert into ort_programacion (id_reporteTecnico, [id_documento.ot], id_usuario, [id_catalogo.actividad], desde_fh, duracion, hasta_fh, id_tipoProgramacion, eid, uid, id_usuario_creo, fecha_creo) " &
+                                        "values (@r, @o, 1, @a, '2026-12-01 08:00', 2, '2026-12-01 10:00', 6, '01', uuid(), 1, now())", "@r", l_int_rep, "@o", l_int_ot, "@a", l_int_act)
+        Return {l_int_rep, l_int_ot, l_int_equipo, l_int_act, l_int_fila}
+    End Function
+
+    ' Abre el reporte y su pestaña de equipos; p_str_subpestana (tiempos, variables, fallas …) si se da.
+    Private Shared Function f_obj_equipos(p_obj_nav As Navegador, p_int_reporte As Integer, Optional p_str_subpestana As String = "") As Respuesta
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, STR_PAGINA & "?id=" & p_int_reporte))
+        l_obj = f_obj_enlace(p_obj_nav, l_obj, "lnk_inc_equipo")
+        If p_str_subpestana <> "" Then l_obj = f_obj_enlace(p_obj_nav, l_obj, "lnk_" & p_str_subpestana)
+        Return l_obj
+    End Function
+
+    ' Desde el menú: la página lista el reporte, su barra abre las búsquedas de OT y la pestaña de equipos muestra la OT del
+    ' reporte con sus pestañas.
+    <Fact>
+    Public Sub reporteTecnico_DesdeElMenuConPestanaDeEquipos()
+        Dim l_intV = f_intV_reporte()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("ort/ort_reporteTecnico.aspx", l_obj.a_str_html)
+            l_obj = f_obj_equipos(l_obj_nav, l_intV(0))
+            IO.File.WriteAllText("/tmp/h8/t.html", l_obj.a_str_html)
+            Dim l_str = Navegador.f_str_sin_etiquetas(l_obj.a_str_html)
+            Assert.Contains("Buscar OT a reportar", l_str)
+            Assert.Contains("OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV(1))), Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos"))
+            For Each l_str_tab In {"lnk_tiempos", "lnk_variables", "lnk_fallas", "lnk_observaciones", "lnk_pendientes"}
+                Assert.Contains(l_str_tab, l_obj.a_str_html)
+            Next
+        End Using
+    End Sub
+
+End Class
