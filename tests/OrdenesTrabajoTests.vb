@@ -56,13 +56,27 @@ Public Class OrdenesTrabajoTests
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
             Assert.Contains("ort/ort_reporteTecnico.aspx", l_obj.a_str_html)
             l_obj = f_obj_equipos(l_obj_nav, l_intV(0))
-            IO.File.WriteAllText("/tmp/h8/t.html", l_obj.a_str_html)
             Dim l_str = Navegador.f_str_sin_etiquetas(l_obj.a_str_html)
             Assert.Contains("Buscar OT a reportar", l_str)
             Assert.Contains("OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV(1))), Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos"))
             For Each l_str_tab In {"lnk_tiempos", "lnk_variables", "lnk_fallas", "lnk_observaciones", "lnk_pendientes"}
                 Assert.Contains(l_str_tab, l_obj.a_str_html)
             Next
+        End Using
+    End Sub
+
+    ' Tiempos: la pestaña lista la actividad del reporte y guarda la duración que da su nueva hora final; una hora final
+    ' anterior al inicio no cambia nada.
+    <Fact>
+    Public Sub tiempos_GuardaLaDuracionYRechazaFinAnterior()
+        Dim l_intV = f_intV_reporte()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_equipos(l_obj_nav, l_intV(0), "tiempos")
+            Assert.Contains("Actividad", Navegador.f_str_texto(l_obj.a_str_html, "grvTiempos"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarTiempos", "txtHasta_0_txt_hora_0", "07:00")
+            Assert.Equal(2D, CDec(f_obj_escalar("select duracion from ort_programacion where id = @i", "@i", l_intV(4))))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarTiempos", "txtHasta_0_txt_hora_0", "11:30")
+            Assert.Equal("3.5000|11:30", CStr(f_obj_escalar("select concat(duracion, '|', date_format(hasta_fh, '%H:%i')) from ort_programacion where id = @i", "@i", l_intV(4))))
         End Using
     End Sub
 

@@ -106,21 +106,26 @@ Namespace samm_logica
         End Function
 
         ''' <summary>
-        ''' Guarda los tiempos de la grilla (id, cantidad, hasta_h): por técnico cada fila empieza donde acabó la anterior,
-        ''' desde p_dat_fecha; sin cantidad la duración sale de la hora final, que debe ser posterior al inicio. "" o el error.
+        ''' Guarda los tiempos de la grilla (id, cantidad, hasta_h): por técnico cada fila empieza donde acabó la anterior
+        ''' (la primera en p_dat_fecha) y dura hasta su hora final (sin ella, su cantidad de horas). Una hora final que no
+        ''' es posterior al inicio no guarda nada y devuelve el mensaje; si no, "" o el error.
         ''' </summary>
         Public Shared Function f_str_guardarTiempos(ByVal p_obj_programacion As samm_datos.ort_programacion, ByVal p_dtt_tiempos As DataTable, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_bol_validarCruce As Boolean) As String
             Dim l_dic_fin As New Dictionary(Of Integer, Date)
+            Dim l_lst As New List(Of Object())
             For Each l_dtr As DataRow In p_dtt_tiempos.Rows
                 Dim l_obj As New samm_datos.ort_programacion(CInt(l_dtr("id")), p_int_idUsuario)
                 Dim l_dat_desde As Date = If(l_dic_fin.ContainsKey(l_obj.a_int_id_usuario), l_dic_fin(l_obj.a_int_id_usuario), If(p_dat_fecha > Date.MinValue, p_dat_fecha, l_obj.a_dat_desde_fh))
                 Dim l_dbl As Double = Miscelanea.f_dbl_stringADouble(Convert.ToString(l_dtr("cantidad")))
                 Dim l_ts As TimeSpan
-                If l_dbl <= 0 AndAlso TimeSpan.TryParse(Convert.ToString(l_dtr("hasta_h")), l_ts) Then l_dbl = (l_dat_desde.Date.Add(l_ts) - l_dat_desde).TotalHours
+                If TimeSpan.TryParse(Convert.ToString(l_dtr("hasta_h")), l_ts) AndAlso Convert.ToString(l_dtr("hasta_h")) <> "00:00" Then l_dbl = (l_dat_desde.Date.Add(l_ts) - l_dat_desde).TotalHours
                 If l_dbl <= 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "horaFinalMenorInicial")
-                Dim l_str As String = Idae.f_str_ejecutarComandoSQL("update ort_programacion set desde_fh = @p1, duracion = @p2, hasta_fh = @p3, id_usuario_modifico = @p4, fecha_modifico = now() where id = @p0", l_obj.a_int_id, l_dat_desde, l_dbl, l_dat_desde.AddHours(l_dbl), p_int_idUsuario)
-                If l_str <> "" Then Return l_str
+                l_lst.Add({l_obj.a_int_id, l_dat_desde, l_dbl, l_dat_desde.AddHours(l_dbl), p_int_idUsuario})
                 l_dic_fin(l_obj.a_int_id_usuario) = l_dat_desde.AddHours(l_dbl)
+            Next
+            For Each l_objV As Object() In l_lst
+                Dim l_str As String = Idae.f_str_ejecutarComandoSQL("update ort_programacion set desde_fh = @p1, duracion = @p2, hasta_fh = @p3, id_usuario_modifico = @p4, fecha_modifico = now() where id = @p0", l_objV)
+                If l_str <> "" Then Return l_str
             Next
             Return ""
         End Function
