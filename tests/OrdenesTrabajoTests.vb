@@ -80,4 +80,37 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
+    ' Variables: la pestaña muestra la variable del equipo con su rango (la comprobación validarIntervaloAtributo) y guarda
+    ' su valor en el equipo, la OT y la fecha dadas.
+    <Fact>
+    Public Sub variables_RangoYGuardaValor()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "Presión " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_atr = f_int_insertar("insert into cat_atributo (atributo, esVariable, valorMinimo, valorMaximo, id_seccionAtributo, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, '10', '20', 0, '01', uuid(), 1, now())", "@a", l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_equipos(l_obj_nav, l_intV(0), "variables")
+            Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvAtributos"))
+            Assert.Contains("validarIntervaloAtributo(", l_obj.a_str_html)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txt_valor_0", "15", "fec_fecha_txt_fecha", "02/12/2026", "txt_horometro", "120")
+            Assert.Equal("15", CStr(f_obj_escalar("select equipoAtributo from equ_equipoAtributo where id_atributo = @a and id_equipo = @e", "@a", l_int_atr, "@e", l_intV(2))))
+        End Using
+        f_int_ejecutar("update cat_atributo set active = 0 where id = @a", "@a", l_int_atr)
+    End Sub
+
+    ' Fallas: marcada una falla y guardada, queda como evento del equipo en el reporte.
+    <Fact>
+    Public Sub fallas_GuardaLaFallaMarcada()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "Fuga " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_falla = f_int_insertar("insert into equ_falla (falla, equ_tipofalla_tipofalla, eid, uid, id_usuario_creo, fecha_creo) values (@f, 'Mecánica', '01', uuid(), 1, now())", "@f", l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_equipos(l_obj_nav, l_intV(0), "fallas")
+            Dim l_str_chb = Navegador.f_str_nombre(l_obj.a_str_html, "chb_fallas")
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_chb, New Dictionary(Of String, String) From {{l_str_chb, "on"}}))
+            Dim l_str_nodo = Regex.Match(l_obj.a_str_html, "name=""([^""]*trv_fallas_cs_\d+)"" type=""checkbox"" /><a [^>]*>" & l_str).Groups(1).Value
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", l_str_nodo, "on")
+            Assert.Equal(l_intV(2), CInt(f_obj_escalar("select e.id_equipo from dis_evento e join equ_trazabilidad t on t.id_evento = e.id where e.id_falla = @f and t.id_reporteTecnico = @r and e.active = 1", "@f", l_int_falla, "@r", l_intV(0))))
+        End Using
+    End Sub
+
 End Class

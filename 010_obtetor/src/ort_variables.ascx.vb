@@ -485,7 +485,7 @@ Partial Class controles_ort_ort_variables
             ' is saved and the user is asked to check the data.
             If IsNumeric(Me.txt_horometro.Text) AndAlso CType(Me.fec_fecha, fechaAvanzada).FechaSeleccionada > CDate("1/1/1900") Then
 
-                Dim v_dtt_trazas As DataTable = equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & CInt(enu_tipoTraza.MovimientoOT) & " and id_reporteTecnico=" & CInt(Me.m_obj_programacion.a_int_id_reporteTecnico) & "and id_equipo=" & Me.a_int_idEquipo,
+                Dim v_dtt_trazas As DataTable = equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & CInt(enu_tipoTraza.MovimientoOT) & " and id_reporteTecnico=" & CInt(Me.m_obj_programacion.a_int_id_reporteTecnico) & " and id_equipo=" & Me.a_int_idEquipo,
                                                                                    "fecha_ff desc", "top 1 id,id_equipo,fecha_ff,horometro", "")
                 ' An existing reading for this report and equipment is updated in place as a
                 ' Normal trace. Otherwise a new reading is registered through the report.
@@ -505,7 +505,7 @@ Partial Class controles_ort_ort_variables
 
         Else
             'Obtiene la última trazabilidad de la ot para verificar si cambió el estado.
-            Dim v_dtt_trazas As DataTable = equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & CInt(enu_tipoTraza.MovimientoOT) & " and id_reporteTecnico=" & CInt(Me.m_obj_programacion.a_int_id_reporteTecnico) & "and id_equipo=" & Me.a_int_idEquipo,
+            Dim v_dtt_trazas As DataTable = equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & CInt(enu_tipoTraza.MovimientoOT) & " and id_reporteTecnico=" & CInt(Me.m_obj_programacion.a_int_id_reporteTecnico) & " and id_equipo=" & Me.a_int_idEquipo,
                                                                                      "fecha_ff desc", "top 1 id,id_equipo,fecha_ff,horometro", "")
 
             Dim v_equ_equipo As New equ_equipo(Me.a_int_idEquipo, f_int_usuarioActual)
