@@ -113,4 +113,21 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
+    ' Técnicos: uno buscado y agregado queda en el reporte con las mismas OT, actividades y horas del primero.
+    <Fact>
+    Public Sub tecnicos_AgregaTecnicoBuscado()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "tec" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_cargo = f_int_insertar("insert into seg_cargo (cargo, estecnico, eid, uid, id_usuario_creo, fecha_creo) values ('Técnico de campo', 1, '01', uuid(), 1, now())")
+        Dim l_int_tec = f_int_insertar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, id_cargo, habilitado, cambiarClave, eid, uid, id_usuario_creo, fecha_creo) values (@u, '', @u, '', 2, @c, 1, 0, '01', uuid(), 1, now())", "@u", l_str, "@c", l_int_cargo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_intV(0))), "lnk_inc_tecnicos")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "busTecnicos_bti_busqueda", "busTecnicos_txt_busqueda", l_str)
+            Dim l_str_casilla = Navegador.f_str_nombre(l_obj.a_str_html, "busTecnicos_cbl_listado_0")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", l_str_casilla, Navegador.f_str_valor(l_obj.a_str_html, l_str_casilla))
+            Assert.Equal("08:00|2.0000", CStr(f_obj_escalar("select concat(date_format(desde_fh, '%H:%i'), '|', duracion) from ort_programacion where id_reporteTecnico = @r and id_usuario = @u and active = 1", "@r", l_intV(0), "@u", l_int_tec)))
+            Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "gri_tecnicos_grvLista"))
+        End Using
+    End Sub
+
 End Class

@@ -7,16 +7,16 @@
 <%@ Register Src="~/controles/doc/inc_pendientes.ascx" TagName="inc_pendientes_5" TagPrefix="uc" %>
 <%@ Register Src="~/controles/ort/ort_reporteTecnico_equipo.ascx" TagName="ort_reporteTecnico_equipo_6" TagPrefix="uc" %>
 <asp:Label ID="lbl_ot" runat="server" />
-<uc:busquedaAvanzada_0 ID="busOts" runat="server" />
+<uc:busquedaAvanzada_0 ID="busOts" runat="server" a_str_tabla="doc_documento_ot" a_str_campo="documento_numero" />
 <asp:Label ID="lbl_equipos" runat="server" />
-<uc:busquedaAvanzada_0 ID="bus_equipo" runat="server" />
+<uc:busquedaAvanzada_0 ID="bus_equipo" runat="server" a_str_tabla="equ_equipo" a_str_campo="equipo" />
 <asp:Label ID="lbl_ots" runat="server" />
 <asp:DropDownList ID="drp_ots" runat="server" AutoPostBack="true" />
 <asp:Label ID="lbl_tipo_ot" runat="server" />
-<uc:busquedaAvanzada_0 ID="bus_tipo_ots" runat="server" />
+<uc:busquedaAvanzada_0 ID="bus_tipo_ots" runat="server" a_str_tabla="doc_subtipoDocumento" />
 <table><tr id="tr_tipo_ot" runat="server"><td></td></tr></table>
 <asp:Label ID="lbl_tiposervicio" runat="server" />
-<uc:busquedaAvanzada_0 ID="bus_tipoServicio" runat="server" />
+<uc:busquedaAvanzada_0 ID="bus_tipoServicio" runat="server" a_str_tabla="gen_tipoServicio" />
 <table><tr id="tr_nuevaOt" runat="server"><td></td></tr></table>
 <samtags:BotonImagen ID="bti_crearOT" runat="server" ImageUrl="~/images/botones/crearot.gif" ToolTip="bti_crearOT" />
 <asp:Label ID="lbl_mensaje" runat="server" />

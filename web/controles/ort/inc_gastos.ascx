@@ -3,11 +3,11 @@
 <%@ Register Src="~/controles/general/popup.ascx" TagName="popup_1" TagPrefix="uc" %>
 <asp:Label ID="lbl_gasto" runat="server" />
 <asp:Label ID="lbl_gastos" runat="server" />
-<uc:busquedaAvanzada_0 ID="bus_gasto" runat="server" />
+<uc:busquedaAvanzada_0 ID="bus_gasto" runat="server" a_str_tabla="gas_gasto" a_str_campo="gasto" />
 <asp:Label ID="lbl_subtipo" runat="server" />
-<uc:busquedaAvanzada_0 ID="bus_subtipo" runat="server" />
+<uc:busquedaAvanzada_0 ID="bus_subtipo" runat="server" a_str_tabla="cat_subtipoCatalogo" />
 <asp:Label ID="lbl_otro" runat="server" />
-<uc:busquedaAvanzada_0 ID="bus_otro" runat="server" />
+<uc:busquedaAvanzada_0 ID="bus_otro" runat="server" a_str_tabla="cat_catalogo_otro" a_str_campo="catalogo" />
 <samtags:BotonImagen ID="bti_aprobar" runat="server" ImageUrl="~/images/botones/aprobar.gif" ToolTip="bti_aprobar" />
 <asp:GridView ID="grd_detalleGasto" runat="server" AutoGenerateColumns="false" CssClass="grilla" DataKeyNames="id">
     <Columns>

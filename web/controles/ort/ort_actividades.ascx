@@ -6,5 +6,5 @@
 <asp:HiddenField ID="hdd_actividadDefectoID" runat="server" />
 <asp:Label ID="lbl_actividadDefecto" runat="server" />
 <samtags:BotonImagen ID="bti_agregar" runat="server" ImageUrl="~/images/botones/agregar.gif" ToolTip="bti_agregar" />
-<uc:busquedaAvanzadaMultiple_0 ID="busActividades" runat="server" />
+<uc:busquedaAvanzadaMultiple_0 ID="busActividades" runat="server" a_str_tabla="cat_catalogo_actividad" a_str_campo="catalogo" />
 <div id="Div1" runat="server"></div>

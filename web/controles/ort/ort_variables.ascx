@@ -2,13 +2,13 @@
 <%@ Register Src="~/controles/general/busquedaAvanzada.ascx" TagName="busquedaAvanzada_0" TagPrefix="uc" %>
 <%@ Register Src="~/controles/general/fechaAvanzada.ascx" TagName="fechaAvanzada_1" TagPrefix="uc" %>
 <asp:Label ID="lbl_equipo" runat="server" />
-<uc:busquedaAvanzada_0 ID="bus_equipo" runat="server" />
+<uc:busquedaAvanzada_0 ID="bus_equipo" runat="server" a_str_tabla="equ_equipo" a_str_campo="equipo" />
 <asp:Label ID="Label1" runat="server" />
 <uc:fechaAvanzada_1 ID="fec_fecha" runat="server" />
 <asp:Label ID="lbl_horometro" runat="server" />
 <asp:TextBox ID="txt_horometro" runat="server" />
 <asp:Label ID="lbl_estadoEquipo" runat="server" />
-<uc:busquedaAvanzada_0 ID="bus_estadoEquipo" runat="server" />
+<uc:busquedaAvanzada_0 ID="bus_estadoEquipo" runat="server" a_str_tabla="equ_estadoEquipo" />
 <asp:Label ID="lbl_atributoOT" runat="server" />
 <asp:Label ID="lbl_evento" runat="server" />
 <asp:HyperLink ID="hyp_evento" runat="server" />
