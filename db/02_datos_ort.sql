@@ -1,7 +1,7 @@
 -- Órdenes de trabajo: las pantallas del módulo en el menú (reporte técnico, motivos de cancelación y departamentos de
 -- solicitud), sus pestañas (las páginas de 006 cargan sus vistas de las hijas de la fila de comandos de la página,
 -- tipo 3; el control de pestañas muestra los enlaces de las hijas de la pantalla, tipo 1: van en las dos), las
--- pestañas de la de equipos (hijas de la primera fila inc_equipo), los botones de la barra del reporte que abren las búsquedas de OT, y los estados de
+-- pestañas de la de equipos (hijas de la primera fila inc_equipo), el botón buscar de la barra del reporte (la selección de OT, que abre la búsqueda de OT a reportar), y los estados de
 -- las OT (tipo de documento 2) y de los gastos que las reglas de reporte leen por código.
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
 ('Reportes técnicos', 'ort_reporteTecnico', '~/forms/ort/ort_reporteTecnico.aspx', 1, 20, '01', uuid(), 1, now()),
@@ -29,8 +29,7 @@ select t.nombre, t.control, null, 1, e.id, t.orden, '01', uuid(), 1, now() from 
 join (select min(id) as id from gui_funcionalidad where nombreControl = 'inc_equipo' and id_tipoFuncionalidad = 1) e;
 insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
 select b.nombre, b.control, '', b.imagen, 2, c.id, b.comando, b.orden, '01', uuid(), 1, now() from (
-  select 'Buscar OT a reportar' as nombre, 'pop_busquedaOtReportar' as control, 'buscar.gif' as imagen, 'busquedaOtReportar' as comando, 5 as orden
-  union all select 'Seleccionar OT', 'pop_busquedaOT', 'buscar.gif', 'busquedaOT', 6) b
+  select 'Seleccionar OT' as nombre, 'inc_seleccionarOT' as control, 'buscar.gif' as imagen, 'buscar' as comando, 5 as orden) b
 join gui_funcionalidad c on c.nombreControl = 'ort_reporteTecnico' and c.id_tipoFuncionalidad = 3;
 
 insert into doc_estadoTipoDocumento (estadoTipoDocumento, estadoTipoDocumento_codigo, id_tipoDocumento, orden, editaDocumento, puedeRegresar, eid, uid, id_usuario_creo, fecha_creo)

@@ -130,4 +130,44 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
+    ' Gastos: un elemento "otro" elegido crea el gasto del reporte con su línea, enlazada a la OT del reporte.
+    <Fact>
+    Public Sub gastos_AgregaLineaYCreaGasto()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "Peaje " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_otro = f_int_insertar("insert into cat_catalogo (catalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, 6, '01', uuid(), 1, now())", "@c", l_str)
+        f_int_ejecutar("insert into [cat_catalogo.otro] (id, costo, eid, uid, id_usuario_creo, fecha_creo) values (@i, 5000, '01', uuid(), 1, now())", "@i", l_int_otro)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_intV(0))), "lnk_inc_gastos")
+            IO.File.WriteAllText("/tmp/h8/t.html", l_obj.a_str_html)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_otro_bti_busqueda", "bus_otro_txt_busqueda", l_str)
+            Dim l_str_lista = Navegador.f_str_nombre(l_obj.a_str_html, "bus_otro_drpListado")
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_lista, New Dictionary(Of String, String) From {{l_str_lista, CStr(l_int_otro)}}))
+            IO.File.WriteAllText("/tmp/h8/t2.html", l_obj.a_str_html)
+            Dim l_int_gasto = CInt(f_obj_escalar("select id_gasto from ort_reporteTecnico where id = @r", "@r", l_intV(0)))
+            Assert.Equal(l_int_otro, CInt(f_obj_escalar("select id_catalogo from gas_detalleGasto where id_gasto = @g and active = 1", "@g", l_int_gasto)))
+            Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_detalleGasto"))
+        End Using
+    End Sub
+
+    ' Selección de OT (botón buscar de la barra) y su búsqueda de OT a reportar: el filtro por cliente deja en la lista la
+    ' OT abierta de ese cliente; con fechas sin OT la lista queda vacía.
+    <Fact>
+    Public Sub seleccionOT_BuscaPorClienteYSinResultado()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "Cliente " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", l_str)
+        f_int_ejecutar("update doc_documento set id_tercero_cliente = @t where id = @o", "@t", l_int_cliente, "@o", l_intV(1))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA)), "lnk_buscar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_buscarOT")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tercero_cliente_bti_busqueda", "bus_tercero_cliente_txt_busqueda", l_str)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", CStr(l_int_cliente))
+            Dim l_str_numero = CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV(1)))
+            Assert.Equal(l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", "-1", "fec_fecha_fh_txt_fecha", "01/01/2001", "fec_fecha_fh_bus_txt_fecha", "02/01/2001")
+            Assert.Equal("", Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
+        End Using
+    End Sub
+
 End Class
