@@ -41,3 +41,14 @@ select e.nombre, e.codigo, e.tipo, e.orden, e.edita, 0, '01', uuid(), 1, now() f
   union all select 'Cancelada', 'CAN', 2, 5, 0
   union all select 'Legalizado', 'LEG', 0, 6, 0) e
 where not exists (select 1 from doc_estadoTipoDocumento d where d.estadoTipoDocumento_codigo = e.codigo and d.id_tipoDocumento = e.tipo);
+
+-- El formato con que se imprime y firma el reporte técnico (reportes/formatos/reporteTecnico.rdlc).
+insert into rep_reporte (reporte, reporte_codigo, esFormato, eid, uid, id_usuario_creo, fecha_creo)
+select 'Reporte técnico', 'formatos/reporteTecnico', 1, '01', uuid(), 1, now() from dual
+where not exists (select 1 from rep_reporte where reporte_codigo = 'formatos/reporteTecnico');
+
+-- La estrategia de correo del reporte técnico firmado (código 5_…, tabla ort_programacion): con ella la firma ofrece
+-- enviar el reporte por correo (ort/pop_correoReporte.ascx).
+insert into gen_envioCorreo (envioCorreo, envioCorreo_codigo, estrategia, tabla, id_estadoTipoDocumento, id_subtipodocumento, id_reporte, eid, uid, id_usuario_creo, fecha_creo)
+select 'Reporte técnico firmado', '5_reporteTecnico', '5', 'ort_programacion', 0, 0, 0, '01', uuid(), 1, now() from dual
+where not exists (select 1 from gen_envioCorreo where envioCorreo_codigo = '5_reporteTecnico');

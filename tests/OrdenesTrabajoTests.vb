@@ -139,11 +139,9 @@ Public Class OrdenesTrabajoTests
         f_int_ejecutar("insert into [cat_catalogo.otro] (id, costo, eid, uid, id_usuario_creo, fecha_creo) values (@i, 5000, '01', uuid(), 1, now())", "@i", l_int_otro)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_intV(0))), "lnk_inc_gastos")
-            IO.File.WriteAllText("/tmp/h8/t.html", l_obj.a_str_html)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_otro_bti_busqueda", "bus_otro_txt_busqueda", l_str)
             Dim l_str_lista = Navegador.f_str_nombre(l_obj.a_str_html, "bus_otro_drpListado")
             l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_lista, New Dictionary(Of String, String) From {{l_str_lista, CStr(l_int_otro)}}))
-            IO.File.WriteAllText("/tmp/h8/t2.html", l_obj.a_str_html)
             Dim l_int_gasto = CInt(f_obj_escalar("select id_gasto from ort_reporteTecnico where id = @r", "@r", l_intV(0)))
             Assert.Equal(l_int_otro, CInt(f_obj_escalar("select id_catalogo from gas_detalleGasto where id_gasto = @g and active = 1", "@g", l_int_gasto)))
             Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_detalleGasto"))
@@ -167,6 +165,46 @@ Public Class OrdenesTrabajoTests
             Assert.Equal(l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", "-1", "fec_fecha_fh_txt_fecha", "01/01/2001", "fec_fecha_fh_bus_txt_fecha", "02/01/2001")
             Assert.Equal("", Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
+        End Using
+    End Sub
+
+    ' Motivos de cancelación y departamentos de solicitud: cada página, desde el menú, guarda un registro nuevo de su tabla.
+    <Fact>
+    Public Sub motivosYDepartamentos_GuardanRegistroNuevo()
+        For Each l_str_tabla In {"ort_motivoCancelacion", "ort_departamentoSolicitud"}
+            Dim l_str_campo = l_str_tabla.Substring(4)
+            Dim l_str = "Registro " & Guid.NewGuid().ToString("N").Substring(0, 8)
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+                Assert.Contains("ort/" & l_str_tabla & ".aspx", l_obj.a_str_html)
+                l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ort/" & l_str_tabla & ".aspx")), "imbNuevo")
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_" & l_str_campo, l_str, "fld_" & l_str_campo & "_codigo", "C1")
+                Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from " & l_str_tabla & " where " & l_str_campo & " = @n and active = 1", "@n", l_str)))
+            End Using
+        Next
+    End Sub
+
+    ' Una imagen PNG de 1x1 como firma dibujada.
+    Private Const STR_FIRMA As String = "data:image/png;base64,iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNkYPhfDwAChwGA60e6kgAAAABJRU5ErkJggg=="
+
+    ' Firma del reporte (forms/ort/rep_indicador.aspx, como la abre la barra): muestra el reporte y su enlace público; la
+    ' firma dibujada queda en gen_firma y el PDF firmado en archivos/; la ventana de correo sin destinatarios lo dice y
+    ' con uno envía el reporte.
+    <Fact>
+    Public Sub firma_FirmaYEnviaPorCorreo()
+        Dim l_intV = f_intV_reporte()
+        Dim l_int_r = CInt(f_obj_escalar("select id from rep_reporte where reporte_codigo = 'formatos/reporteTecnico'"))
+        s_borrar_correos()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/rep_indicador.aspx?t=ort_reporteTecnico&key=f&r=" & l_int_r & "&id=" & l_intV(0) & "&acep=1"))
+            Assert.Contains("servicios/reporte/rep_indicador.aspx?qry=", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", f_dic_campos(l_obj.a_str_html, "hdd_image", STR_FIRMA, "txt_nombre", "Cliente", "chk_envioCorreo", "on")))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from gen_firma where idObjeto = @i and tabla = 'ort_reporteTecnico'", "@i", l_intV(0))))
+            Assert.NotEmpty(Directory.GetFiles(Path.Combine(a_str_sitio, "archivos", "ort_reporteTecnico", CStr(l_intV(0))), "*.pdf"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar")
+            Assert.Equal("No hay destinatarios para el correo", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar", "txt_correosAlternativos", "cliente@samm.local")
+            Assert.Contains("cliente@samm.local", f_lst_esperar_correos(1)(0).f_str_encabezado("To"))
         End Using
     End Sub
 
