@@ -71,19 +71,19 @@ Partial Class servicios_reporte_ort_firmarReporte
         ' does a dictionary that was never set.
         Dim pathReporte As String = web.f_str_pathReporte(a_dic_keyParametros("id"), a_dic_keyParametros("r"), a_str_empresaActual)
 
-        Dim reporte() As String = pathReporte.Split("\"c)
+        Dim reporte() As String = pathReporte.Split(System.IO.Path.DirectorySeparatorChar)
 
         nombreArchivo = reporte(reporte.Length - 1)
 
         ' Strips "\name" to leave the source folder, e.g. "C:\r\a.pdf" gives "C:\r".
-        Dim directorioFActual As String = pathReporte.Replace("\" & nombreArchivo, "")
+        Dim directorioFActual As String = pathReporte.Replace(System.IO.Path.DirectorySeparatorChar & nombreArchivo, "")
 
 
-        directorioPublicacion = directorioFActual & "\publica"
+        directorioPublicacion = System.IO.Path.Combine(directorioFActual, "publica")
 
         ' Removes an older copy of the same name before the move.
-        If System.IO.File.Exists(directorioPublicacion & "\" & nombreArchivo) Then
-            System.IO.File.Delete(directorioPublicacion & "\" & nombreArchivo)
+        If System.IO.File.Exists(System.IO.Path.Combine(directorioPublicacion, nombreArchivo)) Then
+            System.IO.File.Delete(System.IO.Path.Combine(directorioPublicacion, nombreArchivo))
         End If
 
         Dim v_str_resultado As String = v_obj_archivo.f_str_moverArchivo(nombreArchivo, directorioFActual, directorioPublicacion)
