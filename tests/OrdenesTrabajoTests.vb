@@ -23,13 +23,14 @@ Public Class OrdenesTrabajoTests
         Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
     End Function
 
-    ' Un reporte técnico propio de la prueba: equipo, OT en curso con ese equipo, una actividad y el reporte con una fila
+    ' Un reporte técnico propio de la prueba: equipo, OT en curso con ese equipo y un cliente propio, una actividad y el reporte con una fila
     ' de tiempo (2 h desde el 1/12/2026 8:00) del administrador. Devuelve (reporte, OT, equipo, actividad, fila).
     Private Shared Function f_intV_reporte() As Integer()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", "Cliente " & l_str)
         Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values (@e, @e, '01', uuid(), 1, now())", "@e", "Equipo " & l_str)
         Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, id_tipodocumento, id_estadoTipoDocumento, id_equipo, id_tercero_cliente, eid, uid, id_usuario_creo, fecha_creo) " &
-                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = 'CUR'), @e, 0, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo)
+                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = 'CUR'), @e, @c, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo, "@c", l_int_cliente)
         f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@o, @e, '01', uuid(), 1, now())", "@o", l_int_ot, "@e", l_int_equipo)
         Dim l_int_act = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", "Actividad " & l_str)
         f_int_ejecutar("insert into [cat_catalogo.actividad] (id, duracionEstimada, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, '01', uuid(), 1, now())", "@a", l_int_act)
@@ -57,7 +58,7 @@ Public Class OrdenesTrabajoTests
             Assert.Contains("ort/ort_reporteTecnico.aspx", l_obj.a_str_html)
             l_obj = f_obj_equipos(l_obj_nav, l_intV(0))
             Dim l_str = Navegador.f_str_sin_etiquetas(l_obj.a_str_html)
-            Assert.Contains("Buscar OT a reportar", l_str)
+            Assert.Contains("Seleccionar OT", l_str)
             Assert.Contains("OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV(1))), Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos"))
             For Each l_str_tab In {"lnk_tiempos", "lnk_variables", "lnk_fallas", "lnk_observaciones", "lnk_pendientes"}
                 Assert.Contains(l_str_tab, l_obj.a_str_html)
@@ -153,9 +154,8 @@ Public Class OrdenesTrabajoTests
     <Fact>
     Public Sub seleccionOT_BuscaPorClienteYSinResultado()
         Dim l_intV = f_intV_reporte()
-        Dim l_str = "Cliente " & Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", l_str)
-        f_int_ejecutar("update doc_documento set id_tercero_cliente = @t where id = @o", "@t", l_int_cliente, "@o", l_intV(1))
+        Dim l_int_cliente = CInt(f_obj_escalar("select id_tercero_cliente from doc_documento where id = @o", "@o", l_intV(1)))
+        Dim l_str = CStr(f_obj_escalar("select tercero from ter_tercero where id = @t", "@t", l_int_cliente))
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA)), "lnk_buscar")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_buscarOT")
