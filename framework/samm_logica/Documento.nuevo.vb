@@ -36,12 +36,6 @@ Namespace samm_logica
             Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado)
         End Function
 
-        ''' <summary>Id del estado con ese código (doc_estadoTipoDocumento) para el tipo de documento (0: cualquiera); 0 si no hay.</summary>
-        Public Shared Function f_int_estadoDocumento(ByVal p_str_codigo As String, ByVal p_int_idTipoDocumento As Integer, ByVal p_str_eid As String) As Integer
-            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = @p0 and (@p1 = 0 or id_tipoDocumento = @p1) and active = 1 order by id limit 1", p_str_codigo, p_int_idTipoDocumento)
-            Return If(l_dtt.Rows.Count = 0, 0, CInt(l_dtt.Rows(0)(0)))
-        End Function
-
         ''' <summary>
         ''' Crea una OT (copia de cliente, sucursal y zona de p_obj_ot) para el equipo y el servicio, en estado NUE; el id
         ''' de la nueva o 0 con el error en p_str_mensaje.

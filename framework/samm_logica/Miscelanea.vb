@@ -18,16 +18,20 @@ Namespace samm_logica
             Return IsNumeric(p_str_valor)
         End Function
 
-        ''' <summary>Los enteros de una lista "1,2,3" (se omiten los vacíos).</summary>
-        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
-            Return If(p_str_lista, "").Split(","c).Where(Function(s) IsNumeric(s)).Select(Function(s) CInt(s)).ToArray
-        End Function
-
         ''' <summary>El número de un texto con punto decimal; 0 si no lo es.</summary>
         Public Shared Function f_dbl_stringADouble(ByVal p_str_valor As String) As Double
             Dim l_dbl As Double = 0
             Double.TryParse(If(p_str_valor, "").Replace(",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, l_dbl)
             Return l_dbl
+        End Function
+        ''' <summary>Una lista de ids separados por comas como enteros (sin los vacíos).</summary>
+        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
+            Return If(p_str_lista, "").Split(","c).Where(Function(s) s.Trim <> "").Select(Function(s) CInt(s.Trim)).ToArray
+        End Function
+
+        ''' <summary>p_int_cantidad espacios de HTML.</summary>
+        Public Shared Function f_str_espacios(ByVal p_int_cantidad As Integer) As String
+            Return String.Concat(Enumerable.Repeat("&nbsp;", p_int_cantidad))
         End Function
     End Class
 

@@ -27,7 +27,7 @@ Namespace samm_logica
         Public Shared Function f_bol_puedereportar(ByVal p_int_idReporte As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, Optional ByVal p_bol_validarGasto As Boolean = True) As Boolean
             If p_int_idReporte <= 0 Then Return True
             Return Idae.f_dtt_consultar("select 1 from ort_programacion p join doc_documento d on d.id = p.[id_documento.ot] join doc_estadoTipoDocumento e on e.id = d.id_estadoTipoDocumento where p.id_reporteTecnico = @p0 and p.active = 1 and e.editaDocumento = 0 " &
-                If(p_bol_validarGasto, "union select 1 from ort_reporteTecnico r join gas_gasto g on g.id = r.id_gasto join doc_estadoTipoDocumento e on e.id = g.id_estadoTipoDocumento where r.id = @p0 and e.estadoTipoDocumento_codigo in ('LEG', 'CER')", ""), p_int_idReporte).Rows.Count = 0
+                If(p_bol_validarGasto, "union select 1 from ort_reporteTecnico r join gas_gasto g on g.id = r.id_gasto join doc_estadoTipoDocumento e on e.id = g.id_estadoTipoDocumento where r.id = @p0 and e.estadoTipoDocumento_codigo = 'CER'", ""), p_int_idReporte).Rows.Count = 0
         End Function
 
         ''' <summary>Las OT del reporte, "1,2".</summary>
@@ -192,7 +192,7 @@ Namespace samm_logica
 
         ''' <summary>El reporte se puede borrar: no tiene gasto o su gasto no está legalizado ni cerrado.</summary>
         Public Function f_bol_eliminarReporteGasto(ByVal p_int_idReporte As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String) As Boolean
-            Return Idae.f_dtt_consultar("select 1 from ort_reporteTecnico r join gas_gasto g on g.id = r.id_gasto join doc_estadoTipoDocumento e on e.id = g.id_estadoTipoDocumento where r.id = @p0 and e.estadoTipoDocumento_codigo in ('LEG', 'CER')", p_int_idReporte).Rows.Count = 0
+            Return Idae.f_dtt_consultar("select 1 from ort_reporteTecnico r join gas_gasto g on g.id = r.id_gasto join doc_estadoTipoDocumento e on e.id = g.id_estadoTipoDocumento where r.id = @p0 and e.estadoTipoDocumento_codigo = 'CER'", p_int_idReporte).Rows.Count = 0
         End Function
 
         ''' <summary>Borra el reporte técnico (él y sus filas quedan inactivos); "" o el error.</summary>
