@@ -92,7 +92,7 @@ Public Class OrdenesTrabajoTests
             Dim l_obj = f_obj_equipos(l_obj_nav, l_intV(0), "variables")
             Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvAtributos"))
             Assert.Contains("validarIntervaloAtributo(", l_obj.a_str_html)
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txt_valor_0", "15", "fec_fecha_txt_fecha", "02/12/2026", "txt_horometro", "120")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txt_valor_0", "15", "fec_fecha_txt_fecha", "02/12/2026")
             Assert.Equal("15", CStr(f_obj_escalar("select equipoAtributo from equ_equipoAtributo where id_atributo = @a and id_equipo = @e", "@a", l_int_atr, "@e", l_intV(2))))
         End Using
         f_int_ejecutar("update cat_atributo set active = 0 where id = @a", "@a", l_int_atr)
