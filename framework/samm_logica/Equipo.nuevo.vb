@@ -172,6 +172,39 @@ Namespace samm_logica
             If p_str_filtro <> "" Then l_str_filtro &= " and " & p_str_filtro
             Return equ_equipo.f_dttequ_equipos(l_str_filtro, "equipo", "id, equipo, equipo_serial, equipo_codigo", p_str_eid)
         End Function
+
+        ''' <summary>
+        ''' La forma de 10 argumentos (010 ort_variables y el reporte técnico): actualiza la traza p_int_idTraza o, sin ella,
+        ''' pone la lectura en el equipo (y su estado, si viene) y la deja en una traza nueva del tipo, OT y reporte dados.
+        ''' </summary>
+        Public Shared Function f_str_actualizarHorometro(ByVal p_int_idEquipo As Integer, ByVal p_int_idTraza As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, ByVal p_enu_tipo As enu_tipoTraza, ByVal p_str_traza As String, ByVal p_int_idOT As Integer, ByVal p_int_idReporte As Integer, ByVal p_int_idEstado As Integer) As String
+            If p_dat_fecha.Year <= 1900 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "fechaInvalida")
+            If p_int_idTraza > 0 Then Return capadatos.Idae.f_str_ejecutarComandoSQL("update equ_trazabilidad set horometro = @p1, fecha_ff = @p2, id_usuario_modifico = @p3, fecha_modifico = now() where id = @p0", p_int_idTraza, p_dbl_horometro, p_dat_fecha, p_int_idUsuario)
+            Dim l_obj_equipo As New equ_equipo(p_int_idEquipo, p_int_idUsuario)
+            l_obj_equipo.a_dbl_horometroActual = p_dbl_horometro
+            l_obj_equipo.a_dat_ultimaLectura_fh = p_dat_fecha
+            If p_int_idEstado > 0 Then l_obj_equipo.a_int_id_estadoEquipo = p_int_idEstado
+            Dim l_str As String = l_obj_equipo.f_strActualizar()
+            If l_str = "" Then l_str = f_str_trazar(l_obj_equipo, CInt(p_enu_tipo), 0, p_int_idOT, p_dat_fecha, If(p_str_traza, ""), p_dbl_horometro, p_int_idUsuario, p_int_idReporte)
+            Return l_str
+        End Function
+
+        ''' <summary>Guarda el movimiento del equipo (su traza nueva y el equipo); "" o el error.</summary>
+        Public Shared Function f_str_regMovimiento(ByVal p_obj_traza As equ_trazabilidad, ByVal p_obj_equipo As equ_equipo, ByVal p_str_licencia As String, ByVal p_str_eid As String) As String
+            Dim l_str As String = p_obj_traza.f_strInsertar(p_str_licencia, p_str_eid, Nothing)
+            If l_str <> "" Then Return l_str
+            Return p_obj_equipo.f_strActualizar(Nothing)
+        End Function
+
+        ''' <summary>
+        ''' Variables del equipo (cat_atributo.esVariable) agrupadas por sección: una fila de sección (id_atributo vacío) y
+        ''' sus atributos con límites (valorMinimo, valorMaximo) y el último valor registrado (ultimovalor).
+        ''' </summary>
+        Public Shared Function f_dtt_variablesAgrupadas(ByVal p_int_idEquipo As Integer, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer, ByVal p_int_idOT As Integer, ByVal p_int_idReporte As Integer) As DataTable
+            Return Idae.f_dtt_consultar("select * from (select s.id as seccion, s.orden, 0 as o, null as id_atributo, s.seccionAtributo as cat_atributo_atributo, '' as valorMinimo, '' as valorMaximo, 0 as esObligatorio, '' as ultimovalor from cat_seccionAtributo s where s.active = 1 and exists (select 1 from cat_atributo a where a.id_seccionAtributo = s.id and a.esVariable = 1 and a.active = 1) " &
+                "union all select a.id_seccionAtributo, ifnull(s.orden, 0), 1, a.id, a.atributo, ifnull(a.valorMinimo, ''), ifnull(a.valorMaximo, ''), a.esObligatorio, ifnull((select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = @p0 and v.id_atributo = a.id and v.active = 1 order by v.fecha_ff desc, v.id desc limit 1), '') " &
+                "from cat_atributo a left join cat_seccionAtributo s on s.id = a.id_seccionAtributo where a.esVariable = 1 and a.active = 1) x order by orden, seccion, o, cat_atributo_atributo", p_int_idEquipo)
+        End Function
     End Class
 
 End Namespace
