@@ -260,7 +260,7 @@ Partial Class forms_seg_asignarTurnos
                 For Each tc As TableCell In fila.Cells
                     If EsNumero(tc.Text) Then
                         tc.Text = f_str_textoTecnico(CInt(tc.Text))
-                        tc.Attributes("FechaProg") = f_dat_fechaSeleccionada.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+                        tc.Attributes("FechaProg") = f_dat_fechaSeleccionada.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
                     End If
                 Next
             End If
@@ -1871,7 +1871,7 @@ Partial Class forms_seg_asignarTurnos
         For Each str_id As String In p_str_ids.Split(","c)
             Dim int_id As Integer
             If Integer.TryParse(str_id.Trim(), int_id) Then
-                lst_ids.Add(int_id.ToString(Globalization.CultureInfo.InvariantCulture))
+                lst_ids.Add(int_id.ToString(System.Globalization.CultureInfo.InvariantCulture))
             End If
         Next
         If lst_ids.Count = 0 Then Return "0"
@@ -2276,7 +2276,7 @@ Partial Class forms_seg_asignarTurnos
             End If
         Else
             ' No tiene permisos
-            str_mensajeRetorno = f_str_textoDesdeArchivoRecurso("res_mensaje", "ValidarPermisoProgramacion")
+            str_mensajeRetorno = f_str_textoDesdeArchivoRecurso("res_mensajes", "ValidarPermisoProgramacion")
             System.Web.HttpContext.Current.Session("m_bol_cargoCalendario") = True
         End If
 

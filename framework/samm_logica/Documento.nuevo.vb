@@ -36,6 +36,11 @@ Namespace samm_logica
             Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado)
         End Function
 
+        ''' <summary>La forma de 13 argumentos (010 ort_pop_progAuto): la misma regla; motivo, fecha, notificar y adjuntos no cambian el estado.</summary>
+        Public Function f_str_cambiarEstadoDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String, ByVal p_str_motivo As String, ByVal p_dat_fecha As Date, ByVal p_bol_notificar As Boolean, ByVal p_obj_1 As Object, ByVal p_obj_2 As Object, ByVal p_strV_adjuntos() As String) As String
+            Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado)
+        End Function
+
         ''' <summary>Id del estado con ese código (doc_estadoTipoDocumento) para el tipo de documento (0: cualquiera); 0 si no hay.</summary>
         Public Shared Function f_int_estadoDocumento(ByVal p_str_codigo As String, ByVal p_int_idTipoDocumento As Integer, ByVal p_str_eid As String) As Integer
             Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = @p0 and (@p1 = 0 or id_tipoDocumento = @p1) and active = 1 order by id limit 1", p_str_codigo, p_int_idTipoDocumento)

@@ -29,6 +29,18 @@ Namespace samm_logica
             Double.TryParse(If(p_str_valor, "").Replace(",", "."), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, l_dbl)
             Return l_dbl
         End Function
+
+        ''' <summary>Los días de la semana desde p_int_primerDia (DayOfWeek; 0 domingo): dia (DayOfWeek) y textoDia (nombre en la cultura actual).</summary>
+        Public Shared Function f_dtt_diasSemana(ByVal p_int_primerDia As Integer) As DataTable
+            Dim l_dtt As New DataTable
+            l_dtt.Columns.Add("dia", GetType(Integer))
+            l_dtt.Columns.Add("textoDia")
+            For l_int_i As Integer = 0 To 6
+                Dim l_int_dia As Integer = (p_int_primerDia + l_int_i) Mod 7
+                l_dtt.Rows.Add(l_int_dia, Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetDayName(CType(l_int_dia, DayOfWeek)))
+            Next
+            Return l_dtt
+        End Function
     End Class
 
 End Namespace

@@ -119,4 +119,19 @@ Namespace samm_logica
         firma = 5
     End Enum
 
+    ''' <summary>Tipo de una programación (ort_programacion.id_tipoProgramacion).</summary>
+    Public Enum enu_tipoProgramacion
+        Disponible = 1
+        NoDisponible = 2
+        Programada = 3
+        Reportada = 6
+    End Enum
+
+    ''' <summary>Orden de los técnicos en el tablero de programación (tercera parte de la preferencia preferencia_eje_ejecutivo).</summary>
+    Public Enum enu_ordenamiento
+        id_tecnico
+        priori_docu_cons_anio_codigo
+        cargo
+    End Enum
+
 End Namespace

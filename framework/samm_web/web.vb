@@ -128,6 +128,36 @@ Namespace samm_web
                 Return ex.Message
             End Try
         End Function
+
+        ''' <summary>El texto es un número (Miscelanea.EsNumero), para las páginas que lo llaman sin calificar.</summary>
+        Public Shared Function EsNumero(ByVal p_str_valor As String) As Boolean
+            Return samm_logica.Miscelanea.EsNumero(p_str_valor)
+        End Function
+
+        ''' <summary>Parte p_int_parte ("_") de la preferencia preferencia_eje_ejecutivo del tablero de programación (ancho_campos_orden_…); p_str_defecto si no está.</summary>
+        Private Shared Function f_str_parteEjeEjecutivo(ByVal p_int_parte As Integer, ByVal p_str_defecto As String) As String
+            Dim l_strV As String() = f_str_leerPreferencia(samm_logica.enu_preferencias.preferencia_eje_ejecutivo.ToString).Split("_"c)
+            Return If(l_strV.Length > p_int_parte AndAlso l_strV(p_int_parte) <> "", l_strV(p_int_parte), p_str_defecto)
+        End Function
+
+        ''' <summary>Caracteres por línea del texto de un bloque del tablero de programación; "" (sin cortar) si no hay preferencia.</summary>
+        Public Shared Function f_str_anchoProgramacion() As String
+            Return f_str_parteEjeEjecutivo(0, "")
+        End Function
+
+        ''' <summary>Datos de la OT que muestra un bloque del tablero ("1|4": cliente y equipo; 0 tipo de servicio … 9 ciudad).</summary>
+        Public Shared Function f_str_camposProgramacion() As String
+            Return f_str_parteEjeEjecutivo(1, "1|4")
+        End Function
+
+        ''' <summary>Estilo (controles_general_calendario, 0 a 10) de los días del calendario de la programación.</summary>
+        Public Enum enu_coloresCalendario
+            Reportada = 2
+            ProgramadaOt = 4
+            Diafestivo = 5
+            Festivo = 6
+            Disponible = 10
+        End Enum
     End Class
 
 End Namespace
