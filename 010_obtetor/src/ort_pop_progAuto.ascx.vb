@@ -248,6 +248,7 @@ Partial Class controles_ort_pop_progAuto
         Dim p_dbl_duracion As Double = 0
         ' Each entry is converted to an Integer here, so the selection must be a list of numeric
         ' ids.
+        If Me.busOts.ValorSeleccionado = "" Then lbl_mensaje.Text = f_str_textoDesdeArchivoRecurso("res_mensajes", "otSinSeleccionar") : Exit Sub
         For Each var_ot As Integer In Me.busOts.ValorSeleccionado.Split(",")
             Dim obj_ot As New doc_documento_ot(var_ot, -1)
             'Si el documento_ot no tiene duración se presenta un cuadro de texto para ingresar su duración
@@ -278,7 +279,7 @@ Partial Class controles_ort_pop_progAuto
                     p_str_rta = New Documento().f_str_cambiarEstadoDocumento(p_obj_ot, p_estProgramado.a_int_id, f_str_empresaActual("doc_documento"), _
                             f_str_licencia(True), f_int_usuarioActual(), f_str_empresaActual("gen_config"), f_str_empresaActual("doc_estadoTipoDocumento"), _
                             "", Date.MinValue, True, Nothing, Nothing, Nothing)
-                    lbl_mensaje.Text &= f_str_textoDesdeArchivoRecurso("res_mensajes", p_str_rta & " - " & var_ot)
+                    If p_str_rta <> "" Then lbl_mensaje.Text &= f_str_textoDesdeArchivoRecurso("res_mensajes", p_str_rta) & " - " & var_ot
                 End If
             Else
                 lbl_mensaje.Text &= f_str_textoDesdeArchivoRecurso("res_mensajes", p_str_rta)

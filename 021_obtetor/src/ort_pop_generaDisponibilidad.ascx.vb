@@ -222,6 +222,7 @@ Partial Class controles_ort_pop_generaDisponibilidad
 
         ' Rebinding the days leaves all seven days ticked.
         s_enlazarDias()
+        busTecnicos.s_enlazar()
 
         ' The key filter accepts only digits and the decimal separator of the current culture.
         txtPeriodo.Attributes("onkeypress") = "javascript: return pulsaNumero(event,this.id,false,true,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator & "')"
