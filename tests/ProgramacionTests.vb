@@ -21,7 +21,7 @@ Public Class ProgramacionTests
     Private Shared Function f_int_tecnico(ByRef p_str_nombre As String) As Integer
         p_str_nombre = "Técnico " & Guid.NewGuid().ToString("N").Substring(0, 6)
         Return f_int_insertar("insert into seg_usuario (usuario, clave, nombre, id_perfil, habilitado, id_cargo, eid, uid, id_usuario_creo, fecha_creo) " &
-                              "select @u, '', @n, 2, 1, id, '01', uuid(), 1, now() from seg_cargo where cargo = 'Técnico de campo'", "@u", p_str_nombre.Replace(" ", ""), "@n", p_str_nombre)
+                              "select @u, '', @n, 2, 1, min(id), '01', uuid(), 1, now() from seg_cargo where cargo = 'Técnico de campo'", "@u", p_str_nombre.Replace(" ", ""), "@n", p_str_nombre)
     End Function
 
     Private Shared Function f_int_programacion(p_int_tecnico As Integer, p_int_tipo As Integer, p_dat_desde As Date, p_dbl_horas As Double, p_str_texto As String, Optional p_int_ot As Integer = 0) As Integer
