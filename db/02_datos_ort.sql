@@ -2,7 +2,7 @@
 -- solicitud), sus pestañas (las páginas de 006 cargan sus vistas de las hijas de la fila de comandos de la página,
 -- tipo 3; el control de pestañas muestra los enlaces de las hijas de la pantalla, tipo 1: van en las dos), las
 -- pestañas de la de equipos (hijas de la primera fila inc_equipo), el botón buscar de la barra del reporte (la selección de OT, que abre la búsqueda de OT a reportar), y los estados de
--- las OT (tipo de documento 2) y de los gastos que las reglas de reporte leen por código.
+-- las OT (tipo de documento 2) que las reglas de reporte leen por código.
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
 ('Reportes técnicos', 'ort_reporteTecnico', '~/forms/ort/ort_reporteTecnico.aspx', 1, 20, '01', uuid(), 1, now()),
 ('Motivos de cancelación', 'ort_motivoCancelacion', '~/forms/ort/ort_motivoCancelacion.aspx', 1, 21, '01', uuid(), 1, now()),
@@ -38,6 +38,16 @@ select e.nombre, e.codigo, e.tipo, e.orden, e.edita, 0, '01', uuid(), 1, now() f
   union all select 'Programada', 'PRO', 2, 2, 1
   union all select 'En curso', 'CUR', 2, 3, 1
   union all select 'Cerrada', 'CER', 2, 4, 0
-  union all select 'Cancelada', 'CAN', 2, 5, 0
-  union all select 'Legalizado', 'LEG', 0, 6, 0) e
+  union all select 'Cancelada', 'CAN', 2, 5, 0) e
 where not exists (select 1 from doc_estadoTipoDocumento d where d.estadoTipoDocumento_codigo = e.codigo and d.id_tipoDocumento = e.tipo);
+
+-- El formato con que se imprime y firma el reporte técnico (reportes/formatos/reporteTecnico.rdlc).
+insert into rep_reporte (reporte, reporte_codigo, esFormato, eid, uid, id_usuario_creo, fecha_creo)
+select 'Reporte técnico', 'formatos/reporteTecnico', 1, '01', uuid(), 1, now() from dual
+where not exists (select 1 from rep_reporte where reporte_codigo = 'formatos/reporteTecnico');
+
+-- La estrategia de correo del reporte técnico firmado (código 5_…, tabla ort_programacion): con ella la firma ofrece
+-- enviar el reporte por correo (ort/pop_correoReporte.ascx).
+insert into gen_envioCorreo (envioCorreo, envioCorreo_codigo, estrategia, tabla, id_estadoTipoDocumento, id_subtipodocumento, id_reporte, eid, uid, id_usuario_creo, fecha_creo)
+select 'Reporte técnico firmado', '5_reporteTecnico', '5', 'ort_programacion', 0, 0, 0, '01', uuid(), 1, now() from dual
+where not exists (select 1 from gen_envioCorreo where envioCorreo_codigo = '5_reporteTecnico');

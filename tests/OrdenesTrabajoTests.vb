@@ -23,13 +23,14 @@ Public Class OrdenesTrabajoTests
         Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
     End Function
 
-    ' Un reporte técnico propio de la prueba: equipo, OT en curso con ese equipo, una actividad y el reporte con una fila
+    ' Un reporte técnico propio de la prueba: equipo, OT en curso con ese equipo y un cliente propio, una actividad y el reporte con una fila
     ' de tiempo (2 h desde el 1/12/2026 8:00) del administrador. Devuelve (reporte, OT, equipo, actividad, fila).
     Private Shared Function f_intV_reporte() As Integer()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", "Cliente " & l_str)
         Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values (@e, @e, '01', uuid(), 1, now())", "@e", "Equipo " & l_str)
         Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, id_tipodocumento, id_estadoTipoDocumento, id_equipo, id_tercero_cliente, eid, uid, id_usuario_creo, fecha_creo) " &
-                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = 'CUR'), @e, 0, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo)
+                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = 'CUR'), @e, @c, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo, "@c", l_int_cliente)
         f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@o, @e, '01', uuid(), 1, now())", "@o", l_int_ot, "@e", l_int_equipo)
         Dim l_int_act = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", "Actividad " & l_str)
         f_int_ejecutar("insert into [cat_catalogo.actividad] (id, duracionEstimada, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, '01', uuid(), 1, now())", "@a", l_int_act)
@@ -57,7 +58,7 @@ Public Class OrdenesTrabajoTests
             Assert.Contains("ort/ort_reporteTecnico.aspx", l_obj.a_str_html)
             l_obj = f_obj_equipos(l_obj_nav, l_intV(0))
             Dim l_str = Navegador.f_str_sin_etiquetas(l_obj.a_str_html)
-            Assert.Contains("Buscar OT a reportar", l_str)
+            Assert.Contains("Seleccionar OT", l_str)
             Assert.Contains("OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV(1))), Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos"))
             For Each l_str_tab In {"lnk_tiempos", "lnk_variables", "lnk_fallas", "lnk_observaciones", "lnk_pendientes"}
                 Assert.Contains(l_str_tab, l_obj.a_str_html)
@@ -91,7 +92,7 @@ Public Class OrdenesTrabajoTests
             Dim l_obj = f_obj_equipos(l_obj_nav, l_intV(0), "variables")
             Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvAtributos"))
             Assert.Contains("validarIntervaloAtributo(", l_obj.a_str_html)
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txt_valor_0", "15", "fec_fecha_txt_fecha", "02/12/2026", "txt_horometro", "120")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txt_valor_0", "15", "fec_fecha_txt_fecha", "02/12/2026")
             Assert.Equal("15", CStr(f_obj_escalar("select equipoAtributo from equ_equipoAtributo where id_atributo = @a and id_equipo = @e", "@a", l_int_atr, "@e", l_intV(2))))
         End Using
         f_int_ejecutar("update cat_atributo set active = 0 where id = @a", "@a", l_int_atr)
@@ -139,11 +140,9 @@ Public Class OrdenesTrabajoTests
         f_int_ejecutar("insert into [cat_catalogo.otro] (id, costo, eid, uid, id_usuario_creo, fecha_creo) values (@i, 5000, '01', uuid(), 1, now())", "@i", l_int_otro)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_intV(0))), "lnk_inc_gastos")
-            IO.File.WriteAllText("/tmp/h8/t.html", l_obj.a_str_html)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_otro_bti_busqueda", "bus_otro_txt_busqueda", l_str)
             Dim l_str_lista = Navegador.f_str_nombre(l_obj.a_str_html, "bus_otro_drpListado")
             l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_lista, New Dictionary(Of String, String) From {{l_str_lista, CStr(l_int_otro)}}))
-            IO.File.WriteAllText("/tmp/h8/t2.html", l_obj.a_str_html)
             Dim l_int_gasto = CInt(f_obj_escalar("select id_gasto from ort_reporteTecnico where id = @r", "@r", l_intV(0)))
             Assert.Equal(l_int_otro, CInt(f_obj_escalar("select id_catalogo from gas_detalleGasto where id_gasto = @g and active = 1", "@g", l_int_gasto)))
             Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_detalleGasto"))
@@ -155,9 +154,8 @@ Public Class OrdenesTrabajoTests
     <Fact>
     Public Sub seleccionOT_BuscaPorClienteYSinResultado()
         Dim l_intV = f_intV_reporte()
-        Dim l_str = "Cliente " & Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", l_str)
-        f_int_ejecutar("update doc_documento set id_tercero_cliente = @t where id = @o", "@t", l_int_cliente, "@o", l_intV(1))
+        Dim l_int_cliente = CInt(f_obj_escalar("select id_tercero_cliente from doc_documento where id = @o", "@o", l_intV(1)))
+        Dim l_str = CStr(f_obj_escalar("select tercero from ter_tercero where id = @t", "@t", l_int_cliente))
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA)), "lnk_buscar")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_buscarOT")
@@ -167,6 +165,46 @@ Public Class OrdenesTrabajoTests
             Assert.Equal(l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", "-1", "fec_fecha_fh_txt_fecha", "01/01/2001", "fec_fecha_fh_bus_txt_fecha", "02/01/2001")
             Assert.Equal("", Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
+        End Using
+    End Sub
+
+    ' Motivos de cancelación y departamentos de solicitud: cada página, desde el menú, guarda un registro nuevo de su tabla.
+    <Fact>
+    Public Sub motivosYDepartamentos_GuardanRegistroNuevo()
+        For Each l_str_tabla In {"ort_motivoCancelacion", "ort_departamentoSolicitud"}
+            Dim l_str_campo = l_str_tabla.Substring(4)
+            Dim l_str = "Registro " & Guid.NewGuid().ToString("N").Substring(0, 8)
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+                Assert.Contains("ort/" & l_str_tabla & ".aspx", l_obj.a_str_html)
+                l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ort/" & l_str_tabla & ".aspx")), "imbNuevo")
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_" & l_str_campo, l_str, "fld_" & l_str_campo & "_codigo", "C1")
+                Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from " & l_str_tabla & " where " & l_str_campo & " = @n and active = 1", "@n", l_str)))
+            End Using
+        Next
+    End Sub
+
+    ' Una imagen PNG de 1x1 como firma dibujada.
+    Private Const STR_FIRMA As String = "data:image/png;base64,iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNkYPhfDwAChwGA60e6kgAAAABJRU5ErkJggg=="
+
+    ' Firma del reporte (forms/ort/rep_indicador.aspx, como la abre la barra): muestra el reporte y su enlace público; la
+    ' firma dibujada queda en gen_firma y el PDF firmado en archivos/; la ventana de correo sin destinatarios lo dice y
+    ' con uno envía el reporte.
+    <Fact>
+    Public Sub firma_FirmaYEnviaPorCorreo()
+        Dim l_intV = f_intV_reporte()
+        Dim l_int_r = CInt(f_obj_escalar("select id from rep_reporte where reporte_codigo = 'formatos/reporteTecnico'"))
+        s_borrar_correos()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/rep_indicador.aspx?t=ort_reporteTecnico&key=f&r=" & l_int_r & "&id=" & l_intV(0) & "&acep=1"))
+            Assert.Contains("servicios/reporte/rep_indicador.aspx?qry=", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", f_dic_campos(l_obj.a_str_html, "hdd_image", STR_FIRMA, "txt_nombre", "Cliente", "chk_envioCorreo", "on")))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from gen_firma where idObjeto = @i and tabla = 'ort_reporteTecnico'", "@i", l_intV(0))))
+            Assert.NotEmpty(Directory.GetFiles(Path.Combine(a_str_sitio, "archivos", "ort_reporteTecnico", CStr(l_intV(0))), "*.pdf"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar")
+            Assert.Equal("No hay destinatarios para el correo", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar", "txt_correosAlternativos", "cliente@samm.local")
+            Assert.Contains("cliente@samm.local", f_lst_esperar_correos(1)(0).f_str_encabezado("To"))
         End Using
     End Sub
 

@@ -18,11 +18,6 @@ Namespace samm_logica
             Return IsNumeric(p_str_valor)
         End Function
 
-        ''' <summary>Los enteros de una lista "1,2,3" (se omiten los vacíos).</summary>
-        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
-            Return If(p_str_lista, "").Split(","c).Where(Function(s) IsNumeric(s)).Select(Function(s) CInt(s)).ToArray
-        End Function
-
         ''' <summary>El número de un texto con punto decimal; 0 si no lo es.</summary>
         Public Shared Function f_dbl_stringADouble(ByVal p_str_valor As String) As Double
             Dim l_dbl As Double = 0
@@ -40,6 +35,16 @@ Namespace samm_logica
                 l_dtt.Rows.Add(l_int_dia, Globalization.CultureInfo.CurrentCulture.DateTimeFormat.GetDayName(CType(l_int_dia, DayOfWeek)))
             Next
             Return l_dtt
+        End Function
+
+        ''' <summary>Una lista de ids separados por comas como enteros (sin los vacíos).</summary>
+        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
+            Return If(p_str_lista, "").Split(","c).Where(Function(s) s.Trim <> "").Select(Function(s) CInt(s.Trim)).ToArray
+        End Function
+
+        ''' <summary>p_int_cantidad espacios de HTML.</summary>
+        Public Shared Function f_str_espacios(ByVal p_int_cantidad As Integer) As String
+            Return String.Concat(Enumerable.Repeat("&nbsp;", p_int_cantidad))
         End Function
     End Class
 
