@@ -50,6 +50,11 @@ Namespace samm_logica
             Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado, p_str_observaciones, p_dat_fecha, p_bol_validar, p_obj_adicional1, p_obj_adicional2, p_obj_adicional3)
         End Function
 
+        ''' <summary>La forma de 13 argumentos (010 ort_pop_progAuto): la misma regla; motivo, fecha, notificar y adjuntos no cambian el estado.</summary>
+        Public Function f_str_cambiarEstadoDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String, ByVal p_str_motivo As String, ByVal p_dat_fecha As Date, ByVal p_bol_notificar As Boolean, ByVal p_obj_1 As Object, ByVal p_obj_2 As Object, ByVal p_strV_adjuntos() As String) As String
+            Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado)
+        End Function
+
         ''' <summary>
         ''' Crea una OT (copia de cliente, sucursal y zona de p_obj_ot) para el equipo y el servicio, en estado NUE; el id
         ''' de la nueva o 0 con el error en p_str_mensaje.
