@@ -50,7 +50,7 @@ Public Class MovilTests
         Dim l_int_ot = f_int_documento(2, "PRO", l_intV, l_int_equipo, f_int_documento(1, "NUE", l_intV, l_int_equipo))
         If p_bln_tecnico Then
             f_int_ejecutar("insert into ort_programacion ([id_documento.ot], id_usuario, id_tipoProgramacion, desde_fh, duracion, eid, uid, id_usuario_creo, fecha_creo, active) " &
-                           "values (@o, @u, 1, date_add(now(), interval -3 hour), 2, '01', uuid(), 1, now(), 1)", "@o", l_int_ot, "@u", INT_TECNICO)
+                           "values (@o, @u, 3, date_add(now(), interval -3 hour), 2, '01', uuid(), 1, now(), 1)", "@o", l_int_ot, "@u", INT_TECNICO)
         End If
         Return l_int_ot
     End Function
@@ -232,7 +232,7 @@ Public Class MovilTests
     Public Sub programacion_Editar()
         Dim l_int_ot = f_int_ot(False)
         Dim l_dat = Date.Today.AddDays(3)
-        Dim l_int_prog = f_int_insertar("insert into ort_programacion ([id_documento.ot], id_usuario, id_tipoProgramacion, desde_fh, duracion, eid, uid, id_usuario_creo, fecha_creo, active) values (@o, @u, 1, @d, 1, '01', uuid(), 1, now(), 1)",
+        Dim l_int_prog = f_int_insertar("insert into ort_programacion ([id_documento.ot], id_usuario, id_tipoProgramacion, desde_fh, duracion, eid, uid, id_usuario_creo, fecha_creo, active) values (@o, @u, 3, @d, 1, '01', uuid(), 1, now(), 1)",
                                         "@o", l_int_ot, "@u", INT_TECNICO, "@d", l_dat.AddHours(7))
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/programacionID.aspx?id=" & l_int_prog, INT_TECNICO))

@@ -212,7 +212,7 @@ Partial Class controles_ort_ort_variables
                 Me.lbl_horometro.Visible = True
                 'se crearon bocadillos que muestran la fecha y el horómetro último informado
 
-                Me.txt_horometro.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,false,false,'" & Globalization.CultureInfo.CurrentCulture.NumberFormat().CurrencyDecimalSeparator & "');"
+                Me.txt_horometro.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,false,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat().CurrencyDecimalSeparator & "');"
                 Me.txt_horometro.Attributes.Add("onmouseover", "javascript:s_mostrarBocadillo(event,'<strong>" & v_str_ultimaHora & ": </strong>" & v_int_ultimahora & "<br /><strong>" & v_str_fechaHora & ": </strong>" & v_str_fechaUltimaLectura & "'); document.getElementById('tbl_bocadillo').style.position='absolute'; document.getElementById('tbl_bocadillo').style.zIndex='100000';")
                 Me.txt_horometro.Attributes.Add("onmouseout", "javascript:document.getElementById('tbl_bocadillo').style.display='none';")
 
@@ -336,7 +336,7 @@ Partial Class controles_ort_ort_variables
             'Agregando la capacidad para que acepte los atributos que tienen valor Mínimo y Máximo.
             If Not v_str_idAtributo.Value = "-1" Then
                 v_txt_valor = CType(v_fri_Fila.FindControl("txt_valor"), TextBox)
-                v_txt_valor.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,true,false,'" & Globalization.CultureInfo.CurrentCulture.NumberFormat().CurrencyDecimalSeparator & "');"
+                v_txt_valor.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,true,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat().CurrencyDecimalSeparator & "');"
                 Dim v_dbl_maximo As Double = 0
                 Dim v_dbl_minimo As Double = 0
 
@@ -485,7 +485,7 @@ Partial Class controles_ort_ort_variables
             ' is saved and the user is asked to check the data.
             If IsNumeric(Me.txt_horometro.Text) AndAlso CType(Me.fec_fecha, fechaAvanzada).FechaSeleccionada > CDate("1/1/1900") Then
 
-                Dim v_dtt_trazas As DataTable = equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & CInt(enu_tipoTraza.MovimientoOT) & " and id_reporteTecnico=" & CInt(Me.m_obj_programacion.a_int_id_reporteTecnico) & "and id_equipo=" & Me.a_int_idEquipo,
+                Dim v_dtt_trazas As DataTable = equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & CInt(enu_tipoTraza.MovimientoOT) & " and id_reporteTecnico=" & CInt(Me.m_obj_programacion.a_int_id_reporteTecnico) & " and id_equipo=" & Me.a_int_idEquipo,
                                                                                    "fecha_ff desc", "top 1 id,id_equipo,fecha_ff,horometro", "")
                 ' An existing reading for this report and equipment is updated in place as a
                 ' Normal trace. Otherwise a new reading is registered through the report.
@@ -505,7 +505,7 @@ Partial Class controles_ort_ort_variables
 
         Else
             'Obtiene la última trazabilidad de la ot para verificar si cambió el estado.
-            Dim v_dtt_trazas As DataTable = equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & CInt(enu_tipoTraza.MovimientoOT) & " and id_reporteTecnico=" & CInt(Me.m_obj_programacion.a_int_id_reporteTecnico) & "and id_equipo=" & Me.a_int_idEquipo,
+            Dim v_dtt_trazas As DataTable = equ_trazabilidad.f_dttequ_trazabilidades("id_tipoTrazabilidad<>" & CInt(enu_tipoTraza.MovimientoOT) & " and id_reporteTecnico=" & CInt(Me.m_obj_programacion.a_int_id_reporteTecnico) & " and id_equipo=" & Me.a_int_idEquipo,
                                                                                      "fecha_ff desc", "top 1 id,id_equipo,fecha_ff,horometro", "")
 
             Dim v_equ_equipo As New equ_equipo(Me.a_int_idEquipo, f_int_usuarioActual)

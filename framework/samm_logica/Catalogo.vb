@@ -95,6 +95,12 @@ Namespace samm_logica
             Return CDbl(Idae.f_dtt_consultar("select coalesce(sum(case when t.cantidadTropicalizada > 0 then t.cantidadTropicalizada else 1 end * c.precioVenta), 0) from cat_detalleTempario t join cat_catalogo c on c.id = t.id_catalogo " &
                                              "where t.[id_catalogo.tempario] = @p0 and t.active = 1", p_obj_tempario.a_int_id).Rows(0)(0))
         End Function
+
+        ''' <summary>Horas del tempario para la actividad (cat_detalleTempario.cantidadTropicalizada); 0 si no está.</summary>
+        Public Shared Function f_dbl_tiempoTropicalizado(ByVal p_int_idActividad As Integer, ByVal p_str_eid As String) As Double
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select max(cantidadTropicalizada) from cat_detalleTempario where id_catalogo = @p0 and active = 1", p_int_idActividad)
+            Return If(l_dtt.Rows.Count = 0 OrElse IsDBNull(l_dtt.Rows(0)(0)), 0, CDbl(l_dtt.Rows(0)(0)))
+        End Function
     End Class
 
 End Namespace

@@ -30,7 +30,7 @@ Namespace samm_logica
         ''' <summary>
         ''' Crea el reporte técnico de cada OT (trabajos, recomendaciones, compromisos, número y el origen del técnico) y, por
         ''' cada técnico, una programación de parada técnica por actividad, una tras otra desde p_dat_inicio, de p_dbl_duracion
-        ''' horas cada una. La OT debe tener técnico programado. Responde "afirmacion|&lt;id del reporte&gt;" o "negacion|&lt;mensaje&gt;".
+        ''' horas cada una (Reporte.f_str_crearReporte). La OT debe tener técnico programado. Responde "afirmacion|&lt;id del reporte&gt;" o "negacion|&lt;mensaje&gt;".
         ''' </summary>
         Public Function f_str_crearReporteTecnicoConControlTiempos(ByVal p_arl_idOts As ArrayList, ByVal p_arl_idActividades As ArrayList, ByVal p_arl_idUsuarios As ArrayList, ByVal p_dat_inicio As Date, ByVal p_dbl_duracion As Double, ByVal p_str_trabajos As String, ByVal p_str_recomendaciones As String, ByVal p_str_compromisos As String,
                                                                    ByVal p_bol_cerrar As Boolean, ByVal p_bol_recordatorio As Boolean, ByVal p_str_notas As String, ByVal p_str_numero As String, ByVal p_str_otro As String, ByVal p_str_origenY As String, ByVal p_str_origenX As String) As String Implements IDiarioTecnico.f_str_crearReporteTecnicoConControlTiempos
@@ -50,16 +50,11 @@ Namespace samm_logica
                 If l_str <> "" Then Return samcore.respuesta.negacion.ToString & "|errorGuardar|" & l_str
                 l_int_idReporte = l_obj_reporte.a_int_id
                 Idae.f_str_ejecutarComandoSQL("update ort_reporteTecnico set [id_documento.ot] = @p0 where id = @p1", l_int_ot, l_int_idReporte)
-                For Each l_obj_usuario As Object In p_arl_idUsuarios
-                    Dim l_dat As Date = p_dat_inicio
-                    For Each l_obj_actividad As Object In p_arl_idActividades
-                        l_str = Idae.f_str_ejecutarComandoSQL("insert into ort_programacion ([id_documento.ot], id_usuario, id_tipoProgramacion, id_reporteTecnico, [id_catalogo.actividad], desde_fh, duracion, hasta_fh, eid, uid, id_usuario_creo, fecha_creo, active) " &
-                            "values (@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, uuid(), @p9, now(), 1)", l_int_ot, CInt(l_obj_usuario), CInt(Programacion.enumTipoProgramacion.Parada_Tecnica), l_int_idReporte,
-                            CInt(l_obj_actividad), l_dat, p_dbl_duracion, l_dat.AddHours(p_dbl_duracion), m_str_eid, m_int_idUsuario)
-                        If l_str <> "" Then Return samcore.respuesta.negacion.ToString & "|errorGuardar|" & l_str
-                        l_dat = l_dat.AddHours(p_dbl_duracion)
-                    Next
-                Next
+                If p_arl_idActividades.Count > 0 Then
+                    l_str = Reporte.f_str_crearReporte(l_int_ot, l_obj_reporte, String.Join("|", p_arl_idActividades.Cast(Of Object)), False, String.Join(",", p_arl_idUsuarios.Cast(Of Object)), p_dat_inicio,
+                                                       p_dbl_duracion * p_arl_idActividades.Count, "", m_int_idUsuario, m_str_eid, m_str_licencia, False)
+                    If l_str <> "" Then Return samcore.respuesta.negacion.ToString & "|errorGuardar|" & l_str
+                End If
             Next
             Return samcore.respuesta.afirmacion.ToString & "|" & l_int_idReporte
         End Function

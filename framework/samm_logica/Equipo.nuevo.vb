@@ -7,15 +7,16 @@ Namespace samm_logica
 
         ''' <summary>
         ''' Pone la lectura y su fecha en el equipo (y su estado, si se da) y la deja en su trazabilidad, con el reporte técnico y el
-        ''' documento que la tomaron (órdenes, solicitudes y el reporte móvil). Devuelve "" o el error.
+        ''' documento que la tomaron (órdenes, solicitudes y el reporte móvil), del tipo y con las notas dadas (sin ellos, una
+        ''' lectura). Devuelve "" o el error.
         ''' </summary>
-        Public Shared Function f_str_actualizarHorometro(ByVal p_int_idEquipo As Integer, ByVal p_int_idReporte As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, Optional ByVal p_int_idDocumento As Integer = 0, Optional ByVal p_int_idEstado As Integer = 0) As String
+        Public Shared Function f_str_actualizarHorometro(ByVal p_int_idEquipo As Integer, ByVal p_int_idReporte As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, Optional ByVal p_int_idDocumento As Integer = 0, Optional ByVal p_int_idEstado As Integer = 0, Optional ByVal p_int_tipo As Integer = m_int_trazaLectura, Optional ByVal p_str_notas As String = "") As String
             Dim l_obj_equipo As New equ_equipo(p_int_idEquipo, p_int_idUsuario)
             l_obj_equipo.a_dbl_horometroActual = p_dbl_horometro
             l_obj_equipo.a_dat_ultimaLectura_fh = p_dat_fecha
             If p_int_idEstado > 0 Then l_obj_equipo.a_int_id_estadoEquipo = p_int_idEstado
             Dim l_str As String = l_obj_equipo.f_strActualizar()
-            If l_str = "" Then l_str = f_str_trazar(l_obj_equipo, m_int_trazaLectura, 0, p_int_idDocumento, p_dat_fecha, "", p_dbl_horometro, p_int_idUsuario, p_int_idReporte)
+            If l_str = "" Then l_str = f_str_trazar(l_obj_equipo, p_int_tipo, 0, p_int_idDocumento, p_dat_fecha, If(p_str_notas, ""), p_dbl_horometro, p_int_idUsuario, p_int_idReporte)
             Return l_str
         End Function
 
@@ -97,32 +98,6 @@ Namespace samm_logica
                 Return Aplicacion.f_str_textoRecurso("res_mensajes", "serialNoValido")
             End If
             Return ""
-        End Function
-
-        ''' <summary>
-        ''' Variables del modelo del equipo (cat_catalogo.equipo_atributo de atributos variables) agrupadas por sección: una fila sin
-        ''' id_atributo por sección y luego sus atributos, con el último valor tomado (ultimovalor). Columnas id_atributo,
-        ''' cat_atributo_atributo, valorMinimo, ValorMaximo, ultimovalor, valor e id (el valor de este reporte; -1 en las secciones).
-        ''' </summary>
-        Public Shared Function f_dtt_variablesAgrupadas(ByVal p_int_idEquipo As Integer, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer, ByVal p_int_idDocumento As Integer, ByVal p_int_idReporte As Integer) As DataTable
-            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select a.id as id_atributo, a.atributo as cat_atributo_atributo, coalesce(s.seccionAtributo, '') as seccion, ea.valorMinimo, ea.ValorMaximo, " &
-                "(select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = e.id and v.id_atributo = a.id and v.active = 1 order by v.fecha_ff desc, v.id desc limit 1) as ultimovalor, " &
-                "(select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = e.id and v.id_atributo = a.id and v.active = 1 and v.id_reporteTecnico = @p1 and @p1 > 0 limit 1) as valor, " &
-                "coalesce((select v.id from equ_equipoAtributo v where v.id_equipo = e.id and v.id_atributo = a.id and v.active = 1 and v.id_reporteTecnico = @p1 and @p1 > 0 limit 1), 0) as id " &
-                "from equ_equipo e join [cat_catalogo.equipo_atributo] ea on ea.[id_catalogo.equipo] = e.[id_catalogo.equipo] and ea.active = 1 join cat_atributo a on a.id = ea.id_atributo and a.active = 1 and a.esVariable = 1 " &
-                "left join cat_seccionAtributo s on s.id = a.id_seccionAtributo where e.id = @p0 order by s.seccionAtributo, ea.orden, a.atributo", p_int_idEquipo, p_int_idReporte)
-            Dim l_dtt_agrupada As DataTable = l_dtt.Clone
-            For Each l_grp In l_dtt.Rows.Cast(Of DataRow).GroupBy(Function(r) Convert.ToString(r("seccion")))
-                Dim l_row As DataRow = l_dtt_agrupada.NewRow
-                l_row("cat_atributo_atributo") = l_grp.Key
-                l_row("seccion") = l_grp.Key
-                l_row("id") = -1
-                l_dtt_agrupada.Rows.Add(l_row)
-                For Each l_row_atributo As DataRow In l_grp
-                    l_dtt_agrupada.ImportRow(l_row_atributo)
-                Next
-            Next
-            Return l_dtt_agrupada
         End Function
 
         ''' <summary>
@@ -236,6 +211,36 @@ Namespace samm_logica
             If p_bol_soloAtendidos Then l_str_filtro &= " and id in (select id_equipo from equ_trazabilidad where active = 1 and id_documento > 0)"
             If p_str_filtro <> "" Then l_str_filtro &= " and " & p_str_filtro
             Return equ_equipo.f_dttequ_equipos(l_str_filtro, "equipo", "id, equipo, equipo_serial, equipo_codigo", p_str_eid)
+        End Function
+
+        ''' <summary>
+        ''' La forma de 10 argumentos (010 ort_variables y el reporte técnico): actualiza la traza p_int_idTraza o, sin ella,
+        ''' pone la lectura en el equipo (y su estado, si viene) y la deja en una traza nueva del tipo, OT y reporte dados.
+        ''' </summary>
+        Public Shared Function f_str_actualizarHorometro(ByVal p_int_idEquipo As Integer, ByVal p_int_idTraza As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, ByVal p_enu_tipo As enu_tipoTraza, ByVal p_str_traza As String, ByVal p_int_idOT As Integer, ByVal p_int_idReporte As Integer, ByVal p_int_idEstado As Integer) As String
+            If p_dat_fecha.Year <= 1900 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "fechaInvalida")
+            If p_int_idTraza > 0 Then Return capadatos.Idae.f_str_ejecutarComandoSQL("update equ_trazabilidad set horometro = @p1, fecha_ff = @p2, id_usuario_modifico = @p3, fecha_modifico = now() where id = @p0", p_int_idTraza, p_dbl_horometro, p_dat_fecha, p_int_idUsuario)
+            Return f_str_actualizarHorometro(p_int_idEquipo, p_int_idReporte, p_dbl_horometro, p_dat_fecha, p_int_idUsuario, p_int_idOT, p_int_idEstado, CInt(p_enu_tipo), p_str_traza)
+        End Function
+
+        ''' <summary>Guarda el movimiento del equipo (su traza nueva y el equipo); "" o el error.</summary>
+        Public Shared Function f_str_regMovimiento(ByVal p_obj_traza As equ_trazabilidad, ByVal p_obj_equipo As equ_equipo, ByVal p_str_licencia As String, ByVal p_str_eid As String) As String
+            Dim l_str As String = p_obj_traza.f_strInsertar(p_str_licencia, p_str_eid, Nothing)
+            If l_str <> "" Then Return l_str
+            Return p_obj_equipo.f_strActualizar(Nothing)
+        End Function
+
+        ''' <summary>
+        ''' Variables del equipo (cat_atributo.esVariable) agrupadas por sección: una fila de sección (id_atributo vacío, id -1) y
+        ''' sus atributos con límites (valorMinimo, valorMaximo), el último valor registrado (ultimovalor) y el valor tomado en el
+        ''' reporte p_int_idReporte (valor, y su id; 0 sin él).
+        ''' </summary>
+        Public Shared Function f_dtt_variablesAgrupadas(ByVal p_int_idEquipo As Integer, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer, ByVal p_int_idOT As Integer, ByVal p_int_idReporte As Integer) As DataTable
+            Return Idae.f_dtt_consultar("select * from (select s.id as seccion, s.orden, 0 as o, null as id_atributo, s.seccionAtributo as cat_atributo_atributo, '' as valorMinimo, '' as valorMaximo, 0 as esObligatorio, '' as ultimovalor, '' as valor, -1 as id from cat_seccionAtributo s where s.active = 1 and exists (select 1 from cat_atributo a where a.id_seccionAtributo = s.id and a.esVariable = 1 and a.active = 1) " &
+                "union all select a.id_seccionAtributo, ifnull(s.orden, 0), 1, a.id, a.atributo, ifnull(a.valorMinimo, ''), ifnull(a.valorMaximo, ''), a.esObligatorio, ifnull((select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = @p0 and v.id_atributo = a.id and v.active = 1 order by v.fecha_ff desc, v.id desc limit 1), ''), " &
+                "ifnull((select v.equipoAtributo from equ_equipoAtributo v where v.id_equipo = @p0 and v.id_atributo = a.id and v.active = 1 and v.id_reporteTecnico = @p1 and @p1 > 0 limit 1), ''), " &
+                "ifnull((select v.id from equ_equipoAtributo v where v.id_equipo = @p0 and v.id_atributo = a.id and v.active = 1 and v.id_reporteTecnico = @p1 and @p1 > 0 limit 1), 0) " &
+                "from cat_atributo a left join cat_seccionAtributo s on s.id = a.id_seccionAtributo where a.esVariable = 1 and a.active = 1) x order by orden, seccion, o, cat_atributo_atributo", p_int_idEquipo, p_int_idReporte)
         End Function
     End Class
 

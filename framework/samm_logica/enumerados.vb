@@ -83,14 +83,6 @@ Namespace samm_logica
         [Like]
     End Enum
 
-    ''' <summary>Tipos de programación (ort_programacion.id_tipoProgramacion).</summary>
-    Public Enum enu_tipoProgramacion
-        ot = 1
-        planificacion = 2
-        inspeccion = 3
-        reemplazada = 4
-    End Enum
-
     ''' <summary>Tipos de catálogo (cat_tipoCatalogo.id) que nombra el código.</summary>
     Public Enum enu_tipoCatalogo
         repuesto = 1
@@ -122,6 +114,63 @@ Namespace samm_logica
         sol = enu_tipoDocumento.solicitudServicio
         ot = enu_tipoDocumento.orden_trabajo
         rq = enu_tipoDocumento.requisicion
+    End Enum
+
+    ''' <summary>Tipo de una fila de trazabilidad del equipo (equ_trazabilidad.id_tipoTrazabilidad).</summary>
+    Public Enum enu_tipoTraza
+        Normal = 1
+        CambioContador = 2
+        MovimientoOT = 3
+    End Enum
+
+    ''' <summary>Pestaña que abre el reporte técnico al llegar desde otro módulo (parámetro n).</summary>
+    Public Enum enu_nivelOrigen
+        PDV_GOT = 1
+    End Enum
+
+    ''' <summary>Código de archivo (gen_archivo.archivo_codigo) de la firma dibujada de un documento.</summary>
+    Public Enum enu_firma
+        ud
+    End Enum
+
+    ''' <summary>Código numérico del origen de datos de un reporte (rep_origenDato.origenDato_codigo) que da los registros.</summary>
+    Public Enum enu_claveOrigenDato
+        registros = 1
+    End Enum
+
+    ''' <summary>Pestaña que abre el reporte técnico después de guardar (preferencia tabLuegoGuardar).</summary>
+    Public Enum enu_tabsReporte
+        reportar = 0
+        equipo = 1
+        pendientes = 4
+        gasto = 5
+        tecnico = 6
+    End Enum
+
+    ''' <summary>Prefijo del código de las estrategias de correo (gen_envioCorreo.envioCorreo_codigo "&lt;n&gt;_…").</summary>
+    Public Enum enu_estrategias
+        recordatorio = 4
+        firma = 5
+    End Enum
+
+    ''' <summary>Tipo de una programación (ort_programacion.id_tipoProgramacion).</summary>
+    Public Enum enu_tipoProgramacion
+        Disponible = 1
+        NoDisponible = 2
+        Programada = 3
+        reemplazada = 4
+        Reportada = 6
+        ''' <summary>El técnico programado en una OT (el sitio móvil): una programada.</summary>
+        ot = Programada
+        planificacion = 7
+        inspeccion = 8
+    End Enum
+
+    ''' <summary>Orden de los técnicos en el tablero de programación (tercera parte de la preferencia preferencia_eje_ejecutivo).</summary>
+    Public Enum enu_ordenamiento
+        id_tecnico
+        priori_docu_cons_anio_codigo
+        cargo
     End Enum
 
 End Namespace

@@ -150,3 +150,15 @@ function capturarNuevoID(id, funcion) {
     var f = window[String(funcion).replace(/\(\)$/, '')];
     if (typeof f === 'function') f();
 }
+
+// Competencias (051): la casilla del título de una columna marca o desmarca las casillas de esa columna en la grilla.
+function cambiarEstadoChecksXColumna(idTitulo, idGrilla) {
+    s_marcarColumna(document.getElementById(idTitulo), document.getElementById(idGrilla).rows.length, false);
+}
+
+// Localizaciones (013): suma las cajas nombradas y deja el total en la etiqueta.
+function s_sumarCantidades(ids, idTotal) {
+    var total = 0;
+    for (var i = 0; i < ids.length; i++) { var v = parseFloat(document.getElementById(ids[i]).value); if (!isNaN(v)) total += v; }
+    document.getElementById(idTotal).innerHTML = total;
+}
