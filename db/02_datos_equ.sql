@@ -58,3 +58,14 @@ select b.nombre, b.control, '', b.imagen, 2, c.id, b.comando, b.orden, '01', uui
   union all select 'equ_prestamo', 'Devolver', 'pop_devolver', 'devolver.png', 'devolver', 10) b
 join gui_funcionalidad c on c.nombreControl = b.pagina and c.id_tipoFuncionalidad = 3
 where not exists (select 1 from gui_funcionalidad f where f.nombreControl = b.control and f.id_padre = c.id);
+
+-- Registrar parámetros en la barra de equipos (aloja 010 ort_variables) y la pestaña de modelos de la campaña (aloja 025
+-- inc_modelosTempario).
+insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select 'Registrar parámetros', 'pop_registrarParametros', '', 'parametros.png', 2, c.id, 'registrarParametros', 12, '01', uuid(), 1, now()
+from gui_funcionalidad c where c.nombreControl = 'equ_equipo' and c.id_tipoFuncionalidad = 3
+and not exists (select 1 from gui_funcionalidad f where f.nombreControl = 'pop_registrarParametros' and f.id_padre = c.id);
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, orden, eid, uid, id_usuario_creo, fecha_creo)
+select 'Modelos', 'inc_modelosCampana', '', 1, p.id, 3, '01', uuid(), 1, now()
+from gui_funcionalidad p where p.nombreControl = 'equ_campana' and p.id_tipoFuncionalidad = 1 and p.url <> ''
+and not exists (select 1 from gui_funcionalidad f where f.nombreControl = 'inc_modelosCampana' and f.id_padre = p.id);

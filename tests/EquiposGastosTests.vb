@@ -301,4 +301,43 @@ Public Class EquiposGastosTests
             Assert.Contains("Montacargas de campaña", Navegador.f_str_texto(l_obj.a_str_html, "griEquipos_grvLista"))
         End Using
     End Sub
+    ' Registrar parámetros desde la barra del equipo (010 ort_variables sin OT): sin fecha no se guarda la lectura ni la
+    ' variable; con fecha quedan el horómetro en el equipo y el valor de la variable.
+    <Fact>
+    Public Sub equipo_RegistrarParametros()
+        Dim l_str = "Temperatura " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_atr = f_int_insertar("insert into cat_atributo (atributo, esVariable, id_seccionAtributo, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, 0, '01', uuid(), 1, now())", "@a", l_str)
+        Dim l_int_modelo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Modelo con horómetro', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, manejaHorometro, eid, uid, id_usuario_creo, fecha_creo) values (@m, 1, '01', uuid(), 1, now())", "@m", l_int_modelo)
+        Dim l_int_equipo = f_int_equipo("Generador")
+        f_int_ejecutar("update equ_equipo set [id_catalogo.equipo] = @m where id = @e", "@m", l_int_modelo, "@e", l_int_equipo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_equipo.aspx?id=" & l_int_equipo))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_registrarParametros")
+            Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvAtributos"))
+            Dim l_str_valor = Regex.Match(l_obj.a_str_html, "name=""([^""]*\$)hid_id""[^>]*value=""" & l_int_atr & """").Groups(1).Value & "txt_valor"
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txt_horometro", "120", l_str_valor, "7")
+            Assert.Equal("La fecha no puede ser posterior a hoy.", Navegador.f_str_texto(l_obj.a_str_html, "ort_variables1_lbl_mensaje"))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from equ_equipoAtributo where id_equipo = @e", "@e", l_int_equipo)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txt_horometro", "120", l_str_valor, "7", "fec_fecha_txt_fecha", Date.Today.ToString("dd/MM/yyyy"))
+            Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "ort_variables1_lbl_mensaje"))
+            Assert.Equal("120|7", CStr(f_obj_escalar("select concat(round(e.horometroActual), '|', a.equipoAtributo) from equ_equipo e join equ_equipoAtributo a on a.id_equipo = e.id and a.id_atributo = @a where e.id = @e", "@a", l_int_atr, "@e", l_int_equipo)))
+        End Using
+        f_int_ejecutar("update cat_atributo set active = 0 where id = @a", "@a", l_int_atr)
+    End Sub
+
+    ' Pestaña de modelos de la campaña (025 inc_modelosTempario): los modelos de la lista de tareas de la campaña.
+    <Fact>
+    Public Sub campana_PestanaModelos()
+        Dim l_int_tempario = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Revisión semestral', '01', uuid(), 1, now())")
+        Dim l_int_modelo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Modelo de la campaña', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, eid, uid, id_usuario_creo, fecha_creo) values (@m, '01', uuid(), 1, now())", "@m", l_int_modelo)
+        f_int_ejecutar("insert into [cat_catalogo.equipo_catalogo.tempario] ([id_catalogo.equipo], [id_catalogo.tempario], eid, uid, id_usuario_creo, fecha_creo) values (@m, @t, '01', uuid(), 1, now())", "@m", l_int_modelo, "@t", l_int_tempario)
+        Dim l_int_campana = f_int_insertar("insert into equ_campana ([id_catalogo.tempario], eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", l_int_tempario)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_campana.aspx?id=" & l_int_campana))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_modelosCampana")
+            Assert.Contains("Modelo de la campaña", Navegador.f_str_texto(l_obj.a_str_html, "grd_modelo_grvLista"))
+        End Using
+    End Sub
 End Class
