@@ -286,11 +286,12 @@ Public Class EquiposGastosTests
         End Using
     End Sub
 
-    ' Pestaña de la campaña: los equipos de los modelos de su lista de tareas.
+    ' Pestañas de la campaña: los equipos de los modelos de su lista de tareas y esos modelos (025 inc_modelosTempario).
     <Fact>
-    Public Sub campana_PestanaEquiposAtendidos()
+    Public Sub campana_PestanasEquiposAtendidosYModelos()
         Dim l_int_tempario = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Revisión anual', '01', uuid(), 1, now())")
         Dim l_int_modelo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Modelo campaña', '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, eid, uid, id_usuario_creo, fecha_creo) values (@m, '01', uuid(), 1, now())", "@m", l_int_modelo)
         f_int_ejecutar("insert into [cat_catalogo.equipo_catalogo.tempario] ([id_catalogo.equipo], [id_catalogo.tempario], eid, uid, id_usuario_creo, fecha_creo) values (@m, @t, '01', uuid(), 1, now())", "@m", l_int_modelo, "@t", l_int_tempario)
         Dim l_int_equipo = f_int_equipo("Montacargas de campaña")
         f_int_ejecutar("update equ_equipo set [id_catalogo.equipo] = @m where id = @e", "@m", l_int_modelo, "@e", l_int_equipo)
@@ -299,6 +300,8 @@ Public Class EquiposGastosTests
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_campana.aspx?id=" & l_int_campana))
             l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_atendidosCampana")
             Assert.Contains("Montacargas de campaña", Navegador.f_str_texto(l_obj.a_str_html, "griEquipos_grvLista"))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_modelosCampana")
+            Assert.Contains("Modelo campaña", Navegador.f_str_texto(l_obj.a_str_html, "grd_modelo_grvLista"))
         End Using
     End Sub
     ' Registrar parámetros desde la barra del equipo (010 ort_variables sin OT): sin fecha no se guarda la lectura ni la
@@ -324,20 +327,5 @@ Public Class EquiposGastosTests
             Assert.Equal("120|7", CStr(f_obj_escalar("select concat(round(e.horometroActual), '|', a.equipoAtributo) from equ_equipo e join equ_equipoAtributo a on a.id_equipo = e.id and a.id_atributo = @a where e.id = @e", "@a", l_int_atr, "@e", l_int_equipo)))
         End Using
         f_int_ejecutar("update cat_atributo set active = 0 where id = @a", "@a", l_int_atr)
-    End Sub
-
-    ' Pestaña de modelos de la campaña (025 inc_modelosTempario): los modelos de la lista de tareas de la campaña.
-    <Fact>
-    Public Sub campana_PestanaModelos()
-        Dim l_int_tempario = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Revisión semestral', '01', uuid(), 1, now())")
-        Dim l_int_modelo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Modelo de la campaña', '01', uuid(), 1, now())")
-        f_int_ejecutar("insert into [cat_catalogo.equipo] (id, eid, uid, id_usuario_creo, fecha_creo) values (@m, '01', uuid(), 1, now())", "@m", l_int_modelo)
-        f_int_ejecutar("insert into [cat_catalogo.equipo_catalogo.tempario] ([id_catalogo.equipo], [id_catalogo.tempario], eid, uid, id_usuario_creo, fecha_creo) values (@m, @t, '01', uuid(), 1, now())", "@m", l_int_modelo, "@t", l_int_tempario)
-        Dim l_int_campana = f_int_insertar("insert into equ_campana ([id_catalogo.tempario], eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", l_int_tempario)
-        Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_campana.aspx?id=" & l_int_campana))
-            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_modelosCampana")
-            Assert.Contains("Modelo de la campaña", Navegador.f_str_texto(l_obj.a_str_html, "grd_modelo_grvLista"))
-        End Using
     End Sub
 End Class
