@@ -129,6 +129,34 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' Contrato de la orden: abierta desde una visita fija de un contrato (?vst=), toma el equipo, el tipo de servicio y el
+    ' contrato de la visita, y al guardarse queda en la visita; editada, la búsqueda de contratos cambia su contrato.
+    <Fact>
+    Public Sub ordenTrabajo_ContratoDeLaVisitaFija()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("insert into cnt_tipoContrato (tipoContrato, eid, uid, active) values (@c, '01', uuid(), 1)", "@c", "Contrato " & l_str)
+        f_int_ejecutar("insert into cnt_contrato (id_tipoContrato, id_tipoServicio, eid, uid, active) values ((select max(id) from cnt_tipoContrato), 1, '01', uuid(), 1), ((select max(id) from cnt_tipoContrato), 1, '01', uuid(), 1)")
+        Dim l_int_contrato = CInt(f_obj_escalar("select max(id) from cnt_contrato")) - 1
+        f_int_ejecutar("insert into cnt_contratoEquipo (id_contrato, id_equipo, eid, uid, active) values (@c, @e, '01', uuid(), 1)", "@c", l_int_contrato, "@e", l_intV(2))
+        f_int_ejecutar("insert into cnt_visitaFija (id_contratoEquipo, fecha_ff, eid, uid, active) values ((select max(id) from cnt_contratoEquipo), @f, '01', uuid(), 1)", "@f", Now.Date.AddDays(3))
+        Dim l_int_visita = CInt(f_obj_escalar("select max(id) from cnt_visitaFija"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_ot.aspx?nuevo=1&vst=" & l_int_visita))
+            Assert.Contains("*" & l_intV(2), f_strV_opciones(l_obj.a_str_html, "bus_equipo_drpListado"))
+            Assert.Contains("*" & l_int_contrato, f_strV_opciones(l_obj.a_str_html, "bus_contrato_drpListado"))
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_subtipoDocumento", 2)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "bus_prioridadDocumento_drpListado", "3", "txt_documento_ot", "Visita", "txt_contacto", "Ana", "txt_telefono", "555", "rbl_enTaller_1", "0",
+                               "bus_departamentoSolicitud_drpListado", "1", "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")))
+            Dim l_int_ot = CInt(f_obj_escalar("select [id_documento.ot] from cnt_visitaFija where id = @v", "@v", l_int_visita))
+            Assert.Equal({l_int_contrato, l_intV(2), 2}, {CInt(f_obj_escalar("select id_contrato from [doc_documento.ot] where id = @o", "@o", l_int_ot)), CInt(f_obj_escalar("select id_equipo from doc_documento where id = @o", "@o", l_int_ot)), CInt(f_obj_escalar("select id_tipodocumento from doc_documento where id = @o and documento_numero > 0", "@o", l_int_ot))})
+
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_ot.aspx?id=" & l_int_ot))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_contrato_bti_busqueda", "bus_contrato_txt_busqueda", l_str), "imbGuardar", "bus_contrato_drpListado", CStr(l_int_contrato + 1))
+            Assert.Equal(l_int_contrato + 1, CInt(f_obj_escalar("select id_contrato from [doc_documento.ot] where id = @o", "@o", l_int_ot)))
+        End Using
+    End Sub
+
     ' Cambiar estado desde la barra de la orden: la lista trae los estados que se pueden dar desde el actual; el cierre, que
     ' pide observaciones, no se da sin ellas; con ellas queda en el documento y en su historia, y ya no vuelve a Abierta (sólo En ejecución puede regresar).
     <Fact>

@@ -397,6 +397,7 @@ Partial Public Class controles_seg_doc_documento_ot
             ' the new order.
             If Request.QueryString("vst") <> "" Then
                 resultado = objDocumento_ot.f_strInsertar(web.f_str_licencia(True), web.f_str_empresaActual(), Nothing)
+                If resultado = "" Then resultado = FormularioDocumento.f_str_accionesAlCrearDocumento(0, objDocumento_ot.a_int_id, 0)
                 ' The order is reloaded to read the number assigned during the insert.
                 objDocumento_ot = New doc_documento_ot(objDocumento_ot.a_int_id, web.f_int_usuarioActual)
                 txt_documento_numero.Text = objDocumento_ot.a_int_documento_numero
