@@ -256,6 +256,28 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' Evaluaciones: la ventana de una pregunta nueva con su evaluación fija (formNuevo.aspx?nc=doc_pregunta&tid=) la guarda
+    ' en ella; en la página de preguntas, buscar por evaluación trae sólo las suyas.
+    <Fact>
+    Public Sub evaluacion_PreguntasPorEvaluacion()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        f_int_ejecutar("insert into doc_evaluacion (evaluacion, eid, uid, active) values (@e, '01', uuid(), 1)", "@e", "Entrega " & l_str)
+        Dim l_int_eval = CInt(f_obj_escalar("select max(id) from doc_evaluacion"))
+        f_int_ejecutar("insert into doc_pregunta (pregunta, id_evaluacion, activa, orden, eid, uid, active) values (@p, 1, 1, 1, '01', uuid(), 1)", "@p", "¿Amable " & l_str & "?")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=doc_pregunta&tid=" & l_int_eval))
+            Assert.Equal({"*" & l_int_eval}, f_strV_opciones(l_obj.a_str_html, "bus_evaluacion_drpListado").Where(Function(v) v.StartsWith("*")).ToArray)
+            f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_pregunta", "¿A tiempo " & l_str & "?", "txt_orden", "1", "txt_valor", "5", "rbl_activa_0", "1")
+            Assert.Equal(l_int_eval, CInt(f_obj_escalar("select id_evaluacion from doc_pregunta where pregunta = @p", "@p", "¿A tiempo " & l_str & "?")))
+
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_pregunta.aspx")), "imbBuscar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_evaluacion_bti_busqueda", "bus_evaluacion_txt_busqueda", l_str)
+            Dim l_str_lista = Navegador.f_str_texto(f_obj_clic(l_obj_nav, l_obj, "imbBuscar", "txt_pregunta", l_str, "bus_evaluacion_drpListado", CStr(l_int_eval)).a_str_html, "grvLista")
+            Assert.Contains("¿A tiempo " & l_str, l_str_lista)
+            Assert.DoesNotContain("¿Amable " & l_str, l_str_lista)
+        End Using
+    End Sub
+
     ' La solicitud impresa: el botón de la barra de una solicitud abre su formato (015) con el visor del informe.
     <Fact>
     Public Sub solicitud_ImprimeDesdeLaBarra()
