@@ -131,21 +131,41 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
+    ' Abre la pestaña de gastos del reporte y elige el elemento "otro" p_str (de costo 5000), que crea el gasto con su línea.
+    Private Shared Function f_obj_gastoConLinea(p_obj_nav As Navegador, p_int_reporte As Integer, p_str As String) As Respuesta
+        Dim l_int_otro = f_int_insertar("insert into cat_catalogo (catalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, 6, '01', uuid(), 1, now())", "@c", p_str)
+        f_int_ejecutar("insert into [cat_catalogo.otro] (id, costo, eid, uid, id_usuario_creo, fecha_creo) values (@i, 5000, '01', uuid(), 1, now())", "@i", l_int_otro)
+        Dim l_obj = f_obj_enlace(p_obj_nav, f_obj_ok(f_obj_entrar(p_obj_nav, STR_PAGINA & "?id=" & p_int_reporte)), "lnk_inc_gastos")
+        l_obj = f_obj_clic(p_obj_nav, l_obj, "bus_otro_bti_busqueda", "bus_otro_txt_busqueda", p_str)
+        Dim l_str_lista = Navegador.f_str_nombre(l_obj.a_str_html, "bus_otro_drpListado")
+        Return f_obj_ok(p_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_lista, New Dictionary(Of String, String) From {{l_str_lista, CStr(l_int_otro)}}))
+    End Function
+
     ' Gastos: un elemento "otro" elegido crea el gasto del reporte con su línea, enlazada a la OT del reporte.
     <Fact>
     Public Sub gastos_AgregaLineaYCreaGasto()
         Dim l_intV = f_intV_reporte()
         Dim l_str = "Peaje " & Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim l_int_otro = f_int_insertar("insert into cat_catalogo (catalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, 6, '01', uuid(), 1, now())", "@c", l_str)
-        f_int_ejecutar("insert into [cat_catalogo.otro] (id, costo, eid, uid, id_usuario_creo, fecha_creo) values (@i, 5000, '01', uuid(), 1, now())", "@i", l_int_otro)
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_intV(0))), "lnk_inc_gastos")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_otro_bti_busqueda", "bus_otro_txt_busqueda", l_str)
-            Dim l_str_lista = Navegador.f_str_nombre(l_obj.a_str_html, "bus_otro_drpListado")
-            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_lista, New Dictionary(Of String, String) From {{l_str_lista, CStr(l_int_otro)}}))
+            Dim l_obj = f_obj_gastoConLinea(l_obj_nav, l_intV(0), l_str)
             Dim l_int_gasto = CInt(f_obj_escalar("select id_gasto from ort_reporteTecnico where id = @r", "@r", l_intV(0)))
-            Assert.Equal(l_int_otro, CInt(f_obj_escalar("select id_catalogo from gas_detalleGasto where id_gasto = @g and active = 1", "@g", l_int_gasto)))
+            Assert.Equal(l_str, CStr(f_obj_escalar("select c.catalogo from gas_detalleGasto d join cat_catalogo c on c.id = d.id_catalogo where d.id_gasto = @g and d.active = 1", "@g", l_int_gasto)))
             Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_detalleGasto"))
+        End Using
+    End Sub
+
+    ' Legalizar desde la pestaña de gastos: la ventana (gas/pop_legalizar) muestra el total y, aceptada, cierra el gasto y
+    ' deja su línea como ítem ejecutado de la OT del reporte.
+    <Fact>
+    Public Sub gastos_LegalizaElGastoDelReporte()
+        Dim l_intV = f_intV_reporte()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_gastoConLinea(l_obj_nav, l_intV(0), "Peaje " & Guid.NewGuid().ToString("N").Substring(0, 6))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aprobar")
+            Assert.Contains("$5000", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popupInterno1_ctl_popup_bti_aceptar")
+            Assert.Equal("CER", CStr(f_obj_escalar("select e.estadoTipoDocumento_codigo from ort_reporteTecnico r join gas_gasto g on g.id = r.id_gasto join doc_estadoTipoDocumento e on e.id = g.id_estadoTipoDocumento where r.id = @r", "@r", l_intV(0))))
+            Assert.Equal(5000D, CDec(f_obj_escalar("select totalEjecutado from doc_itemDocumento where id_documento = @o and active = 1", "@o", l_intV(1))))
         End Using
     End Sub
 
