@@ -165,6 +165,7 @@ Public Class OrdenesTrabajoTests
             Assert.Contains("$5000", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "popupInterno1_ctl_popup_bti_aceptar")
             Assert.Equal("CER", CStr(f_obj_escalar("select e.estadoTipoDocumento_codigo from ort_reporteTecnico r join gas_gasto g on g.id = r.id_gasto join doc_estadoTipoDocumento e on e.id = g.id_estadoTipoDocumento where r.id = @r", "@r", l_intV(0))))
+            Assert.DoesNotContain("bti_aprobar", l_obj.a_str_html)
             Assert.Equal(5000D, CDec(f_obj_escalar("select totalEjecutado from doc_itemDocumento where id_documento = @o and active = 1", "@o", l_intV(1))))
         End Using
     End Sub
@@ -225,6 +226,27 @@ Public Class OrdenesTrabajoTests
             Assert.Equal("No hay destinatarios para el correo", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar", "txt_correosAlternativos", "cliente@samm.local")
             Assert.Contains("cliente@samm.local", f_lst_esperar_correos(1)(0).f_str_encabezado("To"))
+        End Using
+    End Sub
+
+    ' Enlace público (servicios/reporte/rep_indicador.aspx, el que arma la firma con los parámetros cifrados): sin sesión
+    ' muestra el PDF del reporte; con el parámetro alterado (no se descifra) no se generan los parámetros y no hay reporte.
+    <Fact>
+    Public Sub enlacePublico_MuestraElReporteYRechazaParametroAlterado()
+        Dim l_intV = f_intV_reporte()
+        Dim l_int_r = CInt(f_obj_escalar("select id from rep_reporte where reporte_codigo = 'formatos/reporteTecnico'"))
+        Dim l_str_enlace As String
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/rep_indicador.aspx?t=ort_reporteTecnico&key=f&r=" & l_int_r & "&id=" & l_intV(0) & "&acep=1"))
+            l_str_enlace = Regex.Match(l_obj.a_str_html, "servicios/reporte/rep_indicador\.aspx\?qry=[0-9a-f]+").Value
+        End Using
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(l_obj_nav.f_get("/" & l_str_enlace))
+            Dim l_str_pdf = Regex.Match(l_obj.a_str_html, "<object data=""\.\./\.\./(archivos/temp/publica/[^""]+\.pdf)""").Groups(1).Value
+            Assert.StartsWith("%PDF", f_obj_ok(l_obj_nav.f_get("/" & l_str_pdf)).a_str_html)
+            l_obj = l_obj_nav.f_get("/" & l_str_enlace.Substring(0, l_str_enlace.Length - 2))
+            Assert.NotEqual(200, l_obj.a_int_estado)
+            Assert.DoesNotContain("<object", l_obj.a_str_html)
         End Using
     End Sub
 

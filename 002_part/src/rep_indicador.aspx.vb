@@ -75,7 +75,7 @@ Partial Class servicios_reporte_rep_indicador
         Me.Page.Title = web.f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "firmaReporte")
         Me.m_str_parametroEncriptadoEval = Me.Request.QueryString("qry")
         Me.sub_desencriptarURL()
-        Dim v_dtb_usuario As DataTable = samm_datos.seg_usuario.f_dttseg_usuarios("usuario = 'Superadministrador'", "", "", "01")
+        Dim v_dtb_usuario As DataTable = samm_datos.seg_usuario.f_dttseg_usuarios("id_perfil = 1", "id", "", "01")
         Dim v_seg_usuario As New capadatos.samm_datos.seg_usuario(v_dtb_usuario.Rows(0).Item("id"), v_dtb_usuario.Rows(0).Item("id"))
         Me.a_int_idUsuarioActual = v_seg_usuario.a_int_id
         Me.a_str_empresaActual = v_seg_usuario.f_str_getEid
