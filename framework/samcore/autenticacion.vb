@@ -33,6 +33,7 @@ Namespace samcore
         Function f_str_usuarioYaEstaLogeado(ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_eidUsuario As String, ByVal p_str_campo As String) As String
         Sub s_cerrarSesionesHuerfanas(ByVal p_str_eid As String, ByVal p_int_minutos As Integer)
         Function f_int_numerodeSuperAdministradores(ByVal p_str_eid As String) As Integer
+        Function f_str_filtroSucursal(ByVal p_str_campo As String, ByVal p_bol_sinEmpresa As Boolean, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_int_idCliente As Integer) As String
     End Interface
 
     Public Interface ILicencia
@@ -105,6 +106,18 @@ Namespace samcore
         ''' <summary>Usuarios habilitados con el perfil Superadministrador (1), de la empresa si se da.</summary>
         Public Function f_int_numerodeSuperAdministradores(ByVal p_str_eid As String) As Integer Implements IUsuario.f_int_numerodeSuperAdministradores
             Return CInt(Idae.f_dtt_consultar("select count(*) from seg_usuario where id_perfil = 1 and habilitado = 1 and active = 1 and (@p0 = '' or eid = @p0)", If(p_str_eid, "")).Rows(0)(0))
+        End Function
+
+        ''' <summary>
+        ''' Filtro SQL de las sucursales que ve el usuario sobre la columna p_str_campo (el id de la sucursal): las del
+        ''' cliente p_int_idCliente, o todas si no es cliente; de la empresa p_str_eid salvo con p_bol_sinEmpresa.
+        ''' </summary>
+        Public Function f_str_filtroSucursal(ByVal p_str_campo As String, ByVal p_bol_sinEmpresa As Boolean, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_int_idCliente As Integer) As String Implements IUsuario.f_str_filtroSucursal
+            Dim l_lst As New List(Of String)
+            If p_int_idCliente > 0 Then l_lst.Add("id_tercero = " & p_int_idCliente)
+            If Not p_bol_sinEmpresa AndAlso Not String.IsNullOrEmpty(p_str_eid) Then l_lst.Add("eid = '" & p_str_eid.Replace("'", "''") & "'")
+            If l_lst.Count = 0 Then Return "1 = 1"
+            Return p_str_campo & " in (select id from ter_sucursal where active = 1 and " & String.Join(" and ", l_lst) & ")"
         End Function
     End Class
 

@@ -17,6 +17,18 @@ Namespace samm_logica
         Public Shared Function f_str_espacios(ByVal p_int_cantidad As Integer) As String
             Return String.Concat(Enumerable.Repeat("&nbsp;", p_int_cantidad))
         End Function
+
+        ''' <summary>
+        ''' Plural en español, la regla de los nombres f_dtt&lt;tabla&gt;es/s de la capa de datos: tras vocal "s",
+        ''' tras "z" "ces" y tras otra consonante "es" (equipo → equipos, sucursal → sucursales, ot → otes).
+        ''' </summary>
+        Public Shared Function f_str_plural(ByVal p_str_texto As String) As String
+            Dim l_str As String = If(p_str_texto, "")
+            If l_str = "" Then Return ""
+            If "aeiouáéíóú".Contains(Char.ToLower(l_str(l_str.Length - 1))) Then Return l_str & "s"
+            If l_str.EndsWith("z") Then Return l_str.Substring(0, l_str.Length - 1) & "ces"
+            Return l_str & "es"
+        End Function
     End Class
 
 End Namespace
