@@ -1,18 +1,18 @@
 -- Datos que necesita una instalación nueva: la empresa 01, el perfil y el usuario Superadministrador
--- (usuario admin, contraseña Samm2026), los parámetros de gen_config y las funcionalidades registradas.
+-- (usuario admin, contraseña Mant2026), los parámetros de gen_config y las funcionalidades registradas.
 
 insert into gen_empresa (codigo, empresa, eid, uid, id_usuario_creo, fecha_creo) values ('01', 'Empresa principal', '01', uuid(), 1, now());
 
 insert into seg_perfil (id, perfil, eid, uid, id_usuario_creo, fecha_creo) values (1, 'Superadministrador', '01', '00000000-0000-0000-0000-000000000001', 1, now());
 
 insert into seg_usuario (id, usuario, clave, nombre, email, id_perfil, cambiarClave, eid, uid, id_usuario_creo, fecha_creo)
-values (1, 'admin', 'YA4uV5kCTjPzZvAw+9O9nz3lhXbq1s/ou2MPBlaue0Q=', 'Superadministrador', 'admin@samm.local', 1, 0, '01', uuid(), 1, now());
+values (1, 'admin', 'l0os5t4TXBAlCUDM7QKrzK2UtOy7kKG7O4EjC+/d+Nw=', 'Superadministrador', 'admin@mantenimiento.local', 1, 0, '01', uuid(), 1, now());
 
 insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo) values
 ('tiempoSesion', 'seguridad', '60', 'Minutos de duración de la sesión', '01', uuid(), 1, now()),
 ('logServicios', 'seguridad', '', 'Servicios cuyos llamados se registran en plantillas/logs', '01', uuid(), 1, now()),
-('Correo', 'otros', 'samm@samm.local', 'Remitente de los correos', '01', uuid(), 1, now()),
-('correoSoporte', 'otros', 'soporte@samm.local', 'Copia oculta de los correos al soporte', '01', uuid(), 1, now()),
+('Correo', 'otros', 'notificaciones@mantenimiento.local', 'Remitente de los correos', '01', uuid(), 1, now()),
+('correoSoporte', 'otros', 'soporte@mantenimiento.local', 'Copia oculta de los correos al soporte', '01', uuid(), 1, now()),
 ('BuzonMNVC', 'otros', '', 'URL del sitio MVC enlazado (vacío: ninguno)', '01', uuid(), 1, now()),
 ('versionbd', 'general', '7.1', 'Versión de la base de datos', '01', uuid(), 1, now()),
 ('textoAvisoCookies', 'general', '', 'Archivo con el aviso de cookies del ingreso (vacío: sin aviso)', '01', uuid(), 1, now());
@@ -37,10 +37,10 @@ insert into gui_funcionalidad (id, nombre, nombreControl, url, id_tipoFuncionali
 (11, 'Color azul', '#3a6ea5', '', 0, 0, 'azul', 0, '01', uuid(), 1, now()),
 (12, 'Color verde', '#4a8c3c', '', 0, 0, 'verde', 0, '01', uuid(), 1, now());
 
--- Un perfil sin administración (pruebas de permisos): perfil 2 y su usuario tecnico (contraseña Samm2026), con inicio y cambiarClave.
+-- Un perfil sin administración (pruebas de permisos): perfil 2 y su usuario tecnico (contraseña Mant2026), con inicio y cambiarClave.
 insert into seg_perfil (id, perfil, eid, uid, id_usuario_creo, fecha_creo) values (2, 'Técnico', '01', uuid(), 1, now());
 insert into seg_usuario (id, usuario, clave, nombre, email, id_perfil, cambiarClave, eid, uid, id_usuario_creo, fecha_creo)
-values (2, 'tecnico', 'YA4uV5kCTjPzZvAw+9O9nz3lhXbq1s/ou2MPBlaue0Q=', 'Técnico de pruebas', 'tecnico@samm.local', 2, 0, '01', uuid(), 1, now());
+values (2, 'tecnico', 'l0os5t4TXBAlCUDM7QKrzK2UtOy7kKG7O4EjC+/d+Nw=', 'Técnico de pruebas', 'tecnico@mantenimiento.local', 2, 0, '01', uuid(), 1, now());
 insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
 select 2, id, '', 'buscar', '01', uuid(), 1, now() from gui_funcionalidad where id in (2, 3);
 

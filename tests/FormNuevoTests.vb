@@ -24,7 +24,7 @@ Public Class FormNuevoTests
     ' al volver a abrir, las elegidas van primero. Sin ninguna marcada, el aviso y la preferencia sigue igual.
     <Fact>
     Public Sub col_GuardaLasColumnasElegidas()
-        Dim l_int = CInt(f_obj_escalar("select id from seg_usuario where usuario = @u", "@u", f_str_crear_usuario("Inicial2026", "c@samm.local")))
+        Dim l_int = CInt(f_obj_escalar("select id from seg_usuario where usuario = @u", "@u", f_str_crear_usuario("Inicial2026", "c@mantenimiento.local")))
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_FORM & "?nc=ter_tercero&t=col", l_int))
             Dim l_dic = f_dic_filasColumnas(l_obj.a_str_html)
@@ -56,15 +56,15 @@ Public Class FormNuevoTests
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_FORM & "?nc=enviarmail&s=Aviso%20por%20ventana"))
             Assert.Equal("Aviso por ventana", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txtAsunto")))
-            Assert.Equal("admin@samm.local", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txtCC")))
+            Assert.Equal("admin@mantenimiento.local", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txtCC")))
             Dim l_obj_mal = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "btiEnviar", f_dic_campos(l_obj.a_str_html, "txtMensaje", "Sin destino")))
             Assert.Equal("Escriba al menos un destinatario.", Navegador.f_str_texto(l_obj_mal.a_str_html, "lbl_mensaje"))
             Assert.Empty(f_lst_correos())
-            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "btiEnviar", f_dic_campos(l_obj.a_str_html, "txtPara", "proveedor@samm.local", "txtMensaje", "Hola desde la ventana")))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "btiEnviar", f_dic_campos(l_obj.a_str_html, "txtPara", "proveedor@mantenimiento.local", "txtMensaje", "Hola desde la ventana")))
             Assert.Equal("El correo se envió.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
             Dim l_obj_correo = f_lst_esperar_correos(1).Single()
             Assert.Equal("Aviso por ventana", l_obj_correo.a_str_asunto)
-            Assert.Contains("proveedor@samm.local", l_obj_correo.a_str_para)
+            Assert.Contains("proveedor@mantenimiento.local", l_obj_correo.a_str_para)
             Assert.Contains("Hola desde la ventana", l_obj_correo.a_str_cuerpo)
         End Using
     End Sub
@@ -88,7 +88,7 @@ Public Class FormNuevoTests
     ' acceso, y la ventana se cierra. Al volver, el aviso de que ya tiene firma.
     <Fact>
     Public Sub firma_RegistraLaFirmaDelContacto()
-        Dim l_int = CInt(f_obj_escalar("insert into ter_contacto (contacto, email, eid, uid, id_usuario_creo, fecha_creo, active) values ('Contacto firma', 'firma@samm.local', '01', uuid(), 1, now(), 1) returning id"))
+        Dim l_int = CInt(f_obj_escalar("insert into ter_contacto (contacto, email, eid, uid, id_usuario_creo, fecha_creo, active) values ('Contacto firma', 'firma@mantenimiento.local', '01', uuid(), 1, now(), 1) returning id"))
         Dim l_str_imagen = Convert.ToBase64String({137, 80, 78, 71, 13, 10, 26, 10, 1, 2, 3})
         Using l_obj_nav As New Navegador()
             Dim l_str_url = "/forms/general/firma.aspx?con=" & l_int

@@ -69,7 +69,7 @@ Public Class IngresoTests
     ' Recordar contraseña: manda una clave nueva al correo del usuario y la guarda (con su hash) pidiendo cambiarla.
     <Fact>
     Public Sub publica_login_RecordarContrasena()
-        Dim l_str_email = "recordar." & Guid.NewGuid().ToString("N").Substring(0, 8) & "@samm.local"
+        Dim l_str_email = "recordar." & Guid.NewGuid().ToString("N").Substring(0, 8) & "@mantenimiento.local"
         Dim l_str_usuario = f_str_crear_usuario("ClaveVieja1", l_str_email)
         s_borrar_correos()
         Using l_obj_nav As New Navegador()
@@ -95,13 +95,13 @@ Public Class IngresoTests
     ' Usuario y correo que no coinciden: no manda nada ni cambia la clave.
     <Fact>
     Public Sub publica_login_RecordarContrasena_NoCoinciden()
-        Dim l_str_usuario = f_str_crear_usuario("ClaveVieja1", "propio." & Guid.NewGuid().ToString("N").Substring(0, 8) & "@samm.local")
+        Dim l_str_usuario = f_str_crear_usuario("ClaveVieja1", "propio." & Guid.NewGuid().ToString("N").Substring(0, 8) & "@mantenimiento.local")
         s_borrar_correos()
         Using l_obj_nav As New Navegador()
             Dim l_str_html = l_obj_nav.f_get(STR_LOGIN).a_str_html
 
             Dim l_obj_resp = l_obj_nav.f_clic_imagen(l_str_html, STR_LOGIN, "bti_recordar",
-                f_dic_campos(l_str_html, "txtUsuario_Recordar", l_str_usuario, "txtEmail", "otro@samm.local"))
+                f_dic_campos(l_str_html, "txtUsuario_Recordar", l_str_usuario, "txtEmail", "otro@mantenimiento.local"))
 
             Assert.Contains("No fue posible enviar el correo: el usuario y el correo no coinciden", Navegador.f_str_sin_etiquetas(l_obj_resp.a_str_html))
             Assert.Empty(f_lst_esperar_correos(1, 2))

@@ -209,7 +209,7 @@ Public Class InterfacesTests
         f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, active) values (@o, @e, '01', 1)", "@o", l_int_ot, "@e", l_int_equ)
         Using l_obj_tec As New Navegador(), l_obj_nav As New Navegador()
             f_obj_ok(f_obj_entrar(l_obj_tec, "/forms/general/inicio.aspx", 2))
-            Dim l_str_url = "/servicios/equ/informehv.aspx?token=" & l_obj_tec.f_str_cookie("ASP.NET_SessionId") & "&pwd=Samm2026&idot="
+            Dim l_str_url = "/servicios/equ/informehv.aspx?token=" & l_obj_tec.f_str_cookie("ASP.NET_SessionId") & "&pwd=Mant2026&idot="
             Dim l_int_sesiones = f_int_sesiones()
             Dim l_obj = l_obj_nav.f_get(l_str_url & l_int_ot)
             Assert.Contains("/forms/rep/exportarReporte.aspx?r=44&acep=1&t=equ_equipo&id=" & l_int_equ & "&exportPDF=1", l_obj.a_str_ubicacion)

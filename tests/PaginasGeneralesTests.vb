@@ -16,7 +16,7 @@ Public Class PaginasGeneralesTests
 
     ' Un usuario propio (perfil 1) con la clave dada; devuelve su id.
     Private Shared Function f_int_usuario(p_str_clave As String) As Integer
-        Dim l_str = f_str_crear_usuario(p_str_clave, "p@samm.local")
+        Dim l_str = f_str_crear_usuario(p_str_clave, "p@mantenimiento.local")
         Return CInt(f_obj_escalar("select id from seg_usuario where usuario = @u", "@u", l_str))
     End Function
 
@@ -118,7 +118,7 @@ Public Class PaginasGeneralesTests
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_CAMBIAR, l_int))
             l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "Tabs_lnk_informacion"))
-            Assert.Equal("p@samm.local", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txt_email")))
+            Assert.Equal("p@mantenimiento.local", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txt_email")))
             l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar",
                 f_dic_campos(l_obj.a_str_html, "txt_nombre", "Nombre cambiado", "txt_telefono", "3001234567", Navegador.f_str_nombre(l_obj.a_str_html, "rbl_sexo_0"), "1")))
             Dim l_dtt = f_dtt_consulta("select nombre, telefono, sexo from seg_usuario where id = @i", "@i", l_int)
@@ -201,12 +201,12 @@ Public Class PaginasGeneralesTests
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/enviarMail.aspx?s=Aviso%20de%20prueba"))
             Assert.Equal("Aviso de prueba", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txtAsunto")))
-            Assert.Equal("admin@samm.local", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txtCC")))
-            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "btiAceptar", f_dic_campos(l_obj.a_str_html, "txtPara", "cliente@samm.local", "texMensaje_txt_texto", "Hola desde SAMM")))
+            Assert.Equal("admin@mantenimiento.local", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txtCC")))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "btiAceptar", f_dic_campos(l_obj.a_str_html, "txtPara", "cliente@mantenimiento.local", "texMensaje_txt_texto", "Hola desde mantenimiento")))
             Dim l_obj_correo = f_lst_esperar_correos(1).Single()
             Assert.Equal("Aviso de prueba", l_obj_correo.a_str_asunto)
-            Assert.Contains("cliente@samm.local", l_obj_correo.a_str_para)
-            Assert.Contains("Hola desde SAMM", l_obj_correo.a_str_cuerpo)
+            Assert.Contains("cliente@mantenimiento.local", l_obj_correo.a_str_para)
+            Assert.Contains("Hola desde mantenimiento", l_obj_correo.a_str_cuerpo)
         End Using
     End Sub
 
@@ -223,7 +223,7 @@ Public Class PaginasGeneralesTests
             l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bti_aceptar", f_dic_campos(l_obj.a_str_html, "txt_clave", "Segunda2026")))
             Assert.Contains(STR_LICENCIA_RECHAZADA, Navegador.f_str_texto(l_obj.a_str_html, "cph_general_lbl_mensaje"))
             Dim l_obj_correo = f_lst_esperar_correos(1).Single()
-            Assert.Contains("soporte@samm.local", l_obj_correo.a_str_para)
+            Assert.Contains("soporte@mantenimiento.local", l_obj_correo.a_str_para)
         End Using
     End Sub
 

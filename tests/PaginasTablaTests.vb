@@ -108,8 +108,8 @@ Public Class PaginasTablaTests
             Assert.Contains("%27", l_str_enlace)
             l_obj = f_obj_ok(l_obj_nav.f_get(New Uri(l_str_enlace).PathAndQuery))
             Dim l_str_grilla = Navegador.f_str_texto(l_obj.a_str_html, "grvLista")
-            Assert.Contains("tecnico@samm.local", l_str_grilla)
-            Assert.DoesNotContain("admin@samm.local", l_str_grilla)
+            Assert.Contains("tecnico@mantenimiento.local", l_str_grilla)
+            Assert.DoesNotContain("admin@mantenimiento.local", l_str_grilla)
         End Using
     End Sub
 
@@ -122,7 +122,7 @@ Public Class PaginasTablaTests
             Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_USUARIOS)), "imbNuevo")
             l_obj = f_obj_listasUsuario(l_obj_nav, l_obj)
             Dim l_str_campos = {"txt_usuario", l_str_usuario, "bus_perfil_drpListado", "2", "bus_cargo_drpListado", f_str_idLista("seg_cargo", "cargo", "Administrador"),
-                                "bus_zona_drpListado", f_str_idLista("gen_zona", "zona", "General"), "txt_nombre", "Usuaria nueva", "txt_email", l_str_usuario & "@samm.local",
+                                "bus_zona_drpListado", f_str_idLista("gen_zona", "zona", "General"), "txt_nombre", "Usuaria nueva", "txt_email", l_str_usuario & "@mantenimiento.local",
                                 "txt_costoHora", "15000", "rbl_aplicaRecargo_1", "0", "rbl_sexo_1", "0", "rbl_habilitado_0", "1"}
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", l_str_campos)
             Dim l_dtt = f_dtt_consulta("select id, id_perfil, nombre, costoHora, habilitado from seg_usuario where usuario = @u", "@u", l_str_usuario)
@@ -138,7 +138,7 @@ Public Class PaginasTablaTests
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_usuario", l_str_usuario.Substring(0, 6), "txt_costoHora", "14000", "txt_costoHora_bus", "16000")
             Dim l_str_grilla = Navegador.f_str_texto(l_obj.a_str_html, "grvLista")
             Assert.Contains(l_str_usuario, l_str_grilla)
-            Assert.DoesNotContain("admin@samm.local", l_str_grilla)
+            Assert.DoesNotContain("admin@mantenimiento.local", l_str_grilla)
             l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbBuscar"), "imbGuardar", "txt_usuario", l_str_usuario.Substring(0, 6), "txt_costoHora", "16001")
             Assert.DoesNotContain(l_str_usuario, Navegador.f_str_texto(l_obj.a_str_html, "grvLista"))
 
@@ -178,7 +178,7 @@ Public Class PaginasTablaTests
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_listasUsuario(l_obj_nav, f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_USUARIOS)), "imbNuevo"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_usuario", l_str_usuario, "bus_perfil_drpListado", "2", "bus_zona_drpListado", f_str_idLista("gen_zona", "zona", "General"),
-                               "txt_email", l_str_usuario & "@samm.local", "rbl_aplicaRecargo_1", "0", "rbl_sexo_1", "0")
+                               "txt_email", l_str_usuario & "@mantenimiento.local", "rbl_aplicaRecargo_1", "0", "rbl_sexo_1", "0")
             Assert.Equal(0, CInt(f_obj_escalar("select count(*) from seg_usuario where usuario = @u", "@u", l_str_usuario)))
             Assert.Contains("*", Navegador.f_str_texto(l_obj.a_str_html, "bus_cargo_rfv_listado"))
         End Using

@@ -10,7 +10,7 @@ Public Module Pruebas
 
     ' Usuario de la semilla.
     Public Const STR_ADMIN As String = "admin"
-    Public Const STR_ADMIN_CLAVE As String = "Samm2026"
+    Public Const STR_ADMIN_CLAVE As String = "Mant2026"
 
     ' El hash de claves del sitio: Base64(SHA-256(UTF-8)).
     Public Function f_str_hash(p_str_clave As String) As String

@@ -172,14 +172,14 @@ Public Class SeguridadTests
     ' mensaje y la contraseña no se muestra.
     <Fact>
     Public Sub usuario_GenerarClave()
-        Dim l_int_usuario = f_int_usuario(2, "clave@samm.local")
+        Dim l_int_usuario = f_int_usuario(2, "clave@mantenimiento.local")
         s_borrar_correos()
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_clic(l_obj_nav, f_obj_abrir(l_obj_nav, "seg/seg_usuario", l_int_usuario, "inc_usuarioGenerarClave"), "btn_contraseñaAleatoria")
             Dim l_str_clave = Regex.Match(Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"), ": (\w{7})$").Groups(1).Value
             Assert.Equal(f_str_hash(l_str_clave), CStr(f_obj_escalar("select clave from seg_usuario where id = @u", "@u", l_int_usuario)))
             Dim l_obj_correo = f_lst_esperar_correos().Single
-            Assert.Contains("clave@samm.local", l_obj_correo.a_str_para)
+            Assert.Contains("clave@mantenimiento.local", l_obj_correo.a_str_para)
             Assert.Contains(l_str_clave, l_obj_correo.a_str_cuerpo)
 
             s_borrar_correos()
@@ -246,7 +246,7 @@ Public Class SeguridadTests
     <Fact>
     Public Sub usuario_PasarClientes()
         Dim l_int_usuario = f_int_usuario(2, "")
-        Dim l_int_destino = f_int_usuario(2, "destino@samm.local", "Destino")
+        Dim l_int_destino = f_int_usuario(2, "destino@mantenimiento.local", "Destino")
         Dim l_int_tercero = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", f_str_unico("Cliente"))
         Dim l_int_contacto = f_int_insertar("insert into ter_contacto (contacto, Fax, id_tercero, id_usuario, eid, uid, id_usuario_creo, fecha_creo) values ('Viejo', '', @t, @u, '01', uuid(), 1, now())", "@t", l_int_tercero, "@u", l_int_usuario)
         Using l_obj_nav As New Navegador()
@@ -255,7 +255,7 @@ Public Class SeguridadTests
             Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "lblMensajeAct"))
         End Using
         Assert.Equal(0, CInt(f_obj_escalar("select active from ter_contacto where id = @c", "@c", l_int_contacto)))
-        Assert.Equal("Destino|destino@samm.local", CStr(f_obj_escalar("select concat(contacto, '|', Email) from ter_contacto where id_tercero = @t and id_usuario = @u and active = 1", "@t", l_int_tercero, "@u", l_int_destino)))
+        Assert.Equal("Destino|destino@mantenimiento.local", CStr(f_obj_escalar("select concat(contacto, '|', Email) from ter_contacto where id_tercero = @t and id_usuario = @u and active = 1", "@t", l_int_tercero, "@u", l_int_destino)))
     End Sub
 
     ' Eliminar preferencias (barra de usuarios): las preferencias del usuario quedan vacías.

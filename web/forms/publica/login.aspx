@@ -3,7 +3,7 @@
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head id="Head1" runat="server">
-    <title>SAMM - Ingreso</title>
+    <title>Gestión de mantenimiento - Ingreso</title>
     <meta http-equiv="Content-Type" content="text/html; charset=utf-8" />
     <link href="~/css/samm.css" rel="stylesheet" type="text/css" runat="server" />
 </head>
@@ -18,7 +18,7 @@
         <input id="posx" name="posx" type="hidden" value="" />
         <div class="div_login">
             <div class="div_imagenLogin">
-                <asp:Image ID="imgLogin" runat="server" AlternateText="SAMM" />
+                <asp:Image ID="imgLogin" runat="server" AlternateText="Gestión de mantenimiento" />
             </div>
             <div class="div_portada">
                 <asp:Label ID="lbl_nuevosUsuarios" runat="server" CssClass="lbl_tituloLogin" Text="Nuevos usuarios" />
@@ -116,7 +116,7 @@
                     HeaderText="Los campos marcados son obligatorios:" />
             </asp:Panel>
             <div class="div_pie">
-                <asp:Label ID="lblPie" runat="server" CssClass="lbl_pie" Text="SAMM" />
+                <asp:Label ID="lblPie" runat="server" CssClass="lbl_pie" Text="Gestión de mantenimiento" />
             </div>
         </div>
         <div id="cookies" runat="server" class="cookies" style="display:none;"></div>

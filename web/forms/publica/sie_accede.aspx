@@ -1,7 +1,7 @@
 <%@ Page Language="VB" AutoEventWireup="false" Inherits="samm_web.forms_publica_sie_accede" %>
 <html>
 <head>
-    <title>SAMM</title>
+    <title>Gestión de mantenimiento</title>
 </head>
 <body>
     <form id="form1" runat="server">

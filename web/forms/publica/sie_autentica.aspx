@@ -3,7 +3,7 @@
 <!DOCTYPE html PUBLIC "-//W3C//DTD XHTML 1.0 Transitional//EN" "http://www.w3.org/TR/xhtml1/DTD/xhtml1-transitional.dtd">
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head id="Head1" runat="server">
-    <title>SAMM - Autenticación</title>
+    <title>Gestión de mantenimiento - Autenticación</title>
     <meta http-equiv="Content-Type" content="text/html; charset=utf-8" />
     <link href="~/css/samm.css" rel="stylesheet" type="text/css" runat="server" />
 </head>
@@ -14,7 +14,7 @@
         <div class="div_login">
             <p>Autenticando...</p>
             <div class="div_pie">
-                <asp:Label ID="lblPie" runat="server" CssClass="lbl_pie" Text="SAMM" />
+                <asp:Label ID="lblPie" runat="server" CssClass="lbl_pie" Text="Gestión de mantenimiento" />
             </div>
         </div>
         <script type="text/javascript">

@@ -1,4 +1,4 @@
-/* Funciones de interfaz generales del sitio SAMM (las que llama el código del servidor). */
+/* Funciones de interfaz generales del sitio de gestión de mantenimiento (las que llama el código del servidor). */
 
 /* Muestra el bocadillo (#tbl_bocadillo del control bocadillo.ascx, el id que usa el código) junto al puntero con el texto dado. */
 function s_mostrarBocadillo(e, texto) {
