@@ -362,7 +362,7 @@ Public Class Navegador
         m_obj_cliente = New HttpClient(l_obj_manejador)
         ' La primera petición a una página compila su marcado en el servidor: puede tardar.
         m_obj_cliente.Timeout = TimeSpan.FromMinutes(10)
-        m_obj_cliente.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64) samm-tests")
+        m_obj_cliente.DefaultRequestHeaders.UserAgent.ParseAdd("Mozilla/5.0 (X11; Linux x86_64) pruebas-mantenimiento")
         m_obj_cliente.DefaultRequestHeaders.AcceptLanguage.ParseAdd("es-CO,es;q=0.9")
     End Sub
 

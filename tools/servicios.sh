@@ -36,7 +36,7 @@ srv_configurar() {
     SRV_SOCKET="$SRV_DATOS/sock"
     # Un socket Unix no admite rutas largas (108 bytes): si la corrida está muy honda, va a /tmp.
     if [ ${#SRV_SOCKET} -gt 100 ]; then
-        SRV_SOCKET="/tmp/samm-mariadb-$(printf '%s' "$SRV_RUN" | md5sum | cut -c1-12).sock"
+        SRV_SOCKET="/tmp/mantenimiento-mariadb-$(printf '%s' "$SRV_RUN" | md5sum | cut -c1-12).sock"
     fi
     SRV_LICENCIA_DLL="$SRV_REPO/stubs/licencia/bin/Debug/net10.0/licencia.dll"
     SRV_URL="http://127.0.0.1:$SRV_PUERTO_SITIO"
