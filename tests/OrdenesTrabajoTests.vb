@@ -1,0 +1,211 @@
+' Órdenes de trabajo: la página del reporte técnico (forms/ort/ort_reporteTecnico.aspx) con su grilla, barra, formulario,
+' pestañas (equipos con tiempos, variables y fallas; técnicos; gastos) y búsquedas de OT; las páginas de motivos de
+' cancelación y departamentos de solicitud, y la firma del reporte (forms/ort/rep_indicador.aspx).
+
+Public Class OrdenesTrabajoTests
+
+    Private Const STR_PAGINA As String = "/forms/ort/ort_reporteTecnico.aspx"
+
+    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
+        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
+        Return p_obj
+    End Function
+
+    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
+    End Function
+
+    Private Shared Function f_obj_enlace(p_obj_nav As Navegador, p_obj As Respuesta, p_str_enlace As String) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, p_str_enlace))
+    End Function
+
+    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
+        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
+    End Function
+
+    ' Un reporte técnico propio de la prueba: equipo, OT en curso con ese equipo y un cliente propio, una actividad y el reporte con una fila
+    ' de tiempo (2 h desde el 1/12/2026 8:00) del administrador. Devuelve (reporte, OT, equipo, actividad, fila).
+    Private Shared Function f_intV_reporte() As Integer()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", "Cliente " & l_str)
+        Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values (@e, @e, '01', uuid(), 1, now())", "@e", "Equipo " & l_str)
+        Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, id_tipodocumento, id_estadoTipoDocumento, id_equipo, id_tercero_cliente, eid, uid, id_usuario_creo, fecha_creo) " &
+                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = 'CUR'), @e, @c, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo, "@c", l_int_cliente)
+        f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@o, @e, '01', uuid(), 1, now())", "@o", l_int_ot, "@e", l_int_equipo)
+        Dim l_int_act = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", "Actividad " & l_str)
+        f_int_ejecutar("insert into [cat_catalogo.actividad] (id, duracionEstimada, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, '01', uuid(), 1, now())", "@a", l_int_act)
+        Dim l_int_rep = f_int_insertar("insert into ort_reporteTecnico (reporteTecnico, numero, trabajos, eid, uid, id_usuario_creo, fecha_creo) values (@r, '7', 'Revisión', '01', uuid(), 1, now())", "@r", "Reporte " & l_str)
+        Dim l_int_fila = f_int_insertar("insert into ort_programacion (id_reporteTecnico, [id_documento.ot], id_usuario, [id_catalogo.actividad], desde_fh, duracion, hasta_fh, id_tipoProgramacion, eid, uid, id_usuario_creo, fecha_creo) " &
+                                        "values (@r, @o, 1, @a, '2026-12-01 08:00', 2, '2026-12-01 10:00', 6, '01', uuid(), 1, now())", "@r", l_int_rep, "@o", l_int_ot, "@a", l_int_act)
+        Return {l_int_rep, l_int_ot, l_int_equipo, l_int_act, l_int_fila}
+    End Function
+
+    ' Abre el reporte y su pestaña de equipos; p_str_subpestana (tiempos, variables, fallas …) si se da.
+    Private Shared Function f_obj_equipos(p_obj_nav As Navegador, p_int_reporte As Integer, Optional p_str_subpestana As String = "") As Respuesta
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, STR_PAGINA & "?id=" & p_int_reporte))
+        l_obj = f_obj_enlace(p_obj_nav, l_obj, "lnk_inc_equipo")
+        If p_str_subpestana <> "" Then l_obj = f_obj_enlace(p_obj_nav, l_obj, "lnk_" & p_str_subpestana)
+        Return l_obj
+    End Function
+
+    ' Desde el menú: la página lista el reporte, su barra abre las búsquedas de OT y la pestaña de equipos muestra la OT del
+    ' reporte con sus pestañas.
+    <Fact>
+    Public Sub reporteTecnico_DesdeElMenuConPestanaDeEquipos()
+        Dim l_intV = f_intV_reporte()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Assert.Contains("ort/ort_reporteTecnico.aspx", l_obj.a_str_html)
+            l_obj = f_obj_equipos(l_obj_nav, l_intV(0))
+            Dim l_str = Navegador.f_str_sin_etiquetas(l_obj.a_str_html)
+            Assert.Contains("Seleccionar OT", l_str)
+            Assert.Contains("OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV(1))), Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos"))
+            For Each l_str_tab In {"lnk_tiempos", "lnk_variables", "lnk_fallas", "lnk_observaciones", "lnk_pendientes"}
+                Assert.Contains(l_str_tab, l_obj.a_str_html)
+            Next
+        End Using
+    End Sub
+
+    ' Tiempos: la pestaña lista la actividad del reporte y guarda la duración que da su nueva hora final; una hora final
+    ' anterior al inicio no cambia nada.
+    <Fact>
+    Public Sub tiempos_GuardaLaDuracionYRechazaFinAnterior()
+        Dim l_intV = f_intV_reporte()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_equipos(l_obj_nav, l_intV(0), "tiempos")
+            Assert.Contains("Actividad", Navegador.f_str_texto(l_obj.a_str_html, "grvTiempos"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarTiempos", "txtHasta_0_txt_hora_0", "07:00")
+            Assert.Equal(2D, CDec(f_obj_escalar("select duracion from ort_programacion where id = @i", "@i", l_intV(4))))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarTiempos", "txtHasta_0_txt_hora_0", "11:30")
+            Assert.Equal("3.5000|11:30", CStr(f_obj_escalar("select concat(duracion, '|', date_format(hasta_fh, '%H:%i')) from ort_programacion where id = @i", "@i", l_intV(4))))
+        End Using
+    End Sub
+
+    ' Variables: la pestaña muestra la variable del equipo con su rango (la comprobación validarIntervaloAtributo) y guarda
+    ' su valor en el equipo, la OT y la fecha dadas.
+    <Fact>
+    Public Sub variables_RangoYGuardaValor()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "Presión " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_atr = f_int_insertar("insert into cat_atributo (atributo, esVariable, valorMinimo, valorMaximo, id_seccionAtributo, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, '10', '20', 0, '01', uuid(), 1, now())", "@a", l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_equipos(l_obj_nav, l_intV(0), "variables")
+            Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grvAtributos"))
+            Assert.Contains("validarIntervaloAtributo(", l_obj.a_str_html)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "txt_valor_0", "15", "fec_fecha_txt_fecha", "02/12/2026")
+            Assert.Equal("15", CStr(f_obj_escalar("select equipoAtributo from equ_equipoAtributo where id_atributo = @a and id_equipo = @e", "@a", l_int_atr, "@e", l_intV(2))))
+        End Using
+        f_int_ejecutar("update cat_atributo set active = 0 where id = @a", "@a", l_int_atr)
+    End Sub
+
+    ' Fallas: marcada una falla y guardada, queda como evento del equipo en el reporte.
+    <Fact>
+    Public Sub fallas_GuardaLaFallaMarcada()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "Fuga " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_falla = f_int_insertar("insert into equ_falla (falla, equ_tipofalla_tipofalla, eid, uid, id_usuario_creo, fecha_creo) values (@f, 'Mecánica', '01', uuid(), 1, now())", "@f", l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_equipos(l_obj_nav, l_intV(0), "fallas")
+            Dim l_str_chb = Navegador.f_str_nombre(l_obj.a_str_html, "chb_fallas")
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_chb, New Dictionary(Of String, String) From {{l_str_chb, "on"}}))
+            Dim l_str_nodo = Regex.Match(l_obj.a_str_html, "name=""([^""]*trv_fallas_cs_\d+)"" type=""checkbox"" /><a [^>]*>" & l_str).Groups(1).Value
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", l_str_nodo, "on")
+            Assert.Equal(l_intV(2), CInt(f_obj_escalar("select e.id_equipo from dis_evento e join equ_trazabilidad t on t.id_evento = e.id where e.id_falla = @f and t.id_reporteTecnico = @r and e.active = 1", "@f", l_int_falla, "@r", l_intV(0))))
+        End Using
+    End Sub
+
+    ' Técnicos: uno buscado y agregado queda en el reporte con las mismas OT, actividades y horas del primero.
+    <Fact>
+    Public Sub tecnicos_AgregaTecnicoBuscado()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "tec" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_cargo = f_int_insertar("insert into seg_cargo (cargo, estecnico, eid, uid, id_usuario_creo, fecha_creo) values ('Técnico de campo', 1, '01', uuid(), 1, now())")
+        Dim l_int_tec = f_int_insertar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, id_cargo, habilitado, cambiarClave, eid, uid, id_usuario_creo, fecha_creo) values (@u, '', @u, '', 2, @c, 1, 0, '01', uuid(), 1, now())", "@u", l_str, "@c", l_int_cargo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_intV(0))), "lnk_inc_tecnicos")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "busTecnicos_bti_busqueda", "busTecnicos_txt_busqueda", l_str)
+            Dim l_str_casilla = Navegador.f_str_nombre(l_obj.a_str_html, "busTecnicos_cbl_listado_0")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", l_str_casilla, Navegador.f_str_valor(l_obj.a_str_html, l_str_casilla))
+            Assert.Equal("08:00|2.0000", CStr(f_obj_escalar("select concat(date_format(desde_fh, '%H:%i'), '|', duracion) from ort_programacion where id_reporteTecnico = @r and id_usuario = @u and active = 1", "@r", l_intV(0), "@u", l_int_tec)))
+            Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "gri_tecnicos_grvLista"))
+        End Using
+    End Sub
+
+    ' Gastos: un elemento "otro" elegido crea el gasto del reporte con su línea, enlazada a la OT del reporte.
+    <Fact>
+    Public Sub gastos_AgregaLineaYCreaGasto()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "Peaje " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_otro = f_int_insertar("insert into cat_catalogo (catalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, 6, '01', uuid(), 1, now())", "@c", l_str)
+        f_int_ejecutar("insert into [cat_catalogo.otro] (id, costo, eid, uid, id_usuario_creo, fecha_creo) values (@i, 5000, '01', uuid(), 1, now())", "@i", l_int_otro)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_intV(0))), "lnk_inc_gastos")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_otro_bti_busqueda", "bus_otro_txt_busqueda", l_str)
+            Dim l_str_lista = Navegador.f_str_nombre(l_obj.a_str_html, "bus_otro_drpListado")
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_lista, New Dictionary(Of String, String) From {{l_str_lista, CStr(l_int_otro)}}))
+            Dim l_int_gasto = CInt(f_obj_escalar("select id_gasto from ort_reporteTecnico where id = @r", "@r", l_intV(0)))
+            Assert.Equal(l_int_otro, CInt(f_obj_escalar("select id_catalogo from gas_detalleGasto where id_gasto = @g and active = 1", "@g", l_int_gasto)))
+            Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_detalleGasto"))
+        End Using
+    End Sub
+
+    ' Selección de OT (botón buscar de la barra) y su búsqueda de OT a reportar: el filtro por cliente deja en la lista la
+    ' OT abierta de ese cliente; con fechas sin OT la lista queda vacía.
+    <Fact>
+    Public Sub seleccionOT_BuscaPorClienteYSinResultado()
+        Dim l_intV = f_intV_reporte()
+        Dim l_int_cliente = CInt(f_obj_escalar("select id_tercero_cliente from doc_documento where id = @o", "@o", l_intV(1)))
+        Dim l_str = CStr(f_obj_escalar("select tercero from ter_tercero where id = @t", "@t", l_int_cliente))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA)), "lnk_buscar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_buscarOT")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tercero_cliente_bti_busqueda", "bus_tercero_cliente_txt_busqueda", l_str)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", CStr(l_int_cliente))
+            Dim l_str_numero = CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV(1)))
+            Assert.Equal(l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", "-1", "fec_fecha_fh_txt_fecha", "01/01/2001", "fec_fecha_fh_bus_txt_fecha", "02/01/2001")
+            Assert.Equal("", Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
+        End Using
+    End Sub
+
+    ' Motivos de cancelación y departamentos de solicitud: cada página, desde el menú, guarda un registro nuevo de su tabla.
+    <Fact>
+    Public Sub motivosYDepartamentos_GuardanRegistroNuevo()
+        For Each l_str_tabla In {"ort_motivoCancelacion", "ort_departamentoSolicitud"}
+            Dim l_str_campo = l_str_tabla.Substring(4)
+            Dim l_str = "Registro " & Guid.NewGuid().ToString("N").Substring(0, 8)
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+                Assert.Contains("ort/" & l_str_tabla & ".aspx", l_obj.a_str_html)
+                l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ort/" & l_str_tabla & ".aspx")), "imbNuevo")
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_" & l_str_campo, l_str, "fld_" & l_str_campo & "_codigo", "C1")
+                Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from " & l_str_tabla & " where " & l_str_campo & " = @n and active = 1", "@n", l_str)))
+            End Using
+        Next
+    End Sub
+
+    ' Una imagen PNG de 1x1 como firma dibujada.
+    Private Const STR_FIRMA As String = "data:image/png;base64,iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNkYPhfDwAChwGA60e6kgAAAABJRU5ErkJggg=="
+
+    ' Firma del reporte (forms/ort/rep_indicador.aspx, como la abre la barra): muestra el reporte y su enlace público; la
+    ' firma dibujada queda en gen_firma y el PDF firmado en archivos/; la ventana de correo sin destinatarios lo dice y
+    ' con uno envía el reporte.
+    <Fact>
+    Public Sub firma_FirmaYEnviaPorCorreo()
+        Dim l_intV = f_intV_reporte()
+        Dim l_int_r = CInt(f_obj_escalar("select id from rep_reporte where reporte_codigo = 'formatos/reporteTecnico'"))
+        s_borrar_correos()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/rep_indicador.aspx?t=ort_reporteTecnico&key=f&r=" & l_int_r & "&id=" & l_intV(0) & "&acep=1"))
+            Assert.Contains("servicios/reporte/rep_indicador.aspx?qry=", l_obj.a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", f_dic_campos(l_obj.a_str_html, "hdd_image", STR_FIRMA, "txt_nombre", "Cliente", "chk_envioCorreo", "on")))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from gen_firma where idObjeto = @i and tabla = 'ort_reporteTecnico'", "@i", l_intV(0))))
+            Assert.NotEmpty(Directory.GetFiles(Path.Combine(a_str_sitio, "archivos", "ort_reporteTecnico", CStr(l_intV(0))), "*.pdf"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar")
+            Assert.Equal("No hay destinatarios para el correo", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar", "txt_correosAlternativos", "cliente@samm.local")
+            Assert.Contains("cliente@samm.local", f_lst_esperar_correos(1)(0).f_str_encabezado("To"))
+        End Using
+    End Sub
+
+End Class
