@@ -14,8 +14,8 @@ insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario
 
 insert into seg_cargo (cargo, esTecnico, escoordinador, eid, uid, id_usuario_creo, fecha_creo) values ('Técnico de campo', 1, '0', '01', uuid(), 1, now());
 insert into seg_usuario (usuario, clave, nombre, email, id_perfil, cambiarClave, habilitado, id_cargo, id_zona, eid, uid, id_usuario_creo, fecha_creo)
-select t.usuario, 'YA4uV5kCTjPzZvAw+9O9nz3lhXbq1s/ou2MPBlaue0Q=', t.nombre, t.email, 2, 0, 1, c.id, ifnull((select min(id) from gen_zona), 0), '01', uuid(), 1, now()
-from (select 'cperez' as usuario, 'Carlos Pérez' as nombre, 'cperez@samm.local' as email union all select 'agomez', 'Ana Gómez', 'agomez@samm.local') t
+select t.usuario, 'l0os5t4TXBAlCUDM7QKrzK2UtOy7kKG7O4EjC+/d+Nw=', t.nombre, t.email, 2, 0, 1, c.id, ifnull((select min(id) from gen_zona), 0), '01', uuid(), 1, now()
+from (select 'cperez' as usuario, 'Carlos Pérez' as nombre, 'cperez@mantenimiento.local' as email union all select 'agomez', 'Ana Gómez', 'agomez@mantenimiento.local') t
 join seg_cargo c on c.cargo = 'Técnico de campo';
 
 -- Disponibilidad 8:00-17:00 de lunes a viernes de la semana en curso: la del lunes es la cabeza del grupo.

@@ -203,8 +203,8 @@ Public Class OrdenesTrabajoTests
             Assert.NotEmpty(Directory.GetFiles(Path.Combine(a_str_sitio, "archivos", "ort_reporteTecnico", CStr(l_intV(0))), "*.pdf"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar")
             Assert.Equal("No hay destinatarios para el correo", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar", "txt_correosAlternativos", "cliente@samm.local")
-            Assert.Contains("cliente@samm.local", f_lst_esperar_correos(1)(0).f_str_encabezado("To"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar", "txt_correosAlternativos", "cliente@mantenimiento.local")
+            Assert.Contains("cliente@mantenimiento.local", f_lst_esperar_correos(1)(0).f_str_encabezado("To"))
         End Using
     End Sub
 
