@@ -2,7 +2,7 @@
 <%@ Register TagPrefix="doc" TagName="Evaluaciones" Src="~/controles/doc/inc_evaluaciones.ascx" %>
 <!DOCTYPE html>
 <html>
-<head runat="server"><title>Encuesta de satisfacción</title><link href="../css/samm.css" rel="stylesheet" type="text/css" /></head>
+<head runat="server"><title>Encuesta de satisfacción</title><link href="../css/sitio.css" rel="stylesheet" type="text/css" /></head>
 <body>
     <form id="form1" runat="server">
         <samtags:Informacion ID="infPrincipal" runat="server" />

@@ -5,7 +5,7 @@
 <html>
 <head runat="server">
     <title>Firma</title>
-    <link href="../../css/samm.css" rel="stylesheet" type="text/css" />
+    <link href="../../css/sitio.css" rel="stylesheet" type="text/css" />
 </head>
 <body>
     <form id="form1" runat="server">

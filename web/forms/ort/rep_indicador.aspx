@@ -5,7 +5,7 @@
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server">
     <title>Reporte</title>
-    <link href="~/css/samm.css" rel="stylesheet" type="text/css" runat="server" />
+    <link href="~/css/sitio.css" rel="stylesheet" type="text/css" runat="server" />
 </head>
 <body>
     <script type="text/javascript" src="<%= ResolveUrl("~/js/Interfaz/general.js") %>"></script>

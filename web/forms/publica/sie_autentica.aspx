@@ -5,7 +5,7 @@
 <head id="Head1" runat="server">
     <title>Gestión de mantenimiento - Autenticación</title>
     <meta http-equiv="Content-Type" content="text/html; charset=utf-8" />
-    <link href="~/css/samm.css" rel="stylesheet" type="text/css" runat="server" />
+    <link href="~/css/sitio.css" rel="stylesheet" type="text/css" runat="server" />
 </head>
 <body class="body_login">
     <form id="form1" runat="server">
