@@ -5,6 +5,7 @@ Namespace samcore
     ''' <summary>Resultado de las operaciones que responden "&lt;respuesta&gt;|&lt;dato o mensaje&gt;".</summary>
     Public Enum respuesta
         exitoso
+        exito
         fallido
         ok
         [error]

@@ -8,6 +8,7 @@ Namespace samm_logica
         orden_trabajo = 2
         cotizacion = 3
         documento_alquiler = 4
+        alquiler = 4
         ordencompra = 5
         compra = 5
         entrada = 6
@@ -76,6 +77,7 @@ Namespace samm_logica
     ''' <summary>Subtipos de documento (doc_subtipoDocumento.id) que el código nombra.</summary>
     Public Enum enu_subTipoDocumento
         subtipoDocumento_solicitudOT = 1
+        RS = 4
     End Enum
 
     Partial Public Class Documento
@@ -237,6 +239,12 @@ Namespace samm_logica
                 If l_str <> "" Then l_bol = False
             Next
             Return l_bol
+        End Function
+        ''' <summary>El documento puede pasar del estado actual al nuevo: el nuevo existe, es otro y no va antes en el orden de su tipo.</summary>
+        Public Shared Function f_bln_estadoValido(ByVal p_int_idDocumento As Integer, ByVal p_int_idEstadoActual As Integer, ByVal p_int_idEstadoNuevo As Integer, ByVal p_str_eid As String) As Boolean
+            If p_int_idEstadoNuevo <= 0 OrElse p_int_idEstadoNuevo = p_int_idEstadoActual Then Return False
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select coalesce((select orden from doc_estadoTipoDocumento where id = @p0), 0) as actual, coalesce((select orden from doc_estadoTipoDocumento where id = @p1), 0) as nuevo", p_int_idEstadoActual, p_int_idEstadoNuevo)
+            Return CInt(l_dtt.Rows(0)("nuevo")) >= CInt(l_dtt.Rows(0)("actual"))
         End Function
         ''' <summary>El id del estado con ese código para el tipo de documento (0: los gastos); 0 si no hay.</summary>
         Public Shared Function f_int_estadoDocumento(ByVal p_str_codigo As String, ByVal p_int_idTipoDocumento As Integer, ByVal p_str_eid As String) As Integer

@@ -106,6 +106,19 @@ Namespace samm_logica
             Return l_str
         End Function
 
+        ''' <summary>El equipo y sus componentes montados (equ_equipo.id_equipo = padre), hasta p_int_niveles niveles: id e id_equipo (el padre).</summary>
+        Public Shared Function f_dtt_componentesEquipos(ByVal p_int_idEquipo As Integer, ByVal p_int_niveles As Integer, ByVal p_str_columnas As String) As DataTable
+            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select id, id_equipo from equ_equipo where id = @p0", p_int_idEquipo)
+            Dim l_str_ids As String = CStr(p_int_idEquipo)
+            For l_int As Integer = 1 To Math.Max(p_int_niveles, 1)
+                Dim l_dtt_hijos As DataTable = capadatos.Idae.f_dtt_consultar("select id, id_equipo from equ_equipo where active = 1 and id_equipo in (" & l_str_ids & ") and id not in (" & l_str_ids & ")")
+                If l_dtt_hijos.Rows.Count = 0 Then Exit For
+                l_dtt.Merge(l_dtt_hijos)
+                l_str_ids = String.Join(",", l_dtt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("id"))))
+            Next
+            Return l_dtt
+        End Function
+
         ''' <summary>Un componente: el equipo está montado en otro o alguna vez lo estuvo (trazabilidad de montaje).</summary>
         Public Shared Function f_bol_esComponente(ByVal p_obj_equipo As equ_equipo, ByVal p_int_idDocumento As Integer) As Boolean
             If p_obj_equipo.a_int_id_equipo > 0 Then Return True

@@ -82,4 +82,23 @@ Namespace samm_logica
         unicoValor
     End Enum
 
+    ''' <summary>Tipos de trazabilidad de equipos (equ_trazabilidad.id_tipoTrazabilidad).</summary>
+    Public Enum enu_tipoTrazabilidad
+        lecturaHorometro = 1
+        montaje = 3
+        desmontaje = 4
+        EquiposAlquilados = 5
+        faenaEnProceso = 6
+        inicioTurnoFaena = 7
+        CierreTurnoFaena = 8
+    End Enum
+
+    ''' <summary>Tipos de catálogo (cat_tipoCatalogo.id) y subtipos (cat_subtipoCatalogo.id) que el código nombra.</summary>
+    Public Enum enu_tipoCatalogo
+        Repuesto = 1
+        actividad = 2
+    End Enum
+    Public Enum enu_subTipoCatalogo
+        Repuesto = 1
+    End Enum
 End Namespace
