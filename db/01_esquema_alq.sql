@@ -5,3 +5,20 @@ create or replace view view_alq_tarifa as
   from [alq_tarifa] t
   left join [doc_itemDocumento] j1 on j1.id = t.[id_itemdocumento]
   left join [equ_detalleAlquiler] j2 on j2.id = t.[id_detalleAlquiler];
+-- Tipos de tarifa de alquiler (enu_tipoTarifa), que eligen las búsquedas de tipo de tarifa de las afiliaciones.
+create table [alq_tipotarifa] (
+  [id] int auto_increment primary key,
+  [tipotarifa] varchar(200),
+  [eid] varchar(10),
+  [uid] varchar(64),
+  [id_usuario_creo] int,
+  [fecha_creo] datetime,
+  [id_usuario_modifico] int,
+  [fecha_modifico] datetime,
+  [active] tinyint(1) not null default 1,
+  [fechaCreacion] datetime as (fecha_creo) virtual,
+  [fechaModificacion] datetime as (fecha_modifico) virtual
+);
+create view view_alq_tipotarifa as
+  select t.*
+  from [alq_tipotarifa] t;

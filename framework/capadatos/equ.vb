@@ -533,6 +533,22 @@ Namespace capadatos.samm_datos
                 s_valor("valorPorCobrar", value)
             End Set
         End Property
+        Public Property a_int_id_documento_alquiler As Integer
+            Get
+                Return f_int("id_documento.alquiler")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_documento.alquiler", value)
+            End Set
+        End Property
+        Public Property a_str_pagoAlquiler As String
+            Get
+                Return f_str("pagoAlquiler")
+            End Get
+            Set(ByVal value As String)
+                s_valor("pagoAlquiler", value)
+            End Set
+        End Property
         Public Shared Function f_dttequ_pagoAlquilers(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("equ_pagoAlquiler", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function

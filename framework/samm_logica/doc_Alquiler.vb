@@ -205,6 +205,110 @@ Namespace samm_logica
             Return p_dtt_tarifas
         End Function
 
+        ''' <summary>Devuelve la línea: estado Devuelto con la fecha de devolución, que no puede ser anterior a la de despacho. "" o el mensaje.</summary>
+        Public Shared Function f_str_devolverLinea(ByVal p_int_idDetalle As Integer, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer) As String
+            Dim l_obj As New equ_detalleAlquiler(p_int_idDetalle, p_int_idUsuario)
+            If p_dat_fecha < l_obj.a_dat_fechaDespacho_ff.Date Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "devolucionAntesDespacho")
+            Return f_str_cambiarEstadoLinea(l_obj, enu_estadosAlquiler.Devuelto, p_dat_fecha)
+        End Function
+
+        ''' <summary>Suspende la línea (estado Suspendido): el equipo queda libre para otros alquileres hasta que se renueve. "" o el error.</summary>
+        Public Shared Function f_str_suspenderLinea(ByVal p_int_idDetalle As Integer, ByVal p_int_idUsuario As Integer) As String
+            Return f_str_cambiarEstadoLinea(New equ_detalleAlquiler(p_int_idDetalle, p_int_idUsuario), enu_estadosAlquiler.Suspendido, Date.MinValue)
+        End Function
+
+        Private Shared Function f_str_cambiarEstadoLinea(ByVal p_obj As equ_detalleAlquiler, ByVal p_enu_estado As enu_estadosAlquiler, ByVal p_dat_devolucion As Date) As String
+            p_obj.a_int_estadoalquiler = p_enu_estado
+            p_obj.a_str_detalleAlquiler_codigo = p_enu_estado.ToString
+            If p_dat_devolucion > Date.MinValue Then p_obj.a_dat_fechaDevolucion_ff = p_dat_devolucion
+            Return p_obj.f_strActualizar()
+        End Function
+
+        ''' <summary>
+        ''' La liquidación del alquiler como XML de un DataSet: detalleliquidacion (cada tarifa de cada línea y los cargos adicionales),
+        ''' repuesto y cobro (líneas de repuestos y su cobro), cobroSerializado (el cobro de cada equipo). Los días van del despacho a la
+        ''' devolución (o a hoy); una tarifa de días cobra por día, una de meses por mes empezado, las demás una vez; si el catálogo de la
+        ''' tarifa tiene rangos, el precio es el del rango de esos días. p_dbl_total lleva el total; p_str_error, la tarifa sin rango.
+        ''' </summary>
+        Public Shared Function f_str_liquidar(ByVal p_int_idAlquiler As Integer, ByRef p_dbl_total As Double, ByRef p_str_error As String) As String
+            Dim l_dts As New DataSet("liquidacion")
+            Dim l_dtt_liq As DataTable = l_dts.Tables.Add("detalleliquidacion")
+            Dim l_dtt_rep As DataTable = l_dts.Tables.Add("repuesto")
+            Dim l_dtt_cob As DataTable = l_dts.Tables.Add("cobro")
+            Dim l_dtt_ser As DataTable = l_dts.Tables.Add("cobroSerializado")
+            For Each l_str As String In {"elemento", "tarifa", "dias", "valor", "total"}
+                l_dtt_liq.Columns.Add(l_str)
+            Next
+            For Each l_str As String In {"id_detallealquiler", "elemento", "codigo", "despacho", "devolucion"}
+                l_dtt_rep.Columns.Add(l_str)
+            Next
+            For Each l_str As String In {"id_detallealquiler", "tarifa", "cantidad", "dias", "valor", "total"}
+                l_dtt_cob.Columns.Add(l_str)
+            Next
+            For Each l_str As String In {"id_equipo", "equipo", "serial", "tarifa", "dias", "valor", "total"}
+                l_dtt_ser.Columns.Add(l_str)
+            Next
+            p_dbl_total = 0
+            p_str_error = ""
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select d.id, d.id_equipo, d.id_catalogo, d.cantidadSolicitada, d.fechaDespacho_ff, d.fechaDevolucion_ff, coalesce(e.equipo, c.catalogo) as elemento, " &
+                                                          "coalesce(e.equipo_serial, c.codigoInventario, '') as codigo, t.id_tipotarifa, t.tarifa, i.valorUnitarioPlaneado as valor, i.id_catalogo as id_tarifa " &
+                                                          "from equ_detalleAlquiler d left join equ_equipo e on e.id = d.id_equipo and d.id_equipo > 0 left join cat_catalogo c on c.id = d.id_catalogo " &
+                                                          "join alq_tarifa t on t.active = 1 and t.id_detalleAlquiler = d.id join doc_itemDocumento i on i.id = t.id_itemdocumento and i.active = 1 " &
+                                                          "where d.active = 1 and d.[id_documento.alquiler] = @p0 and d.estadoalquiler <> @p1 order by d.id, t.id", p_int_idAlquiler, CInt(enu_estadosAlquiler.Reservado))
+            For Each l_drw As DataRow In l_dtt.Rows
+                Dim l_dat_ini As Date = If(IsDBNull(l_drw("fechaDespacho_ff")), Now, CDate(l_drw("fechaDespacho_ff")))
+                Dim l_dat_fin As Date = If(IsDBNull(l_drw("fechaDevolucion_ff")) OrElse CDate(l_drw("fechaDevolucion_ff")) > Now, Now, CDate(l_drw("fechaDevolucion_ff")))
+                Dim l_dbl_dias As Double = Math.Max(1, Math.Ceiling((l_dat_fin - l_dat_ini).TotalDays))
+                Dim l_dbl_valor As Double = CDbl(l_drw("valor"))
+                Dim l_dbl_dto As Double = 0
+                samcore.FabricaTarifa.f_obj_obtenerTarifas.s_calcularValorTarifa(p_int_idAlquiler, CInt(l_drw("id_tarifa")), 0, CInt(l_drw("id")), l_dbl_valor, l_dbl_dto)
+                If l_dbl_valor < 0 Then
+                    p_str_error &= Aplicacion.f_str_textoRecurso("res_mensajes", "tarifaSinRango") & ": " & CStr(l_drw("tarifa")) & " "
+                    Continue For
+                End If
+                Dim l_dbl_veces As Double = 1
+                Select Case CInt(l_drw("id_tipotarifa"))
+                    Case enu_tipoTarifa.Dias : l_dbl_veces = l_dbl_dias
+                    Case enu_tipoTarifa.Meses : l_dbl_veces = Math.Ceiling(l_dbl_dias / 30)
+                End Select
+                Dim l_dbl_cant As Double = If(CInt(l_drw("id_equipo")) > 0, 1, Math.Max(1, CInt(l_drw("cantidadSolicitada"))))
+                Dim l_dbl_total As Double = Math.Round(l_dbl_valor * l_dbl_veces * l_dbl_cant, 2)
+                p_dbl_total += l_dbl_total
+                l_dtt_liq.Rows.Add(l_drw("elemento"), l_drw("tarifa"), l_dbl_dias, l_dbl_valor, l_dbl_total)
+                If CInt(l_drw("id_equipo")) > 0 Then
+                    l_dtt_ser.Rows.Add(l_drw("id_equipo"), l_drw("elemento"), l_drw("codigo"), l_drw("tarifa"), l_dbl_dias, l_dbl_valor, l_dbl_total)
+                Else
+                    If l_dtt_rep.Select("id_detallealquiler='" & CStr(l_drw("id")) & "'").Length = 0 Then l_dtt_rep.Rows.Add(l_drw("id"), l_drw("elemento"), l_drw("codigo"), l_dat_ini.ToShortDateString, l_dat_fin.ToShortDateString)
+                    l_dtt_cob.Rows.Add(l_drw("id"), l_drw("tarifa"), l_dbl_cant, l_dbl_dias, l_dbl_valor, l_dbl_total)
+                End If
+            Next
+            ' Los cargos adicionales: ítems del alquiler que no son tarifas de ninguna línea.
+            For Each l_drw As DataRow In Idae.f_dtt_consultar("select itemDocumento, cantidadPlaneado, valorUnitarioPlaneado, porcdto, porciva from doc_itemDocumento i where i.active = 1 and i.id_documento = @p0 " &
+                                                                "and not exists (select 1 from alq_tarifa t where t.id_itemdocumento = i.id)", p_int_idAlquiler).Rows
+                Dim l_dbl_total As Double = Math.Round(CDbl(l_drw("cantidadPlaneado")) * CDbl(l_drw("valorUnitarioPlaneado")) * (1 - CDbl(l_drw("porcdto")) / 100) * (1 + CDbl(l_drw("porciva")) / 100), 2)
+                p_dbl_total += l_dbl_total
+                l_dtt_liq.Rows.Add(l_drw("itemDocumento"), "", l_drw("cantidadPlaneado"), l_drw("valorUnitarioPlaneado"), l_dbl_total)
+            Next
+            Dim l_obj_sw As New IO.StringWriter
+            l_dts.WriteXml(l_obj_sw)
+            Return l_obj_sw.ToString
+        End Function
+
+        ''' <summary>El cobro de la liquidación: un pago del alquiler (equ_pagoAlquiler) por lo que se debe menos lo ya cobrado. "" o el mensaje.</summary>
+        Public Shared Function f_str_cobrar(ByVal p_int_idAlquiler As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As String
+            Dim l_dbl_total As Double, l_str_error As String = ""
+            f_str_liquidar(p_int_idAlquiler, l_dbl_total, l_str_error)
+            If l_str_error <> "" Then Return l_str_error
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select coalesce(sum(valorFacturado + valorPorCobrar), 0) from equ_pagoAlquiler where active = 1 and [id_documento.alquiler] = @p0", p_int_idAlquiler)
+            Dim l_dbl_pendiente As Double = Math.Round(l_dbl_total - CDbl(l_dtt.Rows(0)(0)), 2)
+            If l_dbl_pendiente <= 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "alquilerSinSaldo")
+            Dim l_obj As New equ_pagoAlquiler(p_int_idUsuario)
+            l_obj.a_int_id_documento_alquiler = p_int_idAlquiler
+            l_obj.a_dbl_valorPorCobrar = l_dbl_pendiente
+            l_obj.a_str_pagoAlquiler = New doc_documento(p_int_idAlquiler, -1).a_str_prefijo & "-" & Now.ToString("yyyyMMdd")
+            Return l_obj.f_strInsertar(p_str_licencia, p_str_eid)
+        End Function
+
         ''' <summary>Desactiva un pago no facturado y sus detalles; devuelve "", la clave de mensaje pagoFacturado o el error.</summary>
         Public Shared Function f_str_eliminarPago(ByVal p_int_idPago As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer) As String
             Dim l_obj_pago As New equ_pagoAlquiler(p_int_idPago, p_int_idUsuario)
