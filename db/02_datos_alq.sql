@@ -1,4 +1,4 @@
--- Alquileres: tipo de documento, subtipos (alquiler ALQ y remisión de salida RS, enu_subTipoDocumento.RS = 7), estados
+-- Alquileres (ids altos: los archivos de datos de otros módulos cargan después con ids fijos): tipo de documento, subtipos (alquiler ALQ y remisión de salida RS, enu_subTipoDocumento.RS = 7), estados
 -- (ABI, CUR: equipos afiliados, CER, CAN), prioridad, tipos de tarifa, parámetros del módulo y la página del menú con sus
 -- pestañas y su barra.
 insert into doc_tipoDocumento (id, tipoDocumento, tipoDocumento_codigo, eid, uid, id_usuario_creo, fecha_creo) values
@@ -6,13 +6,13 @@ insert into doc_tipoDocumento (id, tipoDocumento, tipoDocumento_codigo, eid, uid
 insert into doc_subtipoDocumento (id, subtipoDocumento, subtipoDocumento_codigo, id_tipoDocumento, prefijo, consecutivo, eid, uid, id_usuario_creo, fecha_creo) values
 (7, 'Remisión de salida de alquiler', 'RS', 7, 'RS', 1, '01', uuid(), 1, now()),
 (8, 'Alquiler de equipos', 'ALQ', 4, 'ALQ', 1, '01', uuid(), 1, now());
-insert into doc_estadoTipoDocumento (estadoTipoDocumento, estadoTipoDocumento_codigo, id_tipoDocumento, orden, editaDocumento, puedeRegresar, color, eid, uid, id_usuario_creo, fecha_creo) values
-('Abierto', 'ABI', 4, 1, 1, 0, '#3366cc', '01', uuid(), 1, now()),
-('En curso', 'CUR', 4, 2, 1, 1, '#ff9900', '01', uuid(), 1, now()),
-('Cerrado', 'CER', 4, 3, 0, 0, '#339933', '01', uuid(), 1, now()),
-('Cancelado', 'CAN', 4, 4, 0, 0, '#999999', '01', uuid(), 1, now());
-insert into doc_prioridadDocumento (prioridadDocumento, prioridadDocumento_codigo, id_tipoDocumento, id_estrategiaPrioridad, orden, tiempoRespuesta, eid, uid, id_usuario_creo, fecha_creo) values
-('Baja', 'BAJA', 4, 1, 1, 72, '01', uuid(), 1, now());
+insert into doc_estadoTipoDocumento (id, estadoTipoDocumento, estadoTipoDocumento_codigo, id_tipoDocumento, orden, editaDocumento, puedeRegresar, color, eid, uid, id_usuario_creo, fecha_creo) values
+(41, 'Abierto', 'ABI', 4, 1, 1, 0, '#3366cc', '01', uuid(), 1, now()),
+(42, 'En curso', 'CUR', 4, 2, 1, 1, '#ff9900', '01', uuid(), 1, now()),
+(43, 'Cerrado', 'CER', 4, 3, 0, 0, '#339933', '01', uuid(), 1, now()),
+(44, 'Cancelado', 'CAN', 4, 4, 0, 0, '#999999', '01', uuid(), 1, now());
+insert into doc_prioridadDocumento (id, prioridadDocumento, prioridadDocumento_codigo, id_tipoDocumento, id_estrategiaPrioridad, orden, tiempoRespuesta, eid, uid, id_usuario_creo, fecha_creo) values
+(41, 'Baja', 'BAJA', 4, 1, 1, 72, '01', uuid(), 1, now());
 insert into alq_tipotarifa (id, tipotarifa, eid, uid, id_usuario_creo, fecha_creo) values
 (1, 'Arriendo', '01', uuid(), 1, now()), (2, 'Horas', '01', uuid(), 1, now()), (3, 'Días', '01', uuid(), 1, now()), (4, 'Meses', '01', uuid(), 1, now());
 insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo) values
