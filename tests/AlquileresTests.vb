@@ -35,6 +35,127 @@ Public Class AlquileresTests
         Return {l_int_equ, l_int_det}
     End Function
 
+    Private Shared Function f_int_estado(p_int_det As Integer) As Integer
+        Return CInt(f_obj_escalar("select estadoalquiler from equ_detalleAlquiler where id = @d", "@d", p_int_det))
+    End Function
+
+    ' La pestaña de líneas del alquiler (entrando por la página con el alquiler elegido).
+    Private Shared Function f_obj_lineas(p_obj_nav As Navegador, p_int_alq As Integer) As Respuesta
+        f_obj_ok(f_obj_entrar(p_obj_nav, "/forms/doc/doc_documento_alquiler.aspx?id=" & p_int_alq & "&alq=" & p_int_alq))
+        Dim l_obj = f_obj_ok(p_obj_nav.f_get("/forms/doc/doc_documento_alquiler.aspx?id=" & p_int_alq & "&alq=" & p_int_alq))
+        Return f_obj_enlace(p_obj_nav, l_obj, "lnk_inc_detalleAlquiler")
+    End Function
+
+    ' Afiliar un equipo desde la pestaña: se elige la sucursal donde está, se marca y se guarda sin órdenes. Afiliado queda
+    ' despachado, en la sucursal del cliente y con su trazabilidad; si ya está despachado en otro alquiler, no se afilia.
+    <Fact>
+    Public Sub afiliarEquipos_DespachaYRechazaElYaAlquilado()
+        Dim l_intV = f_intV_alquiler()
+        Dim l_int_bodega = f_int_insertar("insert into ter_sucursal (sucursal, id_tercero, paraAlquiler, eid, uid, id_usuario_creo, fecha_creo) values ('Bodega', 0, 1, '01', uuid(), 1, now())")
+        Dim l_int_estado = CInt(f_obj_escalar("select min(id) from equ_estadoEquipo where activo = 1"))
+        Dim l_int_libre = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, id_sucursal, id_estadoEquipo, eid, uid, id_usuario_creo, fecha_creo) values ('Andamio', 'AND-1', @s, @e, '01', uuid(), 1, now())", "@s", l_int_bodega, "@e", l_int_estado)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_afiliarEquipos")
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_sucursal", l_int_bodega)
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "drp_opcionafiliacion", 2, "")
+            Assert.Contains("AND-1", f_str_texto(l_obj))
+            Dim l_str_chk = Regex.Matches(l_obj.a_str_html, "name=""([^""]*grv_equiposSinAlquiler[^""]*chb_seleccionar)""").Cast(Of Match).Last.Groups(1).Value
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", New Dictionary(Of String, String) From {{l_str_chk, "on"}}))
+            Dim l_dtt = f_dtt_consulta("select estadoalquiler, id_sucursal from equ_detalleAlquiler where id_equipo = @e and [id_documento.alquiler] = @a", "@e", l_int_libre, "@a", l_intV(0))
+            Assert.Equal(1, l_dtt.Rows.Count)
+            Assert.Equal(2, CInt(l_dtt.Rows(0)("estadoalquiler")))
+            Assert.Equal(l_intV(1), CInt(f_obj_escalar("select id_sucursal from equ_equipo where id = @e", "@e", l_int_libre)))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from equ_trazabilidad where id_equipo = @e and [id_documento.alquiler] = @a", "@e", l_int_libre, "@a", l_intV(0))))
+
+            ' El mismo equipo, ya despachado, en otro alquiler.
+            Dim l_intV2 = f_intV_alquiler()
+            f_int_ejecutar("update equ_equipo set id_sucursal = @s where id = @e", "@s", l_int_bodega, "@e", l_int_libre)
+            l_obj = f_obj_lineas(l_obj_nav, l_intV2(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_afiliarEquipos")
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_sucursal", l_int_bodega)
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "drp_opcionafiliacion", 2, "")
+            l_str_chk = Regex.Matches(l_obj.a_str_html, "name=""([^""]*grv_equiposSinAlquiler[^""]*chb_seleccionar)""").Cast(Of Match).Last.Groups(1).Value
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", New Dictionary(Of String, String) From {{l_str_chk, "on"}}))
+            Assert.Contains("El equipo está en otro alquiler", f_str_texto(l_obj))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from equ_detalleAlquiler where [id_documento.alquiler] = @a", "@a", l_intV2(0))))
+        End Using
+    End Sub
+
+    ' Elige un valor en una lista con postback (la de una búsqueda: p_str_busqueda & "_drpListado").
+    Private Shared Function f_obj_elegir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_busqueda As String, p_obj_valor As Object, Optional p_str_sufijo As String = "_drpListado") As Respuesta
+        Dim l_str_nombre = Navegador.f_str_nombre(p_obj.a_str_html, p_str_busqueda & p_str_sufijo)
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_nombre, New Dictionary(Of String, String) From {{l_str_nombre, CStr(p_obj_valor)}}))
+    End Function
+
+    ' Devolver una línea: con una fecha anterior al despacho se rechaza; con la de hoy queda devuelta con esa fecha.
+    ' Suspender la deja suspendida.
+    <Fact>
+    Public Sub lineas_DevolverYSuspender()
+        Dim l_intV = f_intV_alquiler()
+        Dim l_intA = f_intV_linea(l_intV(0), l_intV(1), 2)
+        Dim l_intB = f_intV_linea(l_intV(0), l_intV(1), 2)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intA(1) & "_devolver", "txt_fechaDevolucion", Today.AddDays(-20).ToString("yyyy-MM-dd"))
+            Assert.Contains("La fecha de devolución es anterior a la de despacho", f_str_texto(l_obj))
+            Assert.Equal(2, f_int_estado(l_intA(1)))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intA(1) & "_devolver", "txt_fechaDevolucion", Today.ToString("yyyy-MM-dd"))
+            Assert.Equal(5, f_int_estado(l_intA(1)))
+            Assert.Equal(Today, CDate(f_obj_escalar("select fechaDevolucion_ff from equ_detalleAlquiler where id = @d", "@d", l_intA(1))).Date)
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intB(1) & "_suspender")
+            Assert.Equal(4, f_int_estado(l_intB(1)))
+        End Using
+    End Sub
+
+    ' Renovar una línea suspendida: si su equipo quedó despachado en otro alquiler, la ventana lo avisa y no deja renovar;
+    ' libre, la línea vuelve a reservada.
+    <Fact>
+    Public Sub renovar_LineaSuspendida()
+        Dim l_intV = f_intV_alquiler()
+        Dim l_intL = f_intV_linea(l_intV(0), l_intV(1), 4)
+        Dim l_intV2 = f_intV_alquiler()
+        Dim l_int_otra = f_int_insertar("insert into equ_detalleAlquiler ([id_documento.alquiler], id_equipo, id_sucursal, estadoalquiler, fechaDespacho_ff, eid, uid, id_usuario_creo, fecha_creo) values (@a, @e, @s, 2, now(), '01', uuid(), 1, now())", "@a", l_intV2(0), "@e", l_intL(0), "@s", l_intV2(1))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intL(1) & "_pop_renovardetalle")
+            Assert.Contains("El equipo está despachado en otro alquiler", f_str_texto(l_obj))
+            Assert.Equal(4, f_int_estado(l_intL(1)))
+
+            f_int_ejecutar("update equ_detalleAlquiler set estadoalquiler = 5 where id = @d", "@d", l_int_otra)
+            l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intL(1) & "_pop_renovardetalle")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_renovar", "txt_detalle", "Renovada")
+            Assert.Equal(1, f_int_estado(l_intL(1)))
+        End Using
+    End Sub
+
+    ' Tarifas por rango y liquidación: la tarifa de días de la línea cobra el precio del rango que cubre sus días por cada día;
+    ' el rango es el del periodo de la línea (30 días); el cargo adicional suma; generar el cobro deja el pago por ese total. Sin un rango que cubra los días, la liquidación lo dice.
+    <Fact>
+    Public Sub tarifas_PorRangoLiquidacionYCobro()
+        Dim l_intV = f_intV_alquiler()
+        Dim l_intL = f_intV_linea(l_intV(0), l_intV(1), 2)
+        Dim l_int_cat = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Tarifa diaria', '01', uuid(), 1, now())")
+        Dim l_int_item = f_int_insertar("insert into doc_itemDocumento (itemDocumento, id_documento, id_catalogo, cantidadPlaneado, valorUnitarioPlaneado, eid, uid, id_usuario_creo, fecha_creo) values ('Tarifa diaria', @a, @c, 1, 999, '01', uuid(), 1, now())", "@a", l_intV(0), "@c", l_int_cat)
+        f_int_ejecutar("insert into alq_tarifa (id_itemdocumento, id_detalleAlquiler, id_tipotarifa, tarifa, eid, uid, id_usuario_creo, fecha_creo) values (@i, @d, 3, 'Tarifa diaria', '01', uuid(), 1, now())", "@i", l_int_item, "@d", l_intL(1))
+        Dim l_int_rango = f_int_insertar("insert into cat_tarifaRango (id_tarifa, rangoInicio, rangoFin, precio, eid, uid, id_usuario_creo, fecha_creo) values (@c, 1, 60, 100, '01', uuid(), 1, now())", "@c", l_int_cat)
+        f_int_ejecutar("insert into doc_itemDocumento (itemDocumento, id_documento, cantidadPlaneado, valorUnitarioPlaneado, eid, uid, id_usuario_creo, fecha_creo) values ('Transporte', @a, 1, 50, '01', uuid(), 1, now())", "@a", l_intV(0))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_liquidar")
+            Assert.Contains("Tarifa diaria", f_str_texto(l_obj))
+            Assert.Contains("Transporte", f_str_texto(l_obj))
+            ' 10 días despachada a 100 por día (el precio del rango, no el del ítem), más el transporte.
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_generarCobro")
+            Assert.Equal(1050D, CDec(f_obj_escalar("select valorPorCobrar from equ_pagoAlquiler where [id_documento.alquiler] = @a", "@a", l_intV(0))))
+
+            f_int_ejecutar("update cat_tarifaRango set rangoInicio = 40 where id = @r", "@r", l_int_rango)
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_liquidar")
+            Assert.Contains("La tarifa no tiene un rango que cubra los días de la línea", f_str_texto(l_obj))
+        End Using
+    End Sub
+
     ' La página sale del menú y, con un alquiler elegido, trae sus pestañas; la de líneas muestra cada línea con sus ventanas.
     <Fact>
     Public Sub alquiler_PaginaDesdeElMenuConSusPestanas()

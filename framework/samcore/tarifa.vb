@@ -28,7 +28,7 @@ Namespace samcore
             If l_dtt_rangos.Rows.Count = 0 Then Return
             Dim l_obj_det As New equ_detalleAlquiler(p_int_idDetalle, -1)
             Dim l_dat_fin As Date = If(l_obj_det.a_dat_fechaDevolucion_ff > Date.MinValue, l_obj_det.a_dat_fechaDevolucion_ff, New doc_documento_alquiler(p_int_idAlquiler, -1).a_dat_fechaFin_ff)
-            Dim l_dbl_dias As Double = Math.Max(1, Math.Ceiling((l_dat_fin - If(l_obj_det.a_dat_fechaDespacho_ff > Date.MinValue, l_obj_det.a_dat_fechaDespacho_ff, l_dat_fin)).TotalDays))
+            Dim l_dbl_dias As Double = Math.Max(1, (l_dat_fin.Date - If(l_obj_det.a_dat_fechaDespacho_ff > Date.MinValue, l_obj_det.a_dat_fechaDespacho_ff, l_dat_fin).Date).Days)
             Dim l_drw As DataRow = l_dtt_rangos.Rows.Cast(Of DataRow).FirstOrDefault(Function(r) CDbl(r("rangoInicio")) <= l_dbl_dias AndAlso l_dbl_dias <= CDbl(r("rangoFin")))
             p_dbl_valor = If(l_drw Is Nothing, -1, CDbl(l_drw("precio")))
         End Sub

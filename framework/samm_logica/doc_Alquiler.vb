@@ -258,7 +258,7 @@ Namespace samm_logica
             For Each l_drw As DataRow In l_dtt.Rows
                 Dim l_dat_ini As Date = If(IsDBNull(l_drw("fechaDespacho_ff")), Now, CDate(l_drw("fechaDespacho_ff")))
                 Dim l_dat_fin As Date = If(IsDBNull(l_drw("fechaDevolucion_ff")) OrElse CDate(l_drw("fechaDevolucion_ff")) > Now, Now, CDate(l_drw("fechaDevolucion_ff")))
-                Dim l_dbl_dias As Double = Math.Max(1, Math.Ceiling((l_dat_fin - l_dat_ini).TotalDays))
+                Dim l_dbl_dias As Double = Math.Max(1, (l_dat_fin.Date - l_dat_ini.Date).Days)
                 Dim l_dbl_valor As Double = CDbl(l_drw("valor"))
                 Dim l_dbl_dto As Double = 0
                 samcore.FabricaTarifa.f_obj_obtenerTarifas.s_calcularValorTarifa(p_int_idAlquiler, CInt(l_drw("id_tarifa")), 0, CInt(l_drw("id")), l_dbl_valor, l_dbl_dto)
