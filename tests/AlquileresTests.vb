@@ -156,6 +156,62 @@ Public Class AlquileresTests
         End Using
     End Sub
 
+    ' Las ventanas de las líneas: crear la orden de trabajo del equipo (queda hija del alquiler), pasar la línea a otra sucursal
+    ' del cliente, editar un cargo adicional; y se abren las de reservas, servicios, tarifa, movimientos, detalle y cobro.
+    <Fact>
+    Public Sub lineas_OrdenSucursalCargoAdicionalYVentanas()
+        Dim l_intV = f_intV_alquiler()
+        Dim l_intL = f_intV_linea(l_intV(0), l_intV(1), 2)
+        Dim l_int_otraSuc = f_int_insertar("insert into ter_sucursal (sucursal, id_tercero, paraAlquiler, eid, uid, id_usuario_creo, fecha_creo) select 'Obra 2', id_tercero, 1, '01', uuid(), 1, now() from ter_sucursal where id = @s", "@s", l_intV(1))
+        Dim l_int_cat = f_int_insertar("insert into cat_catalogo (catalogo, codigoInventario, eid, uid, id_usuario_creo, fecha_creo) values ('Cable', 'CAB-1', '01', uuid(), 1, now())")
+        Dim l_int_rep = f_int_insertar("insert into equ_detalleAlquiler ([id_documento.alquiler], id_catalogo, id_sucursal, estadoalquiler, cantidadSolicitada, fechaDespacho_ff, eid, uid, id_usuario_creo, fecha_creo) values (@a, @c, @s, 2, 3, now(), '01', uuid(), 1, now())", "@a", l_intV(0), "@c", l_int_cat, "@s", l_intV(1))
+        Dim l_int_item = f_int_insertar("insert into doc_itemDocumento (itemDocumento, id_documento, cantidadPlaneado, valorUnitarioPlaneado, eid, uid, id_usuario_creo, fecha_creo) values ('Flete', @a, 1, 10, '01', uuid(), 1, now())", "@a", l_intV(0))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intL(1) & "_pop_crearCamposOt")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_motivoServicio_txt_texto", "Revisión de la grúa")
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from doc_documento d join [doc_documento.ot] o on o.id = d.id where d.id_documento = @a and o.id_equipo = @e", "@a", l_intV(0), "@e", l_intL(0))))
+
+            l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intL(1) & "_pop_sucursal")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardarSucursal", "bus_sucursal_drpListado", CStr(l_int_otraSuc))
+            Assert.Equal(l_int_otraSuc, CInt(f_obj_escalar("select id_sucursal from equ_detalleAlquiler where id = @d", "@d", l_intL(1))))
+
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_adicionales_" & l_int_item & "_pop_adicional")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btn_editar", "txt_item", "Flete de regreso", "txt_valor", "25", "txt_cantidad", "2", "txt_descuento", "0", "txt_iva", "0")
+            Assert.Equal("Flete de regreso", CStr(f_obj_escalar("select itemDocumento from doc_itemDocumento where id = @i", "@i", l_int_item)))
+            Assert.Equal(25D, CDec(f_obj_escalar("select valorUnitarioPlaneado from doc_itemDocumento where id = @i", "@i", l_int_item)))
+
+            For Each l_str In {"lnk_tbl_lineas_" & l_intL(1) & "_pop_reservasequipo", "lnk_tbl_lineas_" & l_intL(1) & "_pop_servicios", "lnk_tbl_lineas_" & l_intL(1) & "_pop_tarifa",
+                               "lnk_tbl_lineas_" & l_int_rep & "_pop_movimiento", "lnk_tbl_lineas_" & l_int_rep & "_pop_detallenoserializado", "lnk_cobro", "lnk_cobroSerializado"}
+                l_obj = f_obj_enlace(l_obj_nav, f_obj_lineas(l_obj_nav, l_intV(0)), l_str)
+            Next
+        End Using
+    End Sub
+
+    ' Las ventanas de la barra del alquiler (agregar equipo o repuestos, tarifas por tempario, buscar equipos o repuestos) y el
+    ' cargue de elementos de formNuevo: un archivo con un serial reserva ese equipo en el alquiler; un serial que no existe se informa.
+    <Fact>
+    Public Sub barra_VentanasYCargueDeElementos()
+        Dim l_intV = f_intV_alquiler()
+        Dim l_str_serial = "SER-" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_equ = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values ('Compresor', @s, '01', uuid(), 1, now())", "@s", l_str_serial)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_alquiler.aspx?id=" & l_intV(0) & "&alq=" & l_intV(0)))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_alquiler.aspx?id=" & l_intV(0) & "&alq=" & l_intV(0)))
+            Dim l_obj_pagina = l_obj
+            For Each l_str In {"imb_agregarEquipoAlquiler", "imb_agregarRepuestoAlquiler", "imb_afiliarEquiposTempario", "imb_buscarEquiposAlquiler", "imb_buscarRepuestosAlquiler"}
+                l_obj = f_obj_clic(l_obj_nav, l_obj_pagina, l_str)
+            Next
+
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?t=com&nc=equ_detalleAlquiler&id=" & l_intV(0)))
+            Dim l_str_archivo = "serial,cantidad" & vbLf & l_str_serial & ",1" & vbLf & "NO-EXISTE,1" & vbLf
+            l_obj = f_obj_ok(PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "elementos.csv", l_str_archivo, "btn_cargar"))
+            Assert.Contains("No hay un equipo con ese serial", f_str_texto(l_obj))
+            Assert.Equal(1, CInt(f_obj_escalar("select estadoalquiler from equ_detalleAlquiler where [id_documento.alquiler] = @a and id_equipo = @e", "@a", l_intV(0), "@e", l_int_equ)))
+        End Using
+    End Sub
+
     ' La página sale del menú y, con un alquiler elegido, trae sus pestañas; la de líneas muestra cada línea con sus ventanas.
     <Fact>
     Public Sub alquiler_PaginaDesdeElMenuConSusPestanas()

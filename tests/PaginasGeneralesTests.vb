@@ -26,7 +26,7 @@ Public Class PaginasGeneralesTests
     End Function
 
     ' POST multipart del formulario de la página con un archivo en el campo que termina en p_str_campo.
-    Private Shared Function f_obj_subir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_campo As String, p_str_archivo As String, p_str_contenido As String, p_str_boton As String) As Respuesta
+    Friend Shared Function f_obj_subir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_campo As String, p_str_archivo As String, p_str_contenido As String, p_str_boton As String) As Respuesta
         Using l_obj_http As New HttpClient(New HttpClientHandler With {.CookieContainer = p_obj_nav.a_obj_cookies, .AllowAutoRedirect = False})
             Dim l_obj_datos As New MultipartFormDataContent()
             Dim l_str_boton = Navegador.f_str_nombre_o_id(p_obj.a_str_html, p_str_boton)

@@ -309,6 +309,45 @@ Namespace samm_logica
             Return l_obj.f_strInsertar(p_str_licencia, p_str_eid)
         End Function
 
+        ''' <summary>
+        ''' Reserva en el alquiler los elementos de un archivo: por fila, el equipo del serial o el repuesto del código de inventario,
+        ''' con su cantidad y fecha de despacho. Devuelve "" o las filas que no entraron.
+        ''' </summary>
+        Public Shared Function f_str_cargarElementos(ByVal p_int_idAlquiler As Integer, ByVal p_dtt_archivo As DataTable, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As String
+            Dim l_obj_alq As New doc_documento_alquiler(p_int_idAlquiler, -1)
+            If l_obj_alq.a_int_id <= 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "noHaySeleccion")
+            Dim l_str As String = ""
+            Dim l_int_fila As Integer = 1
+            For Each l_drw As DataRow In p_dtt_archivo.Rows
+                l_int_fila += 1
+                Dim l_str_col = Function(c As String) If(p_dtt_archivo.Columns.Contains(c), l_drw(c).ToString.Trim, "")
+                Dim l_obj As New equ_detalleAlquiler(p_int_idUsuario)
+                Dim l_dtt As DataTable
+                If l_str_col("serial") <> "" Then
+                    l_dtt = Idae.f_dtt_consultar("select id from equ_equipo where active = 1 and equipo_serial = @p0", l_str_col("serial"))
+                    If l_dtt.Rows.Count > 0 Then l_obj.a_int_id_equipo = CInt(l_dtt.Rows(0)(0))
+                Else
+                    l_dtt = Idae.f_dtt_consultar("select id from cat_catalogo where active = 1 and codigoInventario = @p0", l_str_col("codigo"))
+                    If l_dtt.Rows.Count > 0 Then l_obj.a_int_id_catalogo = CInt(l_dtt.Rows(0)(0))
+                End If
+                If l_dtt.Rows.Count = 0 Then
+                    l_str &= l_int_fila & ": " & Aplicacion.f_str_textoRecurso("res_mensajes", "elementoNoEncontrado") & vbNewLine
+                    Continue For
+                End If
+                Dim l_dat As Date
+                l_obj.a_int_id_documento_alquiler = p_int_idAlquiler
+                l_obj.a_int_id_sucursal = l_obj_alq.a_int_id_sucursal
+                l_obj.a_int_cantidadSolicitada = Math.Max(1, CInt(Val(l_str_col("cantidad"))))
+                l_obj.a_int_estadoalquiler = enu_estadosAlquiler.Reservado
+                l_obj.a_str_detalleAlquiler_codigo = enu_estadosAlquiler.Reservado.ToString
+                l_obj.a_dat_fechaDespacho_ff = If(Date.TryParse(l_str_col("fechaDespacho"), l_dat), l_dat, Today)
+                If l_obj_alq.a_dat_fechaFin_ff > Date.MinValue Then l_obj.a_dat_fechaDevolucion_ff = l_obj_alq.a_dat_fechaFin_ff
+                Dim l_str_err As String = l_obj.f_strInsertar(p_str_licencia, p_str_eid)
+                If l_str_err <> "" Then l_str &= l_int_fila & ": " & l_str_err & vbNewLine
+            Next
+            Return l_str
+        End Function
+
         ''' <summary>Desactiva un pago no facturado y sus detalles; devuelve "", la clave de mensaje pagoFacturado o el error.</summary>
         Public Shared Function f_str_eliminarPago(ByVal p_int_idPago As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer) As String
             Dim l_obj_pago As New equ_pagoAlquiler(p_int_idPago, p_int_idUsuario)

@@ -10,7 +10,7 @@
 <div id="div_repuestos" runat="server">
 <asp:GridView ID="grv_repuestos" runat="server" AutoGenerateColumns="false" CssClass="grilla">
     <Columns>
-        <asp:TemplateField><ItemTemplate><asp:Label ID="lbl_idRepuesto" runat="server" Text='<%# Eval("id") %>' /> <asp:Label ID="lbl_repuesto" runat="server" /> <asp:Label ID="lbl_serial" runat="server" /> <asp:Label ID="lbl_documentos" runat="server" /></ItemTemplate></asp:TemplateField>
+        <asp:TemplateField><ItemTemplate><asp:Label ID="lbl_idRepuesto" runat="server" Text='<%# Eval("id") %>' /><asp:Label ID="lbl_iditem" runat="server" Text='<%# Eval("id") %>' Visible="false" /><asp:Label ID="lbl_idcatalogo" runat="server" Text='<%# Eval("id_catalogo") %>' Visible="false" /> <%# Eval("cat_catalogo_catalogo") %> <%# Eval("cantidadSolicitada") %> <asp:Label ID="lbl_repuesto" runat="server" /> <asp:Label ID="lbl_serial" runat="server" /> <asp:Label ID="lbl_documentos" runat="server" /></ItemTemplate></asp:TemplateField>
         <asp:TemplateField><ItemTemplate><asp:GridView ID="grv_tarifas" runat="server" AutoGenerateColumns="true" CssClass="grilla" /></ItemTemplate></asp:TemplateField>
     </Columns>
 </asp:GridView>

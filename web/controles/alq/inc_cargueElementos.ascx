@@ -1,0 +1,1 @@
+<%@ Control Language="VB" AutoEventWireup="false" Inherits="obtetor.controles_alq_inc_cargueElementos" %>
