@@ -22,3 +22,8 @@ create table [alq_tipotarifa] (
 create view view_alq_tipotarifa as
   select t.*
   from [alq_tipotarifa] t;
+-- La sucursal de cada bodega: afiliar repuestos ofrece las bodegas de sucursales de alquiler o de la empresa.
+alter table [gen_bodega] add [id_sucursal] int not null default 0;
+create or replace view view_gen_bodega as
+  select t.*
+  from [gen_bodega] t;

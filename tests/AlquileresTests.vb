@@ -2,19 +2,10 @@
 ' ventanas de la barra y de las líneas (movimientos, reservas, tarifa, renovar, sucursal, crear órdenes, cargos adicionales,
 ' liquidación y cobro) y las reglas de despacho, devolución, suspensión, renovación y tarifas por rango.
 
+' f_int_insertar, f_str_texto y f_obj_enlace son los de las pruebas de equipos y gastos.
+Imports tests.EquiposGastosTests
+
 Public Class AlquileresTests
-
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
-    End Function
-
-    Private Shared Function f_str_texto(p_obj As Respuesta) As String
-        Return Navegador.f_str_sin_etiquetas(p_obj.a_str_html)
-    End Function
-
-    Private Shared Function f_obj_enlace(p_obj_nav As Navegador, p_obj As Respuesta, p_str_enlace As String, ParamArray p_str_pares As String()) As Respuesta
-        Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, p_str_enlace, f_dic_campos(p_obj.a_str_html, p_str_pares)))
-    End Function
 
     ' Un cliente con su sucursal y un alquiler suyo (subtipo ALQ, estado abierto, fin en 30 días); devuelve {alquiler, sucursal}.
     Private Shared Function f_intV_alquiler() As Integer()
@@ -87,6 +78,36 @@ Public Class AlquileresTests
         Dim l_str_nombre = Navegador.f_str_nombre(p_obj.a_str_html, p_str_busqueda & p_str_sufijo)
         Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_nombre, New Dictionary(Of String, String) From {{l_str_nombre, CStr(p_obj_valor)}}))
     End Function
+
+    ' Afiliar repuestos desde la pestaña: se eligen el repuesto y la bodega con existencia; sin fecha de entrega no se guarda;
+    ' con fecha y cantidad queda la línea del repuesto con esa cantidad y su remisión de salida (RS) hija del alquiler.
+    <Fact>
+    Public Sub afiliarRepuestos_ConFechaYCantidad()
+        Dim l_intV = f_intV_alquiler()
+        Dim l_int_sub = f_int_insertar("insert into cat_subtipoCatalogo (subtipoCatalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Repuestos de alquiler', 1, '01', uuid(), 1, now())")
+        Dim l_int_cat = f_int_insertar("insert into cat_catalogo (catalogo, codigoInventario, id_subtipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@n, 'MAN-1', @s, '01', uuid(), 1, now())", "@n", "Manguera " & l_intV(0), "@s", l_int_sub)
+        Dim l_int_bod = f_int_insertar("insert into gen_bodega (bodega, id_sucursal, eid, uid, id_usuario_creo, fecha_creo) values (@n, @s, '01', uuid(), 1, now())", "@n", "Central " & l_intV(0), "@s", l_intV(1))
+        f_int_ejecutar("insert into cat_catalogo_bodega (id_catalogo, id_bodega, existencia, eid, uid, id_usuario_creo, fecha_creo) values (@c, @b, 10, '01', uuid(), 1, now())", "@c", l_int_cat, "@b", l_int_bod)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_afiliarRepuestos")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_repuesto_bti_busqueda")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_bodega_bti_busqueda")
+            ' Las búsquedas múltiples son listas de casillas: la de cada texto.
+            Dim f_str_casilla = Function(p_str_busqueda As String, p_str_texto As String) Regex.Match(l_obj.a_str_html, "name=""([^""]*" & p_str_busqueda & "\$cbl_listado\$\d+)""[^>]*/><label[^>]*>" & p_str_texto & "<").Groups(1).Value
+            Dim l_str_rep = f_str_casilla("bus_repuesto", "Manguera " & l_intV(0))
+            Dim l_str_bod = f_str_casilla("bus_bodega", "Central " & l_intV(0))
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_bod, New Dictionary(Of String, String) From {{l_str_rep, CStr(l_int_cat)}, {l_str_bod, CStr(l_int_bod)}}))
+            Dim l_str_chk = Regex.Matches(l_obj.a_str_html, "name=""([^""]*grv_repuestonSinalquiler[^""]*chb_seleccionar)""").Cast(Of Match).Last.Groups(1).Value
+            Dim l_str_cant = Regex.Match(l_obj.a_str_html, "name=""([^""]*grv_repuestonSinalquiler[^""]*txt_cantidad)""").Groups(1).Value
+            Dim l_obj_form = l_obj
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj_form.a_str_html, l_obj_form.a_str_url, "bti_guardar", New Dictionary(Of String, String) From {{l_str_chk, "on"}, {l_str_cant, "4"}}))
+            Assert.Contains("Hay repuestos sin fecha de entrega", f_str_texto(l_obj))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj_form.a_str_html, l_obj_form.a_str_url, "bti_guardar", New Dictionary(Of String, String) From {{l_str_chk, "on"}, {l_str_cant, "4"}, {Navegador.f_str_nombre(l_obj_form.a_str_html, "fec_entrega_txt_fecha"), Today.ToString("dd/MM/yyyy")}}))
+            Assert.Equal(4, CInt(f_obj_escalar("select cantidadSolicitada from equ_detalleAlquiler where [id_documento.alquiler] = @a and id_catalogo = @c", "@a", l_intV(0), "@c", l_int_cat)))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from doc_documento where id_documento = @a and id_subtipoDocumento = 7", "@a", l_intV(0))))
+        End Using
+    End Sub
 
     ' Devolver una línea: con una fecha anterior al despacho se rechaza; con la de hoy queda devuelta con esa fecha.
     ' Suspender la deja suspendida.

@@ -4,7 +4,7 @@
 
 Public Class EquiposGastosTests
 
-    Private Shared Function f_obj_enlace(p_obj_nav As Navegador, p_obj As Respuesta, p_str_enlace As String, ParamArray p_str_pares As String()) As Respuesta
+    Friend Shared Function f_obj_enlace(p_obj_nav As Navegador, p_obj As Respuesta, p_str_enlace As String, ParamArray p_str_pares As String()) As Respuesta
         Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, p_str_enlace, f_dic_campos(p_obj.a_str_html, p_str_pares)))
     End Function
 
@@ -19,11 +19,11 @@ Public Class EquiposGastosTests
         Return Regex.Match(p_obj.a_str_html, "name=""([^""]*" & p_str_popup & "\$[^""]*\$" & p_str_final & ")""").Groups(1).Value
     End Function
 
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
+    Friend Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
         Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
     End Function
 
-    Private Shared Function f_str_texto(p_obj As Respuesta) As String
+    Friend Shared Function f_str_texto(p_obj As Respuesta) As String
         Return Navegador.f_str_sin_etiquetas(p_obj.a_str_html)
     End Function
 
