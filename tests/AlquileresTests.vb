@@ -109,6 +109,36 @@ Public Class AlquileresTests
         End Using
     End Sub
 
+    ' La tarifa de una línea desde su ventana: se elige la tarifa de catálogo y se guarda con su tipo; una tarifa cuyos rangos
+    ' no cubren el periodo de la línea (30 días) no se guarda y la ventana lo dice; con un rango que lo cubre queda la tarifa
+    ' (ítem del alquiler con el precio del rango y su fila de tarifa).
+    <Fact>
+    Public Sub tarifa_SinRangoNoSeGuardaConRangoSi()
+        Dim l_intV = f_intV_alquiler()
+        Dim l_intL = f_intV_linea(l_intV(0), l_intV(1), 2)
+        Dim l_str_tarifa = "Tarifa mensual " & l_intV(0)
+        Dim l_int_cat = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@n, '01', uuid(), 1, now())", "@n", l_str_tarifa)
+        f_int_ejecutar("insert into [cat_catalogo.otro] (id, periodoAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@c, 3, '01', uuid(), 1, now())", "@c", l_int_cat)
+        Dim l_int_rango = f_int_insertar("insert into cat_tarifaRango (id_tarifa, rangoInicio, rangoFin, precio, eid, uid, id_usuario_creo, fecha_creo) values (@c, 60, 90, 700, '01', uuid(), 1, now())", "@c", l_int_cat)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
+            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intL(1) & "_pop_tarifa")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tarifa_bti_busqueda", "bus_tarifa_txt_busqueda", l_str_tarifa)
+            Dim l_str_casilla = Regex.Match(l_obj.a_str_html, "name=""([^""]*bus_tarifa\$cbl_listado\$\d+)""[^>]*/><label[^>]*>" & l_str_tarifa & "<").Groups(1).Value
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_casilla, New Dictionary(Of String, String) From {{l_str_casilla, CStr(l_int_cat)}}))
+            Dim l_obj_grilla = l_obj
+            Dim l_str_tipo = Regex.Match(l_obj.a_str_html, "name=""([^""]*grv_tarifa[^""]*drp_tipotarifa)""").Groups(1).Value
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj_grilla.a_str_html, l_obj_grilla.a_str_url, "btn_guardartarifa", New Dictionary(Of String, String) From {{l_str_tipo, "4"}}))
+            Assert.Contains("La tarifa no tiene un rango que cubra los días de la línea", f_str_texto(l_obj))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from alq_tarifa where id_detalleAlquiler = @d", "@d", l_intL(1))))
+
+            f_int_ejecutar("update cat_tarifaRango set rangoInicio = 1 where id = @r", "@r", l_int_rango)
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj_grilla.a_str_html, l_obj_grilla.a_str_url, "btn_guardartarifa", New Dictionary(Of String, String) From {{l_str_tipo, "4"}}))
+            Assert.Equal(4, CInt(f_obj_escalar("select id_tipotarifa from alq_tarifa where id_detalleAlquiler = @d and active = 1", "@d", l_intL(1))))
+            Assert.Equal(l_int_cat, CInt(f_obj_escalar("select i.id_catalogo from alq_tarifa t join doc_itemDocumento i on i.id = t.id_itemdocumento where t.id_detalleAlquiler = @d", "@d", l_intL(1))))
+        End Using
+    End Sub
+
     ' Devolver una línea: con una fecha anterior al despacho se rechaza; con la de hoy queda devuelta con esa fecha.
     ' Suspender la deja suspendida.
     <Fact>

@@ -3,7 +3,7 @@
 <asp:Label ID="lbl_item" runat="server" CssClass="lbl" /> <samtags:BusquedaAvanzadaMultiple ID="bus_itemdocumento" runat="server" a_str_tabla="doc_itemDocumento" a_bol_postBack="true" />
 <asp:GridView ID="grv_tarifa" runat="server" AutoGenerateColumns="false" CssClass="grilla">
     <Columns>
-        <asp:TemplateField><ItemTemplate><asp:HiddenField ID="hdd_id" runat="server" Value='<%# Eval("id_catalogo") %>' /><asp:HiddenField ID="hdd_idtarifa" runat="server" Value='<%# Eval("id") %>' /><asp:HiddenField ID="hdd_iditemdocumento" runat="server" Value='<%# Eval("id_itemdocumento") %>' /><asp:HiddenField ID="hdd_iddetalle" runat="server" Value='<%# Eval("id_detallealquiler") %>' /><%# Eval("tarifa") %></ItemTemplate></asp:TemplateField>
+        <asp:TemplateField><ItemTemplate><asp:HiddenField ID="hdd_id" runat="server" Value='<%# Eval("id") %>' /><asp:HiddenField ID="hdd_idtarifa" runat="server" Value='<%# Eval("id_catalogo") %>' /><asp:HiddenField ID="hdd_iditemdocumento" runat="server" Value='<%# Eval("id_itemdocumento") %>' /><asp:HiddenField ID="hdd_iddetalle" runat="server" Value='<%# Eval("id_detallealquiler") %>' /><%# Eval("tarifa") %></ItemTemplate></asp:TemplateField>
         <asp:BoundField DataField="periodoalq" />
         <asp:TemplateField><ItemTemplate><asp:TextBox ID="txt_valor" runat="server" Width="70px" Text='<%# Eval("valor") %>' /></ItemTemplate></asp:TemplateField>
         <asp:TemplateField><ItemTemplate><asp:TextBox ID="txt_descuento" runat="server" Width="40px" Text='<%# Eval("descuento") %>' /></ItemTemplate></asp:TemplateField>
