@@ -5,23 +5,16 @@ Namespace samm_logica
     ''' <summary>Reglas de los equipos.</summary>
     Partial Public Class Equipo
 
-        ''' <summary>El equipo del modelo (cat_catalogo.equipo) lleva horómetro.</summary>
-        Public Shared Function f_bol_manejaHorometro(ByVal p_int_idCatalogoEquipo As Integer) As Boolean
-            Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select manejaHorometro from [cat_catalogo.equipo] where id = @p0", p_int_idCatalogoEquipo)
-            Return l_dtt.Rows.Count > 0 AndAlso CBool(l_dtt.Rows(0)(0))
-        End Function
-
-        ''' <summary>La lectura tomada en un reporte técnico (idReporte): la misma que la de abajo, con el reporte en la trazabilidad.</summary>
+        ''' <summary>La forma con el reporte técnico (órdenes y solicitudes): la misma lectura, con el documento que la tomó.</summary>
         Public Shared Function f_str_actualizarHorometro(ByVal p_int_idEquipo As Integer, ByVal p_int_idReporte As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, ByVal p_int_idDocumento As Integer) As String
-            Return f_str_actualizarHorometro(p_int_idEquipo, p_dbl_horometro, p_dat_fecha, p_int_idUsuario, p_int_idDocumento, p_int_idReporte)
+            Return f_str_actualizarHorometro(p_int_idEquipo, p_dbl_horometro, p_dat_fecha, p_int_idUsuario, p_int_idDocumento)
         End Function
 
-        ''' <summary>El documento pasa a usar el equipo: queda en la trazabilidad del equipo con la sucursal del documento; "" o el error.</summary>
+        ''' <summary>El documento pasa a usar el equipo: queda en la trazabilidad del equipo (tipo lectura, con su horómetro actual); "" o el error.</summary>
         Public Shared Function f_str_actualizarTrazabilidadDocumento(ByVal p_int_idDocumento As Integer, ByVal p_int_idEquipo As Integer, ByVal p_int_idSucursal As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer) As String
             If p_int_idEquipo <= 0 Then Return ""
             Dim l_obj As New equ_equipo(p_int_idEquipo, p_int_idUsuario)
-            l_obj.a_int_id_sucursal = p_int_idSucursal
-            Return f_str_trazar(l_obj, 0, 0, p_int_idDocumento, Now, "", l_obj.a_dbl_horometroActual, p_int_idUsuario)
+            Return f_str_trazar(l_obj, m_int_trazaLectura, 0, p_int_idDocumento, Now, "", l_obj.a_dbl_horometroActual, p_int_idUsuario)
         End Function
 
         ''' <summary>El tercero que presta el servicio del equipo: el dueño del equipo (0 si no tiene).</summary>
