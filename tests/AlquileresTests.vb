@@ -240,7 +240,7 @@ Public Class AlquileresTests
         End Using
     End Sub
 
-    ' Las ventanas de la barra del alquiler (agregar equipo o repuestos, tarifas por tempario, buscar equipos o repuestos) y el
+    ' Las ventanas de la barra del alquiler (agregar equipo, que deja la línea, o repuestos, tarifas por tempario, buscar) y el
     ' cargue de elementos de formNuevo: un archivo con un serial reserva ese equipo en el alquiler; un serial que no existe se informa.
     <Fact>
     Public Sub barra_VentanasYCargueDeElementos()
@@ -251,9 +251,16 @@ Public Class AlquileresTests
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_alquiler.aspx?id=" & l_intV(0) & "&alq=" & l_intV(0)))
             l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_alquiler.aspx?id=" & l_intV(0) & "&alq=" & l_intV(0)))
             Dim l_obj_pagina = l_obj
-            For Each l_str In {"imb_agregarEquipoAlquiler", "imb_agregarRepuestoAlquiler", "imb_afiliarEquiposTempario", "imb_buscarEquiposAlquiler", "imb_buscarRepuestosAlquiler"}
+            For Each l_str In {"imb_agregarRepuestoAlquiler", "imb_afiliarEquiposTempario", "imb_buscarEquiposAlquiler", "imb_buscarRepuestosAlquiler"}
                 l_obj = f_obj_clic(l_obj_nav, l_obj_pagina, l_str)
             Next
+            ' Agregar equipo: el equipo elegido queda como línea del alquiler en la sucursal del cliente.
+            l_obj = f_obj_clic(l_obj_nav, l_obj_pagina, "imb_agregarEquipoAlquiler")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_equipo_bti_busqueda", "bus_equipo_txt_busqueda", "Compresor")
+            Dim l_str_casilla = Regex.Match(l_obj.a_str_html, "name=""([^""]*bus_equipo\$cbl_listado\$\d+)""[^>]*value=""" & l_int_equ & """").Groups(1).Value
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "AgregarEquipo", New Dictionary(Of String, String) From {{l_str_casilla, CStr(l_int_equ)}, {Navegador.f_str_nombre(l_obj.a_str_html, "drp_sucursal"), CStr(l_intV(1))}}))
+            Assert.Equal(l_intV(1), CInt(f_obj_escalar("select id_sucursal from equ_detalleAlquiler where [id_documento.alquiler] = @a and id_equipo = @e", "@a", l_intV(0), "@e", l_int_equ)))
+            f_int_ejecutar("delete from equ_detalleAlquiler where [id_documento.alquiler] = @a", "@a", l_intV(0))
 
             l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?t=com&nc=equ_detalleAlquiler&id=" & l_intV(0)))
             Dim l_str_archivo = "serial,cantidad" & vbLf & l_str_serial & ",1" & vbLf & "NO-EXISTE,1" & vbLf
