@@ -8,6 +8,7 @@ Namespace samm_logica
         orden_trabajo = 2
         cotizacion = 3
         documento_alquiler = 4
+        alquiler = 4
         ordencompra = 5
         compra = 5
         entrada = 6
@@ -86,6 +87,7 @@ Namespace samm_logica
     ''' <summary>Subtipos de documento (doc_subtipoDocumento.id) que el código nombra.</summary>
     Public Enum enu_subTipoDocumento
         subtipoDocumento_solicitudOT = 1
+        RS = 4
     End Enum
 
     Partial Public Class Documento
@@ -248,6 +250,13 @@ Namespace samm_logica
             Return Idae.f_dtt_consultar("select distinct s.id, s.subtipoDocumento as subtipodocumento from doc_flujoDocumento f join doc_subtipoDocumento s on s.id = f.id_subtipoDocumento_destino and s.active = 1 " &
                 "where f.active = 1 and f.id_subtipoDocumento_origen = @p0 and (f.id_estadotipoDocumento_origen = 0 or f.id_estadotipoDocumento_origen = @p1) and s.id_tipoDocumento = @p2 order by s.subtipoDocumento",
                 p_int_idSubtipo, p_int_idEstado, p_int_tipoDestino)
+        End Function
+
+        ''' <summary>El documento puede pasar del estado actual al nuevo: el nuevo existe, es otro y no va antes en el orden de su tipo.</summary>
+        Public Shared Function f_bln_estadoValido(ByVal p_int_idDocumento As Integer, ByVal p_int_idEstadoActual As Integer, ByVal p_int_idEstadoNuevo As Integer, ByVal p_str_eid As String) As Boolean
+            If p_int_idEstadoNuevo <= 0 OrElse p_int_idEstadoNuevo = p_int_idEstadoActual Then Return False
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select coalesce((select orden from doc_estadoTipoDocumento where id = @p0), 0) as actual, coalesce((select orden from doc_estadoTipoDocumento where id = @p1), 0) as nuevo", p_int_idEstadoActual, p_int_idEstadoNuevo)
+            Return CInt(l_dtt.Rows(0)("nuevo")) >= CInt(l_dtt.Rows(0)("actual"))
         End Function
 
         ''' <summary>Id del estado de código p_str_codigo del tipo de documento (o del tipo del subtipo) dado; 0: los de los gastos. 0 si no hay.</summary>

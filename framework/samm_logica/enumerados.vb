@@ -173,4 +173,19 @@ Namespace samm_logica
         cargo
     End Enum
 
+    ''' <summary>Tipos de trazabilidad de equipos (equ_trazabilidad.id_tipoTrazabilidad).</summary>
+    Public Enum enu_tipoTrazabilidad
+        lecturaHorometro = 1
+        montaje = 3
+        desmontaje = 4
+        EquiposAlquilados = 5
+        faenaEnProceso = 6
+        inicioTurnoFaena = 7
+        CierreTurnoFaena = 8
+    End Enum
+
+    ''' <summary>Subtipos de catálogo (cat_subtipoCatalogo.id) que el código nombra.</summary>
+    Public Enum enu_subTipoCatalogo
+        Repuesto = 1
+    End Enum
 End Namespace
