@@ -9,6 +9,7 @@ create or replace view view_alq_tarifa as
 create table [alq_tipotarifa] (
   [id] int auto_increment primary key,
   [tipotarifa] varchar(200),
+  [tipotarifa_codigo] varchar(200),
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,

@@ -1,22 +1,4 @@
--- Catálogo: los tipos de tarifa que elige la pestaña de tarifas del elemento (cat_tarifaCatalogo.id_tipotarifa) y la
--- vista de cat_tarifaCatalogo con su nombre.
-create table if not exists [alq_tipotarifa] (
-  [id] int auto_increment primary key,
-  [tipotarifa] varchar(200),
-  [tipotarifa_codigo] varchar(200),
-  [eid] varchar(10),
-  [uid] varchar(64),
-  [id_usuario_creo] int,
-  [fecha_creo] datetime,
-  [id_usuario_modifico] int,
-  [fecha_modifico] datetime,
-  [active] tinyint(1) not null default 1,
-  [fechaCreacion] datetime as (fecha_creo) virtual,
-  [fechaModificacion] datetime as (fecha_modifico) virtual
-);
-create or replace view view_alq_tipotarifa as
-  select t.*
-  from [alq_tipotarifa] t;
+-- Catálogo: la vista de cat_tarifaCatalogo con el nombre de su tipo de tarifa (alq_tipotarifa, del esquema de alquileres).
 create or replace view view_cat_tarifaCatalogo as
   select t.[id], t.[id_catalogo_elemento], t.[id_catalogo_tarifa], t.[id_tipotarifa], coalesce(j3.[tipotarifa], t.[alq_tipotarifa_tipotarifa]) as [alq_tipotarifa_tipotarifa],
     t.[eid], t.[uid], t.[id_usuario_creo], t.[fecha_creo], t.[id_usuario_modifico], t.[fecha_modifico], t.[active], t.[fechaCreacion], t.[fechaModificacion],

@@ -13,8 +13,8 @@ insert into doc_estadoTipoDocumento (id, estadoTipoDocumento, estadoTipoDocument
 (44, 'Cancelado', 'CAN', 4, 4, 0, 0, '#999999', '01', uuid(), 1, now());
 insert into doc_prioridadDocumento (id, prioridadDocumento, prioridadDocumento_codigo, id_tipoDocumento, id_estrategiaPrioridad, orden, tiempoRespuesta, eid, uid, id_usuario_creo, fecha_creo) values
 (41, 'Baja', 'BAJA', 4, 1, 1, 72, '01', uuid(), 1, now());
-insert into alq_tipotarifa (id, tipotarifa, eid, uid, id_usuario_creo, fecha_creo) values
-(1, 'Arriendo', '01', uuid(), 1, now()), (2, 'Horas', '01', uuid(), 1, now()), (3, 'Días', '01', uuid(), 1, now()), (4, 'Meses', '01', uuid(), 1, now());
+insert into alq_tipotarifa (id, tipotarifa, tipotarifa_codigo, eid, uid, id_usuario_creo, fecha_creo) values
+(1, 'Arriendo', 'A', '01', uuid(), 1, now()), (2, 'Horas', 'H', '01', uuid(), 1, now()), (3, 'Días', 'D', '01', uuid(), 1, now()), (4, 'Meses', 'M', '01', uuid(), 1, now());
 insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo) values
 ('appcodigo', 'alq', 'False', 'Renovar líneas sin mirar otros alquileres del equipo', '01', uuid(), 1, now()),
 ('est_askalq', 'alq', 'False', 'Confirmar antes de reservar equipos', '01', uuid(), 1, now()),

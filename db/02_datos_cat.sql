@@ -1,7 +1,7 @@
 -- Catálogo (009, 022, 024, 025, 053): las pantallas del menú en la página genérica (forms/cat/<tabla>.aspx), sus
 -- pestañas (tipo 1 sin url, id_padre = la pantalla; controles/cat/<nombreControl>.ascx), las ventanas de su barra
 -- (tipo 2 sin url: cat/<nombreControl>.ascx en el popup), las ventanas de formNuevo y los permisos que nombra el código
--- (tipo 5), los tipos de catálogo, los tipos de tarifa y los decimales de los precios. Cada fila entra sólo si no está.
+-- (tipo 5), los tipos de catálogo y los decimales de los precios. Cada fila entra sólo si no está.
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo)
 select p.nombre, p.tabla, concat('~/forms/cat/', p.tabla, '.aspx'), 1, p.orden, '01', uuid(), 1, now() from (
   select 'Repuestos' as nombre, 'cat_catalogo_repuesto' as tabla, 20 as orden
@@ -95,16 +95,12 @@ select v.nombre, v.control, '', 5, 0, v.control, 0, '01', uuid(), 1, now() from 
   union all select 'Opciones dependientes', 'equ_opcionAtributoDependiente') v
 where not exists (select 1 from gui_funcionalidad g where g.nombreControl = v.control);
 
-insert into cat_tipoCatalogo (tipocatalogo, afectaInventario, eid, uid, id_usuario_creo, fecha_creo)
-select t.nombre, t.inventario, '01', uuid(), 1, now() from (
-  select 'Repuesto' as nombre, 1 as inventario union all select 'Tempario', 0 union all select 'Equipo', 0
-  union all select 'Producto', 1 union all select 'Otro', 0 union all select 'Actividad', 0) t
+-- Los ids que nombra el código: 1 repuesto, 2 equipo, 3 actividad, 4 tempario, 6 otros.
+insert into cat_tipoCatalogo (id, tipocatalogo, afectaInventario, eid, uid, id_usuario_creo, fecha_creo)
+select t.id, t.nombre, t.inventario, '01', uuid(), 1, now() from (
+  select 1 as id, 'Repuesto' as nombre, 1 as inventario union all select 2, 'Equipo', 0 union all select 3, 'Actividad', 0
+  union all select 4, 'Tempario', 0 union all select 5, 'Producto', 1 union all select 6, 'Otro', 0) t
 where not exists (select 1 from cat_tipoCatalogo c where c.tipocatalogo = t.nombre);
-
-insert into alq_tipotarifa (tipotarifa, tipotarifa_codigo, eid, uid, id_usuario_creo, fecha_creo)
-select t.nombre, t.codigo, '01', uuid(), 1, now() from (
-  select 'Por hora' as nombre, 'H' as codigo union all select 'Por día', 'D' union all select 'Por mes', 'M') t
-where not exists (select 1 from alq_tipotarifa a where a.tipotarifa = t.nombre);
 
 insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo)
 select 'num_decimales_mostrar', 'general', '2', 'Decimales con que se muestran los precios de las listas', '01', uuid(), 1, now() from dual

@@ -30,7 +30,7 @@ Public Class OrdenesTrabajoTests
         Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", "Cliente " & l_str)
         Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values (@e, @e, '01', uuid(), 1, now())", "@e", "Equipo " & l_str)
         Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, id_tipodocumento, id_estadoTipoDocumento, id_equipo, id_tercero_cliente, eid, uid, id_usuario_creo, fecha_creo) " &
-                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = 'CUR'), @e, @c, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo, "@c", l_int_cliente)
+                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where id_tipoDocumento = 2 and estadoTipoDocumento_codigo = 'CUR'), @e, @c, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo, "@c", l_int_cliente)
         f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@o, @e, '01', uuid(), 1, now())", "@o", l_int_ot, "@e", l_int_equipo)
         Dim l_int_act = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", "Actividad " & l_str)
         f_int_ejecutar("insert into [cat_catalogo.actividad] (id, duracionEstimada, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, '01', uuid(), 1, now())", "@a", l_int_act)
