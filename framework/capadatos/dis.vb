@@ -158,6 +158,52 @@ Namespace capadatos.samm_datos
     End Class
 
     <Serializable()>
+    Public Class dis_obra
+        Inherits tabla
+        Public Sub New(ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_idUsuario)
+        End Sub
+        Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
+            MyBase.New(p_int_id, p_int_idUsuario)
+        End Sub
+        Public Property a_str_obra As String
+            Get
+                Return f_str("obra")
+            End Get
+            Set(ByVal value As String)
+                s_valor("obra", value)
+            End Set
+        End Property
+        Public Property a_int_id_tercero As Integer
+            Get
+                Return f_int("id_tercero")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_tercero", value)
+            End Set
+        End Property
+        Public Property a_dat_fechaInicio_ff As Date
+            Get
+                Return f_dat("fechaInicio_ff")
+            End Get
+            Set(ByVal value As Date)
+                s_valor("fechaInicio_ff", value)
+            End Set
+        End Property
+        Public Property a_dat_fechaFin_ff As Date
+            Get
+                Return f_dat("fechaFin_ff")
+            End Get
+            Set(ByVal value As Date)
+                s_valor("fechaFin_ff", value)
+            End Set
+        End Property
+        Public Shared Function f_dttdis_obras(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
+            Return f_dtt_leer("dis_obra", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
+        End Function
+    End Class
+
+    <Serializable()>
     Public Class dis_obra_catalogo
         Inherits tabla
         Public Sub New(ByVal p_int_idUsuario As Integer)

@@ -144,6 +144,14 @@ Namespace capadatos.samm_datos
                 s_valor("programacion", value)
             End Set
         End Property
+        Public Property a_dat_hasta_fh As Date
+            Get
+                Return f_dat("hasta_fh")
+            End Get
+            Set(ByVal value As Date)
+                s_valor("hasta_fh", value)
+            End Set
+        End Property
         Public Shared Function f_dttort_programaciones(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("ort_programacion", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function

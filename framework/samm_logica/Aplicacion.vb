@@ -41,6 +41,11 @@ Namespace samm_logica
             Return CStr(l_dtt.Rows(0)(0))
         End Function
 
+        ''' <summary>Los caracteres que, además de los dígitos, admite una caja numérica: el separador decimal de la cultura actual.</summary>
+        Public Shared Function f_str_validarCaracteres() As String
+            Return Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
+        End Function
+
         Public Shared Function f_str_EmpresaPorDefecto() As String
             Dim l_dtt As DataTable = Idae.f_dtt_consultar("select codigo from gen_empresa where active = 1 order by id")
             Return If(l_dtt.Rows.Count = 0, "", CStr(l_dtt.Rows(0)(0)))

@@ -27,6 +27,61 @@ Namespace samm_logica
             Return Idae.f_str_ejecutarComandoSQL("insert into doc_documento_estadoTipoDocumento (id_documento, id_estadoTipoDocumento, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p2, uuid(), @p3, now(), 1)",
                                                  p_obj_documento.a_int_id, p_int_idEstado, p_str_eid, p_int_idUsuario)
         End Function
+
+        ''' <summary>
+        ''' Cambia el estado del documento por el API REST de la aplicación (PATCH api/doc/cambiarEstado, Basic
+        ''' "token@cronograma:&lt;sesión&gt;") cuando el parámetro urlAPI tiene una URL; sin ella, aquí mismo
+        ''' (f_str_cambiarEstadoDocumento). Devuelve "" o el error.
+        ''' </summary>
+        Public Function f_str_cambiarEstadoDocumentoAPI(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String,
+                                                        ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String, ByVal p_bol_notificar As Boolean,
+                                                        ByVal p_str_observaciones As String, ByVal p_dat_fecha As Date, ByVal p_bol_validar As Boolean, ByVal p_obj_a As Object, ByVal p_obj_b As Object,
+                                                        ByVal p_obj_c As Object, ByVal p_bol_historia As Boolean, ByVal p_str_motivo As String, ByVal p_str_sesion As String) As String
+            If Aplicacion.f_str_parametroGeneral("urlAPI", "general", p_str_eidConfig) = "" Then
+                Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado)
+            End If
+            Dim l_obj_api As New samm_notificacion.WebServices("", "")
+            Dim l_obj_json As New System.Web.Script.Serialization.JavaScriptSerializer
+            Dim l_str As String = l_obj_api.f_str_consumirSAMMAPI("PATCH", "api/doc/cambiarEstado", l_obj_json.Serialize(New Dictionary(Of String, Object) From {{"id", p_obj_documento.a_int_id}, {"idEstado", p_int_idEstado}}), True,
+                                                            "Basic " & Convert.ToBase64String(Encoding.UTF8.GetBytes("token@cronograma:" & p_str_sesion)))
+            If Not l_obj_api.m_bol_exitoso Then Return l_str
+            Dim l_obj_respuesta As Dictionary(Of String, Object) = l_obj_json.Deserialize(Of Dictionary(Of String, Object))(l_str)
+            If CStr(l_obj_respuesta("respuesta")) <> "200" Then Return CStr(l_obj_respuesta("descripcion"))
+            p_obj_documento.a_int_id_estadoTipoDocumento = p_int_idEstado
+            Return ""
+        End Function
+
+        ''' <summary>Pone en la orden los ítems de la visita: su rutina y los elementos de la visita (cnt_visitaFija_catalogo). "" o el error.</summary>
+        Public Function f_str_insertarItemContrato(ByVal p_obj_visita As samm_datos.cnt_visitaFija, ByVal p_obj_ot As samm_datos.doc_documento_ot, ByVal p_str_licencia As String, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer) As String
+            Dim l_lst As New List(Of Object())
+            If p_obj_visita.a_int_id_catalogo_tempario > 0 Then l_lst.Add({p_obj_visita.a_int_id_catalogo_tempario, 1.0})
+            For Each l_row As DataRow In samm_datos.cnt_visitaFija_catalogo.f_dttcnt_visitaFija_catalogos("active=1 and id_visitaFija=" & p_obj_visita.a_int_id, "id", "id_catalogo,cantidad").Rows
+                l_lst.Add({l_row("id_catalogo"), l_row("cantidad")})
+            Next
+            For Each l_par As Object() In l_lst
+                Dim l_obj As New samm_datos.doc_itemDocumento(p_int_idUsuario)
+                l_obj.a_int_id_documento = p_obj_ot.a_int_id
+                l_obj.a_int_id_catalogo = CInt(l_par(0))
+                l_obj.a_dbl_cantidadPlaneado = CDbl(l_par(1))
+                l_obj.a_dbl_valorUnitarioPlaneado = New samm_datos.cat_catalogo(CInt(l_par(0)), -1).a_dbl_precioVenta
+                Dim l_str As String = l_obj.f_strInsertar(p_str_licencia, p_str_eid)
+                If l_str <> "" Then Return l_str
+            Next
+            Return ""
+        End Function
+
+        ''' <summary>Completa el valor planeado de los ítems del documento que no lo tienen con el precio de venta de su elemento. "" o el error.</summary>
+        Public Shared Function f_str_guardarDetalleDocumento(ByVal p_int_idDocumento As Integer, ByVal p_str_licencia As String, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer, ByVal p_enu_tipo As enu_tipoDocumento) As String
+            Return Idae.f_str_ejecutarComandoSQL("update doc_itemDocumento i join cat_catalogo c on c.id = i.id_catalogo set i.valorUnitarioPlaneado = c.precioVenta, i.id_usuario_modifico = @p1, i.fecha_modifico = now() " &
+                                                 "where i.id_documento = @p0 and i.active = 1 and i.valorUnitarioPlaneado = 0", p_int_idDocumento, p_int_idUsuario)
+        End Function
+
+        ''' <summary>Los totales planeados del documento (subtotal, IVA y total) de sus ítems activos. "" o el error.</summary>
+        Public Shared Function f_str_totalizarDocumento(ByVal p_int_idDocumento As Integer, ByVal p_bol_planeado As Boolean, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer) As String
+            Return Idae.f_str_ejecutarComandoSQL("update doc_documento d join (select id_documento, sum(cantidadPlaneado * valorUnitarioPlaneado * (1 - porcdto / 100)) as sub, " &
+                "sum(cantidadPlaneado * valorUnitarioPlaneado * (1 - porcdto / 100) * porciva / 100) as iva from doc_itemDocumento where id_documento = @p0 and active = 1 group by id_documento) t on t.id_documento = d.id " &
+                "set d.subtotalPlaneado = t.sub, d.ivaPlaneado = t.iva, d.totalPlaneado = t.sub + t.iva, d.id_usuario_modifico = @p1, d.fecha_modifico = now() where d.id = @p0", p_int_idDocumento, p_int_idUsuario)
+        End Function
     End Class
 
 End Namespace

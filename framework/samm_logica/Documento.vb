@@ -14,6 +14,8 @@ Namespace samm_logica
         salida = 7
         documentoAdjunto = 8
         requisicion = 9
+        ot = 2
+        ots = 2
     End Enum
 
     ''' <summary>Subtipos de documento (doc_subtipoDocumento.id) que el código nombra.</summary>

@@ -82,4 +82,19 @@ Namespace samm_logica
         unicoValor
     End Enum
 
+    ''' <summary>Tipos de registro de la trazabilidad del equipo (equ_trazabilidad.id_tipoTrazabilidad).</summary>
+    Public Enum enu_tipoTrazabilidad
+        EquiposAlquilados = 1
+        faenaEnProceso = 2
+        inicioTurnoFaena = 3
+        CierreTurnoFaena = 4
+    End Enum
+
+    ''' <summary>Paso del asistente de la visita del contrato (cnt_contratoDetalleVisita.aspx).</summary>
+    Public Enum enu_estadoContrato
+        estrategia
+        buscar
+        informacion
+    End Enum
+
 End Namespace
