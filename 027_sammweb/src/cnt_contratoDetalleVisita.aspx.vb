@@ -81,8 +81,8 @@ Partial Class forms_cnt_cnt_contratoDetalleVisita
     Sub s_llenarInformacion()
         inf_contrato.a_str_tabla = "cnt_contrato"
         inf_contrato.a_int_id = a_int_idContrato
-        inf_contrato.s_eligeTabla()
         inf_contrato.a_str_textoHtml = web.f_str_controlToHtmlPlano(afiliacion.f_tbl_Informacion(a_int_idContrato, True), False)
+        inf_contrato.s_eligeTabla()
     End Sub
 
     Private Sub s_redireccionarTab()

@@ -1,9 +1,13 @@
 ' SUSTITUTO DEL API REST DE LA APLICACIÓN.
 ' Hace las veces del API propio de la aplicación, al que llama cambiarClave.aspx cuando el parámetro urlAPI
 ' (gen_config, módulo general) tiene una URL; vacío por defecto: entonces la página cambia la clave ella misma.
-' Atiende sólo PATCH api/seg/cambiarClave, con autorización Basic "token@cronograma:<sesión abierta en
-' seg_sesion>": con la clave actual del usuario de esa sesión guarda el hash de la nueva (SHA-256 en Base64,
-' el del sitio). Responde JSON {"respuesta": "200" | "400" | "401", "descripcion": "..."}.
+' Atiende, con autorización Basic "token@cronograma:<sesión abierta en seg_sesion>":
+' - PATCH api/seg/cambiarClave: con la clave actual del usuario de esa sesión guarda el hash de la nueva (SHA-256 en
+'   Base64, el del sitio).
+' - PATCH api/doc/cambiarEstado ({"id", "idEstado"}, lo que manda Documento.f_str_cambiarEstadoDocumentoAPI, p. ej. al
+'   crear las órdenes de las visitas en el cronograma): lleva el documento al estado, si es de su tipo, y deja el
+'   cambio en su historia (doc_documento_estadoTipoDocumento) a nombre del usuario de la sesión.
+' Responde JSON {"respuesta": "200" | "400" | "401", "descripcion": "..."}.
 '
 ' Uso: api <puerto> <cadena de conexión MySqlConnector>     (escucha en http://127.0.0.1:<puerto>/)
 
@@ -54,7 +58,9 @@ Module Program
     End Function
 
     Private Function f_str_atender(p_obj_req As HttpListenerRequest) As String
-        If p_obj_req.HttpMethod <> "PATCH" OrElse Not p_obj_req.Url.AbsolutePath.TrimEnd("/"c).EndsWith("/api/seg/cambiarClave", StringComparison.OrdinalIgnoreCase) Then
+        Dim l_str_ruta = p_obj_req.Url.AbsolutePath.TrimEnd("/"c)
+        Dim l_bol_estado = l_str_ruta.EndsWith("/api/doc/cambiarEstado", StringComparison.OrdinalIgnoreCase)
+        If p_obj_req.HttpMethod <> "PATCH" OrElse Not (l_bol_estado OrElse l_str_ruta.EndsWith("/api/seg/cambiarClave", StringComparison.OrdinalIgnoreCase)) Then
             Return f_str_respuesta("404", "Servicio no encontrado")
         End If
         Dim l_str_auth = If(p_obj_req.Headers("Authorization"), "")
@@ -78,6 +84,7 @@ Module Program
                 End If
             End Using
             If l_int_usuario = 0 Then Return f_str_respuesta("401", "La sesión no es válida.")
+            If l_bol_estado Then Return f_str_cambiarEstado(l_obj_cnx, l_int_usuario, l_obj_datos.GetProperty("id").GetInt32(), l_obj_datos.GetProperty("idEstado").GetInt32())
             If f_str_hash(l_obj_datos.GetProperty("claveAntigua").GetString()) <> l_str_clave Then Return f_str_respuesta("400", "La contraseña no es correcta.")
             Dim l_str_nueva = l_obj_datos.GetProperty("claveNueva").GetString()
             If l_str_nueva <> l_obj_datos.GetProperty("claveNuevaConfirmacion").GetString() Then Return f_str_respuesta("400", "La confirmación no coincide con la nueva contraseña.")
@@ -86,6 +93,19 @@ Module Program
             l_obj_cmd.Parameters.AddWithValue("@u", l_int_usuario)
             l_obj_cmd.ExecuteNonQuery()
         End Using
+        Return f_str_respuesta("200", "Los datos se actualizaron correctamente.")
+    End Function
+
+    Private Function f_str_cambiarEstado(p_obj_cnx As MySqlConnection, p_int_usuario As Integer, p_int_documento As Integer, p_int_estado As Integer) As String
+        Dim l_obj_cmd As New MySqlCommand("update doc_documento d join doc_estadoTipoDocumento e on e.id = @e and e.id_tipoDocumento = d.id_tipodocumento and e.active = 1 " &
+                                          "set d.id_estadoTipoDocumento = @e, d.id_usuario_modifico = @u, d.fecha_modifico = now() where d.id = @d", p_obj_cnx)
+        l_obj_cmd.Parameters.AddWithValue("@e", p_int_estado)
+        l_obj_cmd.Parameters.AddWithValue("@u", p_int_usuario)
+        l_obj_cmd.Parameters.AddWithValue("@d", p_int_documento)
+        If l_obj_cmd.ExecuteNonQuery() = 0 Then Return f_str_respuesta("400", "El estado no es del tipo del documento.")
+        l_obj_cmd.CommandText = "insert into doc_documento_estadoTipoDocumento (id_documento, id_estadoTipoDocumento, eid, uid, id_usuario_creo, fecha_creo, active) " &
+                                "select id, @e, eid, uuid(), @u, now(), 1 from doc_documento where id = @d"
+        l_obj_cmd.ExecuteNonQuery()
         Return f_str_respuesta("200", "Los datos se actualizaron correctamente.")
     End Function
 

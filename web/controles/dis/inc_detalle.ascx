@@ -20,7 +20,7 @@
             <ItemTemplate><asp:TextBox ID="txt_valorUnitario" runat="server" CssClass="txt_numero" Text='<%# Eval("valorUnitario") %>' /></ItemTemplate>
         </asp:TemplateField>
         <asp:TemplateField HeaderText="res_metadata,dis_evento_catalogo_equipoAuxiliar">
-            <ItemTemplate><asp:CheckBox ID="chb" runat="server" Checked='<%# Not IsDBNull(Eval("equipoauxiliar")) AndAlso CBool(Eval("equipoauxiliar")) %>' /></ItemTemplate>
+            <ItemTemplate><asp:CheckBox ID="chb" runat="server" Checked='<%# Not TypeOf Eval("equipoauxiliar") Is DBNull AndAlso CBool(Eval("equipoauxiliar")) %>' /></ItemTemplate>
         </asp:TemplateField>
         <asp:BoundField DataField="subtipo" />
         <asp:TemplateField HeaderText="res_metadata,dis_evento_catalogo_observaciones">

@@ -7,7 +7,7 @@
             <asp:TemplateField Visible="false"><ItemTemplate><asp:Label ID="lbl_id" runat="server" Text='<%# Eval("id") %>' /></ItemTemplate></asp:TemplateField>
             <asp:BoundField DataField="dis_estadoEvento_estadoEvento" HeaderText="Estado" />
             <asp:TemplateField HeaderText="Fecha">
-                <ItemTemplate><samtags:FechaAvanzada ID="fec_fechaStatusEvento" runat="server" FechaSeleccionada='<%# If(IsDBNull(Eval("fechaHoraRegistro_fh")), Nothing, CDate(Eval("fechaHoraRegistro_fh"))) %>' /></ItemTemplate>
+                <ItemTemplate><samtags:FechaAvanzada ID="fec_fechaStatusEvento" runat="server" FechaSeleccionada='<%# If(TypeOf Eval("fechaHoraRegistro_fh") Is DBNull, Nothing, CDate(Eval("fechaHoraRegistro_fh"))) %>' /></ItemTemplate>
             </asp:TemplateField>
             <asp:TemplateField HeaderText="Observaciones">
                 <ItemTemplate><asp:TextBox ID="txt_obsevaciones" runat="server" CssClass="txt_formulario" Text='<%# Eval("observaciones") %>' /></ItemTemplate>

@@ -1,0 +1,89 @@
+' Contratos y disponibilidad: el contrato (forms/cnt/cnt_contrato.aspx) y su visita en tres pasos (estrategia, equipos,
+' información) con las visitas que genera (027); el cronograma de mantenimiento y su versión ligera (semana, día, filtro,
+' detalle y corrimiento de la visita, órdenes de trabajo de las visitas por el API); la carga de visitas; la
+' disponibilidad (016): el turno del equipo, el detalle y el histórico de estados del evento y las cantidades y equipos
+' de la obra.
+
+Imports System.Net.Http
+
+Public Class ContratosTests
+
+    Private Const STR_CRONOGRAMA As String = "/forms/cnt/cnt_cronogramaMantenimiento.aspx"
+
+    Private Shared Function f_str_unico() As String
+        Return Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_objV As Object()) As Integer
+        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_objV))
+    End Function
+
+    Private Shared Function f_int_registro(p_str_tabla As String, p_str_columnas As String, ParamArray p_objV As Object()) As Integer
+        Dim l_strV = p_str_columnas.Split(","c)
+        Return f_int_insertar("insert into [" & p_str_tabla & "] (" & p_str_columnas & ", eid, uid, id_usuario_creo, fecha_creo, fecha_modifico) values (" &
+                              String.Join(", ", l_strV.Select(Function(c, i) "@p" & i)) & ", '01', uuid(), 1, now(), now())", p_objV.SelectMany(Function(o, i) New Object() {"@p" & i, o}).ToArray)
+    End Function
+
+    ' Un equipo (del tercero y la zona dados).
+    Private Shared Function f_int_equipo(p_str_nombre As String, Optional p_int_tercero As Integer = 0, Optional p_int_zona As Integer = 0) As Integer
+        Return f_int_registro("equ_equipo", "equipo,equipo_serial,id_tercero,id_zona,promedioHoras", p_str_nombre, "S" & p_str_nombre, p_int_tercero, p_int_zona, 8)
+    End Function
+
+    ' Un contrato con un equipo y una visita del equipo en la fecha; devuelve el id de la visita.
+    Private Shared Function f_int_visita(p_str As String, p_int_equipo As Integer, p_dat As Date, Optional p_int_tipo As Integer = 0) As Integer
+        Dim l_int_contrato = f_int_registro("cnt_contrato", "contrato,contrato_numero,id_tipoContrato", "Contrato " & p_str, "N" & p_str, p_int_tipo)
+        Dim l_int_ce = f_int_registro("cnt_contratoEquipo", "id_contrato,id_equipo", l_int_contrato, p_int_equipo)
+        Return f_int_registro("cnt_visitaFija", "id_contratoEquipo,fecha_ff", l_int_ce, p_dat)
+    End Function
+
+    Private Shared Function f_obj_pestana(p_obj_nav As Navegador, p_obj As Respuesta, p_str_pestana As String) As Respuesta
+        Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, "lnk_" & p_str_pestana))
+    End Function
+
+    ' Elige en una búsqueda avanzada (su botón y su lista) el registro p_int_id.
+    Private Shared Function f_obj_elegir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_busqueda As String, p_int_id As Integer) As Respuesta
+        p_obj = f_obj_clic(p_obj_nav, p_obj, p_str_busqueda & "_bti_busqueda")
+        Dim l_str_nombre = Navegador.f_str_nombre(p_obj.a_str_html, p_str_busqueda & "_drpListado")
+        Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_nombre, New Dictionary(Of String, String) From {{l_str_nombre, CStr(p_int_id)}}))
+    End Function
+
+    ' El name de la casilla o caja p_str_id de la fila de la grilla que muestra p_str_texto.
+    Private Shared Function f_str_enFila(p_str_html As String, p_str_texto As String, p_str_id As String) As String
+        Dim l_str_fila = Regex.Matches(p_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains(p_str_texto) AndAlso m.Value.Contains(p_str_id)).Value
+        Return Regex.Match(l_str_fila, "name=""([^""]*\$" & p_str_id & "[^""]*)""").Groups(1).Value
+    End Function
+
+    ' Del menú al contrato nuevo y, desde su pestaña Visitas, la visita: una estrategia fuera de la vigencia del contrato se
+    ' rechaza; la válida pasa a los equipos del cliente, el elegido recibe sus visitas (una cada 90 días en 2027) y la
+    ' información las cuenta.
+    <Fact>
+    Public Sub contrato_VisitaConEstrategiaEquiposEInformacion()
+        Dim l_str = f_str_unico()
+        Dim l_int_tercero = f_int_registro("ter_tercero", "tercero,tercero_nit", "Cliente " & l_str, l_str)
+        Dim l_int_equipo = f_int_equipo("Bomba " & l_str, l_int_tercero)
+        f_int_equipo("Motor " & l_str, l_int_tercero)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            For Each l_str_url In {"cnt/cnt_contrato.aspx", "cnt/cnt_cronogramaMantenimiento.aspx", "cnt/cnt_cronogramaMantenimientoLight.aspx", "dis/evento.aspx", "dis/dis_evento.aspx", "dis/dis_obra.aspx", "formNuevo.aspx?t=cgv"}
+                Assert.Contains(l_str_url, l_obj.a_str_html)
+            Next
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/cnt/cnt_contrato.aspx")), "imbNuevo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_contrato", "Contrato " & l_str, "fld_contrato_numero", l_str, "fld_id_tercero", CStr(l_int_tercero),
+                               "fld_fechaInicio_ff", "01/01/2027", "fld_fechaFin_ff", "31/12/2027")
+            Dim l_int_contrato = CInt(f_obj_escalar("select id from cnt_contrato where contrato_numero = @n", "@n", l_str))
+            l_obj = f_obj_pestana(l_obj_nav, l_obj, "inc_detalleVisita")
+            Assert.Contains("cnt_contratoDetalleVisita.aspx?c=" & l_int_contrato, Navegador.f_dic_elemento(l_obj.a_str_html, "hyp_nueva")("href"))
+
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/cnt/cnt_contratoDetalleVisita.aspx?c=" & l_int_contrato))
+            Assert.Contains("Cliente:</td><td>Cliente " & l_str, l_obj.a_str_html)
+            Dim l_obj_mal = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", "txt_nombre", "Preventiva", "txt_frecuencia", "90", "fec_inicio_txt_fecha", "01/12/2026", "fec_fin_txt_fecha", "31/12/2027")
+            Assert.Equal("Las fechas de la visita deben estar dentro de la vigencia del contrato.", Navegador.f_str_texto(l_obj_mal.a_str_html, "inc_estrategia_lbl_mensaje"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", "txt_nombre", "Preventiva", "txt_frecuencia", "90", "fec_inicio_txt_fecha", "01/01/2027", "fec_fin_txt_fecha", "31/12/2027")
+            Assert.Contains("Motor " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_equipos"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", f_str_enFila(l_obj.a_str_html, "Bomba " & l_str, "chb_elegido"), "on")
+            Assert.Equal(5, CInt(f_obj_escalar("select count(*) from cnt_visitaFija v join cnt_contratoEquipo c on c.id = v.id_contratoEquipo where c.id_contrato = @c and c.id_equipo = @e and v.active = 1", "@c", l_int_contrato, "@e", l_int_equipo)))
+            Assert.Matches("Bomba " & l_str & "\s+SBomba " & l_str & "\s+5\s+01/01/2027", Navegador.f_str_texto(l_obj.a_str_html, "grd_equipos"))
+        End Using
+    End Sub
+
+End Class
