@@ -86,4 +86,33 @@ Public Class ContratosTests
         End Using
     End Sub
 
+    ' Cronograma: la semana de ?f= muestra la visita (también el ligero) y ?z=&tc= la filtra por zona y tipo de contrato;
+    ' el día del rango elegido la lista, su detalle se abre en el popup y la corre a otra fecha; un mes sin visitas no
+    ' lista ninguna.
+    <Fact>
+    Public Sub cronograma_SemanaDiaFiltroYDetalleDeLaVisita()
+        Dim l_str = f_str_unico()
+        Dim l_int_zona = f_int_registro("gen_zona", "zona", "Zona " & l_str)
+        Dim l_int_tipo = f_int_registro("cnt_tipoContrato", "tipoContrato", "Tipo " & l_str)
+        Dim l_int_visita = f_int_visita(l_str, f_int_equipo("Compresor " & l_str, 0, l_int_zona), New Date(2027, 3, 10), l_int_tipo)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_CRONOGRAMA & "?f=20270310"))
+            Assert.Contains("Compresor " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas"))
+            Assert.Contains("Compresor " & l_str, f_obj_ok(l_obj_nav.f_get("/forms/cnt/cnt_cronogramaMantenimientoLight.aspx?f=20270310")).a_str_html)
+            Assert.Contains("Compresor " & l_str, f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA & "?f=20270310&z=" & l_int_zona & "&tc=" & l_int_tipo)).a_str_html)
+            Assert.DoesNotContain("Compresor " & l_str, f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA & "?f=20270310&tc=" & l_int_tipo + 1000)).a_str_html)
+
+            l_obj = f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA))
+            Dim l_obj_vacio = f_obj_clic(l_obj_nav, l_obj, "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", "01/02/2030", "ff_fechaFiltroHasta_txt_fecha", "28/02/2030")
+            Assert.DoesNotContain("lbl_id", l_obj_vacio.a_str_html)
+            Assert.EndsWith("Visitas: 0", Navegador.f_str_texto(l_obj_vacio.a_str_html, "lbl_fechaSel"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", "10/03/2027", "ff_fechaFiltroHasta_txt_fecha", "10/03/2027")
+            Assert.Contains("Compresor " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnkSeleccionarVisita", f_dic_campos(l_obj.a_str_html, "cph_general_hddIdVisita", CStr(l_int_visita))))
+            Assert.Contains("Contrato " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "pnl_popup"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_correr", "fec_fecha_txt_fecha", "12/03/2027")
+            Assert.Equal(New Date(2027, 3, 12), CDate(f_obj_escalar("select fecha_ff from cnt_visitaFija where id = @v", "@v", l_int_visita)))
+        End Using
+    End Sub
+
 End Class

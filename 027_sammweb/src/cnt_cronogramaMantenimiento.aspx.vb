@@ -348,7 +348,7 @@ Partial Class forms_cnt_cronogramaMantenimiento
             s_limpiarPanelProgramar()
             Dim v_dtv_ots As DataView = m_dtt_visitas.DefaultView
             ' The programming panels are shown only when at least one loaded visit has an OT.
-            v_dtv_ots.RowFilter = "id_documento.ot >0"
+            v_dtv_ots.RowFilter = "[id_documento.ot] >0"
             If v_dtv_ots.ToTable.Rows.Count > 0 Then
                 pnl_programarUsuario.Visible = True
                 pnl_programar.Visible = True

@@ -337,7 +337,7 @@ Partial Class forms_cnt_cronogramaMantenimientoLight
             Dim temp As DataView = m_dtt_visitas.DefaultView
             ' The programming panels act only on visits that already have an OT, so they appear
             ' only when at least one visit has one.
-            temp.RowFilter = "id_documento.ot >0"
+            temp.RowFilter = "[id_documento.ot] >0"
             If temp.ToTable.Rows.Count > 0 Then
                 pnl_programarUsuario.Visible = True
                 pnl_programar.Visible = True

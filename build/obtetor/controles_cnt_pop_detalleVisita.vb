@@ -42,7 +42,7 @@ Public Class controles_cnt_pop_detalleVisita
         Dim l_lst As List(Of Integer) = m_lst_ids
         If l_lst.Count = 0 Then l_lst.Add(0)
         grd_visitas.DataSource = capadatos.Idae.f_dtt_consultar("select v.id, v.fecha_ff, coalesce(c.contrato, '') as contrato, coalesce(e.equipo, '') as equipo, coalesce(e.equipo_serial, '') as serial, " &
-            "coalesce(t.catalogo, '') as tempario, v.[id_documento.ot] as id_ot, coalesce(concat(d.prefijo, '-', d.documento_numero), '') as ot from cnt_visitaFija v " &
+            "coalesce(t.catalogo, '') as tempario, v.[id_documento.ot] as id_orden, coalesce(concat(d.prefijo, '-', d.documento_numero), '') as orden from cnt_visitaFija v " &
             "join cnt_contratoEquipo ce on ce.id = v.id_contratoEquipo left join cnt_contrato c on c.id = ce.id_contrato left join equ_equipo e on e.id = ce.id_equipo " &
             "left join cat_catalogo t on t.id = v.[id_catalogo.tempario] left join doc_documento d on d.id = v.[id_documento.ot] where v.active = 1 and find_in_set(v.id, @p0) order by v.fecha_ff",
             String.Join(",", l_lst))

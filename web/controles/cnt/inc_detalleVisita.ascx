@@ -3,7 +3,7 @@
 <asp:HyperLink ID="hyp_nueva" runat="server" CssClass="lnk" Text="Nueva visita" />
 <asp:GridView ID="grd_visitas" runat="server" CssClass="grilla" HeaderStyle-CssClass="grilla_titulo" AutoGenerateColumns="false">
     <Columns>
-        <asp:HyperLinkField DataTextField="contratoDetalleVisita" HeaderText="Visita" DataNavigateUrlFields="id" DataNavigateUrlFormatString="~/forms/cnt/cnt_contratoDetalleVisita.aspx?cdv={0}" />
+        <asp:TemplateField HeaderText="Visita"><ItemTemplate><asp:HyperLink ID="hyp_visita" runat="server" Text='<%# Eval("contratoDetalleVisita") %>' NavigateUrl='<%# "~/forms/cnt/cnt_contratoDetalleVisita.aspx?cdv=" & Eval("id") %>' /></ItemTemplate></asp:TemplateField>
         <asp:BoundField DataField="tempario" HeaderText="Rutina" />
         <asp:BoundField DataField="frecuencia" HeaderText="Frecuencia (días)" />
         <asp:BoundField DataField="fechaInicio_ff" HeaderText="Desde" DataFormatString="{0:dd/MM/yyyy}" />

@@ -5,8 +5,7 @@
         <asp:BoundField DataField="equipo" HeaderText="Equipo" />
         <asp:BoundField DataField="serial" HeaderText="Serial" />
         <asp:BoundField DataField="visitas" HeaderText="Visitas" />
-        <asp:HyperLinkField DataTextField="proximaVisita" DataTextFormatString="{0:dd/MM/yyyy}" HeaderText="Próxima visita"
-            DataNavigateUrlFields="proximaVisita" DataNavigateUrlFormatString="../../forms/cnt/cnt_cronogramaMantenimiento.aspx?f={0:yyyyMMdd}" />
+        <asp:TemplateField HeaderText="Próxima visita"><ItemTemplate><asp:HyperLink ID="hyp_proxima" runat="server" Text='<%# Eval("proximaVisita", "{0:dd/MM/yyyy}") %>' NavigateUrl='<%# Eval("proximaVisita", "~/forms/cnt/cnt_cronogramaMantenimiento.aspx?f={0:yyyyMMdd}") %>' /></ItemTemplate></asp:TemplateField>
     </Columns>
 </asp:GridView>
 <samtags:BotonImagen ID="bti_atras" runat="server" ImageUrl="~/img/menuAnterior.svg" AlternateText="Atrás" CausesValidation="false" />

@@ -7,7 +7,7 @@
         <asp:BoundField DataField="equipo" HeaderText="Equipo" />
         <asp:BoundField DataField="serial" HeaderText="Serial" />
         <asp:BoundField DataField="tempario" HeaderText="Rutina" />
-        <asp:HyperLinkField DataTextField="ot" HeaderText="Orden" Target="_blank" DataNavigateUrlFields="id_ot" DataNavigateUrlFormatString="~/forms/doc/doc_documento_ot.aspx?id={0}" />
+        <asp:TemplateField HeaderText="Orden"><ItemTemplate><asp:HyperLink ID="hyp_ot" runat="server" Target="_blank" Text='<%# Eval("orden") %>' NavigateUrl='<%# "~/forms/doc/doc_documento_ot.aspx?id=" & Eval("id_orden") %>' /></ItemTemplate></asp:TemplateField>
     </Columns>
 </asp:GridView>
 <asp:Label ID="lbl_fecha" runat="server" CssClass="lbl" Text="Correr al:" />
