@@ -86,6 +86,51 @@ Public Class ContratosTests
         End Using
     End Sub
 
+    ' Órdenes de las visitas elegidas en el día del cronograma: sin subtipo de orden de trabajo no se crean; con él, la
+    ' visita queda con su orden, cuyo estado se cambia por el API de la aplicación (su sustituto, con urlAPI puesto).
+    <Fact>
+    Public Sub cronograma_CreaLaOrdenDeLaVisitaPorElApi()
+        Dim l_str = f_str_unico()
+        Dim l_int_visita = f_int_visita(l_str, f_int_equipo("Caldera " & l_str), New Date(2027, 5, 4))
+        Dim l_str_subtipos = String.Join(",", f_dtt_consulta("select id from doc_subtipoDocumento where id_tipoDocumento = 2 and active = 1").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).Append("0"))
+        f_int_ejecutar("update doc_subtipoDocumento set active = 0 where id in (" & l_str_subtipos & ")")
+        Dim l_str_repo = AppContext.BaseDirectory
+        While Not File.Exists(Path.Combine(l_str_repo, "samm.sln"))
+            l_str_repo = Path.GetDirectoryName(l_str_repo.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Dim l_int_puerto = New Random().Next(30000, 60000)
+        Dim l_obj_inicio As New ProcessStartInfo("dotnet") With {.RedirectStandardOutput = True}
+        For Each l_str_arg In {Path.Combine(l_str_repo, "stubs", "api", "bin", "Debug", "net10.0", "api.dll"), CStr(l_int_puerto), a_str_db}
+            l_obj_inicio.ArgumentList.Add(l_str_arg)
+        Next
+        Dim l_obj_api = Process.Start(l_obj_inicio)
+        Dim l_int_subtipo = 0
+        Try
+            l_obj_api.StandardOutput.ReadLine()
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_CRONOGRAMA))
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", "04/05/2027", "ff_fechaFiltroHasta_txt_fecha", "04/05/2027")
+                Dim l_str_casilla = f_str_enFila(l_obj.a_str_html, "Caldera " & l_str, "chb_seleccionar")
+                Dim l_obj_sin = f_obj_clic(l_obj_nav, l_obj, "bti_agregarOT", l_str_casilla, "on")
+                Assert.Equal("El contrato no tiene subtipo de orden de trabajo.", Navegador.f_str_texto(l_obj_sin.a_str_html, "lbl_mensajeCrearOT"))
+
+                l_int_subtipo = f_int_registro("doc_subtipoDocumento", "subtipoDocumento,prefijo,id_tipoDocumento", "Preventiva " & l_str, "P" & l_str.Substring(0, 4), 2)
+                Dim l_int_estado = f_int_registro("doc_estadoTipoDocumento", "estadoTipoDocumento,estadoTipoDocumento_codigo,id_tipoDocumento,orden", "Abierta", "ABI", 2, 1)
+                f_int_ejecutar("update gen_config set valor = @v where config = 'urlAPI'", "@v", "http://127.0.0.1:" & l_int_puerto & "/")
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregarOT", l_str_casilla, "on")
+                Dim l_int_ot = CInt(f_obj_escalar("select [id_documento.ot] from cnt_visitaFija where id = @v", "@v", l_int_visita))
+                Assert.Equal($"2|{l_int_estado}|1", CStr(f_obj_escalar("select concat(d.id_tipodocumento, '|', d.id_estadoTipoDocumento, '|', count(h.id)) from doc_documento d join doc_documento_estadoTipoDocumento h on h.id_documento = d.id where d.id = @d", "@d", l_int_ot)))
+                Assert.Equal("PATCH /api/doc/cambiarEstado", l_obj_api.StandardOutput.ReadLine())
+                Assert.Contains("P" & l_str.Substring(0, 4) & "-1", Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"))
+            End Using
+        Finally
+            f_int_ejecutar("update gen_config set valor = '' where config = 'urlAPI'")
+            f_int_ejecutar("update doc_subtipoDocumento set active = 1 where id in (" & l_str_subtipos & ")")
+            f_int_ejecutar("update doc_subtipoDocumento set active = 0 where id = @s", "@s", l_int_subtipo)
+            l_obj_api.Kill()
+        End Try
+    End Sub
+
     ' Cronograma: la semana de ?f= muestra la visita (también el ligero) y ?z=&tc= la filtra por zona y tipo de contrato;
     ' el día del rango elegido la lista, su detalle se abre en el popup y la corre a otra fecha; un mes sin visitas no
     ' lista ninguna.

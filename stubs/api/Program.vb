@@ -7,7 +7,7 @@
 ' - PATCH api/doc/cambiarEstado ({"id", "idEstado"}, lo que manda Documento.f_str_cambiarEstadoDocumentoAPI, p. ej. al
 '   crear las órdenes de las visitas en el cronograma): lleva el documento al estado, si es de su tipo, y deja el
 '   cambio en su historia (doc_documento_estadoTipoDocumento) a nombre del usuario de la sesión.
-' Responde JSON {"respuesta": "200" | "400" | "401", "descripcion": "..."}.
+' Escribe en la salida cada petición (método y ruta). Responde JSON {"respuesta": "200" | "400" | "401", "descripcion": "..."}.
 '
 ' Uso: api <puerto> <cadena de conexión MySqlConnector>     (escucha en http://127.0.0.1:<puerto>/)
 
@@ -36,6 +36,7 @@ Module Program
         While True
             Dim l_obj_ctx = l_obj_escucha.GetContext()
             Dim l_str_json As String
+            Console.WriteLine(l_obj_ctx.Request.HttpMethod & " " & l_obj_ctx.Request.Url.AbsolutePath)
             Try
                 l_str_json = f_str_atender(l_obj_ctx.Request)
             Catch ex As Exception
