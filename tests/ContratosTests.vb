@@ -104,7 +104,7 @@ Public Class ContratosTests
             l_obj_inicio.ArgumentList.Add(l_str_arg)
         Next
         Dim l_obj_api = Process.Start(l_obj_inicio)
-        Dim l_int_subtipo = 0
+        Dim l_int_subtipo = 0, l_int_estado = 0
         Try
             l_obj_api.StandardOutput.ReadLine()
             Using l_obj_nav As New Navegador()
@@ -115,11 +115,11 @@ Public Class ContratosTests
                 Assert.Equal("El contrato no tiene subtipo de orden de trabajo.", Navegador.f_str_texto(l_obj_sin.a_str_html, "lbl_mensajeCrearOT"))
 
                 l_int_subtipo = f_int_registro("doc_subtipoDocumento", "subtipoDocumento,prefijo,id_tipoDocumento", "Preventiva " & l_str, "P" & l_str.Substring(0, 4), 2)
-                Dim l_int_estado = f_int_registro("doc_estadoTipoDocumento", "estadoTipoDocumento,estadoTipoDocumento_codigo,id_tipoDocumento,orden", "Abierta", "ABI", 2, 1)
+                l_int_estado = f_int_registro("doc_estadoTipoDocumento", "estadoTipoDocumento,estadoTipoDocumento_codigo,id_tipoDocumento,orden", "Abierta", "ABI", 2, 1)
                 f_int_ejecutar("update gen_config set valor = @v where config = 'urlAPI'", "@v", "http://127.0.0.1:" & l_int_puerto & "/")
                 l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregarOT", l_str_casilla, "on")
                 Dim l_int_ot = CInt(f_obj_escalar("select [id_documento.ot] from cnt_visitaFija where id = @v", "@v", l_int_visita))
-                Assert.Equal($"2|{l_int_estado}|1", CStr(f_obj_escalar("select concat(d.id_tipodocumento, '|', d.id_estadoTipoDocumento, '|', count(h.id)) from doc_documento d join doc_documento_estadoTipoDocumento h on h.id_documento = d.id where d.id = @d", "@d", l_int_ot)))
+                Assert.Equal("2|ABI|1", CStr(f_obj_escalar("select concat(d.id_tipodocumento, '|', e.estadoTipoDocumento_codigo, '|', count(h.id)) from doc_documento d join doc_estadoTipoDocumento e on e.id = d.id_estadoTipoDocumento join doc_documento_estadoTipoDocumento h on h.id_documento = d.id where d.id = @d", "@d", l_int_ot)))
                 Assert.Equal("PATCH /api/doc/cambiarEstado", l_obj_api.StandardOutput.ReadLine())
                 Assert.Contains("P" & l_str.Substring(0, 4) & "-1", Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"))
             End Using
@@ -127,8 +127,75 @@ Public Class ContratosTests
             f_int_ejecutar("update gen_config set valor = '' where config = 'urlAPI'")
             f_int_ejecutar("update doc_subtipoDocumento set active = 1 where id in (" & l_str_subtipos & ")")
             f_int_ejecutar("update doc_subtipoDocumento set active = 0 where id = @s", "@s", l_int_subtipo)
+            f_int_ejecutar("update doc_estadoTipoDocumento set active = 0 where id = @e", "@e", l_int_estado)
             l_obj_api.Kill()
         End Try
+    End Sub
+
+    ' Disponibilidad del equipo (?e=&fec=): el turno del día se guarda con sus horómetros (inicio y cierre en la
+    ' trazabilidad); un cierre antes del inicio se rechaza.
+    <Fact>
+    Public Sub turno_GuardaYRechazaCierreAntesDelInicio()
+        Dim l_int_equipo = f_int_equipo("Volqueta " & f_str_unico())
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/dis/evento.aspx?e=" & l_int_equipo & "&fec=10/03/2027"))
+            Assert.Equal("10/03/2027", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "fecFecha_txt_fecha")))
+            Dim l_obj_mal = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "chb_guardarTurno", "on", "txtNuevoHorometro", "100", "txtNuevoHorometro_f", "108", "fecFecha_f_txt_fecha", "09/03/2027")
+            Assert.Equal("La fecha inicial debe ser anterior a la final.", Navegador.f_str_texto(l_obj_mal.a_str_html, "lblmensaje"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "chb_guardarTurno", "on", "txtNuevoHorometro", "100", "txtNuevoHorometro_f", "108")
+            Assert.Equal("3|2027-03-10 06:00|100.0000,4|2027-03-11 06:00|108.0000", CStr(f_obj_escalar("select group_concat(concat(id_tipoTrazabilidad, '|', date_format(fecha_ff, '%Y-%m-%d %H:%i'), '|', horometro) order by id) from equ_trazabilidad where id_equipo = @e and active = 1", "@e", l_int_equipo)))
+        End Using
+    End Sub
+
+    ' Evento de disponibilidad: la pestaña Detalle lista los elementos de la obra de su equipo y guarda las cantidades
+    ' numéricas (una cantidad que no es número no se guarda); su histórico de estados (barra) guarda la observación
+    ' editada y elimina el estado.
+    <Fact>
+    Public Sub evento_DetalleYHistoricoDeEstados()
+        Dim l_str = f_str_unico()
+        Dim l_int_equipo = f_int_equipo("Grua " & l_str)
+        Dim l_int_obra = f_int_registro("dis_obra", "obra", "Obra " & l_str)
+        f_int_registro("dis_obra_equipo", "id_obra,id_equipo", l_int_obra, l_int_equipo)
+        Dim l_int_subtipo = f_int_insertar("insert into cat_tipoCatalogo (tipocatalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Insumos', '01', uuid(), 1, now()); " &
+                                           "insert into cat_subtipoCatalogo (subtipoCatalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Combustible', last_insert_id(), '01', uuid(), 1, now())")
+        For Each l_str_elemento In {"ACPM ", "Aceite "}
+            f_int_registro("dis_obra_catalogo", "id_obra,id_catalogo", l_int_obra, f_int_registro("cat_catalogo", "catalogo,id_subtipocatalogo", l_str_elemento & l_str, l_int_subtipo))
+        Next
+        Dim l_int_evento = f_int_registro("dis_evento", "evento,id_equipo,fechaHoraInicio_ff", "Parada " & l_str, l_int_equipo, New Date(2027, 3, 10, 8, 0, 0))
+        Dim l_int_estado = f_int_registro("dis_evento_estadoEvento", "id_evento,evento_estadoEvento,fechaHoraRegistro_fh", l_int_evento, "Inicial", New Date(2027, 3, 10, 9, 0, 0))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/dis/dis_evento.aspx?id=" & l_int_evento)), "inc_detalle")
+            Assert.Contains("Aceite " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_catalogo"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_detalle_bti_aceptar", f_str_enFila(l_obj.a_str_html, "ACPM " & l_str, "txt_cantidad"), "12", f_str_enFila(l_obj.a_str_html, "Aceite " & l_str, "txt_cantidad"), "doce")
+            Assert.Equal("ACPM " & l_str & "|12.0000", CStr(f_obj_escalar("select group_concat(concat(c.catalogo, '|', e.cantidad)) from dis_evento_catalogo e join cat_catalogo c on c.id = e.id_catalogo where e.id_evento = @e and e.active = 1", "@e", l_int_evento)))
+
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_historicoEstatus")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_Aceptar", f_str_enFila(l_obj.a_str_html, "Inicial", "txt_obsevaciones"), "Revisada")
+            Assert.Equal("Revisada", CStr(f_obj_escalar("select evento_estadoEvento from dis_evento_estadoEvento where id = @i", "@i", l_int_estado)))
+            l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_eliminar_0"))
+            Assert.False(CBool(f_obj_escalar("select active from dis_evento_estadoEvento where id = @i", "@i", l_int_estado)))
+        End Using
+    End Sub
+
+    ' Obra: en la pestaña Cantidades se agrega un elemento (con cantidad 1 y su precio) y se guarda su cantidad; en la
+    ' pestaña Equipos se agrega un equipo y se guardan sus horas esperadas.
+    <Fact>
+    Public Sub obra_CantidadesYEquipos()
+        Dim l_str = f_str_unico()
+        Dim l_int_obra = f_int_registro("dis_obra", "obra", "Obra " & l_str)
+        Dim l_int_catalogo = f_int_registro("cat_catalogo", "catalogo,precioVenta", "Cemento " & l_str, 25000)
+        Dim l_int_equipo = f_int_equipo("Mezcladora " & l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/dis/dis_obra.aspx?id=" & l_int_obra)), "inc_cantidades")
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_catalogo", l_int_catalogo)
+            Assert.Contains("Cemento " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_catalogo"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_cantidades_bti_aceptar", f_str_enFila(l_obj.a_str_html, "Cemento " & l_str, "txt_cantidad"), "40")
+            Assert.Equal("40.0000|25000.0000", CStr(f_obj_escalar("select concat(cantidad, '|', valorUnitario) from dis_obra_catalogo where id_obra = @o and id_catalogo = @c and active = 1", "@o", l_int_obra, "@c", l_int_catalogo)))
+
+            l_obj = f_obj_elegir(l_obj_nav, f_obj_pestana(l_obj_nav, l_obj, "inc_equipos"), "bus_equipo", l_int_equipo)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_equipos_bti_aceptar", f_str_enFila(l_obj.a_str_html, "Mezcladora " & l_str, "txt_horas"), "7")
+            Assert.Equal(7.0, CDbl(f_obj_escalar("select promedioEsperado from dis_obra_equipo where id_obra = @o and id_equipo = @e and active = 1", "@o", l_int_obra, "@e", l_int_equipo)))
+        End Using
     End Sub
 
     ' Cronograma: la semana de ?f= muestra la visita (también el ligero) y ?z=&tc= la filtra por zona y tipo de contrato;

@@ -254,6 +254,15 @@ Namespace capadatos
                     l_dtt.Load(l_obj_lector)
                 End Using
             End Using
+            ' Como el llenado sin esquema de SQL Server: sin clave, sin restricciones ni largos (el código agrega filas y
+            ' valores propios a las tablas leídas, p. ej. los encabezados de grupo de 016 inc_detalle).
+            l_dtt.PrimaryKey = Nothing
+            l_dtt.Constraints.Clear()
+            For Each l_col As DataColumn In l_dtt.Columns
+                l_col.AllowDBNull = True
+                l_col.ReadOnly = False
+                l_col.MaxLength = -1
+            Next
             Return l_dtt
         End Function
 

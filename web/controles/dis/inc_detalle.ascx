@@ -13,7 +13,7 @@
         <asp:TemplateField HeaderText="res_metadata,dis_evento_catalogo_cantidad">
             <ItemTemplate>
                 <asp:TextBox ID="txt_cantidad" runat="server" CssClass="txt_numero" Text='<%# Eval("cantidad") %>' />
-                <asp:RangeValidator ID="rnv_cantidad" runat="server" ControlToValidate="txt_cantidad" Text="*" CssClass="vld" MinimumValue="0" MaximumValue="999999999" Type="Double" />
+                <asp:RangeValidator ID="rnv_cantidad" runat="server" ControlToValidate="txt_cantidad" Text="*" CssClass="vld" MinimumValue="-1" MaximumValue="999999999" Type="Double" />
             </ItemTemplate>
         </asp:TemplateField>
         <asp:TemplateField HeaderText="res_metadata,dis_evento_catalogo_valorUnitario">
