@@ -87,7 +87,8 @@ Public Class ContratosTests
     End Sub
 
     ' Órdenes de las visitas elegidas en el día del cronograma: sin subtipo de orden de trabajo no se crean; con él, la
-    ' visita queda con su orden, cuyo estado se cambia por el API de la aplicación (su sustituto, con urlAPI puesto).
+    ' visita queda con su orden, cuyo estado se cambia por el API de la aplicación (su sustituto, con urlAPI puesto);
+    ' luego un técnico se programa en la orden y se le asigna.
     <Fact>
     Public Sub cronograma_CreaLaOrdenDeLaVisitaPorElApi()
         Dim l_str = f_str_unico()
@@ -122,6 +123,19 @@ Public Class ContratosTests
                 Assert.Equal("2|ABI|1", CStr(f_obj_escalar("select concat(d.id_tipodocumento, '|', e.estadoTipoDocumento_codigo, '|', count(h.id)) from doc_documento d join doc_estadoTipoDocumento e on e.id = d.id_estadoTipoDocumento join doc_documento_estadoTipoDocumento h on h.id_documento = d.id where d.id = @d", "@d", l_int_ot)))
                 Assert.Equal("PATCH /api/doc/cambiarEstado", l_obj_api.StandardOutput.ReadLine())
                 Assert.Contains("P" & l_str.Substring(0, 4) & "-1", Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"))
+
+                ' Con la orden, el técnico se programa en ella el día de la visita (de 08:00 a 17:00) y queda asignado.
+                l_str_casilla = f_str_enFila(l_obj.a_str_html, "Caldera " & l_str, "chb_seleccionar")
+                Dim l_int_cargo = f_int_registro("seg_cargo", "cargo,esTecnico", "Técnico", 1)
+                Dim l_int_tecnico = f_int_registro("seg_usuario", "usuario,clave,nombre,id_perfil,id_cargo,habilitado", "tec" & l_str, "-", "Técnico " & l_str, 1, l_int_cargo, 1)
+                l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA)), "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", "04/05/2027", "ff_fechaFiltroHasta_txt_fecha", "04/05/2027")
+                Dim l_str_tecnico = Regex.Match(l_obj.a_str_html, "name=""([^""]*busTecnicos\$cbl_listado\$\d+)""[^>]*value=""" & l_int_tecnico & """").Groups(1).Value
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_AceptarPro", l_str_casilla, "on", l_str_tecnico, CStr(l_int_tecnico), "fecFechaIni_txt_fecha", "04/05/2027", "fecFechaFin_txt_fecha", "04/05/2027",
+                                   "fecHoraIni_txt_hora", "08:00", "fecHoraFin_txt_hora", "17:00")
+                Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensajeProgramacion"))
+                Assert.Equal("2027-05-04 08:00", CStr(f_obj_escalar("select date_format(desde_fh, '%Y-%m-%d %H:%i') from ort_programacion where [id_documento.ot] = @o and id_usuario = @u", "@o", l_int_ot, "@u", l_int_tecnico)))
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_AceptarUsua", f_str_enFila(l_obj.a_str_html, "Caldera " & l_str, "chb_seleccionar"), "on", "busTecnicosUsuarios_drpListado", CStr(l_int_tecnico))
+                Assert.Equal(l_int_tecnico, CInt(f_obj_escalar("select id_usuario_coordinador from [doc_documento.ot] where id = @o", "@o", l_int_ot)))
             End Using
         Finally
             f_int_ejecutar("update gen_config set valor = '' where config = 'urlAPI'")
@@ -130,6 +144,29 @@ Public Class ContratosTests
             f_int_ejecutar("update doc_estadoTipoDocumento set active = 0 where id = @e", "@e", l_int_estado)
             l_obj_api.Kill()
         End Try
+    End Sub
+
+    ' Cargar visitas (menú, formNuevo t=cgv): de un CSV contrato_numero;equipo_serial;fecha carga la visita del equipo del
+    ' contrato y dice qué fila no pudo (una fecha mal escrita).
+    <Fact>
+    Public Sub cargarVisitas_DesdeUnArchivo()
+        Dim l_str = f_str_unico()
+        Dim l_int_ce = CInt(f_obj_escalar("select id_contratoEquipo from cnt_visitaFija where id = @v", "@v", f_int_visita(l_str, f_int_equipo("Torno " & l_str), New Date(2027, 1, 5))))
+        Using l_obj_nav As New Navegador(), l_obj_http As New HttpClient(New HttpClientHandler With {.CookieContainer = l_obj_nav.a_obj_cookies})
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?t=cgv"))
+            Dim l_obj_datos As New MultipartFormDataContent()
+            For Each l_par In Navegador.f_lst_campos_formulario(l_obj.a_str_html)
+                l_obj_datos.Add(New StringContent(If(l_par.Value, "")), l_par.Key)
+            Next
+            Dim l_str_boton = Navegador.f_str_nombre(l_obj.a_str_html, "bti_cargar")
+            l_obj_datos.Add(New StringContent("5"), l_str_boton & ".x")
+            l_obj_datos.Add(New StringContent("5"), l_str_boton & ".y")
+            l_obj_datos.Add(New ByteArrayContent(Encoding.UTF8.GetBytes("contrato_numero;equipo_serial;fecha" & vbLf & "N" & l_str & ";STorno " & l_str & ";20/08/2027" & vbLf & "N" & l_str & ";STorno " & l_str & ";32/08/2027")),
+                            Navegador.f_str_nombre(l_obj.a_str_html, "fup_archivo"), "visitas.csv")
+            Dim l_str_html = l_obj_http.PostAsync(l_obj.a_str_url, l_obj_datos).GetAwaiter().GetResult().Content.ReadAsStringAsync().GetAwaiter().GetResult()
+            Assert.Equal("Visitas: 1 3: La fecha no es válida (dd/mm/aaaa).", Navegador.f_str_texto(l_str_html, "lbl_mensaje"))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from cnt_visitaFija where id_contratoEquipo = @c and fecha_ff = '2027-08-20' and active = 1", "@c", l_int_ce)))
+        End Using
     End Sub
 
     ' Disponibilidad del equipo (?e=&fec=): el turno del día se guarda con sus horómetros (inicio y cierre en la

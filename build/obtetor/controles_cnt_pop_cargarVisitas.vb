@@ -25,12 +25,12 @@ Public Class controles_cnt_pop_cargarVisitas
             Dim l_dat As Date
             Dim l_str_error As String = ""
             If l_strV.Length < 3 OrElse Not Date.TryParseExact(l_strV(2).Trim, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, l_dat) Then
-                l_str_error = f_str_textoDesdeArchivoRecurso("res_mensajes", "fechaInvalida")
+                l_str_error = f_str_textoDesdeArchivoRecurso("res_etiquetas_cnt", "fechaNoValida")
             Else
                 Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select ce.id, ce.id_contratoDetalleVisita from cnt_contratoEquipo ce join cnt_contrato c on c.id = ce.id_contrato join equ_equipo e on e.id = ce.id_equipo " &
                     "where ce.active = 1 and c.active = 1 and c.contrato_numero = @p0 and e.equipo_serial = @p1 order by ce.id", l_strV(0).Trim, l_strV(1).Trim)
                 If l_dtt.Rows.Count = 0 Then
-                    l_str_error = f_str_textoDesdeArchivoRecurso("res_etiquetas_cnt", "sinEquipos")
+                    l_str_error = f_str_textoDesdeArchivoRecurso("res_etiquetas_cnt", "equipoNoEnContrato")
                 Else
                     Dim l_obj_detalle As New cnt_contratoDetalleVisita(CInt(l_dtt.Rows(0)(1)), -1)
                     l_str_error = New cnt_visitaFija(f_int_usuarioActual) With {.a_int_id_contratoEquipo = CInt(l_dtt.Rows(0)(0)), .a_dat_fecha_ff = l_dat, .a_int_id_configContrato = l_obj_detalle.a_int_id,
