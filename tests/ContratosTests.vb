@@ -10,14 +10,6 @@ Public Class ContratosTests
 
     Private Const STR_CRONOGRAMA As String = "/forms/cnt/cnt_cronogramaMantenimiento.aspx"
 
-    Private Shared Function f_str_unico() As String
-        Return Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_objV As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_objV))
-    End Function
-
     Private Shared Function f_int_registro(p_str_tabla As String, p_str_columnas As String, ParamArray p_objV As Object()) As Integer
         Dim l_strV = p_str_columnas.Split(","c)
         Return f_int_insertar("insert into [" & p_str_tabla & "] (" & p_str_columnas & ", eid, uid, id_usuario_creo, fecha_creo, fecha_modifico) values (" &
@@ -95,19 +87,9 @@ Public Class ContratosTests
         Dim l_int_visita = f_int_visita(l_str, f_int_equipo("Caldera " & l_str), New Date(2027, 5, 4))
         Dim l_str_subtipos = String.Join(",", f_dtt_consulta("select id from doc_subtipoDocumento where id_tipoDocumento = 2 and active = 1").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).Append("0"))
         f_int_ejecutar("update doc_subtipoDocumento set active = 0 where id in (" & l_str_subtipos & ")")
-        Dim l_str_repo = AppContext.BaseDirectory
-        While Not File.Exists(Path.Combine(l_str_repo, "samm.sln"))
-            l_str_repo = Path.GetDirectoryName(l_str_repo.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Dim l_int_puerto = New Random().Next(30000, 60000)
-        Dim l_obj_inicio As New ProcessStartInfo("dotnet") With {.RedirectStandardOutput = True}
-        For Each l_str_arg In {Path.Combine(l_str_repo, "stubs", "api", "bin", "Debug", "net10.0", "api.dll"), CStr(l_int_puerto), a_str_db}
-            l_obj_inicio.ArgumentList.Add(l_str_arg)
-        Next
-        Dim l_obj_api = Process.Start(l_obj_inicio)
         Dim l_int_subtipo = 0, l_int_estado = 0
+        Dim l_obj_api = f_obj_iniciarApi()
         Try
-            l_obj_api.StandardOutput.ReadLine()
             Using l_obj_nav As New Navegador()
                 Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_CRONOGRAMA))
                 l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", "04/05/2027", "ff_fechaFiltroHasta_txt_fecha", "04/05/2027")
@@ -117,7 +99,6 @@ Public Class ContratosTests
 
                 l_int_subtipo = f_int_registro("doc_subtipoDocumento", "subtipoDocumento,prefijo,id_tipoDocumento", "Preventiva " & l_str, "P" & l_str.Substring(0, 4), 2)
                 l_int_estado = f_int_registro("doc_estadoTipoDocumento", "estadoTipoDocumento,estadoTipoDocumento_codigo,id_tipoDocumento,orden", "Abierta", "ABI", 2, 1)
-                f_int_ejecutar("update gen_config set valor = @v where config = 'urlAPI'", "@v", "http://127.0.0.1:" & l_int_puerto & "/")
                 l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregarOT", l_str_casilla, "on")
                 Dim l_int_ot = CInt(f_obj_escalar("select [id_documento.ot] from cnt_visitaFija where id = @v", "@v", l_int_visita))
                 Assert.Equal("2|ABI|1", CStr(f_obj_escalar("select concat(d.id_tipodocumento, '|', e.estadoTipoDocumento_codigo, '|', count(h.id)) from doc_documento d join doc_estadoTipoDocumento e on e.id = d.id_estadoTipoDocumento join doc_documento_estadoTipoDocumento h on h.id_documento = d.id where d.id = @d", "@d", l_int_ot)))
@@ -138,11 +119,10 @@ Public Class ContratosTests
                 Assert.Equal(l_int_tecnico, CInt(f_obj_escalar("select id_usuario_coordinador from [doc_documento.ot] where id = @o", "@o", l_int_ot)))
             End Using
         Finally
-            f_int_ejecutar("update gen_config set valor = '' where config = 'urlAPI'")
+            s_detenerApi(l_obj_api)
             f_int_ejecutar("update doc_subtipoDocumento set active = 1 where id in (" & l_str_subtipos & ")")
             f_int_ejecutar("update doc_subtipoDocumento set active = 0 where id = @s", "@s", l_int_subtipo)
             f_int_ejecutar("update doc_estadoTipoDocumento set active = 0 where id = @e", "@e", l_int_estado)
-            l_obj_api.Kill()
         End Try
     End Sub
 

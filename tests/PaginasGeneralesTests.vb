@@ -83,19 +83,8 @@ Public Class PaginasGeneralesTests
     ' que con la sesión del usuario cambia la clave; y muestra la respuesta del API si la clave actual no es.
     <Fact>
     Public Sub cambiarClave_PorElApi()
-        Dim l_str_repo = AppContext.BaseDirectory
-        While Not File.Exists(Path.Combine(l_str_repo, "samm.sln"))
-            l_str_repo = Path.GetDirectoryName(l_str_repo.TrimEnd(Path.DirectorySeparatorChar))
-        End While
-        Dim l_int_puerto = New Random().Next(30000, 60000)
-        Dim l_obj_inicio As New ProcessStartInfo("dotnet") With {.RedirectStandardOutput = True}
-        For Each l_str In {Path.Combine(l_str_repo, "stubs", "api", "bin", "Debug", "net10.0", "api.dll"), CStr(l_int_puerto), a_str_db}
-            l_obj_inicio.ArgumentList.Add(l_str)
-        Next
-        Dim l_obj_api = Process.Start(l_obj_inicio)
+        Dim l_obj_api = f_obj_iniciarApi()
         Try
-            l_obj_api.StandardOutput.ReadLine()
-            f_int_ejecutar("update gen_config set valor = @v where config = 'urlAPI'", "@v", "http://127.0.0.1:" & l_int_puerto & "/")
             Dim l_int = f_int_usuario("Inicial2026")
             Using l_obj_nav As New Navegador()
                 Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_CAMBIAR, l_int))
@@ -106,8 +95,7 @@ Public Class PaginasGeneralesTests
                 Assert.Equal(f_str_hash("PorApi2026"), CStr(f_obj_escalar("select clave from seg_usuario where id = @i", "@i", l_int)))
             End Using
         Finally
-            f_int_ejecutar("update gen_config set valor = '' where config = 'urlAPI'")
-            l_obj_api.Kill()
+            s_detenerApi(l_obj_api)
         End Try
     End Sub
 

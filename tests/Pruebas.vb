@@ -71,4 +71,36 @@ Public Module Pruebas
         Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
     End Function
 
+    Public Function f_str_unico() As String
+        Return Guid.NewGuid().ToString("N").Substring(0, 8)
+    End Function
+
+    ' Inserta y devuelve el id del registro nuevo.
+    Public Function f_int_insertar(p_str_sql As String, ParamArray p_objV As Object()) As Integer
+        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_objV))
+    End Function
+
+    ' Arranca el sustituto del API de la aplicación (stubs/api) en un puerto al azar, espera su primera línea y pone su URL
+    ' en urlAPI; s_detenerApi lo detiene y deja urlAPI vacío.
+    Public Function f_obj_iniciarApi() As Process
+        Dim l_str_repo = AppContext.BaseDirectory
+        While Not File.Exists(Path.Combine(l_str_repo, "samm.sln"))
+            l_str_repo = Path.GetDirectoryName(l_str_repo.TrimEnd(Path.DirectorySeparatorChar))
+        End While
+        Dim l_int_puerto = New Random().Next(30000, 60000)
+        Dim l_obj_inicio As New ProcessStartInfo("dotnet") With {.RedirectStandardOutput = True}
+        For Each l_str In {Path.Combine(l_str_repo, "stubs", "api", "bin", "Debug", "net10.0", "api.dll"), CStr(l_int_puerto), a_str_db}
+            l_obj_inicio.ArgumentList.Add(l_str)
+        Next
+        Dim l_obj_api = Process.Start(l_obj_inicio)
+        l_obj_api.StandardOutput.ReadLine()
+        f_int_ejecutar("update gen_config set valor = @v where config = 'urlAPI'", "@v", "http://127.0.0.1:" & l_int_puerto & "/")
+        Return l_obj_api
+    End Function
+
+    Public Sub s_detenerApi(p_obj_api As Process)
+        f_int_ejecutar("update gen_config set valor = '' where config = 'urlAPI'")
+        p_obj_api.Kill()
+    End Sub
+
 End Module

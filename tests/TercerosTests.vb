@@ -26,14 +26,6 @@ Public Class TercerosTests
         Return f_obj_accion(p_obj_nav, p_obj, p_str_busqueda & "_drpListado", CStr(p_int_id))
     End Function
 
-    Private Shared Function f_str_unico() As String
-        Return Guid.NewGuid().ToString("N").Substring(0, 8)
-    End Function
-
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_objV As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_objV))
-    End Function
-
     Private Shared Function f_int_tercero(p_str_nombre As String, p_str_nit As String, Optional p_bln_proveedor As Boolean = False) As Integer
         Return f_int_insertar("insert into ter_tercero (tercero, tercero_nit, esProveedor, eid, uid, id_usuario_creo, fecha_creo, fecha_modifico) values (@t, @n, @p, '01', uuid(), 1, now(), now())",
                               "@t", p_str_nombre, "@n", p_str_nit, "@p", p_bln_proveedor)
