@@ -70,17 +70,14 @@ Namespace samm_logica
             Return ""
         End Function
 
-        ''' <summary>Completa el valor planeado de los ítems del documento que no lo tienen con el precio de venta de su elemento. "" o el error.</summary>
+        ''' <summary>
+        ''' Completa el valor planeado de los ítems del documento que no lo tienen con el precio de venta de su elemento, y el total
+        ''' planeado de cada ítem (cantidad por valor). "" o el error.
+        ''' </summary>
         Public Shared Function f_str_guardarDetalleDocumento(ByVal p_int_idDocumento As Integer, ByVal p_str_licencia As String, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer, ByVal p_enu_tipo As enu_tipoDocumento) As String
-            Return Idae.f_str_ejecutarComandoSQL("update doc_itemDocumento i join cat_catalogo c on c.id = i.id_catalogo set i.valorUnitarioPlaneado = c.precioVenta, i.id_usuario_modifico = @p1, i.fecha_modifico = now() " &
-                                                 "where i.id_documento = @p0 and i.active = 1 and i.valorUnitarioPlaneado = 0", p_int_idDocumento, p_int_idUsuario)
-        End Function
-
-        ''' <summary>Los totales planeados del documento (subtotal, IVA y total) de sus ítems activos. "" o el error.</summary>
-        Public Shared Function f_str_totalizarDocumento(ByVal p_int_idDocumento As Integer, ByVal p_bol_planeado As Boolean, ByVal p_str_eid As String, ByVal p_int_idUsuario As Integer) As String
-            Return Idae.f_str_ejecutarComandoSQL("update doc_documento d join (select id_documento, sum(cantidadPlaneado * valorUnitarioPlaneado * (1 - porcdto / 100)) as sub, " &
-                "sum(cantidadPlaneado * valorUnitarioPlaneado * (1 - porcdto / 100) * porciva / 100) as iva from doc_itemDocumento where id_documento = @p0 and active = 1 group by id_documento) t on t.id_documento = d.id " &
-                "set d.subtotalPlaneado = t.sub, d.ivaPlaneado = t.iva, d.totalPlaneado = t.sub + t.iva, d.id_usuario_modifico = @p1, d.fecha_modifico = now() where d.id = @p0", p_int_idDocumento, p_int_idUsuario)
+            Return Idae.f_str_ejecutarComandoSQL("update doc_itemDocumento i join cat_catalogo c on c.id = i.id_catalogo set i.valorUnitarioPlaneado = if(i.valorUnitarioPlaneado = 0, c.precioVenta, i.valorUnitarioPlaneado), " &
+                                                 "i.totalPlaneado = i.cantidadPlaneado * if(i.valorUnitarioPlaneado = 0, c.precioVenta, i.valorUnitarioPlaneado), i.id_usuario_modifico = @p1, i.fecha_modifico = now() " &
+                                                 "where i.id_documento = @p0 and i.active = 1", p_int_idDocumento, p_int_idUsuario)
         End Function
     End Class
 

@@ -30,6 +30,17 @@ Namespace samm_logica
             Next
             Return l_dtt
         End Function
+
+        ''' <summary>Los enteros de una lista separada por comas ("3,5,8"); lo que no es entero no entra.</summary>
+        Public Shared Function f_intV_crearLista(ByVal p_str_lista As String) As Integer()
+            Dim l_int As Integer
+            Return (If(p_str_lista, "")).Split(","c).Where(Function(s) Integer.TryParse(s.Trim, l_int)).Select(Function(s) CInt(s.Trim)).ToArray
+        End Function
+
+        ''' <summary>p_int_cantidad espacios de HTML.</summary>
+        Public Shared Function f_str_espacios(ByVal p_int_cantidad As Integer) As String
+            Return String.Concat(Enumerable.Repeat("&nbsp;", p_int_cantidad))
+        End Function
     End Class
 
 End Namespace
