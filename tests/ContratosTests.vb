@@ -221,7 +221,7 @@ Public Class ContratosTests
     <Fact>
     Public Sub cronograma_SemanaDiaFiltroYDetalleDeLaVisita()
         Dim l_str = f_str_unico()
-        Dim l_int_zona = f_int_registro("gen_zona", "zona", "Zona " & l_str)
+        Dim l_int_zona = f_int_registro("gen_zona", "zona", "Sector " & l_str)
         Dim l_int_tipo = f_int_registro("cnt_tipoContrato", "tipoContrato", "Tipo " & l_str)
         Dim l_int_visita = f_int_visita(l_str, f_int_equipo("Compresor " & l_str, 0, l_int_zona), New Date(2027, 3, 10), l_int_tipo)
         Using l_obj_nav As New Navegador()
