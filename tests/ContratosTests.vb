@@ -215,6 +215,25 @@ Public Class ContratosTests
         End Using
     End Sub
 
+    ' Ajustar el cronograma: las visitas pendientes por trabajo del equipo vuelven a generarse desde hoy con la estrategia de
+    ' su visita (cada 30 días desde su inicio); la que se había movido a mano queda fuera.
+    <Fact>
+    Public Sub cronograma_AjustaLasVisitasPorTrabajo()
+        Dim l_str = f_str_unico()
+        Dim l_int_visita = f_int_visita(l_str, f_int_equipo("Planta " & l_str), Today.AddDays(5))
+        Dim l_int_ce = CInt(f_obj_escalar("select id_contratoEquipo from cnt_visitaFija where id = @v", "@v", l_int_visita))
+        Dim l_int_detalle = f_int_registro("cnt_contratoDetalleVisita", "id_contrato,frecuencia,fechaInicio_ff,fechaFin_ff,esPorTrabajo", CInt(f_obj_escalar("select id_contrato from cnt_contratoEquipo where id = @c", "@c", l_int_ce)), 30, Today.AddDays(-10), Today.AddDays(60), 1)
+        f_int_ejecutar("update cnt_contratoEquipo set id_contratoDetalleVisita = @d where id = @c; update cnt_visitaFija set esPorTrabajo = 1 where id = @v", "@d", l_int_detalle, "@c", l_int_ce, "@v", l_int_visita)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_CRONOGRAMA))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", Today.ToString("dd/MM/yyyy"), "ff_fechaFiltroHasta_txt_fecha", Today.AddDays(60).ToString("dd/MM/yyyy"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_ajustarcronograma")
+            Assert.Contains("Los datos se actualizaron correctamente.", l_obj.a_str_html)
+        End Using
+        Assert.Equal(Today.AddDays(20).ToString("yyyy-MM-dd") & "," & Today.AddDays(50).ToString("yyyy-MM-dd"),
+                     CStr(f_obj_escalar("select group_concat(date_format(fecha_ff, '%Y-%m-%d') order by fecha_ff) from cnt_visitaFija where id_contratoEquipo = @c and active = 1", "@c", l_int_ce)))
+    End Sub
+
     ' Cronograma: la semana de ?f= muestra la visita (también el ligero) y ?z=&tc= la filtra por zona y tipo de contrato;
     ' el día del rango elegido la lista, su detalle se abre en el popup y la corre a otra fecha; un mes sin visitas no
     ' lista ninguna.
