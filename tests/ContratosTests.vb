@@ -234,7 +234,8 @@ Public Class ContratosTests
                      CStr(f_obj_escalar("select group_concat(date_format(fecha_ff, '%Y-%m-%d') order by fecha_ff) from cnt_visitaFija where id_contratoEquipo = @c and active = 1", "@c", l_int_ce)))
     End Sub
 
-    ' Cronograma: la semana de ?f= muestra la visita (también el ligero) y ?z=&tc= la filtra por zona y tipo de contrato;
+    ' Cronograma: la semana de ?f= muestra la visita (también el ligero) y ?z=&tc=, ?t= la filtran por zona, tipo de contrato
+    ' y cliente;
     ' el día del rango elegido la lista, su detalle se abre en el popup y la corre a otra fecha; un mes sin visitas no
     ' lista ninguna.
     <Fact>
@@ -249,6 +250,9 @@ Public Class ContratosTests
             Assert.Contains("Compresor " & l_str, f_obj_ok(l_obj_nav.f_get("/forms/cnt/cnt_cronogramaMantenimientoLight.aspx?f=20270310")).a_str_html)
             Assert.Contains("Compresor " & l_str, f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA & "?f=20270310&z=" & l_int_zona & "&tc=" & l_int_tipo)).a_str_html)
             Assert.DoesNotContain("Compresor " & l_str, f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA & "?f=20270310&tc=" & l_int_tipo + 1000)).a_str_html)
+            Dim l_int_tercero = f_int_registro("ter_tercero", "tercero,tercero_nit", "Dueño " & l_str, "D" & l_str)
+            f_int_ejecutar("update cnt_contrato set id_tercero = @t where contrato_numero = @n", "@t", l_int_tercero, "@n", "N" & l_str)
+            Assert.Contains("Compresor " & l_str, f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA & "?t=" & l_int_tercero & "&f=20270310")).a_str_html)
 
             l_obj = f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA))
             Dim l_obj_vacio = f_obj_clic(l_obj_nav, l_obj, "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", "01/02/2030", "ff_fechaFiltroHasta_txt_fecha", "28/02/2030")

@@ -262,7 +262,7 @@ Partial Class forms_cnt_cronogramaMantenimiento
 
             If Request.QueryString("t") <> "" Then
                 bus_tercero.ValorSeleccionado = f_str_listaIds(Request.QueryString("t").Split(CType("&", Char))(0))
-                Calendario4meses1.a_dat_fechaSeleccionada = CDate(Request.QueryString("f").Split(CType("&", Char))(1).Split(CType("=", Char))(1))
+                If (Request.QueryString("f") & "").Contains("=") Then Calendario4meses1.a_dat_fechaSeleccionada = CDate(Request.QueryString("f").Split(CType("&", Char))(1).Split(CType("=", Char))(1))
                 v_bln_seleccionFecha = True
             End If
             If Request.QueryString("z") <> "" Then

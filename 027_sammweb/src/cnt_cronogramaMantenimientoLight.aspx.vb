@@ -251,7 +251,7 @@ Partial Class forms_cnt_cronogramaMantenimientoLight
             ' name=date. The date is taken after its "=".
             If Request.QueryString("t") <> "" Then
                 bus_tercero.ValorSeleccionado = Request.QueryString("t").Split("&")(0)
-                Calendario4meses1.a_dat_fechaSeleccionada = CDate(Request.QueryString("f").Split("&")(1).Split("=")(1))
+                If (Request.QueryString("f") & "").Contains("=") Then Calendario4meses1.a_dat_fechaSeleccionada = CDate(Request.QueryString("f").Split("&")(1).Split("=")(1))
                 bln_cargarCronograma = True
             End If
 
