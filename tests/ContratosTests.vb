@@ -235,7 +235,7 @@ Public Class ContratosTests
     End Sub
 
     ' Cronograma: la semana de ?f= muestra la visita (también el ligero) y ?z=&tc=, ?t= la filtran por zona, tipo de contrato
-    ' y cliente;
+    ' y cliente, ?v= abre la visita;
     ' el día del rango elegido la lista, su detalle se abre en el popup y la corre a otra fecha; un mes sin visitas no
     ' lista ninguna.
     <Fact>
@@ -253,6 +253,7 @@ Public Class ContratosTests
             Dim l_int_tercero = f_int_registro("ter_tercero", "tercero,tercero_nit", "Dueño " & l_str, "D" & l_str)
             f_int_ejecutar("update cnt_contrato set id_tercero = @t where contrato_numero = @n", "@t", l_int_tercero, "@n", "N" & l_str)
             Assert.Contains("Compresor " & l_str, f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA & "?t=" & l_int_tercero & "&f=20270310")).a_str_html)
+            Assert.Contains("Contrato " & l_str, Navegador.f_str_texto(f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA & "?v=" & l_int_visita)).a_str_html, "pnl_popup"))
 
             l_obj = f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA))
             Dim l_obj_vacio = f_obj_clic(l_obj_nav, l_obj, "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", "01/02/2030", "ff_fechaFiltroHasta_txt_fecha", "28/02/2030")
