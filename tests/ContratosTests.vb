@@ -160,7 +160,7 @@ Public Class ContratosTests
             Dim l_obj_mal = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "chb_guardarTurno", "on", "txtNuevoHorometro", "100", "txtNuevoHorometro_f", "108", "fecFecha_f_txt_fecha", "09/03/2027")
             Assert.Equal("La fecha inicial debe ser anterior a la final.", Navegador.f_str_texto(l_obj_mal.a_str_html, "lblmensaje"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "chb_guardarTurno", "on", "txtNuevoHorometro", "100", "txtNuevoHorometro_f", "108")
-            Assert.Equal("3|2027-03-10 06:00|100.0000,4|2027-03-11 06:00|108.0000", CStr(f_obj_escalar("select group_concat(concat(id_tipoTrazabilidad, '|', date_format(fecha_ff, '%Y-%m-%d %H:%i'), '|', horometro) order by id) from equ_trazabilidad where id_equipo = @e and active = 1", "@e", l_int_equipo)))
+            Assert.Equal("12|2027-03-10 06:00|100.0000,13|2027-03-11 06:00|108.0000", CStr(f_obj_escalar("select group_concat(concat(id_tipoTrazabilidad, '|', date_format(fecha_ff, '%Y-%m-%d %H:%i'), '|', horometro) order by id) from equ_trazabilidad where id_equipo = @e and active = 1", "@e", l_int_equipo)))
         End Using
     End Sub
 

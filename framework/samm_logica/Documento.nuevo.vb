@@ -18,9 +18,24 @@ Namespace samm_logica
                 "order by e.orden, e.id", p_int_idDocumento, p_int_idPerfil)
         End Function
 
-        ''' <summary>Lleva el documento al estado y deja el cambio en su historia (doc_documento_estadoTipoDocumento); "" o el error.</summary>
-        Public Function f_str_cambiarEstadoDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String) As String
-            If Idae.f_dtt_consultar("select id from doc_estadoTipoDocumento where id = @p0 and active = 1", p_int_idEstado).Rows.Count = 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "estadoNoPermitidoGuardar")
+        ''' <summary>
+        ''' Lleva el documento al estado y deja el cambio en su historia (doc_documento_estadoTipoDocumento); "" o el error.
+        ''' Con p_bol_validar el estado debe ser de los que el perfil del usuario puede dar desde el actual
+        ''' (f_dtt_estadosDocumentoActual), y las observaciones no pueden faltar si el estado las pide.
+        ''' </summary>
+        Public Function f_str_cambiarEstadoDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String,
+                                                     Optional ByVal p_str_observaciones As String = "", Optional ByVal p_dat_fecha As Date = Nothing, Optional ByVal p_bol_validar As Boolean = True,
+                                                     Optional ByVal p_obj_adicional1 As Object = Nothing, Optional ByVal p_obj_adicional2 As Object = Nothing, Optional ByVal p_obj_adicional3 As Object = Nothing) As String
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id, observacionesObligatorio from doc_estadoTipoDocumento where id = @p0 and active = 1", p_int_idEstado)
+            If l_dtt.Rows.Count = 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "estadoNoPermitido")
+            If p_bol_validar AndAlso p_int_idEstado <> p_obj_documento.a_int_id_estadoTipoDocumento Then
+                Dim l_dtt_perfil As DataTable = Idae.f_dtt_consultar("select id_perfil from seg_usuario where id = @p0", p_int_idUsuario)
+                Dim l_int_perfil As Integer = If(l_dtt_perfil.Rows.Count = 0, 0, CInt(l_dtt_perfil.Rows(0)(0)))
+                If Not f_dtt_estadosDocumentoActual(p_obj_documento.a_int_id, p_int_idUsuario, p_str_eid, l_int_perfil).Rows.Cast(Of DataRow).Any(Function(r) CInt(r("id")) = p_int_idEstado) Then
+                    Return Aplicacion.f_str_textoRecurso("res_mensajes", "estadoNoPermitido")
+                End If
+                If CBool(l_dtt.Rows(0)("observacionesObligatorio")) AndAlso If(p_str_observaciones, "").Trim = "" Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "observacionesObligatorias")
+            End If
             Dim l_str As String = Idae.f_str_ejecutarComandoSQL("update doc_documento set id_estadoTipoDocumento = @p0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p2", p_int_idEstado, p_int_idUsuario, p_obj_documento.a_int_id)
             If l_str <> "" Then Return l_str
             p_obj_documento.a_int_id_estadoTipoDocumento = p_int_idEstado
@@ -28,17 +43,47 @@ Namespace samm_logica
                                                  p_obj_documento.a_int_id, p_int_idEstado, p_str_eid, p_int_idUsuario)
         End Function
 
+        ''' <summary>La forma con una marca antes de las observaciones (15 y 16 argumentos): el mismo cambio de estado.</summary>
+        Public Function f_str_cambiarEstadoDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String,
+                                                     ByVal p_bol_marca As Boolean, ByVal p_str_observaciones As String, ByVal p_dat_fecha As Date, ByVal p_bol_validar As Boolean,
+                                                     ByVal p_obj_adicional1 As Object, ByVal p_obj_adicional2 As Object, ByVal p_obj_adicional3 As Object, Optional ByVal p_bol_marca2 As Boolean = False, Optional ByVal p_str_adicional As String = "") As String
+            Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado, p_str_observaciones, p_dat_fecha, p_bol_validar, p_obj_adicional1, p_obj_adicional2, p_obj_adicional3)
+        End Function
+
+        ''' <summary>La forma de 13 argumentos (010 ort_pop_progAuto): la misma regla; motivo, fecha, notificar y adjuntos no cambian el estado.</summary>
+        Public Function f_str_cambiarEstadoDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String, ByVal p_str_motivo As String, ByVal p_dat_fecha As Date, ByVal p_bol_notificar As Boolean, ByVal p_obj_1 As Object, ByVal p_obj_2 As Object, ByVal p_strV_adjuntos() As String) As String
+            Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado)
+        End Function
+
+        ''' <summary>
+        ''' Crea una OT (copia de cliente, sucursal y zona de p_obj_ot) para el equipo y el servicio, en estado NUE; el id
+        ''' de la nueva o 0 con el error en p_str_mensaje.
+        ''' </summary>
+        Public Shared Function f_int_crearOT(ByVal p_obj_ot As samm_datos.doc_documento_ot, ByVal p_int_idSubtipo As Integer, ByVal p_int_idEquipo As Integer, ByVal p_int_idServicio As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByRef p_str_mensaje As String) As Integer
+            Try
+                Dim l_lng As Long = Idae.f_lng_ejecutar(Nothing, "insert into doc_documento (documento, documento_numero, fecha_fh, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, id_zona, prefijo, id_equipo, eid, uid, id_usuario_creo, fecha_creo, active) " &
+                    "select @p1, ifnull(max(documento_numero), 0) + 1, now(), 2, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, uuid(), @p0, now(), 1 from doc_documento where id_tipodocumento = 2",
+                    p_int_idUsuario, p_obj_ot.a_str_documento_ot, p_int_idSubtipo, f_int_estadoDocumento("NUE", 2, p_str_eid), p_obj_ot.a_int_id_tercero_cliente, p_obj_ot.a_int_id_sucursal, p_obj_ot.a_int_id_zona, p_obj_ot.a_str_prefijo, p_int_idEquipo, p_str_eid)
+                p_str_mensaje = Idae.f_str_ejecutarComandoSQL("insert into [doc_documento.ot] (id, id_equipo, id_tipoServicio) values (@p0, @p1, @p2)", l_lng, p_int_idEquipo, p_int_idServicio)
+                Return If(p_str_mensaje = "", CInt(l_lng), 0)
+            Catch ex As Exception
+                p_str_mensaje = ex.Message
+                Return 0
+            End Try
+        End Function
+
         ''' <summary>
         ''' Cambia el estado del documento por el API REST de la aplicación (PATCH api/doc/cambiarEstado, Basic
         ''' "token@cronograma:&lt;sesión&gt;") cuando el parámetro urlAPI tiene una URL; sin ella, aquí mismo
-        ''' (f_str_cambiarEstadoDocumento). Devuelve "" o el error.
+        ''' (f_str_cambiarEstadoDocumento, la forma de 16 argumentos). Devuelve "" o el error.
         ''' </summary>
         Public Function f_str_cambiarEstadoDocumentoAPI(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String,
                                                         ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String, ByVal p_bol_notificar As Boolean,
                                                         ByVal p_str_observaciones As String, ByVal p_dat_fecha As Date, ByVal p_bol_validar As Boolean, ByVal p_obj_a As Object, ByVal p_obj_b As Object,
                                                         ByVal p_obj_c As Object, ByVal p_bol_historia As Boolean, ByVal p_str_motivo As String, ByVal p_str_sesion As String) As String
             If Aplicacion.f_str_parametroGeneral("urlAPI", "general", p_str_eidConfig) = "" Then
-                Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado)
+                Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado, p_bol_notificar,
+                                                    p_str_observaciones, p_dat_fecha, p_bol_validar, p_obj_a, p_obj_b, p_obj_c, p_bol_historia, p_str_motivo)
             End If
             Dim l_obj_api As New samm_notificacion.WebServices("", "")
             Dim l_obj_json As New System.Web.Script.Serialization.JavaScriptSerializer

@@ -13,6 +13,11 @@ Namespace samm_logica
             Return String.Join(p_str_separador, p_dtt.Rows.Cast(Of DataRow).Where(Function(r) Not IsDBNull(r(p_str_columna)) AndAlso CStr(r(p_str_columna)) <> "").Select(Function(r) CStr(r(p_str_columna))))
         End Function
 
+        ''' <summary>El texto es un número.</summary>
+        Public Shared Function EsNumero(ByVal p_str_texto As String) As Boolean
+            Return IsNumeric(p_str_texto)
+        End Function
+
         ''' <summary>El texto cortado a p_int_largo caracteres, con "..." si se cortó.</summary>
         Public Shared Function f_str_textoLargoCompleto(ByVal p_str_texto As String, ByVal p_int_largo As Integer) As String
             Dim l_str As String = If(p_str_texto, "")

@@ -82,12 +82,66 @@ Namespace samm_logica
         unicoValor
     End Enum
 
-    ''' <summary>Tipos de registro de la trazabilidad del equipo (equ_trazabilidad.id_tipoTrazabilidad).</summary>
+    ''' <summary>Tipo de una fila de trazabilidad del equipo (equ_trazabilidad.id_tipoTrazabilidad).</summary>
+    Public Enum enu_tipoTraza
+        Normal = 1
+        CambioContador = 2
+        MovimientoOT = 3
+    End Enum
+
+    ''' <summary>Pestaña que abre el reporte técnico al llegar desde otro módulo (parámetro n).</summary>
+    Public Enum enu_nivelOrigen
+        PDV_GOT = 1
+    End Enum
+
+    ''' <summary>Código de archivo (gen_archivo.archivo_codigo) de la firma dibujada de un documento.</summary>
+    Public Enum enu_firma
+        ud
+    End Enum
+
+    ''' <summary>Código numérico del origen de datos de un reporte (rep_origenDato.origenDato_codigo) que da los registros.</summary>
+    Public Enum enu_claveOrigenDato
+        registros = 1
+    End Enum
+
+    ''' <summary>Pestaña que abre el reporte técnico después de guardar (preferencia tabLuegoGuardar).</summary>
+    Public Enum enu_tabsReporte
+        reportar = 0
+        equipo = 1
+        pendientes = 4
+        gasto = 5
+        tecnico = 6
+    End Enum
+
+    ''' <summary>Prefijo del código de las estrategias de correo (gen_envioCorreo.envioCorreo_codigo "&lt;n&gt;_…").</summary>
+    Public Enum enu_estrategias
+        recordatorio = 4
+        firma = 5
+    End Enum
+
+    ''' <summary>Tipo de una programación (ort_programacion.id_tipoProgramacion).</summary>
+    Public Enum enu_tipoProgramacion
+        Disponible = 1
+        NoDisponible = 2
+        Programada = 3
+        Reportada = 6
+        ' La programación de un técnico en una orden de trabajo (el cronograma de mantenimiento).
+        orden_trabajo = 3
+    End Enum
+
+    ''' <summary>Orden de los técnicos en el tablero de programación (tercera parte de la preferencia preferencia_eje_ejecutivo).</summary>
+    Public Enum enu_ordenamiento
+        id_tecnico
+        priori_docu_cons_anio_codigo
+        cargo
+    End Enum
+
+    ''' <summary>Tipos de registro de la trazabilidad del equipo de alquileres y turnos (equ_trazabilidad.id_tipoTrazabilidad; los de enu_tipoTraza van de 1 a 3).</summary>
     Public Enum enu_tipoTrazabilidad
-        EquiposAlquilados = 1
-        faenaEnProceso = 2
-        inicioTurnoFaena = 3
-        CierreTurnoFaena = 4
+        EquiposAlquilados = 10
+        faenaEnProceso = 11
+        inicioTurnoFaena = 12
+        CierreTurnoFaena = 13
     End Enum
 
     ''' <summary>Paso del asistente de la visita del contrato (cnt_contratoDetalleVisita.aspx).</summary>

@@ -142,3 +142,23 @@ function sugerirNombrePosicion(idX, idY, idZ, idPosicion) {
     });
     document.getElementById(idPosicion).value = partes.join('-');
 }
+
+// La ventana de un registro nuevo devuelve su id a la búsqueda que la abrió: lo guarda y llama su función
+// (s_busquedaAvanzada_<id de la búsqueda>()), que vuelve a buscar con él elegido.
+function capturarNuevoID(id, funcion) {
+    window.ultimoNuevoID = id;
+    var f = window[String(funcion).replace(/\(\)$/, '')];
+    if (typeof f === 'function') f();
+}
+
+// Competencias (051): la casilla del título de una columna marca o desmarca las casillas de esa columna en la grilla.
+function cambiarEstadoChecksXColumna(idTitulo, idGrilla) {
+    s_marcarColumna(document.getElementById(idTitulo), document.getElementById(idGrilla).rows.length, false);
+}
+
+// Localizaciones (013): suma las cajas nombradas y deja el total en la etiqueta.
+function s_sumarCantidades(ids, idTotal) {
+    var total = 0;
+    for (var i = 0; i < ids.length; i++) { var v = parseFloat(document.getElementById(ids[i]).value); if (!isNaN(v)) total += v; }
+    document.getElementById(idTotal).innerHTML = total;
+}
