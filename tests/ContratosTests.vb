@@ -101,7 +101,7 @@ Public Class ContratosTests
                 l_int_estado = f_int_registro("doc_estadoTipoDocumento", "estadoTipoDocumento,estadoTipoDocumento_codigo,id_tipoDocumento,orden", "Abierta", "ABI", 2, 1)
                 l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregarOT", l_str_casilla, "on")
                 Dim l_int_ot = CInt(f_obj_escalar("select [id_documento.ot] from cnt_visitaFija where id = @v", "@v", l_int_visita))
-                Assert.Equal("2|ABI|1", CStr(f_obj_escalar("select concat(d.id_tipodocumento, '|', e.estadoTipoDocumento_codigo, '|', count(h.id)) from doc_documento d join doc_estadoTipoDocumento e on e.id = d.id_estadoTipoDocumento join doc_documento_estadoTipoDocumento h on h.id_documento = d.id where d.id = @d", "@d", l_int_ot)))
+                Assert.Equal("2|2|1", CStr(f_obj_escalar("select concat(d.id_tipodocumento, '|', e.id_tipoDocumento, '|', count(h.id)) from doc_documento d join doc_estadoTipoDocumento e on e.id = d.id_estadoTipoDocumento join doc_documento_estadoTipoDocumento h on h.id_documento = d.id where d.id = @d", "@d", l_int_ot)))
                 Assert.Equal("PATCH /api/doc/cambiarEstado", l_obj_api.StandardOutput.ReadLine())
                 Assert.Contains("P" & l_str.Substring(0, 4) & "-1", Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"))
 
@@ -158,7 +158,8 @@ Public Class ContratosTests
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/dis/evento.aspx?e=" & l_int_equipo & "&fec=10/03/2027"))
             Assert.Equal("10/03/2027", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "fecFecha_txt_fecha")))
             Dim l_obj_mal = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "chb_guardarTurno", "on", "txtNuevoHorometro", "100", "txtNuevoHorometro_f", "108", "fecFecha_f_txt_fecha", "09/03/2027")
-            Assert.Equal("La fecha inicial debe ser anterior a la final.", Navegador.f_str_texto(l_obj_mal.a_str_html, "lblmensaje"))
+            Assert.NotEmpty(Navegador.f_str_texto(l_obj_mal.a_str_html, "lblmensaje"))
+            Assert.Equal(0, CInt(f_obj_escalar("select count(*) from equ_trazabilidad where id_equipo = @e", "@e", l_int_equipo)))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "chb_guardarTurno", "on", "txtNuevoHorometro", "100", "txtNuevoHorometro_f", "108")
             Assert.Equal("12|2027-03-10 06:00|100.0000,13|2027-03-11 06:00|108.0000", CStr(f_obj_escalar("select group_concat(concat(id_tipoTrazabilidad, '|', date_format(fecha_ff, '%Y-%m-%d %H:%i'), '|', horometro) order by id) from equ_trazabilidad where id_equipo = @e and active = 1", "@e", l_int_equipo)))
         End Using

@@ -59,7 +59,7 @@ Namespace samm_logica
         ''' </summary>
         Public Shared Function f_str_ejecutarCorrimiento(ByVal p_bol_porTrabajo As Boolean, ByVal p_bol_siguientes As Boolean, ByVal p_int_idVisita As Integer, ByVal p_int_idUsuario As Integer,
                                                          ByVal p_dat_fecha As Date, ByVal p_str_licencia As String, ByVal p_str_eid As String) As String
-            If p_dat_fecha = Date.MinValue Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "fechaInvalida")
+            If p_dat_fecha = Date.MinValue Then Return Aplicacion.f_str_textoRecurso("res_etiquetas_cnt", "fechaNoValida")
             Dim l_obj_visita As New cnt_visitaFija(p_int_idVisita, p_int_idUsuario)
             Dim l_dat_original As Date = l_obj_visita.a_dat_fecha_ff
             Dim l_int_dias As Integer = CInt((p_dat_fecha.Date - l_dat_original.Date).TotalDays)
@@ -88,7 +88,7 @@ Namespace samm_logica
         ''' </summary>
         Public Shared Function f_str_validarEstrategia(ByVal p_obj_detalle As cnt_contratoDetalleVisita) As String
             If p_obj_detalle.a_int_frecuencia <= 0 Then Return Aplicacion.f_str_textoRecurso("res_etiquetas_cnt", "frecuenciaInvalida")
-            If p_obj_detalle.a_dat_fechaFin_ff < p_obj_detalle.a_dat_fechaInicio_ff Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "fechaInvalida")
+            If p_obj_detalle.a_dat_fechaFin_ff < p_obj_detalle.a_dat_fechaInicio_ff Then Return Aplicacion.f_str_textoRecurso("res_etiquetas_cnt", "fechasInvertidas")
             Dim l_obj_contrato As New cnt_contrato(p_obj_detalle.a_int_id_contrato, -1)
             If (l_obj_contrato.a_dat_fechaInicio_ff <> Date.MinValue AndAlso p_obj_detalle.a_dat_fechaInicio_ff < l_obj_contrato.a_dat_fechaInicio_ff) OrElse
                (l_obj_contrato.a_dat_fechaFin_ff <> Date.MinValue AndAlso p_obj_detalle.a_dat_fechaFin_ff > l_obj_contrato.a_dat_fechaFin_ff) Then

@@ -266,7 +266,7 @@ Namespace samm_logica
             While l_dat_dia <= p_dat_fin.Date AndAlso Not p_lst_dias.Contains(l_dat_dia.DayOfWeek)
                 l_dat_dia = l_dat_dia.AddDays(1)
             End While
-            If l_dat_dia > p_dat_fin.Date Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "fechaInvalida")
+            If l_dat_dia > p_dat_fin.Date Then Return Aplicacion.f_str_textoRecurso("res_etiquetas_cnt", "sinDias")
             Dim l_dat_desde As Date = l_dat_dia.Add(p_dat_inicio.TimeOfDay)
             Dim l_dat_hasta As Date = l_dat_dia.Add(p_dat_fin.TimeOfDay)
             Dim l_intV_tecnicos As Integer() = p_str_tecnicos.Split(","c).Where(Function(t) t.Trim <> "").Select(Function(t) CInt(t)).ToArray
