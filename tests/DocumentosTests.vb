@@ -136,7 +136,7 @@ Public Class DocumentosTests
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
         Dim l_intV = f_intV_equipo(l_str)
         f_int_ejecutar("insert into cnt_tipoContrato (tipoContrato, eid, uid, active) values (@c, '01', uuid(), 1)", "@c", "Contrato " & l_str)
-        f_int_ejecutar("insert into cnt_contrato (id_tipoContrato, id_tipoServicio, eid, uid, active) values ((select max(id) from cnt_tipoContrato), 1, '01', uuid(), 1), ((select max(id) from cnt_tipoContrato), 1, '01', uuid(), 1)")
+        f_int_ejecutar("insert into cnt_contrato (contrato, id_tipoContrato, id_tipoServicio, eid, uid, active) values (@c, (select max(id) from cnt_tipoContrato), 1, '01', uuid(), 1), (@c, (select max(id) from cnt_tipoContrato), 1, '01', uuid(), 1)", "@c", "Contrato " & l_str)
         Dim l_int_contrato = CInt(f_obj_escalar("select max(id) from cnt_contrato")) - 1
         f_int_ejecutar("insert into cnt_contratoEquipo (id_contrato, id_equipo, eid, uid, active) values (@c, @e, '01', uuid(), 1)", "@c", l_int_contrato, "@e", l_intV(2))
         f_int_ejecutar("insert into cnt_visitaFija (id_contratoEquipo, fecha_ff, eid, uid, active) values ((select max(id) from cnt_contratoEquipo), @f, '01', uuid(), 1)", "@f", Now.Date.AddDays(3))
