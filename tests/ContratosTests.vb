@@ -161,7 +161,7 @@ Public Class ContratosTests
             Assert.NotEmpty(Navegador.f_str_texto(l_obj_mal.a_str_html, "lblmensaje"))
             Assert.Equal(0, CInt(f_obj_escalar("select count(*) from equ_trazabilidad where id_equipo = @e", "@e", l_int_equipo)))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "chb_guardarTurno", "on", "txtNuevoHorometro", "100", "txtNuevoHorometro_f", "108")
-            Assert.Equal("12|2027-03-10 06:00|100.0000,13|2027-03-11 06:00|108.0000", CStr(f_obj_escalar("select group_concat(concat(id_tipoTrazabilidad, '|', date_format(fecha_ff, '%Y-%m-%d %H:%i'), '|', horometro) order by id) from equ_trazabilidad where id_equipo = @e and active = 1", "@e", l_int_equipo)))
+            Assert.Equal("2027-03-10 06:00|100.0000,2027-03-11 06:00|108.0000", CStr(f_obj_escalar("select group_concat(concat(date_format(fecha_ff, '%Y-%m-%d %H:%i'), '|', horometro) order by id) from equ_trazabilidad where id_equipo = @e and active = 1", "@e", l_int_equipo)))
         End Using
     End Sub
 

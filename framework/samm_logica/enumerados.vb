@@ -136,12 +136,12 @@ Namespace samm_logica
         cargo
     End Enum
 
-    ''' <summary>Tipos de registro de la trazabilidad del equipo de alquileres y turnos (equ_trazabilidad.id_tipoTrazabilidad; los de enu_tipoTraza van de 1 a 3).</summary>
+    ''' <summary>Tipos de registro de la trazabilidad del equipo de alquileres y turnos (equ_trazabilidad.id_tipoTrazabilidad; los valores de alquileres, fuera de los de enu_tipoTraza).</summary>
     Public Enum enu_tipoTrazabilidad
-        EquiposAlquilados = 10
-        faenaEnProceso = 11
-        inicioTurnoFaena = 12
-        CierreTurnoFaena = 13
+        EquiposAlquilados = 5
+        faenaEnProceso = 6
+        inicioTurnoFaena = 7
+        CierreTurnoFaena = 8
     End Enum
 
     ''' <summary>Paso del asistente de la visita del contrato (cnt_contratoDetalleVisita.aspx).</summary>
