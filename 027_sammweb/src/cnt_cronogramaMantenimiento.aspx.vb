@@ -262,7 +262,7 @@ Partial Class forms_cnt_cronogramaMantenimiento
 
             If Request.QueryString("t") <> "" Then
                 bus_tercero.ValorSeleccionado = f_str_listaIds(Request.QueryString("t").Split(CType("&", Char))(0))
-                Calendario4meses1.a_dat_fechaSeleccionada = CDate(Request.QueryString("f").Split(CType("&", Char))(1).Split(CType("=", Char))(1))
+                If (Request.QueryString("f") & "").Contains("=") Then Calendario4meses1.a_dat_fechaSeleccionada = CDate(Request.QueryString("f").Split(CType("&", Char))(1).Split(CType("=", Char))(1))
                 v_bln_seleccionFecha = True
             End If
             If Request.QueryString("z") <> "" Then
@@ -348,7 +348,7 @@ Partial Class forms_cnt_cronogramaMantenimiento
             s_limpiarPanelProgramar()
             Dim v_dtv_ots As DataView = m_dtt_visitas.DefaultView
             ' The programming panels are shown only when at least one loaded visit has an OT.
-            v_dtv_ots.RowFilter = "id_documento.ot >0"
+            v_dtv_ots.RowFilter = "[id_documento.ot] >0"
             If v_dtv_ots.ToTable.Rows.Count > 0 Then
                 pnl_programarUsuario.Visible = True
                 pnl_programar.Visible = True

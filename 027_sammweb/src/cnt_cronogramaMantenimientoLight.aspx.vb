@@ -251,7 +251,7 @@ Partial Class forms_cnt_cronogramaMantenimientoLight
             ' name=date. The date is taken after its "=".
             If Request.QueryString("t") <> "" Then
                 bus_tercero.ValorSeleccionado = Request.QueryString("t").Split("&")(0)
-                Calendario4meses1.a_dat_fechaSeleccionada = CDate(Request.QueryString("f").Split("&")(1).Split("=")(1))
+                If (Request.QueryString("f") & "").Contains("=") Then Calendario4meses1.a_dat_fechaSeleccionada = CDate(Request.QueryString("f").Split("&")(1).Split("=")(1))
                 bln_cargarCronograma = True
             End If
 
@@ -337,7 +337,7 @@ Partial Class forms_cnt_cronogramaMantenimientoLight
             Dim temp As DataView = m_dtt_visitas.DefaultView
             ' The programming panels act only on visits that already have an OT, so they appear
             ' only when at least one visit has one.
-            temp.RowFilter = "id_documento.ot >0"
+            temp.RowFilter = "[id_documento.ot] >0"
             If temp.ToTable.Rows.Count > 0 Then
                 pnl_programarUsuario.Visible = True
                 pnl_programar.Visible = True

@@ -25,6 +25,8 @@ Namespace samm_logica
         PRODUCCION = 12
         FACTURACION = 13
         MANTENIMIENTO = 14
+        ot = 2
+        ots = 2
         ' Los nombres con que los formularios de documentos nombran los tipos.
         Servicio = 1
         gen_solicitud = 1

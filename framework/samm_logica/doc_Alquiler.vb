@@ -362,6 +362,11 @@ Namespace samm_logica
             If New equ_pagoAlquiler(p_int_idPago, p_int_idUsuario).a_dbl_valorPorCobrar <= 0 Then Return "pagoFacturado"
             Return Idae.f_str_ejecutarComandoSQL("update equ_pagoAlquiler set valorFacturado = valorFacturado + valorPorCobrar, valorPorCobrar = 0, fecha_factura_ff = now(), pagoAlquiler = @p1, id_usuario_modifico = @p2, fecha_modifico = now() where id = @p0", p_int_idPago, p_str_factura, p_int_idUsuario)
         End Function
+
+        ''' <summary>El alquiler activo más reciente que tiene el equipo en una de sus líneas activas; 0 si no tiene.</summary>
+        Public Function f_int_obtenerAlquilerActualEquipo(ByVal p_int_idEquipo As Integer) As Integer
+            Return CInt(capadatos.Idae.f_dtt_consultar("select coalesce(max(a.id), 0) from equ_detalleAlquiler l join doc_documento a on a.id = l.[id_documento.alquiler] and a.active = 1 where l.id_equipo = @p0 and l.active = 1", p_int_idEquipo).Rows(0)(0))
+        End Function
     End Class
 
 End Namespace

@@ -164,6 +164,8 @@ Namespace samm_logica
         ot = Programada
         planificacion = 7
         inspeccion = 8
+        ' La programación de un técnico en una orden de trabajo (el cronograma de mantenimiento).
+        orden_trabajo = Programada
     End Enum
 
     ''' <summary>Orden de los técnicos en el tablero de programación (tercera parte de la preferencia preferencia_eje_ejecutivo).</summary>
@@ -188,4 +190,12 @@ Namespace samm_logica
     Public Enum enu_subTipoCatalogo
         Repuesto = 1
     End Enum
+
+    ''' <summary>Paso del asistente de la visita del contrato (cnt_contratoDetalleVisita.aspx).</summary>
+    Public Enum enu_estadoContrato
+        estrategia
+        buscar
+        informacion
+    End Enum
+
 End Namespace
