@@ -33,3 +33,9 @@ select b.nombre, b.control, '', b.imagen, 2, (select min(id) from gui_funcionali
   select 'Proveedores' as nombre, 'cat_verProveedor' as control, 'proveedores.png' as imagen, 10 as orden
   union all select 'Unificar otros', 'pop_unificarOtros', 'unificar.png', 11) b
 where not exists (select 1 from gui_funcionalidad where nombreControl = b.control and id_tipoFuncionalidad = 2);
+
+-- Barra de terceros: Cotización abre formNuevo con nc = su urlFormulario (s_cargarNuevo carga controles/formsN/<nc>.ascx):
+-- el formulario de un documento nuevo (doc_documento); Imprimir es el botón fijo de la página (formNuevo t=imp).
+insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormulario, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select 'Cotización', '', '#', 'cotizacion.png', 'doc_documento', 2, id, 'cotizacion', 2, '01', uuid(), 1, now()
+from gui_funcionalidad where nombreControl = 'ter_tercero' and id_tipoFuncionalidad = 3;

@@ -118,6 +118,23 @@ Public Class TercerosTests
         End Using
     End Sub
 
+    ' La barra del tercero elegido: Cotización abre en formNuevo el formulario de un documento nuevo (nc de su fila) e
+    ' Imprimir los reportes del tercero (t=imp).
+    <Fact>
+    Public Sub tercero_CotizacionEImprimir()
+        Dim l_int_id = f_int_tercero("Tercero " & f_str_unico(), "")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_TERCEROS & "?id=" & l_int_id))
+            Dim l_str_enlace = WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_obj.a_str_html, "lnk_cotizacion")("href"))
+            Assert.Contains("popup_ventanaNuevo('doc_documento','' ,'' ,'' ,'&t=t&id_tercero=" & l_int_id & "')", l_str_enlace)
+            Assert.Contains("popup_ventanaNuevo('ter_tercero','imp',null,null,'&id=" & l_int_id & "')", WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_obj.a_str_html, "imbImprimir")("onclick")))
+            Dim l_obj_cot = f_obj_ok(l_obj_nav.f_get_siguiendo("/forms/general/formNuevo.aspx?nc=doc_documento&t=t&id_tercero=" & l_int_id))
+            Assert.Contains("imbGuardar", l_obj_cot.a_str_html)
+            Dim l_obj_imp = f_obj_ok(l_obj_nav.f_get_siguiendo("/forms/general/formNuevo.aspx?nc=ter_tercero&t=imp&id=" & l_int_id))
+            Assert.Contains("rep_indicador.aspx", l_obj_imp.a_str_url)
+        End Using
+    End Sub
+
     ' Un tercero que usan documentos no se elimina: la página da el aviso y él y su sucursal siguen activos.
     <Fact>
     Public Sub tercero_NoSeEliminaSiLoUsanDocumentos()
