@@ -68,3 +68,7 @@ create or replace view view_cnt_visitaFija as
 create or replace view view_cnt_visitaFija_catalogo as
   select t.*
   from [cnt_visitaFija_catalogo] t;
+
+-- Los filtros de comprador y centro de costo del cronograma (equ.id_tercero_comprador, equ.[id_centroCosto]); la vista
+-- view_equ_equipo, que db/01_esquema_doc.sql vuelve a crear con t.*, los toma.
+alter table [equ_equipo] add [id_tercero_comprador] int not null default 0, add [id_centroCosto] int not null default 0;

@@ -26,6 +26,10 @@ create table if not exists [gen_centroCosto] (
   [fecha_modifico] datetime,
   [active] tinyint(1) not null default 1
 );
+-- La búsqueda del centro de costo (filtro del cronograma de mantenimiento) lee su vista.
+create or replace view view_gen_centroCosto as
+  select t.*
+  from [gen_centroCosto] t;
 -- Juego de datos del ERP de los sustitutos de stubs/interfaces (ASW/Telrezo, SAP por Cylanix, inventario de la mina).
 create table [erp_cliente] (
   [codigo] varchar(50) primary key, [nit] varchar(50), [nombre] varchar(200), [direccion] varchar(200),

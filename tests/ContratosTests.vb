@@ -269,4 +269,30 @@ Public Class ContratosTests
         End Using
     End Sub
 
+    ' Filtro del cronograma por comprador y por centro de costo del equipo: en la semana de sus visitas solo queda el equipo
+    ' del comprador o del centro de costo elegido en su búsqueda.
+    <Fact>
+    Public Sub cronograma_FiltraPorCompradorYCentroDeCosto()
+        Dim l_str = f_str_unico()
+        Dim l_int_comprador = f_int_registro("ter_tercero", "tercero,tercero_nit", "Comprador " & l_str, "C" & l_str)
+        Dim l_int_centro = f_int_registro("gen_centroCosto", "centroCosto", "Centro " & l_str)
+        Dim l_int_bomba = f_int_equipo("Bomba " & l_str), l_int_motor = f_int_equipo("Motor " & l_str)
+        f_int_ejecutar("update equ_equipo set id_tercero_comprador = @t where id = @e", "@t", l_int_comprador, "@e", l_int_bomba)
+        f_int_ejecutar("update equ_equipo set id_centroCosto = @c where id = @e", "@c", l_int_centro, "@e", l_int_motor)
+        f_int_visita(l_str & "a", l_int_bomba, New Date(2027, 6, 15))
+        f_int_visita(l_str & "b", l_int_motor, New Date(2027, 6, 15))
+        Using l_obj_nav As New Navegador()
+            f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            For Each l_tpl In {("bus_terceroComprador", "Comprador " & l_str, l_int_comprador, "Bomba ", "Motor "), ("bus_centroCosto", "Centro " & l_str, l_int_centro, "Motor ", "Bomba ")}
+                Dim l_obj = f_obj_ok(l_obj_nav.f_get(STR_CRONOGRAMA & "?f=20270615"))
+                l_obj = f_obj_clic(l_obj_nav, l_obj, l_tpl.Item1 & "_bti_busqueda", l_tpl.Item1 & "_txt_busqueda", l_tpl.Item2)
+                Dim l_str_casilla = Regex.Match(l_obj.a_str_html, "name=""([^""]*" & l_tpl.Item1 & "\$cbl_listado\$\d+)""[^>]*value=""" & l_tpl.Item3 & """").Groups(1).Value
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", l_str_casilla, CStr(l_tpl.Item3))
+                Dim l_str_grilla = Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas")
+                Assert.Contains(l_tpl.Item4 & l_str, l_str_grilla)
+                Assert.DoesNotContain(l_tpl.Item5 & l_str, l_str_grilla)
+            Next
+        End Using
+    End Sub
+
 End Class

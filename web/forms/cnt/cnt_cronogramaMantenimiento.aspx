@@ -62,7 +62,7 @@
         </tr>
         <tr>
             <td class="td_tituloCampo"><asp:Label ID="lbl_centroCosto" runat="server" CssClass="lbl" Text="Centro de costo:" /></td>
-            <td class="td_campo"><samtags:BusquedaAvanzadaMultiple ID="bus_centroCosto" runat="server" a_str_tabla="gen_zona" a_str_campo="zona" /></td>
+            <td class="td_campo"><samtags:BusquedaAvanzadaMultiple ID="bus_centroCosto" runat="server" a_str_tabla="gen_centroCosto" a_str_campo="centroCosto" /></td>
         </tr>
         <tr>
             <td colspan="2">
