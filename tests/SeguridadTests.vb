@@ -382,15 +382,18 @@ Public Class SeguridadTests
         Assert.Equal(1, CInt(f_obj_escalar("select count(*) from gen_configuracionServicio where id_tipoServicio = @s and id_tercero = @t and id_catalogo = @a and active = 1", "@s", l_int_servicio, "@t", l_int_tercero, "@a", l_int_actividad)))
     End Sub
 
-    ' El motivo del festivo (barra de días festivos) se abre con el registro y vuelve a la página al aceptar.
+    ' El motivo del festivo (barra de días festivos) se abre con el del festivo elegido y al aceptar se guarda en él.
     <Fact>
     Public Sub festivo_Motivo()
-        Dim l_int_dia = f_int_insertar("insert into gen_diaFestivo (diaFestivo, eid, uid, id_usuario_creo, fecha_creo) values (@d, '01', uuid(), 1, now())", "@d", f_str_unico("Festivo"))
+        Dim l_str_motivo = f_str_unico("Festivo")
+        Dim l_int_dia = f_int_insertar("insert into gen_diaFestivo (diaFestivo, eid, uid, id_usuario_creo, fecha_creo) values (@d, '01', uuid(), 1, now())", "@d", l_str_motivo)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_abrir(l_obj_nav, "gen/gen_diaFestivo", l_int_dia, "motivoFestivo")
-            Assert.Equal(CStr(l_int_dia), Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "txt_motivoFestivo")))
-            f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", "txt_motivoFestivo", "Fiesta")
+            Dim l_str_caja = Navegador.f_str_nombre(l_obj.a_str_html, "txt_motivoFestivo")
+            Assert.Equal(l_str_motivo, Navegador.f_str_valor(l_obj.a_str_html, l_str_caja))
+            f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", l_str_caja, "Fiesta patria")
         End Using
+        Assert.Equal("Fiesta patria", CStr(f_obj_escalar("select diaFestivo from gen_diaFestivo where id = @d", "@d", l_int_dia)))
     End Sub
 
     ' Parámetros de la licencia: un valor más corto que la longitud del código numérico se completa con ceros. El serial se

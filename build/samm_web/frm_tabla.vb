@@ -351,12 +351,17 @@ Public Class frm_tabla
         Dim l_str_localActual As String = m_str_tabla.Substring(0, 3)
         popup.a_str_titulo = web.f_str_textoDesdeArchivoRecurso("res_etiquetas_" & l_str_localActual, p_str_comando.Split("|"c)(1))
         popup.a_str_control = l_str_localActual & "/" & p_str_comando.Split("|"c)(1) & ".ascx"
-        popup.a_str_parametro = CStr(a_int_idRegistroSeleccionado)
+        popup.a_str_parametro = f_str_parametroBarra()
         popup.a_bol_visible = True
     End Sub
 
+    ''' <summary>El parámetro del popup de un botón de la barra: el registro elegido.</summary>
+    Protected Overridable Function f_str_parametroBarra() As String
+        Return CStr(a_int_idRegistroSeleccionado)
+    End Function
+
     ''' <summary>Confirmada la eliminación, desactiva el registro por su clase de la capa de datos.</summary>
-    Protected Sub popup_aceptar(ByVal sender As Object, ByVal e As CommandEventArgs) Handles popupInterno.aceptar
+    Protected Overridable Sub popup_aceptar(ByVal sender As Object, ByVal e As CommandEventArgs) Handles popupInterno.aceptar
         If e Is Nothing Then Return
         If e.CommandName = "aceptarConfirmar" AndAlso CStr(e.CommandArgument) = "eliminar" Then
             Dim l_obj_registro As samm_datos.tabla = CType(Activator.CreateInstance(a_tip_clase, web.f_int_usuarioActual), samm_datos.tabla)

@@ -210,6 +210,14 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_str_diaFestivo As String
+            Get
+                Return f_str("diaFestivo")
+            End Get
+            Set(ByVal value As String)
+                s_valor("diaFestivo", value)
+            End Set
+        End Property
         Public Shared Function f_dttgen_diaFestivos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("gen_diaFestivo", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
