@@ -328,4 +328,19 @@ Public Class EquiposGastosTests
         End Using
         f_int_ejecutar("update cat_atributo set active = 0 where id = @a", "@a", l_int_atr)
     End Sub
+    ' Las ventanas de la pestaña de detalles (formNuevo, formulario genérico): agregar (&gas=) crea la línea en su gasto y
+    ' editar (&id=) abre la línea elegida y guarda el cambio en ella.
+    <Fact>
+    Public Sub gasto_DetalleAgregarYEditarEnSuVentana()
+        Dim l_intV = f_intV_gasto(2)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=gas_detalleGasto&gas=" & l_intV(0)))
+            f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_detalleGasto", "Hospedaje", "fld_cantidad", "1", "fld_valor", "90000")
+            Assert.Equal(l_intV(0), CInt(f_obj_escalar("select id_gasto from gas_detalleGasto where detalleGasto = 'Hospedaje' order by id desc limit 1")))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=gas_detalleGasto&id=" & l_intV(1)))
+            Assert.Equal("Peajes", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "fld_detalleGasto")))
+            f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_valor", "18000")
+            Assert.Equal("18000|2", CStr(f_obj_escalar("select concat(round(d.valor), '|', (select count(*) from gas_detalleGasto where id_gasto = d.id_gasto)) from gas_detalleGasto d where d.id = @d", "@d", l_intV(1))))
+        End Using
+    End Sub
 End Class

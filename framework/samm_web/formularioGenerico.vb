@@ -119,17 +119,37 @@ Namespace samm_web
             a_int_idRegistroSeleccionado = p_int_idRegistro
             a_str_uid = CType(l_obj_registro, samm_datos.tabla).f_str_getUid
             For Each l_pri As PropertyInfo In m_lst_propiedades
-                Dim l_ctl As WebControl = m_dic_campos(f_str_columna(l_pri))
                 Dim l_obj_valor As Object = l_pri.GetValue(l_obj_registro, Nothing)
-                If TypeOf l_ctl Is TextBox Then
-                    CType(l_ctl, TextBox).Text = If(TypeOf l_obj_valor Is Date AndAlso CDate(l_obj_valor) = Date.MinValue, "", Convert.ToString(l_obj_valor))
-                Else
-                    Dim l_ddl As DropDownList = CType(l_ctl, DropDownList)
-                    Dim l_str_valor As String = If(TypeOf l_obj_valor Is Boolean, If(CBool(l_obj_valor), "1", "0"), Convert.ToString(l_obj_valor))
-                    l_ddl.SelectedIndex = Math.Max(0, l_ddl.Items.IndexOf(l_ddl.Items.FindByValue(l_str_valor)))
-                End If
+                s_ponerValor(f_str_columna(l_pri), If(TypeOf l_obj_valor Is Date AndAlso CDate(l_obj_valor) = Date.MinValue, "", If(TypeOf l_obj_valor Is Boolean, If(CBool(l_obj_valor), "1", "0"), Convert.ToString(l_obj_valor))))
             Next
             a_enu_estadoFormulario = If(a_bln_puedeEditar, enu_estadoFormulario.edicion, enu_estadoFormulario.consulta)
+        End Sub
+
+        Private Sub s_ponerValor(ByVal p_str_columna As String, ByVal p_str_valor As String)
+            Dim l_ctl As WebControl = m_dic_campos(p_str_columna)
+            If TypeOf l_ctl Is TextBox Then
+                CType(l_ctl, TextBox).Text = p_str_valor
+            Else
+                Dim l_ddl As DropDownList = CType(l_ctl, DropDownList)
+                l_ddl.SelectedIndex = Math.Max(0, l_ddl.Items.IndexOf(l_ddl.Items.FindByValue(p_str_valor)))
+            End If
+        End Sub
+
+        ''' <summary>La ventana formNuevo (nc = la tabla) al abrirse: carga el registro de &amp;id= para editarlo; en uno nuevo, un
+        ''' parámetro de la dirección con que empieza una clave id_&lt;x&gt; la llena (&amp;gas= el gasto de un detalle nuevo).</summary>
+        Protected Overrides Sub OnPreRender(ByVal e As EventArgs)
+            MyBase.OnPreRender(e)
+            If IsPostBack OrElse a_int_idRegistroSeleccionado > 0 OrElse Request.QueryString("nc") <> a_str_tabla Then Return
+            Dim l_int_id As Integer
+            If Integer.TryParse(Request.QueryString("id"), l_int_id) AndAlso l_int_id > 0 Then
+                s_enlazar(l_int_id)
+                Return
+            End If
+            For Each l_str_clave As String In Request.QueryString.AllKeys.Where(Function(k) k IsNot Nothing AndAlso Not {"nc", "t", "id", "nx"}.Contains(k) AndAlso IsNumeric(Request.QueryString(k)))
+                For Each l_str_columna As String In m_dic_campos.Keys.Where(Function(c) c.StartsWith("id_" & l_str_clave, StringComparison.OrdinalIgnoreCase)).ToList
+                    s_ponerValor(l_str_columna, Request.QueryString(l_str_clave))
+                Next
+            Next
         End Sub
 
         ''' <summary>Habilita los campos en edición y búsqueda; la búsqueda empieza vacía y sin campos obligatorios.</summary>
