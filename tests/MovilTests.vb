@@ -397,4 +397,23 @@ Public Class MovilTests
             Assert.Contains("item.aspx?doc=" & l_int_rq, f_obj_ok(l_obj_nav.f_get("/mob/app/docsHijos.aspx?id=" & l_int_ot)).a_str_html)
         End Using
     End Sub
+    ' Lista de chequeo del reporte: se agrega la lista a la OT, se elige en su grilla y el valor escrito (atributo de texto) queda
+    ' en equ_equipoAtributo del equipo con la OT y la lista; guardar sigue al estado.
+    <Fact>
+    Public Sub reporte_ListaDeChequeo()
+        Dim l_int_ot = f_int_ot()
+        Dim l_int_lista = f_int_insertar("insert into cat_pruebaCheckList (pruebaCheckList, eid, uid, id_usuario_creo, fecha_creo) values ('Arranque', '01', uuid(), 1, now())")
+        Dim l_int_atributo = f_int_insertar("insert into cat_atributo (atributo, id_tipoAtributo, id_seccionAtributo, eid, uid, id_usuario_creo, fecha_creo) values ('Ruido', 1, 1, '01', uuid(), 1, now())")
+        f_int_ejecutar("insert into cat_pruebaCheckList_atributo (id_atributo, id_pruebaCheckList, eid, uid, id_usuario_creo, fecha_creo) values (@a, @l, '01', uuid(), 1, now())", "@a", l_int_atributo, "@l", l_int_lista)
+        Using l_obj_nav As New Navegador()
+            f_obj_ok(f_obj_paso1(l_obj_nav, l_int_ot, f_int_actividad("Arranque " & l_int_ot)))
+            Dim l_int_r = CInt(f_obj_escalar("select id from ort_reporteTecnico where [id_documento.ot] = @o", "@o", l_int_ot))
+            Dim l_obj = f_obj_elegir(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/mob/srv/rep_6.aspx?r=" & l_int_r)), "drp_checkList", CStr(l_int_lista))
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, "gri_check", Nothing, "Select$0"))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar", "dtlDatos$ctl01$txtValor", "Normal")
+            s_en(l_obj, "estado.aspx?r=" & l_int_r)
+            Assert.Equal("Normal", CStr(f_obj_escalar("select v.equipoAtributo from equ_equipoAtributo v join doc_documento d on d.id = v.[id_documento.ot] and d.id_equipo = v.id_equipo " &
+                                                      "where d.id = @o and v.id_atributo = @a and v.id_pruebaCheckList = @l and v.active = 1", "@o", l_int_ot, "@a", l_int_atributo, "@l", l_int_lista)))
+        End Using
+    End Sub
 End Class

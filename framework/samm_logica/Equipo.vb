@@ -101,14 +101,17 @@ Namespace samm_logica
         End Function
 
         ''' <summary>
-        ''' Atributos de la prueba (cat_pruebaCheckList_atributo) con el valor tomado en la OT para el equipo: id_atributo,
-        ''' cat_atributo_atributo, id_tipoAtributo, id (del valor), equipoAtributo, id_opcionAtributo, fecha_ff.
+        ''' Atributos de la prueba (cat_pruebaCheckList_atributo) con el valor tomado en la OT para el equipo, con los nombres que lee
+        ''' la lista de chequeo móvil: id_atributo, cat_atributo_atributo, cat_atributo_id_tipoAtributo, cat_atributo_id_seccionAtributo,
+        ''' id (del valor), valor (las opciones elegidas separadas por || en el tipo 5, selección múltiple), id_opcionatributo, fechaToma.
         ''' </summary>
         Public Shared Function f_dtt_variablesChecklist(ByVal p_int_idEquipo As Integer, ByVal p_int_idDocumento As Integer, ByVal p_str_eid As String, ByVal p_int_idPrueba As Integer) As DataTable
-            Return capadatos.Idae.f_dtt_consultar("select a.id as id_atributo, a.atributo as cat_atributo_atributo, a.id_tipoAtributo, v.id, v.equipoAtributo, v.id_opcionAtributo, v.fecha_ff " &
+            Return capadatos.Idae.f_dtt_consultar("select a.id as id_atributo, a.atributo as cat_atributo_atributo, a.id_tipoAtributo as cat_atributo_id_tipoAtributo, " &
+                "a.id_seccionAtributo as cat_atributo_id_seccionAtributo, max(v.id) as id, case when a.id_tipoAtributo = 5 then group_concat(cast(v.id_opcionAtributo as char) separator '||') " &
+                "else max(v.equipoAtributo) end as valor, coalesce(max(v.id_opcionAtributo), 0) as id_opcionatributo, max(v.fecha_ff) as fechaToma " &
                 "from cat_pruebaCheckList_atributo p join cat_atributo a on a.id = p.id_atributo and a.active = 1 " &
                 "left join equ_equipoAtributo v on v.id_atributo = a.id and v.id_equipo = @p0 and v.[id_documento.ot] = @p1 and v.id_pruebaCheckList = @p2 and v.active = 1 " &
-                "where p.id_pruebaCheckList = @p2 and p.active = 1 order by a.atributo", p_int_idEquipo, p_int_idDocumento, p_int_idPrueba)
+                "where p.id_pruebaCheckList = @p2 and p.active = 1 group by a.id, a.atributo, a.id_tipoAtributo, a.id_seccionAtributo, p.orden order by p.orden, a.atributo", p_int_idEquipo, p_int_idDocumento, p_int_idPrueba)
         End Function
 
         ''' <summary>Tipos de trazabilidad (equ_trazabilidad.id_tipoTrazabilidad) que escriben estas reglas.</summary>

@@ -32,15 +32,16 @@
     <asp:ListItem Value="0" /><asp:ListItem Value="1" /><asp:ListItem Value="2" Selected="True" />
 </asp:RadioButtonList><br />
 <table><tr id="tr1" runat="server"><td></td></tr></table>
+<div id="div_actividades" runat="server">
 <asp:Label ID="lbl_Buscar" runat="server" /><br />
 <asp:TextBox ID="txt_busActividad" runat="server" /><br />
 <asp:Button ID="btn_buscar" runat="server" /><br />
-<div id="div_actividades" runat="server"></div>
+<div id="div_actividadesFiltradas" runat="server"><asp:CheckBoxList ID="cbl_actividadesFiltradas" runat="server" /></div>
+</div>
+<div id="div_actividadesCompletas" runat="server">
 <asp:DropDownList ID="drp_temparios" runat="server" AutoPostBack="true" /><br />
-<asp:CheckBoxList ID="cblActividades" runat="server" /><br />
-<div id="div_actividadesCompletas" runat="server"></div>
-<asp:CheckBoxList ID="cbl_actividadesFiltradas" runat="server" /><br />
-<div id="div_actividadesFiltradas" runat="server"></div>
+<asp:CheckBoxList ID="cblActividades" runat="server" />
+</div>
 <table><tr id="tr_actividades" runat="server"><td></td></tr></table>
 <asp:Label ID="lbl_trabajos1" runat="server" /><br />
 <asp:DropDownList ID="drp_trabajos" runat="server" /><br />
