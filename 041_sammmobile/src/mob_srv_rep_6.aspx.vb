@@ -249,7 +249,7 @@ Partial Class mob_srv_rep_6
 
 
                 If m_dtt_atributosEquipo Is Nothing Then
-                    m_dtt_atributosEquipo = capadatos.samm_datos.equ_equipoAtributo.f_dttequ_equipoAtributos("[id_documento.ot]=" & l_propietario.a_int_id & " and id_equipo=" & m_int_idEquipo & " and id_pruebaCheckList=" & p_int_check, "", "id,id_opcionatributo", web.f_str_empresaActual("equ_equipo"))
+                    m_dtt_atributosEquipo = capadatos.samm_datos.equ_equipoAtributo.f_dttequ_equipoAtributos("[id_documento.ot]=" & l_propietario.a_int_id & " and id_equipo=" & m_int_idEquipo & " and id_pruebaCheckList=" & p_int_check, "", "id,id_opcionatributo,id_atributo", web.f_str_empresaActual("equ_equipo"))
                 End If
 
                 s_guardarMultipleSeleccion(l_chb, CInt(l_lbl_idAtributo.Text), l_fechaToma.FechaSeleccionada, p_int_check)
@@ -284,7 +284,7 @@ Partial Class mob_srv_rep_6
 
 
         For Each l_item As ListItem In p_chb.Items
-            l_dtv_atributosEquipo.RowFilter = "id_opcionatributo=" & l_item.Value
+            l_dtv_atributosEquipo.RowFilter = "id_opcionatributo=" & l_item.Value & " and id_atributo=" & p_int_idAtributo
 
 
             If l_item.Selected Then

@@ -27,7 +27,7 @@
 <samtags:FechaMobile ID="FechaCopia" runat="server" /><br />
 <asp:CheckBox ID="chb_fechas" runat="server" AutoPostBack="true" /><br />
 <asp:Label ID="lbl_copiarFechas" runat="server" /><br />
-<asp:GridView ID="dtlDatos" runat="server" AutoGenerateColumns="false" ShowHeader="false">
+<asp:GridView ID="dtlDatos" runat="server" AutoGenerateColumns="false" ShowHeader="false" ClientIDMode="AutoID">
     <Columns>
         <asp:TemplateField><ItemTemplate>
             <table id="tblDato" runat="server">
