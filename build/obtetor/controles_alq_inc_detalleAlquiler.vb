@@ -57,7 +57,7 @@ Public Class controles_alq_inc_detalleAlquiler
         If m_txt_fecha.Text = "" Then m_txt_fecha.Text = Today.ToString("yyyy-MM-dd")
         Dim l_int_alq As Integer = a_int_idRegistro
         Dim l_int_subOT As Integer = CInt(If(capadatos.Idae.f_dtt_consultar("select coalesce(min(id), 0) from doc_subtipoDocumento where active = 1 and id_tipoDocumento = @p0", CInt(enu_tipoDocumento.orden_trabajo)).Rows(0)(0), 0))
-        s_fila(m_tbl_lineas, "id", {"elemento", "estadoalquiler", "fechaDespacho", "fechaDevolucion"}, Nothing)
+        s_fila(m_tbl_lineas, "id", Array.ConvertAll({"elemento", "codigo", "fechaDespacho", "fechaDevolucion"}, AddressOf web_texto), Nothing)
         For Each l_drw As DataRow In capadatos.Idae.f_dtt_consultar("select d.id, d.id_equipo, d.id_catalogo, d.id_sucursal, d.detalleAlquiler_codigo, d.fechaDespacho_ff, d.fechaDevolucion_ff, coalesce(e.equipo, c.catalogo) as elemento, " &
                                                                   "coalesce(e.[id_catalogo.equipo], d.id_catalogo) as id_modelo from equ_detalleAlquiler d left join equ_equipo e on e.id = d.id_equipo and d.id_equipo > 0 " &
                                                                   "left join cat_catalogo c on c.id = d.id_catalogo where d.active = 1 and d.[id_documento.alquiler] = @p0 order by d.id", l_int_alq).Rows
@@ -80,7 +80,7 @@ Public Class controles_alq_inc_detalleAlquiler
             l_lst.Add({"suspender", CStr(l_int_id)})
             s_fila(m_tbl_lineas, CStr(l_int_id), {CStr(l_drw("elemento")), CStr(If(l_drw("detalleAlquiler_codigo"), "").ToString), f_str_fecha(l_drw("fechaDespacho_ff")), f_str_fecha(l_drw("fechaDevolucion_ff"))}, l_lst)
         Next
-        s_fila(m_tbl_adicionales, "id", {"adicional", "cantidad", "valor"}, Nothing)
+        s_fila(m_tbl_adicionales, "id", Array.ConvertAll({"adicional", "cantidad", "valor"}, AddressOf web_texto), Nothing)
         For Each l_drw As DataRow In capadatos.Idae.f_dtt_consultar("select i.id, i.itemDocumento, i.cantidadPlaneado, i.valorUnitarioPlaneado from doc_itemDocumento i where i.active = 1 and i.id_documento = @p0 " &
                                                                   "and not exists (select 1 from alq_tarifa t where t.id_itemdocumento = i.id and t.active = 1) order by i.id", l_int_alq).Rows
             s_fila(m_tbl_adicionales, CStr(l_drw("id")), {CStr(If(l_drw("itemDocumento"), "").ToString), CStr(l_drw("cantidadPlaneado")), CStr(l_drw("valorUnitarioPlaneado"))}, New List(Of String()) From {New String() {"alq/pop_adicional", CStr(l_drw("id"))}})

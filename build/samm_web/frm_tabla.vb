@@ -349,7 +349,10 @@ Public Class frm_tabla
     ''' <summary>Un botón de la barra sin dirección abre en el popup la ventana de su módulo (AccionBarra "comando|nombreControl").</summary>
     Private Sub s_accionBarra(ByVal p_str_comando As String)
         Dim l_str_localActual As String = m_str_tabla.Substring(0, 3)
-        popup.a_str_titulo = web.f_str_textoDesdeArchivoRecurso("res_etiquetas_" & l_str_localActual, p_str_comando.Split("|"c)(1))
+        Dim l_str_control As String = p_str_comando.Split("|"c)(1)
+        'una ventana de otro módulo ("../alq/pop_equipo") toma su título del recurso de ese módulo
+        Dim l_str_recurso As String = If(l_str_control.StartsWith("../"), l_str_control.Substring(3, 3), l_str_localActual)
+        popup.a_str_titulo = web.f_str_textoDesdeArchivoRecurso("res_etiquetas_" & l_str_recurso, l_str_control.Substring(l_str_control.LastIndexOf("/"c) + 1))
         popup.a_str_control = l_str_localActual & "/" & p_str_comando.Split("|"c)(1) & ".ascx"
         popup.a_str_parametro = CStr(a_int_idRegistroSeleccionado)
         popup.a_bol_visible = True
