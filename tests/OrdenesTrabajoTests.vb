@@ -250,4 +250,14 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
+    ' "Planear nueva" de las actividades programadas (../doc/itemDocumento.aspx?d=<OT>) abre los ítems de la OT.
+    <Fact>
+    Public Sub itemDocumento_EnlaceMuestraLosItemsDeLaOT()
+        Dim l_intV = f_intV_reporte()
+        f_int_ejecutar("insert into doc_itemDocumento (itemDocumento, id_documento, cantidadPlaneado, eid, uid, id_usuario_creo, fecha_creo) values ('Cambio de filtro', @o, 1, '01', uuid(), 1, now())", "@o", l_intV(1))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/itemDocumento.aspx?d=" & l_intV(1)))
+            Assert.Contains("Cambio de filtro", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+        End Using
+    End Sub
 End Class
