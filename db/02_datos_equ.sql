@@ -33,7 +33,7 @@ insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad,
 select v.nombre, v.control, v.url, 1, v.orden, '01', uuid(), 1, now() from (
   select 'Equipos' as nombre, 'equ_equipo' as control, '~/forms/equ/equ_equipo.aspx' as url, 32 as orden
   union all select 'Préstamos de equipos', 'equ_prestamo', '~/forms/equ/equ_prestamo.aspx', 33
-  union all select 'Alquileres', 'equ_alquiler', '~/forms/equ/equ_alquiler.aspx', 34
+  union all select 'Alquileres de equipos', 'equ_alquiler', '~/forms/equ/equ_alquiler.aspx', 34
   union all select 'Campañas', 'equ_campana', '~/forms/equ/equ_campana.aspx', 35) v
 where not exists (select 1 from gui_funcionalidad f where f.nombreControl = v.control and f.url <> '');
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, orden, eid, uid, id_usuario_creo, fecha_creo)
