@@ -2,7 +2,7 @@
 ' ventanas de la barra y de las líneas (movimientos, reservas, tarifa, renovar, sucursal, crear órdenes, cargos adicionales,
 ' liquidación y cobro) y las reglas de despacho, devolución, suspensión, renovación y tarifas por rango.
 
-' f_int_insertar, f_str_texto y f_obj_enlace son los de las pruebas de equipos y gastos.
+' f_str_texto y f_obj_enlace son los de las pruebas de equipos y gastos.
 Imports tests.EquiposGastosTests
 
 Public Class AlquileresTests

@@ -2,10 +2,6 @@
 ' pestañas (controles/cat/) y las ventanas que abren su barra y sus botones, con los elementos sembrados aquí.
 Public Class CatalogoTests
 
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
-    End Function
-
     ' Un elemento del catálogo del subtipo dado (repuesto, tempario, equipo, producto, otro, actividad); devuelve su id.
     Private Shared Function f_int_elemento(p_str_subtipo As String, p_str_nombre As String, Optional p_int_tipo As Integer = 0, Optional p_dbl_precio As Double = 0) As Integer
         Dim l_int = f_int_insertar("insert into cat_catalogo (catalogo, catalogo_codigo, codigoInventario, id_tipoCatalogo, precioVenta, eid, uid, id_usuario_creo, fecha_creo) values (@n, @n, @n, @t, @p, '01', uuid(), 1, now())",

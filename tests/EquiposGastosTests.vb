@@ -19,10 +19,6 @@ Public Class EquiposGastosTests
         Return Regex.Match(p_obj.a_str_html, "name=""([^""]*" & p_str_popup & "\$[^""]*\$" & p_str_final & ")""").Groups(1).Value
     End Function
 
-    Friend Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
-    End Function
-
     Friend Shared Function f_str_texto(p_obj As Respuesta) As String
         Return Navegador.f_str_sin_etiquetas(p_obj.a_str_html)
     End Function

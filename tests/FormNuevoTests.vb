@@ -6,11 +6,6 @@ Public Class FormNuevoTests
 
     Private Const STR_FORM As String = "/forms/general/formNuevo.aspx"
 
-    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
-        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
-        Return p_obj
-    End Function
-
     ' Filas de la grilla de columnas: columna -> prefijo del name de sus campos (…$ctlNN$).
     Private Shared Function f_dic_filasColumnas(p_str_html As String) As Dictionary(Of String, String)
         Dim l_dic As New Dictionary(Of String, String)

@@ -7,19 +7,6 @@ Imports System.Text
 
 Public Class InterfacesTests
 
-    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
-        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
-        Return p_obj
-    End Function
-
-    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
-        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
-    End Function
-
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
-    End Function
-
     ' Cifra como samcore.Criptografia con la clave vacía de los enlaces públicos: AES, IV delante, en hexadecimal.
     Private Shared Function f_str_cifrar(p_str As String) As String
         Using l_aes = Aes.Create()

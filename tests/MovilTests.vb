@@ -7,10 +7,6 @@ Public Class MovilTests
 
     Private Const INT_TECNICO As Integer = 2
 
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_objV As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_objV))
-    End Function
-
     Private Shared Function f_int_estado(p_int_tipo As Integer, p_str_codigo As String) As Integer
         Return CInt(f_obj_escalar("select id from doc_estadoTipoDocumento where id_tipoDocumento = @t and estadoTipoDocumento_codigo = @c", "@t", p_int_tipo, "@c", p_str_codigo))
     End Function

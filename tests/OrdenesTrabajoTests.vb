@@ -6,21 +6,8 @@ Public Class OrdenesTrabajoTests
 
     Private Const STR_PAGINA As String = "/forms/ort/ort_reporteTecnico.aspx"
 
-    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
-        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
-        Return p_obj
-    End Function
-
-    Private Shared Function f_obj_clic(p_obj_nav As Navegador, p_obj As Respuesta, p_str_boton As String, ParamArray p_str_pares As String()) As Respuesta
-        Return f_obj_ok(p_obj_nav.f_clic_imagen(p_obj.a_str_html, p_obj.a_str_url, p_str_boton, f_dic_campos(p_obj.a_str_html, p_str_pares)))
-    End Function
-
     Private Shared Function f_obj_enlace(p_obj_nav As Navegador, p_obj As Respuesta, p_str_enlace As String) As Respuesta
         Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, p_str_enlace))
-    End Function
-
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
     End Function
 
     ' Un reporte técnico propio de la prueba: equipo, OT en curso con ese equipo y un cliente propio, una actividad y el reporte con una fila

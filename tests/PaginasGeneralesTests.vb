@@ -9,11 +9,6 @@ Public Class PaginasGeneralesTests
 
     Private Const STR_CAMBIAR As String = "/forms/general/cambiarClave.aspx"
 
-    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
-        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
-        Return p_obj
-    End Function
-
     ' Un usuario propio (perfil 1) con la clave dada; devuelve su id.
     Private Shared Function f_int_usuario(p_str_clave As String) As Integer
         Dim l_str = f_str_crear_usuario(p_str_clave, "p@mantenimiento.local")

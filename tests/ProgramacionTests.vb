@@ -6,10 +6,6 @@ Public Class ProgramacionTests
 
     Private Const STR_PAGINA As String = "/forms/ort/asignarTurnos.aspx"
 
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
-    End Function
-
     ' Lunes de la semana en curso (el que el tablero muestra al abrir).
     Private Shared ReadOnly Property a_dat_lunes As Date
         Get

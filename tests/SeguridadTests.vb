@@ -26,10 +26,6 @@ Public Class SeguridadTests
     End Function
 
     ' Inserta una fila y devuelve su id.
-    Private Shared Function f_int_insertar(p_str_sql As String, ParamArray p_obj_parametros As Object()) As Integer
-        Return CInt(f_obj_escalar(p_str_sql & "; select last_insert_id()", p_obj_parametros))
-    End Function
-
     Private Shared Function f_str_unico(p_str_prefijo As String) As String
         Return p_str_prefijo & " " & Guid.NewGuid().ToString("N").Substring(0, 8)
     End Function

@@ -6,11 +6,6 @@ Public Class TercerosTests
 
     Private Const STR_TERCEROS As String = "/forms/ter/ter_tercero.aspx"
 
-    Private Shared Function f_obj_ok(p_obj As Respuesta) As Respuesta
-        Assert.True(p_obj.a_int_estado = 200, p_obj.ToString() & vbLf & Navegador.f_str_sin_etiquetas(p_obj.a_str_html))
-        Return p_obj
-    End Function
-
     ' Pulsa una imagen (o, con p_str_lista, elige en la lista que hace postback) con los campos dados, y exige HTTP 200.
     Private Shared Function f_obj_accion(p_obj_nav As Navegador, p_obj As Respuesta, p_str_control As String, Optional p_str_lista As String = Nothing, Optional p_strV_pares As String() = Nothing) As Respuesta
         Dim l_dic = f_dic_campos(p_obj.a_str_html, If(p_strV_pares, {}))
