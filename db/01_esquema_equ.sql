@@ -17,3 +17,16 @@ create table [gas_tipogasto] (
 create trigger gas_gasto_estadoInicial before insert on gas_gasto for each row
 set new.id_estadoTipoDocumento = if(new.id_estadoTipoDocumento > 0, new.id_estadoTipoDocumento,
   coalesce((select min(e.id) from doc_estadoTipoDocumento e where e.active = 1 and e.id_tipoDocumento = 0 and e.estadoTipoDocumento_codigo = 'NUE'), 0));
+
+-- Alquileres de equipos (forms/equ/equ_alquiler.aspx): el alquiler es el documento de alquiler, con su id; su fecha de
+-- compromiso es la de fin. Sus pestañas leen los pagos por id_alquiler y los documentos por [id_documento.alquiler], que
+-- es lo que escribe el cobro: id_alquiler es esa misma columna. Un alquiler nuevo se hace como documento (la vista no
+-- acepta uno sin id).
+alter table [equ_pagoAlquiler] drop [id_alquiler], add [id_alquiler] int as ([id_documento.alquiler]) virtual;
+drop table [equ_alquiler];
+create view [equ_alquiler] as
+  select id, fechaFin_ff as fechaCompromiso_ff, eid, uid, id_usuario_creo, fecha_creo, id_usuario_modifico, fecha_modifico, active, fechaCreacion, fechaModificacion
+  from [doc_documento.alquiler] where id > 0 with check option;
+create or replace view view_equ_alquiler as
+  select t.*
+  from [equ_alquiler] t;

@@ -69,3 +69,9 @@ insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad,
 select 'Modelos', 'inc_modelosCampana', '', 1, p.id, 3, '01', uuid(), 1, now()
 from gui_funcionalidad p where p.nombreControl = 'equ_campana' and p.id_tipoFuncionalidad = 1 and p.url <> ''
 and not exists (select 1 from gui_funcionalidad f where f.nombreControl = 'inc_modelosCampana' and f.id_padre = p.id);
+
+-- Importar horómetros en la barra de equipos: abre formNuevo t=hor (012 pop_importarHorometro), como las otras ventanas t=.
+insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormulario, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select 'Importar horómetros', '', '#', 'importar.png', 'equ_equipo', 2, c.id, 'hor', 13, '01', uuid(), 1, now()
+from gui_funcionalidad c where c.nombreControl = 'equ_equipo' and c.id_tipoFuncionalidad = 3
+and not exists (select 1 from gui_funcionalidad f where f.nombreComando = 'hor' and f.id_padre = c.id);

@@ -54,8 +54,13 @@ where not exists (select 1 from gui_funcionalidad h where h.id_padre = f.id and 
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
 select concat('Barra de ', p.pagina), p.pagina, '', 3, 0, '', 0, '01', uuid(), 1, now() from (
   select 'seg_usuario' as pagina union all select 'gen_zona' union all select 'gen_familia' union all select 'gen_diaFestivo'
-  union all select 'lic_licencia') p
+  union all select 'lic_licencia' union all select 'gen_empresa') p
 where not exists (select 1 from gui_funcionalidad f where f.nombreControl = p.pagina and f.id_tipoFuncionalidad = 3);
+-- Logo de la empresa en la barra de empresas: abre formNuevo t=empresa (013 pop_logoEmpresa).
+insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormulario, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select 'Logo de la empresa', '', '#', 'importar.png', 'gen_empresa', 2, c.id, 'empresa', 1, '01', uuid(), 1, now()
+from gui_funcionalidad c where c.nombreControl = 'gen_empresa' and c.id_tipoFuncionalidad = 3
+and not exists (select 1 from gui_funcionalidad h where h.id_padre = c.id and h.nombreComando = 'empresa');
 insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
 select b.nombre, b.control, '', b.imagen, 2, c.id, b.comando, b.orden, '01', uuid(), 1, now() from (
   select 'seg_usuario' as pagina, 'Cambiar de empresa' as nombre, 'pop_cambiarEmpresa' as control, 'empresa.png' as imagen, 'cambiarEmpresa' as comando, 1 as orden

@@ -8,7 +8,7 @@ Imports tests.EquiposGastosTests
 Public Class AlquileresTests
 
     ' Un cliente con su sucursal y un alquiler suyo (subtipo ALQ, estado abierto, fin en 30 días); devuelve {alquiler, sucursal}.
-    Private Shared Function f_intV_alquiler() As Integer()
+    Friend Shared Function f_intV_alquiler() As Integer()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
         Dim l_int_ter = f_int_insertar("insert into ter_tercero (tercero, tercero_codigo, esCliente, eid, uid, id_usuario_creo, fecha_creo) values (@t, @t, 1, '01', uuid(), 1, now())", "@t", "Cliente " & l_str)
         Dim l_int_suc = f_int_insertar("insert into ter_sucursal (sucursal, id_tercero, paraAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@s, @t, 1, '01', uuid(), 1, now())", "@s", "Obra " & l_str, "@t", l_int_ter)
@@ -31,7 +31,7 @@ Public Class AlquileresTests
     End Function
 
     ' La pestaña de líneas del alquiler (entrando por la página con el alquiler elegido).
-    Private Shared Function f_obj_lineas(p_obj_nav As Navegador, p_int_alq As Integer) As Respuesta
+    Friend Shared Function f_obj_lineas(p_obj_nav As Navegador, p_int_alq As Integer) As Respuesta
         f_obj_ok(f_obj_entrar(p_obj_nav, "/forms/doc/doc_documento_alquiler.aspx?id=" & p_int_alq & "&alq=" & p_int_alq))
         Dim l_obj = f_obj_ok(p_obj_nav.f_get("/forms/doc/doc_documento_alquiler.aspx?id=" & p_int_alq & "&alq=" & p_int_alq))
         Return f_obj_enlace(p_obj_nav, l_obj, "lnk_inc_detalleAlquiler")

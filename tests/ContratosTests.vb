@@ -295,4 +295,45 @@ Public Class ContratosTests
         End Using
     End Sub
 
+    ' Programar técnicos en el día elegido en el calendario (y en el ligero): quedan las horas elegidas (10:00 a 11:00), no
+    ' sumadas a la hora con que abre el día.
+    <Fact>
+    Public Sub cronograma_ProgramaLasHorasElegidas()
+        Dim l_str = f_str_unico()
+        Dim l_int_tecnico = f_int_registro("seg_usuario", "usuario,clave,nombre,id_perfil,id_cargo,habilitado", "tec" & l_str, "-", "Técnico " & l_str, 1, f_int_registro("seg_cargo", "cargo,esTecnico", "Técnico", 1), 1)
+        Dim l_dat = Today.AddDays(14 + (9 - CInt(Today.DayOfWeek)) Mod 7)
+        For Each l_tpl In {(STR_CRONOGRAMA, l_dat), ("/forms/cnt/cnt_cronogramaMantenimientoLight.aspx", l_dat.AddDays(1))}
+            Dim l_int_ot = f_int_registro("doc_documento", "documento,prefijo,documento_numero", "OT " & l_str, "OT", l_tpl.Item2.Day)
+            f_int_registro("doc_documento.ot", "id", l_int_ot)
+            f_int_ejecutar("update cnt_visitaFija set [id_documento.ot] = @o where id = @v", "@o", l_int_ot, "@v", f_int_visita(l_str & l_tpl.Item2.Day, f_int_equipo("Chiller " & l_str), l_tpl.Item2))
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, l_tpl.Item1))
+                Dim l_str_dia = CStr((l_tpl.Item2 - New Date(2000, 1, 1)).Days)
+                l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*cld_\d)(?:'|&#39;),(?:'|&#39;)" & l_str_dia).Groups(1).Value, Nothing, l_str_dia))
+                Dim l_str_tecnico = Regex.Match(l_obj.a_str_html, "name=""([^""]*busTecnicos\$cbl_listado\$\d+)""[^>]*value=""" & l_int_tecnico & """").Groups(1).Value
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_AceptarPro", f_str_enFila(l_obj.a_str_html, "Chiller " & l_str, "chb_seleccionar"), "on", l_str_tecnico, CStr(l_int_tecnico),
+                                   "fecHoraIni_txt_hora", "10:00", "fecHoraFin_txt_hora", "11:00")
+                Assert.Equal(l_tpl.Item2.ToString("yyyy-MM-dd") & " 10:00-11:00", CStr(f_obj_escalar("select concat(date_format(desde_fh, '%Y-%m-%d %H:%i'), '-', date_format(hasta_fh, '%H:%i')) from ort_programacion where [id_documento.ot] = @o and id_usuario = @u", "@o", l_int_ot, "@u", l_int_tecnico)))
+            End Using
+        Next
+    End Sub
+
+    ' Obra: en las pestañas Cantidades y Equipos, un clic en la fila la elige y quitar la deja inactiva.
+    <Fact>
+    Public Sub obra_QuitarElementoYEquipoDeLaFila()
+        Dim l_str = f_str_unico()
+        Dim l_int_obra = f_int_registro("dis_obra", "obra", "Obra " & l_str)
+        Dim l_int_cat = f_int_registro("dis_obra_catalogo", "id_obra,id_catalogo,cantidad", l_int_obra, f_int_registro("cat_catalogo", "catalogo", "Arena " & l_str), 3)
+        Dim l_int_equ = f_int_registro("dis_obra_equipo", "id_obra,id_equipo", l_int_obra, f_int_equipo("Vibrador " & l_str))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/dis/dis_obra.aspx?id=" & l_int_obra))
+            For Each l_tpl In {("inc_cantidades", "grd_catalogo", "dis_obra_catalogo", l_int_cat), ("inc_equipos", "grd_equipos", "dis_obra_equipo", l_int_equ)}
+                l_obj = f_obj_pestana(l_obj_nav, l_obj, l_tpl.Item1)
+                l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*" & l_tpl.Item2 & ")").Groups(1).Value, Nothing, "Select$0"))
+                l_obj = f_obj_clic(l_obj_nav, l_obj, l_tpl.Item1 & "_bti_eliminar")
+                Assert.False(CBool(f_obj_escalar("select active from " & l_tpl.Item3 & " where id = @i", "@i", l_tpl.Item4)))
+            Next
+        End Using
+    End Sub
+
 End Class

@@ -252,9 +252,9 @@ Public Class EquiposGastosTests
     ' de lo que se debe en sus popups) y documentos (los de su trazabilidad, con enlace a su página).
     <Fact>
     Public Sub alquiler_PestanasPagosYDocumentos()
-        Dim l_int_alquiler = f_int_insertar("insert into equ_alquiler (eid, uid, id_usuario_creo, fecha_creo) values ('01', uuid(), 1, now())")
-        Dim l_int_debe = f_int_insertar("insert into equ_pagoAlquiler (id_alquiler, valorPorCobrar, fechaesperadapago_ff, pagoAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@a, 500, curdate(), 'P1', '01', uuid(), 1, now())", "@a", l_int_alquiler)
-        Dim l_int_facturado = f_int_insertar("insert into equ_pagoAlquiler (id_alquiler, valorFacturado, fechaesperadapago_ff, pagoAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@a, 700, curdate(), 'P2', '01', uuid(), 1, now())", "@a", l_int_alquiler)
+        Dim l_int_alquiler = AlquileresTests.f_intV_alquiler()(0)
+        Dim l_int_debe = f_int_insertar("insert into equ_pagoAlquiler ([id_documento.alquiler], valorPorCobrar, fechaesperadapago_ff, pagoAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@a, 500, curdate(), 'P1', '01', uuid(), 1, now())", "@a", l_int_alquiler)
+        Dim l_int_facturado = f_int_insertar("insert into equ_pagoAlquiler ([id_documento.alquiler], valorFacturado, fechaesperadapago_ff, pagoAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@a, 700, curdate(), 'P2', '01', uuid(), 1, now())", "@a", l_int_alquiler)
         Dim l_int_subtipo = f_int_insertar("insert into doc_subtipoDocumento (subtipoDocumento, id_tipoDocumento, eid, uid, id_usuario_creo, fecha_creo) values ('Entregas', 7, '01', uuid(), 1, now())")
         Dim l_int_doc = f_int_insertar("insert into doc_documento (documento, prefijo, documento_numero, id_subtipoDocumento, eid, uid, id_usuario_creo, fecha_creo) values ('Entrega de grúa', 'ENT', 12, @s, '01', uuid(), 1, now())", "@s", l_int_subtipo)
         f_int_ejecutar("insert into equ_detallePagoAlquiler (id_documento, id_pagoAlquiler, eid, uid, id_usuario_creo, fecha_creo) values (@d, @p, '01', uuid(), 1, now())", "@d", l_int_doc, "@p", l_int_facturado)
@@ -337,6 +337,60 @@ Public Class EquiposGastosTests
             Assert.Equal("Peajes", Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "fld_detalleGasto")))
             f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_valor", "18000")
             Assert.Equal("18000|2", CStr(f_obj_escalar("select concat(round(d.valor), '|', (select count(*) from gas_detalleGasto where id_gasto = d.id_gasto)) from gas_detalleGasto d where d.id = @d", "@d", l_intV(1))))
+        End Using
+    End Sub
+
+    ' Alquileres de equipos: el alquiler es el documento de alquiler; el cobro que se genera en él sale en su pestaña Pagos.
+    <Fact>
+    Public Sub alquiler_ElCobroDelDocumentoSaleEnPagos()
+        Dim l_int_alq = AlquileresTests.f_intV_alquiler()(0)
+        f_int_ejecutar("insert into doc_itemDocumento (itemDocumento, id_documento, cantidadPlaneado, valorUnitarioPlaneado, eid, uid, id_usuario_creo, fecha_creo) values ('Flete', @a, 1, 80, '01', uuid(), 1, now())", "@a", l_int_alq)
+        Using l_obj_nav As New Navegador()
+            f_obj_enlace(l_obj_nav, AlquileresTests.f_obj_lineas(l_obj_nav, l_int_alq), "lnk_generarCobro")
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/equ/equ_alquiler.aspx?id=" & l_int_alq)), "lnk_inc_pagosAlquiler")
+            Assert.Contains("80", Navegador.f_str_texto(l_obj.a_str_html, "gri_pagos_grvLista"))
+        End Using
+    End Sub
+
+    ' Importar horómetros desde la barra del equipo (formNuevo t=hor): la lectura del archivo queda en el equipo y en su
+    ' trazabilidad como lectura de horómetro (tipo 1).
+    <Fact>
+    Public Sub equipo_ImportarHorometrosDesdeLaBarra()
+        Dim l_int_equipo = f_int_equipo("Excavadora")
+        Dim l_str_serial = CStr(f_obj_escalar("select equipo_serial from equ_equipo where id = @e", "@e", l_int_equipo))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/equ/equ_equipo.aspx?id=" & l_int_equipo))
+            Assert.Contains("popup_ventanaNuevo('equ_equipo','' ,'' ,'' ,'&t=hor&id=" & l_int_equipo & "')", Navegador.f_dic_elemento(l_obj.a_str_html, "lnk_hor")("href"))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=equ_equipo&t=hor&id=" & l_int_equipo))
+            l_obj = f_obj_ok(PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "horometros.csv", "serial;lectura;fecha" & vbLf & l_str_serial & ";150;2026-12-01", "imbAceptar"))
+            f_obj_clic(l_obj_nav, l_obj, "bti_actualizar", "drp_serial", "0", "drp_horometro", "1", "drp_fechaLectura", "2")
+            Assert.Equal("1|150.0000", CStr(f_obj_escalar("select concat(id_tipoTrazabilidad, '|', horometro) from equ_trazabilidad where id_equipo = @e", "@e", l_int_equipo)))
+        End Using
+    End Sub
+
+    ' Detalles del gasto: la línea eliminada sale de la lista, también al volver a abrir el gasto.
+    <Fact>
+    Public Sub gasto_LineaEliminadaSaleDeLaLista()
+        Dim l_intV = f_intV_gasto(2)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gas/gas_gasto.aspx?id=" & l_intV(0))), "lnk_inc_detalleGasto")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_detalle", 0), "bti_eliminar")
+            Assert.DoesNotContain("Peajes", Navegador.f_str_texto(l_obj.a_str_html, "gri_detalle_grvLista"))
+            l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/gas/gas_gasto.aspx?id=" & l_intV(0))), "lnk_inc_detalleGasto")
+            Assert.DoesNotContain("Peajes", Navegador.f_str_texto(l_obj.a_str_html, "gri_detalle_grvLista"))
+        End Using
+    End Sub
+
+    ' Deshacer la legalización de un gasto legalizado: el popup dice que se deshizo.
+    <Fact>
+    Public Sub gasto_DeslegalizarDiceQueSeDeshizo()
+        Dim l_intV = f_intV_gasto(2)
+        f_int_ejecutar("update gas_gasto set id_estadoTipoDocumento = (select id from doc_estadoTipoDocumento where id_tipoDocumento = 0 and estadoTipoDocumento_codigo = 'CER') where id = @g", "@g", l_intV(0))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gas/gas_gasto.aspx?id=" & l_intV(0))), "lnk_deslegalizar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar")
+            Assert.Equal("Se deshizo la legalización del gasto.", Navegador.f_str_texto(l_obj.a_str_html, "lblMensaje"))
+            Assert.Equal("NUE", f_str_estadoGasto(l_intV(0)))
         End Using
     End Sub
 End Class

@@ -425,4 +425,14 @@ Public Class SeguridadTests
         End Using
     End Sub
 
+    ' Logo de la empresa desde la barra de empresas: su botón abre formNuevo t=empresa, la carga del logo.
+    <Fact>
+    Public Sub empresa_LogoDesdeLaBarra()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gen/gen_empresa.aspx?id=1"))
+            Assert.Contains("popup_ventanaNuevo('gen_empresa','' ,'' ,'' ,'&t=empresa&id=1')", Navegador.f_dic_elemento(l_obj.a_str_html, "lnk_empresa")("href"))
+            Assert.Contains("flu_logo", f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=gen_empresa&t=empresa&id=1")).a_str_html)
+        End Using
+    End Sub
+
 End Class

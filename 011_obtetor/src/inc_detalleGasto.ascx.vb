@@ -89,7 +89,7 @@ Partial Class controles_gas_inc_detalleGasto
 
     Private Sub s_cargarGrilla()
         Dim dtt_detalles As DataTable = samm_datos.gas_detalleGasto.f_dttgas_detalleGastos( _
-            "id_gasto=" & a_int_idRegistro, , "id,cat_catalogo_codigoInventario,detalleGasto,fecha_ff,valor,cantidad", f_str_empresaActual("gas_detalleGasto"))
+            "active = 1 and id_gasto=" & a_int_idRegistro, , "id,cat_catalogo_codigoInventario,detalleGasto,fecha_ff,valor,cantidad", f_str_empresaActual("gas_detalleGasto"))
 
         ' For each line this holds the comma-joined work-order prefixes, or 0 when the line has no
         ' work order.

@@ -594,6 +594,14 @@ Namespace capadatos.samm_datos
                 s_valor("id_documento.alquiler", value)
             End Set
         End Property
+        Public Property a_dat_fechaesperadapago_ff As Date
+            Get
+                Return f_dat("fechaesperadapago_ff")
+            End Get
+            Set(ByVal value As Date)
+                s_valor("fechaesperadapago_ff", value)
+            End Set
+        End Property
         Public Property a_str_pagoAlquiler As String
             Get
                 Return f_str("pagoAlquiler")

@@ -64,6 +64,7 @@ Namespace samm_logica
                     Dim l_obj_traza As New equ_trazabilidad(p_int_idUsuario)
                     l_obj_traza.a_int_id_equipo = l_obj_equipo.a_int_id
                     l_obj_traza.a_dbl_horometro = l_dbl_horometro
+                    l_obj_traza.a_int_id_tipoTrazabilidad = m_int_trazaLectura
                     l_obj_traza.a_dat_fecha_ff = l_dat_fecha
                     l_obj_traza.a_int_id_sucursal = l_obj_equipo.a_int_id_sucursal
                     l_obj_traza.a_int_id_tercero = l_obj_equipo.a_int_id_tercero

@@ -294,7 +294,7 @@ Namespace samm_logica
             Return l_obj_sw.ToString
         End Function
 
-        ''' <summary>El cobro de la liquidación: un pago del alquiler (equ_pagoAlquiler) por lo que se debe menos lo ya cobrado. "" o el mensaje.</summary>
+        ''' <summary>El cobro de la liquidación: un pago del alquiler (equ_pagoAlquiler), esperado hoy, por lo que se debe menos lo ya cobrado. "" o el mensaje.</summary>
         Public Shared Function f_str_cobrar(ByVal p_int_idAlquiler As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As String
             Dim l_dbl_total As Double, l_str_error As String = ""
             f_str_liquidar(p_int_idAlquiler, l_dbl_total, l_str_error)
@@ -305,6 +305,7 @@ Namespace samm_logica
             Dim l_obj As New equ_pagoAlquiler(p_int_idUsuario)
             l_obj.a_int_id_documento_alquiler = p_int_idAlquiler
             l_obj.a_dbl_valorPorCobrar = l_dbl_pendiente
+            l_obj.a_dat_fechaesperadapago_ff = Today
             l_obj.a_str_pagoAlquiler = New doc_documento(p_int_idAlquiler, -1).a_str_prefijo & "-" & Now.ToString("yyyyMMdd")
             Return l_obj.f_strInsertar(p_str_licencia, p_str_eid)
         End Function

@@ -136,8 +136,8 @@
     </asp:Panel>
     <asp:Panel ID="pnl_programar" runat="server">
         <table class="tbl_general">
-            <tr><td><asp:Label ID="lbl_inicio" runat="server" CssClass="lbl" /></td><td><samtags:FechaAvanzada ID="fecFechaIni" runat="server" /></td>
-                <td><asp:Label ID="lbl_final" runat="server" CssClass="lbl" /></td><td><samtags:FechaAvanzada ID="fecFechaFin" runat="server" /></td></tr>
+            <tr><td><asp:Label ID="lbl_inicio" runat="server" CssClass="lbl" /></td><td><samtags:FechaAvanzada ID="fecFechaIni" runat="server" a_str_prefijo="ff" /></td>
+                <td><asp:Label ID="lbl_final" runat="server" CssClass="lbl" /></td><td><samtags:FechaAvanzada ID="fecFechaFin" runat="server" a_str_prefijo="ff" /></td></tr>
             <tr><td><asp:Label ID="lbl_hinicio" runat="server" CssClass="lbl" /></td><td><samtags:FechaAvanzada ID="fecHoraIni" runat="server" /></td>
                 <td><asp:Label ID="lbl_hfin" runat="server" CssClass="lbl" /></td><td><samtags:FechaAvanzada ID="fecHoraFin" runat="server" /></td></tr>
             <tr><td><asp:Label ID="lbl_dia" runat="server" CssClass="lbl" /></td><td colspan="3"><asp:CheckBoxList ID="cblDiasSemana" runat="server" RepeatDirection="Horizontal" /></td></tr>

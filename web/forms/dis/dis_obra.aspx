@@ -1,1 +1,1 @@
-<%@ Page Language="VB" AutoEventWireup="false" Inherits="samm_web.frm_tabla" %>
+<%@ Page Language="VB" AutoEventWireup="false" Inherits="samm_web.frm_tabla" EnableEventValidation="false" %>
