@@ -90,13 +90,13 @@ Partial Class controles_gas_pop_deslegalizar
             ' Utilizamos la propiedad del boton par indicar que el proceso de aceptar fue satisfactorio
 
             lblMensaje.Text = f_str_textoDesdeArchivoRecurso("res_mensajes", "deslegalizacionExitosa")
-        Else
-            lblMensaje.Text = f_str_textoDesdeArchivoRecurso("res_mensajes", "errorFuncion")
         End If
         ' Utilizamos la propiedad del boton par indicar que el proceso de aceptar fue satisfactorio
 
         If lblMensaje.Text <> "" Then
             OnAceptar(New CommandEventArgs("deslegalizar", ""))
+        Else
+            lblMensaje.Text = f_str_textoDesdeArchivoRecurso("res_mensajes", "errorFuncion")
         End If
 
     End Sub
