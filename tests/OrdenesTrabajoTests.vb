@@ -10,21 +10,39 @@ Public Class OrdenesTrabajoTests
         Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, p_str_enlace))
     End Function
 
-    ' Un reporte técnico propio de la prueba: equipo, OT en curso con ese equipo y un cliente propio, una actividad y el reporte con una fila
-    ' de tiempo (2 h desde el 1/12/2026 8:00) del administrador. Devuelve (reporte, OT, equipo, actividad, fila).
+    ' Un cliente, un equipo y una OT en curso de ese equipo y cliente, propios de la prueba. Devuelve (OT, equipo).
+    Private Shared Function f_intV_ot(p_str As String) As Integer()
+        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", "Cliente " & p_str)
+        Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values (@e, @e, '01', uuid(), 1, now())", "@e", "Equipo " & p_str)
+        Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, id_tipodocumento, id_estadoTipoDocumento, id_equipo, id_tercero_cliente, eid, uid, id_usuario_creo, fecha_creo) " &
+                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where id_tipoDocumento = 2 and estadoTipoDocumento_codigo = 'CUR'), @e, @c, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & p_str, "@e", l_int_equipo, "@c", l_int_cliente)
+        f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@o, @e, '01', uuid(), 1, now())", "@o", l_int_ot, "@e", l_int_equipo)
+        Return {l_int_ot, l_int_equipo}
+    End Function
+
+    ' Nuevo (el ?prog= del bloque ya lo abre en nuevo) y Guardar en la página abierta en p_str_url, con el nombre p_str;
+    ' devuelve el id del reporte guardado.
+    Private Shared Function f_int_guardarNuevo(p_obj_nav As Navegador, p_str_url As String, p_str As String) As Integer
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, p_str_url))
+        If Not p_str_url.Contains("prog=") Then l_obj = f_obj_clic(p_obj_nav, l_obj, "imbNuevo")
+        f_obj_ok(p_obj_nav.f_seguir(p_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar", f_dic_campos(l_obj.a_str_html, "fld_reporteTecnico", p_str))))
+        Return CInt(f_obj_escalar("select id from ort_reporteTecnico where reporteTecnico = @r", "@r", p_str))
+    End Function
+
+    ' Un reporte técnico hecho en su página desde el bloque del tablero (?prog=) que programa al administrador 2 h desde el
+    ' 1/12/2026 8:00 en una OT propia (f_intV_ot) con una actividad. Devuelve (reporte, OT, equipo, actividad, fila del reporte).
     Private Shared Function f_intV_reporte() As Integer()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", "Cliente " & l_str)
-        Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values (@e, @e, '01', uuid(), 1, now())", "@e", "Equipo " & l_str)
-        Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, id_tipodocumento, id_estadoTipoDocumento, id_equipo, id_tercero_cliente, eid, uid, id_usuario_creo, fecha_creo) " &
-                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where id_tipoDocumento = 2 and estadoTipoDocumento_codigo = 'CUR'), @e, @c, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo, "@c", l_int_cliente)
-        f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@o, @e, '01', uuid(), 1, now())", "@o", l_int_ot, "@e", l_int_equipo)
+        Dim l_intV = f_intV_ot(l_str)
         Dim l_int_act = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", "Actividad " & l_str)
         f_int_ejecutar("insert into [cat_catalogo.actividad] (id, duracionEstimada, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, '01', uuid(), 1, now())", "@a", l_int_act)
-        Dim l_int_rep = f_int_insertar("insert into ort_reporteTecnico (reporteTecnico, numero, trabajos, eid, uid, id_usuario_creo, fecha_creo) values (@r, '7', 'Revisión', '01', uuid(), 1, now())", "@r", "Reporte " & l_str)
-        Dim l_int_fila = f_int_insertar("insert into ort_programacion (id_reporteTecnico, [id_documento.ot], id_usuario, [id_catalogo.actividad], desde_fh, duracion, hasta_fh, id_tipoProgramacion, eid, uid, id_usuario_creo, fecha_creo) " &
-                                        "values (@r, @o, 1, @a, '2026-12-01 08:00', 2, '2026-12-01 10:00', 6, '01', uuid(), 1, now())", "@r", l_int_rep, "@o", l_int_ot, "@a", l_int_act)
-        Return {l_int_rep, l_int_ot, l_int_equipo, l_int_act, l_int_fila}
+        Dim l_int_prog = f_int_insertar("insert into ort_programacion ([id_documento.ot], id_usuario, [id_catalogo.actividad], desde_fh, duracion, hasta_fh, id_tipoProgramacion, eid, uid, id_usuario_creo, fecha_creo) " &
+                                        "values (@o, 1, @a, '2026-12-01 08:00', 2, '2026-12-01 10:00', 3, '01', uuid(), 1, now())", "@o", l_intV(0), "@a", l_int_act)
+        Dim l_int_rep As Integer
+        Using l_obj_nav As New Navegador()
+            l_int_rep = f_int_guardarNuevo(l_obj_nav, STR_PAGINA & "?prog=" & l_int_prog, "Reporte " & l_str)
+        End Using
+        Return {l_int_rep, l_intV(0), l_intV(1), l_int_act, CInt(f_obj_escalar("select id from ort_programacion where id_reporteTecnico = @r", "@r", l_int_rep))}
     End Function
 
     ' Abre el reporte y su pestaña de equipos; p_str_subpestana (tiempos, variables, fallas …) si se da.
@@ -50,6 +68,25 @@ Public Class OrdenesTrabajoTests
             For Each l_str_tab In {"lnk_tiempos", "lnk_variables", "lnk_fallas", "lnk_observaciones", "lnk_pendientes"}
                 Assert.Contains(l_str_tab, l_obj.a_str_html)
             Next
+        End Using
+    End Sub
+
+    ' Nuevo en la página, sin OT: el reporte guardado se abre (con su firma) con una fila sin OT, y en la pestaña de equipos la
+    ' OT buscada la reemplaza; sin OT elegida lo avisa.
+    <Fact>
+    Public Sub reporteNuevo_SinOTLaEligeEnEquipos()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_ot = f_intV_ot(l_str)(0)
+        Using l_obj_nav As New Navegador()
+            Dim l_int_rep = f_int_guardarNuevo(l_obj_nav, STR_PAGINA, "Rep " & l_str)
+            Assert.Equal("0|6", CStr(f_obj_escalar("select concat([id_documento.ot], '|', id_tipoProgramacion) from ort_programacion where id_reporteTecnico = @r", "@r", l_int_rep)))
+            f_obj_ok(l_obj_nav.f_get("/forms/ort/rep_indicador.aspx?t=ort_reporteTecnico&key=f&r=1&id=" & l_int_rep & "&acep=1"))
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(l_obj_nav.f_get(STR_PAGINA & "?n=1&id=" & l_int_rep)), "lnk_inc_equipo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_crearOT")
+            Assert.Contains("Seleccione las OT", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "busOts_bti_busqueda", "busOts_txt_busqueda", CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_int_ot)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_crearOT", "busOts_drpListado", CStr(l_int_ot))
+            Assert.Equal(l_int_ot, CInt(f_obj_escalar("select [id_documento.ot] from ort_programacion where id_reporteTecnico = @r", "@r", l_int_rep)))
         End Using
     End Sub
 

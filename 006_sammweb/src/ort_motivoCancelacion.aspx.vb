@@ -69,8 +69,7 @@ Partial Class frm_ort_motivoCancelacion
 
     Protected Sub imbEliminar_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles imbEliminar.Click
         popupInterno.a_str_titulo = Resources.res_controles.eliminar
-        popupInterno.a_str_control = """
-"""
+        popupInterno.a_str_control = ""
         popupInterno.a_bol_mostrarSAMM = True
         popupInterno.a_str_parametro = "eliminar|" & Resources.res_mensajes.confirmarEliminacion & "|" & m_str_tabla & "|" & a_int_idRegistroSeleccionado
         popupInterno.a_bol_visible = True

@@ -817,6 +817,7 @@ Partial Class frm_ort_reporteTecnico
                     griPrincipal.a_int_valorSeleccionado = a_int_idRegistroSeleccionado
                 Else
                     griPrincipal.a_int_indiceSeleccionado = 0
+                    Reporte.f_str_crearReporteNuevo(m_obj_formulario.a_int_idRegistroSeleccionado, Val(Request.QueryString("ot")), Val(Request.QueryString("prog")), web.f_int_usuarioActual, web.f_str_empresaActual, web.f_str_licencia(True))
                 End If
                 griPrincipal.a_int_valorSeleccionado = m_obj_formulario.a_int_idRegistroSeleccionado
                 s_seleccionarItemGrilla(Me, New System.Web.UI.WebControls.CommandEventArgs("", m_obj_formulario.a_int_idRegistroSeleccionado))

@@ -86,6 +86,23 @@ Namespace samm_logica
             Return ""
         End Function
 
+        ''' <summary>
+        ''' La fila del reporte que se acaba de crear en su página (ort_reporteTecnico.aspx): la del bloque del tablero
+        ''' (?prog=: su OT, técnico, actividad, inicio y horas); si no, la de la OT (?ot=; 0 sin ella, que se elige luego en la
+        ''' pestaña de equipos) para el usuario, en el tiempo sugerido (f_dat_fechaReporte). "" o el error.
+        ''' </summary>
+        Public Shared Function f_str_crearReporteNuevo(ByVal p_int_idReporte As Integer, ByVal p_int_idOT As Integer, ByVal p_int_idProgramacion As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As String
+            Dim l_obj_reporte As New samm_datos.ort_reporteTecnico(p_int_idReporte, p_int_idUsuario)
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select [id_documento.ot] as ot, id_usuario, [id_catalogo.actividad] as actividad, desde_fh, duracion from ort_programacion where id = @p0", p_int_idProgramacion)
+            If l_dtt.Rows.Count > 0 Then
+                With l_dtt.Rows(0)
+                    Return f_str_crearReporte(CInt(!ot), l_obj_reporte, Convert.ToString(!actividad), False, CStr(!id_usuario), CDate(!desde_fh), CDbl(!duracion), "", p_int_idUsuario, p_str_eid, p_str_licencia, False)
+                End With
+            End If
+            Dim l_dat As Date = f_dat_fechaReporte(p_int_idOT, p_int_idUsuario, p_str_eid)
+            Return f_str_crearReporte(p_int_idOT, l_obj_reporte, "", False, CStr(p_int_idUsuario), l_dat, (f_dat_fechaReporteFin(p_int_idOT, p_int_idUsuario, p_str_eid) - l_dat).TotalHours, "", p_int_idUsuario, p_str_eid, p_str_licencia, False)
+        End Function
+
         ''' <summary>Lleva la OT al estado de ese código (tipo de documento 2); "" o el error.</summary>
         Public Shared Function f_str_cambiarEstado(ByVal p_int_idOT As Integer, ByVal p_str_codigo As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As String
             Dim l_int_estado As Integer = samm_logica.Documento.f_int_estadoDocumento(p_str_codigo, 2, p_str_eid)

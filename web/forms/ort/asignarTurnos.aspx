@@ -29,7 +29,7 @@
                         <samtags:BotonImagen ID="btiDisponibilidades" runat="server" ImageUrl="~/images/botones/disponibilidad.gif" ToolTip="Disponibilidad" CausesValidation="false" OnClick="btiDisponibilidades_Click" />
                         <samtags:BotonImagen ID="btiProgramacionAutomatica" runat="server" ImageUrl="~/images/botones/programacionAutomatica.gif" ToolTip="Programación automática" CausesValidation="false" OnClick="btiProgramacionAutomatica_Click" />
                         <samtags:BotonImagen ID="btiImprimir" runat="server" ImageUrl="~/images/botones/imprimir.gif" ToolTip="Imprimir" CausesValidation="false" />
-                        <samtags:BotonImagen ID="btnEliminar" runat="server" ImageUrl="~/images/botones/eliminar.gif" ToolTip="Eliminar" CausesValidation="false" Visible="false" />
+                        <samtags:BotonImagen ID="btnEliminar" runat="server" ImageUrl="~/images/botones/eliminar.gif" ToolTip="Eliminar" CausesValidation="false" OnClick="btiCerrarEliminarProgramacion_Click" />
                         <asp:Label ID="lbl_horarioLaboralNormal" runat="server" CssClass="lbl_horarioLaboral" />
                         <asp:CheckBox ID="chb_calendarioCompleto" runat="server" Text="Día completo" AutoPostBack="true" />
                         <asp:CheckBox ID="chkDisponibles" runat="server" Text="Disponibles" AutoPostBack="true" OnCheckedChanged="s_seleccionarTipoProgramacion" />
