@@ -90,6 +90,70 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
+    ' Busca el equipo de nombre p_str en la pestaña de equipos y lo elige (la lista de sus OT abiertas más "crear OT").
+    Private Shared Function f_obj_elegirEquipo(p_obj_nav As Navegador, p_obj As Respuesta, p_str As String, p_int_equipo As Integer) As Respuesta
+        Dim l_obj = f_obj_clic(p_obj_nav, p_obj, "bus_equipo_bti_busqueda", "bus_equipo_txt_busqueda", p_str)
+        Dim l_str_lista = Navegador.f_str_nombre(l_obj.a_str_html, "bus_equipo_drpListado")
+        Return f_obj_ok(p_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_lista, New Dictionary(Of String, String) From {{l_str_lista, CStr(p_int_equipo)}}))
+    End Function
+
+    ' Pestaña de equipos: a la OT del reporte se le suma la OT abierta de otro equipo y una OT nueva para un tercero; la grilla
+    ' lista las tres, y elegida la segunda, quitarla la deja fuera del reporte.
+    <Fact>
+    Public Sub equipos_AsignaCreaYQuitaOT()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_intV2 = f_intV_ot(l_str & "b")
+        Dim l_intV3 = f_intV_ot(l_str & "c")
+        Dim l_str_ots = "select count(distinct [id_documento.ot]) from ort_programacion where id_reporteTecnico = @r and active = 1"
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV(0)), "Equipo " & l_str & "b", l_intV2(1))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_crearOT", "drp_ots", CStr(l_intV2(0)))
+            Assert.Equal(2L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_elegirEquipo(l_obj_nav, l_obj, "Equipo " & l_str & "c", l_intV3(1)), "bti_crearOT", "drp_ots", "0")
+            Assert.Equal(3L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ort_programacion p join doc_documento d on d.id = p.[id_documento.ot] where p.id_reporteTecnico = @r and d.id_equipo = @e and d.id <> @o", "@r", l_intV(0), "@e", l_intV3(1), "@o", l_intV3(0))))
+            Dim l_str_numero = "OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV2(0)))
+            Assert.Equal(3, f_int_contar(Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos"), "OT-"))
+            Dim l_str_destino = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*lnk_documento)[^>]*>" & l_str_numero & "<").Groups(1).Value
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_destino)), "bti_eliminar")
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where id_reporteTecnico = @r and [id_documento.ot] = @o and active = 1", "@r", l_intV(0), "@o", l_intV2(0))))
+            Assert.Equal(2L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
+        End Using
+    End Sub
+
+    ' interfaces/servicio/reporte.aspx: "Reportar" de la OT móvil (type=mob) lleva al reporte paso a paso de la OT; sin él, a un
+    ' reporte nuevo de la página para la OT, que al guardarse queda con ella.
+    <Fact>
+    Public Sub reporteInterfaz_LlevaAlMovilOAlReporteDeLaOT()
+        Dim l_int_ot = f_intV_ot(Guid.NewGuid().ToString("N").Substring(0, 6))(0)
+        Dim l_str = "Rep " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Using l_obj_nav As New Navegador()
+            Assert.Contains("/mob/srv/rep_1.aspx?ot=" & l_int_ot, f_obj_ok(f_obj_entrar(l_obj_nav, "/interfaces/servicio/reporte.aspx?idot=" & l_int_ot & "&type=mob")).a_str_url)
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/interfaces/servicio/reporte.aspx?idot=" & l_int_ot))
+            f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar", f_dic_campos(l_obj.a_str_html, "fld_reporteTecnico", l_str))))
+            Assert.Equal(l_int_ot, CInt(f_obj_escalar("select p.[id_documento.ot] from ort_programacion p join ort_reporteTecnico r on r.id = p.id_reporteTecnico where r.reporteTecnico = @r", "@r", l_str)))
+        End Using
+    End Sub
+
+    ' Eliminar programación del tablero (ort/pop_eliminarProgramacion.ascx): sin bloque marcado lo avisa; marcados dos bloques
+    ' de la semana, los quita.
+    <Fact>
+    Public Sub eliminarProgramacion_QuitaDosBloques()
+        Dim l_dat = Date.Today.AddDays(-((CInt(Date.Today.DayOfWeek) + 6) Mod 7)).AddHours(7)
+        Dim l_str = "Bloque " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_intV = {1, 2}.Select(Function(i) f_int_insertar("insert into ort_programacion (id_usuario, id_tipoProgramacion, desde_fh, duracion, hasta_fh, programacion, eid, uid, id_usuario_creo, fecha_creo) " &
+                                                              "values (1, 2, @d, 1, date_add(@d, interval 1 hour), @p, '01', uuid(), 1, now())", "@d", l_dat.AddHours(i), "@p", l_str & i)).ToArray
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/asignarTurnos.aspx")), "btnEliminar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_eliminar")
+            Assert.Contains("No hay un registro seleccionado", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            Dim l_lst = l_intV.Select(Function(i) Regex.Match(l_obj.a_str_html, "name=""([^""]*cbl_programaciones\$\d+)""[^>]*value=""" & i & """").Groups(1).Value).ToArray
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_eliminar", l_lst(0), CStr(l_intV(0)), l_lst(1), CStr(l_intV(1)))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where programacion like @p and active = 1", "@p", l_str & "%")))
+        End Using
+    End Sub
+
     ' Tiempos: la pestaña lista la actividad del reporte y guarda la duración que da su nueva hora final; una hora final
     ' anterior al inicio no cambia nada.
     <Fact>
@@ -213,9 +277,10 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
-    ' Motivos de cancelación y departamentos de solicitud: cada página, desde el menú, guarda un registro nuevo de su tabla.
+    ' Motivos de cancelación y departamentos de solicitud: cada página, desde el menú, guarda un registro nuevo de su tabla y
+    ' lo elimina tras confirmar.
     <Fact>
-    Public Sub motivosYDepartamentos_GuardanRegistroNuevo()
+    Public Sub motivosYDepartamentos_GuardanYEliminan()
         For Each l_str_tabla In {"ort_motivoCancelacion", "ort_departamentoSolicitud"}
             Dim l_str_campo = l_str_tabla.Substring(4)
             Dim l_str = "Registro " & Guid.NewGuid().ToString("N").Substring(0, 8)
@@ -225,6 +290,9 @@ Public Class OrdenesTrabajoTests
                 l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ort/" & l_str_tabla & ".aspx")), "imbNuevo")
                 l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_" & l_str_campo, l_str, "fld_" & l_str_campo & "_codigo", "C1")
                 Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from " & l_str_tabla & " where " & l_str_campo & " = @n and active = 1", "@n", l_str)))
+                l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ort/" & l_str_tabla & ".aspx?id=" & CStr(f_obj_escalar("select id from " & l_str_tabla & " where " & l_str_campo & " = @n", "@n", l_str)))), "imbEliminar")
+                f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar"))
+                Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from " & l_str_tabla & " where " & l_str_campo & " = @n and active = 1", "@n", l_str)))
             End Using
         Next
     End Sub
@@ -232,7 +300,7 @@ Public Class OrdenesTrabajoTests
     ' Una imagen PNG de 1x1 como firma dibujada.
     Private Const STR_FIRMA As String = "data:image/png;base64,iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNkYPhfDwAChwGA60e6kgAAAABJRU5ErkJggg=="
 
-    ' Firma del reporte (forms/ort/rep_indicador.aspx, como la abre la barra): muestra el reporte y su enlace público; la
+    ' Firma del reporte (formNuevo t=firma, como la abre la barra, que lleva a forms/ort/rep_indicador.aspx): muestra el reporte y su enlace público; la
     ' firma dibujada queda en gen_firma y el PDF firmado en archivos/; la ventana de correo sin destinatarios lo dice y
     ' con uno envía el reporte.
     <Fact>
@@ -241,7 +309,7 @@ Public Class OrdenesTrabajoTests
         Dim l_int_r = CInt(f_obj_escalar("select id from rep_reporte where reporte_codigo = 'formatos/reporteTecnico'"))
         s_borrar_correos()
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/rep_indicador.aspx?t=ort_reporteTecnico&key=f&r=" & l_int_r & "&id=" & l_intV(0) & "&acep=1"))
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=ort_reporteTecnico&t=firma&qry=r=" & l_int_r & "|id=" & l_intV(0) & "|acep=1"))
             Assert.Contains("servicios/reporte/rep_indicador.aspx?qry=", l_obj.a_str_html)
             l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", f_dic_campos(l_obj.a_str_html, "hdd_image", STR_FIRMA, "txt_nombre", "Cliente", "chk_envioCorreo", "on")))
             Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from gen_firma where idObjeto = @i and tabla = 'ort_reporteTecnico'", "@i", l_intV(0))))
