@@ -54,7 +54,7 @@ Public Class OrdenesTrabajoTests
     End Function
 
     ' Desde el menú: la página lista el reporte, su barra abre las búsquedas de OT y la pestaña de equipos muestra la OT del
-    ' reporte con sus pestañas.
+    ' reporte con sus pestañas, que abren observaciones y pendientes.
     <Fact>
     Public Sub reporteTecnico_DesdeElMenuConPestanaDeEquipos()
         Dim l_intV = f_intV_reporte()
@@ -68,6 +68,7 @@ Public Class OrdenesTrabajoTests
             For Each l_str_tab In {"lnk_tiempos", "lnk_variables", "lnk_fallas", "lnk_observaciones", "lnk_pendientes"}
                 Assert.Contains(l_str_tab, l_obj.a_str_html)
             Next
+            f_obj_enlace(l_obj_nav, f_obj_enlace(l_obj_nav, l_obj, "lnk_observaciones"), "lnk_pendientes")
         End Using
     End Sub
 
@@ -322,7 +323,7 @@ Public Class OrdenesTrabajoTests
     End Sub
 
     ' Enlace público (servicios/reporte/rep_indicador.aspx, el que arma la firma con los parámetros cifrados): sin sesión
-    ' muestra el PDF del reporte; con el parámetro alterado (no se descifra) no se generan los parámetros y no hay reporte.
+    ' muestra el PDF del reporte y guarda el firmado; con el parámetro alterado (no se descifra) no se generan los parámetros y no hay reporte.
     <Fact>
     Public Sub enlacePublico_MuestraElReporteYRechazaParametroAlterado()
         Dim l_intV = f_intV_reporte()
@@ -336,6 +337,9 @@ Public Class OrdenesTrabajoTests
             Dim l_obj = f_obj_ok(l_obj_nav.f_get("/" & l_str_enlace))
             Dim l_str_pdf = Regex.Match(l_obj.a_str_html, "<object data=""\.\./\.\./(archivos/temp/publica/[^""]+\.pdf)""").Groups(1).Value
             Assert.StartsWith("%PDF", f_obj_ok(l_obj_nav.f_get("/" & l_str_pdf)).a_str_html)
+            f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", f_dic_campos(l_obj.a_str_html, "hdd_image", STR_FIRMA, "txt_nombre", "Cliente"))))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from gen_firma where idObjeto = @i and tabla = 'ort_reporteTecnico'", "@i", l_intV(0))))
+            Assert.NotEmpty(Directory.GetFiles(Path.Combine(a_str_sitio, "archivos", "ort_reporteTecnico", CStr(l_intV(0))), "*.pdf"))
             l_obj = l_obj_nav.f_get("/" & l_str_enlace.Substring(0, l_str_enlace.Length - 2))
             Assert.NotEqual(200, l_obj.a_int_estado)
             Assert.DoesNotContain("<object", l_obj.a_str_html)
