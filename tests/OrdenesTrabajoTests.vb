@@ -10,21 +10,39 @@ Public Class OrdenesTrabajoTests
         Return f_obj_ok(p_obj_nav.f_clic_enlace(p_obj.a_str_html, p_obj.a_str_url, p_str_enlace))
     End Function
 
-    ' Un reporte técnico propio de la prueba: equipo, OT en curso con ese equipo y un cliente propio, una actividad y el reporte con una fila
-    ' de tiempo (2 h desde el 1/12/2026 8:00) del administrador. Devuelve (reporte, OT, equipo, actividad, fila).
+    ' Un cliente, un equipo y una OT en curso de ese equipo y cliente, propios de la prueba. Devuelve (OT, equipo).
+    Private Shared Function f_intV_ot(p_str As String) As Integer()
+        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", "Cliente " & p_str)
+        Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values (@e, @e, '01', uuid(), 1, now())", "@e", "Equipo " & p_str)
+        Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, id_tipodocumento, id_estadoTipoDocumento, id_equipo, id_tercero_cliente, eid, uid, id_usuario_creo, fecha_creo) " &
+                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where id_tipoDocumento = 2 and estadoTipoDocumento_codigo = 'CUR'), @e, @c, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & p_str, "@e", l_int_equipo, "@c", l_int_cliente)
+        f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@o, @e, '01', uuid(), 1, now())", "@o", l_int_ot, "@e", l_int_equipo)
+        Return {l_int_ot, l_int_equipo}
+    End Function
+
+    ' Nuevo (el ?prog= del bloque ya lo abre en nuevo) y Guardar en la página abierta en p_str_url, con el nombre p_str;
+    ' devuelve el id del reporte guardado.
+    Private Shared Function f_int_guardarNuevo(p_obj_nav As Navegador, p_str_url As String, p_str As String) As Integer
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, p_str_url))
+        If Not p_str_url.Contains("prog=") Then l_obj = f_obj_clic(p_obj_nav, l_obj, "imbNuevo")
+        f_obj_ok(p_obj_nav.f_seguir(p_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar", f_dic_campos(l_obj.a_str_html, "fld_reporteTecnico", p_str))))
+        Return CInt(f_obj_escalar("select id from ort_reporteTecnico where reporteTecnico = @r", "@r", p_str))
+    End Function
+
+    ' Un reporte técnico hecho en su página desde el bloque del tablero (?prog=) que programa al administrador 2 h desde el
+    ' 1/12/2026 8:00 en una OT propia (f_intV_ot) con una actividad. Devuelve (reporte, OT, equipo, actividad, fila del reporte).
     Private Shared Function f_intV_reporte() As Integer()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim l_int_cliente = f_int_insertar("insert into ter_tercero (tercero, eid, uid, id_usuario_creo, fecha_creo) values (@t, '01', uuid(), 1, now())", "@t", "Cliente " & l_str)
-        Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, id_usuario_creo, fecha_creo) values (@e, @e, '01', uuid(), 1, now())", "@e", "Equipo " & l_str)
-        Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, id_tipodocumento, id_estadoTipoDocumento, id_equipo, id_tercero_cliente, eid, uid, id_usuario_creo, fecha_creo) " &
-                                      "select @d, 100 + count(*), 'OT', now(), 2, (select id from doc_estadoTipoDocumento where id_tipoDocumento = 2 and estadoTipoDocumento_codigo = 'CUR'), @e, @c, '01', uuid(), 1, now() from doc_documento", "@d", "OT " & l_str, "@e", l_int_equipo, "@c", l_int_cliente)
-        f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, uid, id_usuario_creo, fecha_creo) values (@o, @e, '01', uuid(), 1, now())", "@o", l_int_ot, "@e", l_int_equipo)
+        Dim l_intV = f_intV_ot(l_str)
         Dim l_int_act = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", "Actividad " & l_str)
         f_int_ejecutar("insert into [cat_catalogo.actividad] (id, duracionEstimada, eid, uid, id_usuario_creo, fecha_creo) values (@a, 1, '01', uuid(), 1, now())", "@a", l_int_act)
-        Dim l_int_rep = f_int_insertar("insert into ort_reporteTecnico (reporteTecnico, numero, trabajos, eid, uid, id_usuario_creo, fecha_creo) values (@r, '7', 'Revisión', '01', uuid(), 1, now())", "@r", "Reporte " & l_str)
-        Dim l_int_fila = f_int_insertar("insert into ort_programacion (id_reporteTecnico, [id_documento.ot], id_usuario, [id_catalogo.actividad], desde_fh, duracion, hasta_fh, id_tipoProgramacion, eid, uid, id_usuario_creo, fecha_creo) " &
-                                        "values (@r, @o, 1, @a, '2026-12-01 08:00', 2, '2026-12-01 10:00', 6, '01', uuid(), 1, now())", "@r", l_int_rep, "@o", l_int_ot, "@a", l_int_act)
-        Return {l_int_rep, l_int_ot, l_int_equipo, l_int_act, l_int_fila}
+        Dim l_int_prog = f_int_insertar("insert into ort_programacion ([id_documento.ot], id_usuario, [id_catalogo.actividad], desde_fh, duracion, hasta_fh, id_tipoProgramacion, eid, uid, id_usuario_creo, fecha_creo) " &
+                                        "values (@o, 1, @a, '2026-12-01 08:00', 2, '2026-12-01 10:00', 3, '01', uuid(), 1, now())", "@o", l_intV(0), "@a", l_int_act)
+        Dim l_int_rep As Integer
+        Using l_obj_nav As New Navegador()
+            l_int_rep = f_int_guardarNuevo(l_obj_nav, STR_PAGINA & "?prog=" & l_int_prog, "Reporte " & l_str)
+        End Using
+        Return {l_int_rep, l_intV(0), l_intV(1), l_int_act, CInt(f_obj_escalar("select id from ort_programacion where id_reporteTecnico = @r", "@r", l_int_rep))}
     End Function
 
     ' Abre el reporte y su pestaña de equipos; p_str_subpestana (tiempos, variables, fallas …) si se da.
@@ -36,7 +54,7 @@ Public Class OrdenesTrabajoTests
     End Function
 
     ' Desde el menú: la página lista el reporte, su barra abre las búsquedas de OT y la pestaña de equipos muestra la OT del
-    ' reporte con sus pestañas.
+    ' reporte con sus pestañas, que abren observaciones y pendientes.
     <Fact>
     Public Sub reporteTecnico_DesdeElMenuConPestanaDeEquipos()
         Dim l_intV = f_intV_reporte()
@@ -50,6 +68,90 @@ Public Class OrdenesTrabajoTests
             For Each l_str_tab In {"lnk_tiempos", "lnk_variables", "lnk_fallas", "lnk_observaciones", "lnk_pendientes"}
                 Assert.Contains(l_str_tab, l_obj.a_str_html)
             Next
+            f_obj_enlace(l_obj_nav, f_obj_enlace(l_obj_nav, l_obj, "lnk_observaciones"), "lnk_pendientes")
+        End Using
+    End Sub
+
+    ' Nuevo en la página, sin OT: el reporte guardado se abre (con su firma) con una fila sin OT, y en la pestaña de equipos la
+    ' OT buscada la reemplaza; sin OT elegida lo avisa.
+    <Fact>
+    Public Sub reporteNuevo_SinOTLaEligeEnEquipos()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_ot = f_intV_ot(l_str)(0)
+        Using l_obj_nav As New Navegador()
+            Dim l_int_rep = f_int_guardarNuevo(l_obj_nav, STR_PAGINA, "Rep " & l_str)
+            Assert.Equal("0|6", CStr(f_obj_escalar("select concat([id_documento.ot], '|', id_tipoProgramacion) from ort_programacion where id_reporteTecnico = @r", "@r", l_int_rep)))
+            f_obj_ok(l_obj_nav.f_get("/forms/ort/rep_indicador.aspx?t=ort_reporteTecnico&key=f&r=1&id=" & l_int_rep & "&acep=1"))
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(l_obj_nav.f_get(STR_PAGINA & "?n=1&id=" & l_int_rep)), "lnk_inc_equipo")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_crearOT")
+            Assert.Contains("Seleccione las OT", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "busOts_bti_busqueda", "busOts_txt_busqueda", CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_int_ot)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_crearOT", "busOts_drpListado", CStr(l_int_ot))
+            Assert.Equal(l_int_ot, CInt(f_obj_escalar("select [id_documento.ot] from ort_programacion where id_reporteTecnico = @r", "@r", l_int_rep)))
+        End Using
+    End Sub
+
+    ' Busca el equipo de nombre p_str en la pestaña de equipos y lo elige (la lista de sus OT abiertas más "crear OT").
+    Private Shared Function f_obj_elegirEquipo(p_obj_nav As Navegador, p_obj As Respuesta, p_str As String, p_int_equipo As Integer) As Respuesta
+        Dim l_obj = f_obj_clic(p_obj_nav, p_obj, "bus_equipo_bti_busqueda", "bus_equipo_txt_busqueda", p_str)
+        Dim l_str_lista = Navegador.f_str_nombre(l_obj.a_str_html, "bus_equipo_drpListado")
+        Return f_obj_ok(p_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_lista, New Dictionary(Of String, String) From {{l_str_lista, CStr(p_int_equipo)}}))
+    End Function
+
+    ' Pestaña de equipos: a la OT del reporte se le suma la OT abierta de otro equipo y una OT nueva para un tercero; la grilla
+    ' lista las tres, y elegida la segunda, quitarla la deja fuera del reporte.
+    <Fact>
+    Public Sub equipos_AsignaCreaYQuitaOT()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_intV2 = f_intV_ot(l_str & "b")
+        Dim l_intV3 = f_intV_ot(l_str & "c")
+        Dim l_str_ots = "select count(distinct [id_documento.ot]) from ort_programacion where id_reporteTecnico = @r and active = 1"
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV(0)), "Equipo " & l_str & "b", l_intV2(1))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_crearOT", "drp_ots", CStr(l_intV2(0)))
+            Assert.Equal(2L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_elegirEquipo(l_obj_nav, l_obj, "Equipo " & l_str & "c", l_intV3(1)), "bti_crearOT", "drp_ots", "0")
+            Assert.Equal(3L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ort_programacion p join doc_documento d on d.id = p.[id_documento.ot] where p.id_reporteTecnico = @r and d.id_equipo = @e and d.id <> @o", "@r", l_intV(0), "@e", l_intV3(1), "@o", l_intV3(0))))
+            Dim l_str_numero = "OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV2(0)))
+            Assert.Equal(3, f_int_contar(Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos"), "OT-"))
+            Dim l_str_destino = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*lnk_documento)[^>]*>" & l_str_numero & "<").Groups(1).Value
+            l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_destino)), "bti_eliminar")
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where id_reporteTecnico = @r and [id_documento.ot] = @o and active = 1", "@r", l_intV(0), "@o", l_intV2(0))))
+            Assert.Equal(2L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
+        End Using
+    End Sub
+
+    ' interfaces/servicio/reporte.aspx: "Reportar" de la OT móvil (type=mob) lleva al reporte paso a paso de la OT; sin él, a un
+    ' reporte nuevo de la página para la OT, que al guardarse queda con ella.
+    <Fact>
+    Public Sub reporteInterfaz_LlevaAlMovilOAlReporteDeLaOT()
+        Dim l_int_ot = f_intV_ot(Guid.NewGuid().ToString("N").Substring(0, 6))(0)
+        Dim l_str = "Rep " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Using l_obj_nav As New Navegador()
+            Assert.Contains("/mob/srv/rep_1.aspx?ot=" & l_int_ot, f_obj_ok(f_obj_entrar(l_obj_nav, "/interfaces/servicio/reporte.aspx?idot=" & l_int_ot & "&type=mob")).a_str_url)
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/interfaces/servicio/reporte.aspx?idot=" & l_int_ot))
+            f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar", f_dic_campos(l_obj.a_str_html, "fld_reporteTecnico", l_str))))
+            Assert.Equal(l_int_ot, CInt(f_obj_escalar("select p.[id_documento.ot] from ort_programacion p join ort_reporteTecnico r on r.id = p.id_reporteTecnico where r.reporteTecnico = @r", "@r", l_str)))
+        End Using
+    End Sub
+
+    ' Eliminar programación del tablero (ort/pop_eliminarProgramacion.ascx): sin bloque marcado lo avisa; marcados dos bloques
+    ' de la semana, los quita.
+    <Fact>
+    Public Sub eliminarProgramacion_QuitaDosBloques()
+        Dim l_dat = Date.Today.AddDays(-((CInt(Date.Today.DayOfWeek) + 6) Mod 7)).AddHours(7)
+        Dim l_str = "Bloque " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_intV = {1, 2}.Select(Function(i) f_int_insertar("insert into ort_programacion (id_usuario, id_tipoProgramacion, desde_fh, duracion, hasta_fh, programacion, eid, uid, id_usuario_creo, fecha_creo) " &
+                                                              "values (1, 2, @d, 1, date_add(@d, interval 1 hour), @p, '01', uuid(), 1, now())", "@d", l_dat.AddHours(i), "@p", l_str & i)).ToArray
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/asignarTurnos.aspx")), "btnEliminar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_eliminar")
+            Assert.Contains("No hay un registro seleccionado", Navegador.f_str_sin_etiquetas(l_obj.a_str_html))
+            Dim l_lst = l_intV.Select(Function(i) Regex.Match(l_obj.a_str_html, "name=""([^""]*cbl_programaciones\$\d+)""[^>]*value=""" & i & """").Groups(1).Value).ToArray
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_eliminar", l_lst(0), CStr(l_intV(0)), l_lst(1), CStr(l_intV(1)))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where programacion like @p and active = 1", "@p", l_str & "%")))
         End Using
     End Sub
 
@@ -176,9 +278,10 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
-    ' Motivos de cancelación y departamentos de solicitud: cada página, desde el menú, guarda un registro nuevo de su tabla.
+    ' Motivos de cancelación y departamentos de solicitud: cada página, desde el menú, guarda un registro nuevo de su tabla y
+    ' lo elimina tras confirmar.
     <Fact>
-    Public Sub motivosYDepartamentos_GuardanRegistroNuevo()
+    Public Sub motivosYDepartamentos_GuardanYEliminan()
         For Each l_str_tabla In {"ort_motivoCancelacion", "ort_departamentoSolicitud"}
             Dim l_str_campo = l_str_tabla.Substring(4)
             Dim l_str = "Registro " & Guid.NewGuid().ToString("N").Substring(0, 8)
@@ -188,6 +291,9 @@ Public Class OrdenesTrabajoTests
                 l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ort/" & l_str_tabla & ".aspx")), "imbNuevo")
                 l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_" & l_str_campo, l_str, "fld_" & l_str_campo & "_codigo", "C1")
                 Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from " & l_str_tabla & " where " & l_str_campo & " = @n and active = 1", "@n", l_str)))
+                l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ort/" & l_str_tabla & ".aspx?id=" & CStr(f_obj_escalar("select id from " & l_str_tabla & " where " & l_str_campo & " = @n", "@n", l_str)))), "imbEliminar")
+                f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_aceptar"))
+                Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from " & l_str_tabla & " where " & l_str_campo & " = @n and active = 1", "@n", l_str)))
             End Using
         Next
     End Sub
@@ -195,7 +301,7 @@ Public Class OrdenesTrabajoTests
     ' Una imagen PNG de 1x1 como firma dibujada.
     Private Const STR_FIRMA As String = "data:image/png;base64,iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mNkYPhfDwAChwGA60e6kgAAAABJRU5ErkJggg=="
 
-    ' Firma del reporte (forms/ort/rep_indicador.aspx, como la abre la barra): muestra el reporte y su enlace público; la
+    ' Firma del reporte (formNuevo t=firma, como la abre la barra, que lleva a forms/ort/rep_indicador.aspx): muestra el reporte y su enlace público; la
     ' firma dibujada queda en gen_firma y el PDF firmado en archivos/; la ventana de correo sin destinatarios lo dice y
     ' con uno envía el reporte.
     <Fact>
@@ -204,7 +310,7 @@ Public Class OrdenesTrabajoTests
         Dim l_int_r = CInt(f_obj_escalar("select id from rep_reporte where reporte_codigo = 'formatos/reporteTecnico'"))
         s_borrar_correos()
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/rep_indicador.aspx?t=ort_reporteTecnico&key=f&r=" & l_int_r & "&id=" & l_intV(0) & "&acep=1"))
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=ort_reporteTecnico&t=firma&qry=r=" & l_int_r & "|id=" & l_intV(0) & "|acep=1"))
             Assert.Contains("servicios/reporte/rep_indicador.aspx?qry=", l_obj.a_str_html)
             l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", f_dic_campos(l_obj.a_str_html, "hdd_image", STR_FIRMA, "txt_nombre", "Cliente", "chk_envioCorreo", "on")))
             Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from gen_firma where idObjeto = @i and tabla = 'ort_reporteTecnico'", "@i", l_intV(0))))
@@ -217,7 +323,7 @@ Public Class OrdenesTrabajoTests
     End Sub
 
     ' Enlace público (servicios/reporte/rep_indicador.aspx, el que arma la firma con los parámetros cifrados): sin sesión
-    ' muestra el PDF del reporte; con el parámetro alterado (no se descifra) no se generan los parámetros y no hay reporte.
+    ' muestra el PDF del reporte y guarda el firmado; con el parámetro alterado (no se descifra) no se generan los parámetros y no hay reporte.
     <Fact>
     Public Sub enlacePublico_MuestraElReporteYRechazaParametroAlterado()
         Dim l_intV = f_intV_reporte()
@@ -231,6 +337,9 @@ Public Class OrdenesTrabajoTests
             Dim l_obj = f_obj_ok(l_obj_nav.f_get("/" & l_str_enlace))
             Dim l_str_pdf = Regex.Match(l_obj.a_str_html, "<object data=""\.\./\.\./(archivos/temp/publica/[^""]+\.pdf)""").Groups(1).Value
             Assert.StartsWith("%PDF", f_obj_ok(l_obj_nav.f_get("/" & l_str_pdf)).a_str_html)
+            f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", f_dic_campos(l_obj.a_str_html, "hdd_image", STR_FIRMA, "txt_nombre", "Cliente"))))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from gen_firma where idObjeto = @i and tabla = 'ort_reporteTecnico'", "@i", l_intV(0))))
+            Assert.NotEmpty(Directory.GetFiles(Path.Combine(a_str_sitio, "archivos", "ort_reporteTecnico", CStr(l_intV(0))), "*.pdf"))
             l_obj = l_obj_nav.f_get("/" & l_str_enlace.Substring(0, l_str_enlace.Length - 2))
             Assert.NotEqual(200, l_obj.a_int_estado)
             Assert.DoesNotContain("<object", l_obj.a_str_html)
