@@ -40,8 +40,8 @@ Namespace Global.samm_web
         End Sub
 
         ''' <summary>
-        ''' Lo que sigue a insertar un documento: su número por prefijo (p_int_numero), los ítems del documento duplicado o,
-        ''' si el flujo lo pide, los del documento padre, y su primer estado en la historia; "" o el error.
+        ''' Lo que sigue a insertar un documento en su página (el insert ya le dio estado e historia): su número por prefijo
+        ''' (p_int_numero), y los ítems del documento duplicado o, si el flujo lo pide, los del documento padre; "" o el error.
         ''' </summary>
         Public Shared Function f_str_accionesAlCrearDocumento(ByVal p_int_idDuplicar As Integer, ByVal p_int_idDocumento As Integer, ByRef p_int_numero As Integer) As String
             Dim l_str As String = Documento.f_str_numerarDocumento(p_int_idDocumento, p_int_numero, web.f_str_empresaActual())
@@ -54,9 +54,6 @@ Namespace Global.samm_web
                 If Documento.f_int_validaReplicarItemsEnFlujoDocumento(l_obj_padre.a_int_id_subtipoDocumento, l_obj_padre.a_int_id_estadoTipoDocumento, l_obj.a_int_id_subtipoDocumento, web.f_str_empresaActual) = enu_replicarItems.todos Then
                     l_str = Documento.f_str_copiarItems(l_obj.a_int_id_documento, p_int_idDocumento, web.f_int_usuarioActual)
                 End If
-            End If
-            If l_str = "" AndAlso l_obj.a_int_id_estadoTipoDocumento > 0 Then
-                l_str = New Documento().f_str_cambiarEstadoDocumento(l_obj, l_obj.a_int_id_estadoTipoDocumento, web.f_str_empresaActual, web.f_str_licencia(True), web.f_int_usuarioActual, web.f_str_empresaActual, web.f_str_empresaActual)
             End If
             Return l_str
         End Function

@@ -12,6 +12,12 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        ''' <summary>Todo documento nuevo, venga del camino que venga, toma aquí su número, estado inicial e historia (Documento.f_str_alCrearDocumento) y se recarga con ellos.</summary>
+        Protected Overrides Function f_str_alInsertar() As String
+            Dim l_str As String = samm_logica.Documento.f_str_alCrearDocumento(Me, m_int_idUsuario)
+            If l_str = "" Then s_cargar(a_int_id)
+            Return l_str
+        End Function
         Public Property a_dat_fecha_fh As Date
             Get
                 Return f_dat("fecha_fh")

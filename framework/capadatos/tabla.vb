@@ -37,7 +37,7 @@ Namespace capadatos.samm_datos
             s_cargar(p_int_id)
         End Sub
 
-        Private Sub s_cargar(ByVal p_int_id As Integer)
+        Protected Sub s_cargar(ByVal p_int_id As Integer)
             For Each l_str_tabla As String In f_strV_tablas()
                 Dim l_dtt As DataTable = Idae.f_dtt_consultar("select * from [" & l_str_tabla & "] where id = @p0", p_int_id)
                 If l_dtt.Rows.Count = 0 Then Exit For
@@ -206,7 +206,13 @@ Namespace capadatos.samm_datos
                 End Try
             End Function)
             If l_str = "" Then m_lst_modificados.Clear()
+            If l_str = "" Then l_str = f_str_alInsertar()
             Return l_str
+        End Function
+
+        ''' <summary>Lo que la clase hace con su registro recién insertado (fuera de la transacción del insert); "" o el error.</summary>
+        Protected Overridable Function f_str_alInsertar() As String
+            Return ""
         End Function
 
         ''' <summary>Guarda los campos asignados desde la carga; devuelve "" o el error.</summary>

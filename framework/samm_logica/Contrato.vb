@@ -199,7 +199,6 @@ Namespace samm_logica
             p_obj.a_int_id_estadoTipoDocumento = Documento.f_int_estadoInicial(CType(p_int_idSubtipo, enu_subTipoDocumento), "")
             p_obj.a_int_id_prioridadDocumento = If(l_dtt_prioridad.Rows.Count = 0, 0, CInt(l_dtt_prioridad.Rows(0)(0)))
             p_obj.a_str_prefijo = l_str_prefijo
-            p_obj.a_int_documento_numero = CInt(capadatos.Idae.f_dtt_consultar("select coalesce(max(documento_numero), 0) + 1 from doc_documento where prefijo = @p0", l_str_prefijo).Rows(0)(0))
             p_obj.a_dat_fecha_fh = p_obj_visita.a_dat_fecha_ff
             p_obj.a_int_id_equipo = l_obj_ce.a_int_id_equipo
             p_obj.a_int_id_sucursal = l_obj_equipo.a_int_id_sucursal

@@ -37,6 +37,9 @@ Namespace samm_logica
                 End If
                 If CBool(l_dtt.Rows(0)("observacionesObligatorio")) AndAlso If(p_str_observaciones, "").Trim = "" Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "observacionesObligatorias")
             End If
+            ' El mismo estado sin observaciones, cuando la historia ya termina en él (el insert la empezó), no añade nada.
+            If p_int_idEstado = p_obj_documento.a_int_id_estadoTipoDocumento AndAlso If(p_str_observaciones, "") = "" AndAlso Idae.f_dtt_consultar("select id_estadoTipoDocumento from doc_documento_estadoTipoDocumento " &
+                "where id_documento = @p0 and active = 1 order by id desc limit 1", p_obj_documento.a_int_id).Rows.Cast(Of DataRow).Any(Function(r) CInt(r(0)) = p_int_idEstado) Then Return ""
             Dim l_str As String = Idae.f_str_ejecutarComandoSQL("update doc_documento set id_estadoTipoDocumento = @p0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p2", p_int_idEstado, p_int_idUsuario, p_obj_documento.a_int_id)
             If l_str <> "" Then Return l_str
             p_obj_documento.a_int_id_estadoTipoDocumento = p_int_idEstado
@@ -53,14 +56,15 @@ Namespace samm_logica
 
         ''' <summary>
         ''' Crea una OT (copia de cliente, sucursal y zona de p_obj_ot) para el equipo y el servicio, en estado NUE; el id
-        ''' de la nueva o 0 con el error en p_str_mensaje.
+        ''' de la nueva (numerada con su historia, f_str_alCrearDocumento) o 0 con el error en p_str_mensaje.
         ''' </summary>
         Public Shared Function f_int_crearOT(ByVal p_obj_ot As samm_datos.doc_documento_ot, ByVal p_int_idSubtipo As Integer, ByVal p_int_idEquipo As Integer, ByVal p_int_idServicio As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByRef p_str_mensaje As String) As Integer
             Try
                 Dim l_lng As Long = Idae.f_lng_ejecutar(Nothing, "insert into doc_documento (documento, documento_numero, fecha_fh, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, id_zona, prefijo, id_equipo, eid, uid, id_usuario_creo, fecha_creo, active) " &
-                    "select @p1, ifnull(max(documento_numero), 0) + 1, now(), 2, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, uuid(), @p0, now(), 1 from doc_documento where id_tipodocumento = 2",
+                    "values (@p1, 0, now(), 2, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, uuid(), @p0, now(), 1)",
                     p_int_idUsuario, p_obj_ot.a_str_documento_ot, p_int_idSubtipo, f_int_estadoDocumento("NUE", 2, p_str_eid), p_obj_ot.a_int_id_tercero_cliente, p_obj_ot.a_int_id_sucursal, p_obj_ot.a_int_id_zona, p_obj_ot.a_str_prefijo, p_int_idEquipo, p_str_eid)
                 p_str_mensaje = Idae.f_str_ejecutarComandoSQL("insert into [doc_documento.ot] (id, id_equipo, id_tipoServicio) values (@p0, @p1, @p2)", l_lng, p_int_idEquipo, p_int_idServicio)
+                If p_str_mensaje = "" Then p_str_mensaje = f_str_alCrearDocumento(New samm_datos.doc_documento(CInt(l_lng), p_int_idUsuario), p_int_idUsuario)
                 Return If(p_str_mensaje = "", CInt(l_lng), 0)
             Catch ex As Exception
                 p_str_mensaje = ex.Message

@@ -137,17 +137,41 @@ Namespace samm_logica
         End Function
 
         ''' <summary>
-        ''' Número del documento nuevo por su prefijo: el siguiente al mayor de los documentos de la empresa con ese
-        ''' prefijo, y no menos que el consecutivo de su subtipo. Lo deja en documento_numero, arma el nombre y pone el tipo del subtipo.
+        ''' Número del documento nuevo por su prefijo (el de su subtipo si no trae): el siguiente al mayor de los documentos de
+        ''' la empresa con ese prefijo, y no menos que el consecutivo de su subtipo. Lo deja en documento_numero, arma el nombre y pone el tipo del subtipo.
         ''' </summary>
         Public Shared Function f_str_numerarDocumento(ByVal p_int_idDocumento As Integer, ByRef p_int_numero As Integer, ByVal p_str_eid As String) As String
-            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select d.prefijo, coalesce(s.consecutivo, 0) as consecutivo, " &
-                "(select coalesce(max(o.documento_numero), 0) from doc_documento o where o.prefijo = d.prefijo and o.eid = d.eid and o.id <> d.id and o.active = 1) as ultimo " &
-                "from doc_documento d left join doc_subtipoDocumento s on s.id = d.id_subtipoDocumento where d.id = @p0", p_int_idDocumento)
+            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select x.prefijo, x.consecutivo, (select coalesce(max(o.documento_numero), 0) from doc_documento o where o.prefijo = x.prefijo and o.eid = x.eid and o.id <> x.id and o.active = 1) as ultimo " &
+                "from (select d.id, d.eid, coalesce(nullif(d.prefijo, ''), s.prefijo, '') as prefijo, coalesce(s.consecutivo, 0) as consecutivo " &
+                "from doc_documento d left join doc_subtipoDocumento s on s.id = d.id_subtipoDocumento where d.id = @p0) x", p_int_idDocumento)
             If l_dtt.Rows.Count = 0 Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "errorGuardar")
             p_int_numero = Math.Max(CInt(l_dtt.Rows(0)("ultimo")) + 1, CInt(l_dtt.Rows(0)("consecutivo")))
-            Return Idae.f_str_ejecutarComandoSQL("update doc_documento set documento_numero = @p1, documento = coalesce(nullif(documento, ''), concat(prefijo, '-', @p1)), " &
-                "id_tipodocumento = coalesce((select s.id_tipoDocumento from doc_subtipoDocumento s where s.id = id_subtipoDocumento), id_tipodocumento) where id = @p0", p_int_idDocumento, p_int_numero)
+            Return Idae.f_str_ejecutarComandoSQL("update doc_documento set prefijo = @p2, documento_numero = @p1, documento = coalesce(nullif(documento, ''), concat(@p2, '-', @p1)), " &
+                "id_tipodocumento = coalesce((select s.id_tipoDocumento from doc_subtipoDocumento s where s.id = id_subtipoDocumento), id_tipodocumento) where id = @p0", p_int_idDocumento, p_int_numero, CStr(l_dtt.Rows(0)("prefijo")))
+        End Function
+
+        ''' <summary>
+        ''' Lo que todo documento recibe al insertarse (doc_documento.f_strInsertar, venga del camino que venga): su número si no
+        ''' trae uno, el estado inicial de su subtipo si no trae estado, y la primera fila de su historia. "" o el error.
+        ''' </summary>
+        Public Shared Function f_str_alCrearDocumento(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idUsuario As Integer) As String
+            Dim l_str As String = ""
+            If p_obj_documento.a_int_documento_numero = 0 Then l_str = f_str_numerarDocumento(p_obj_documento.a_int_id, 0, p_obj_documento.f_str_getEid)
+            Dim l_int_estado As Integer = p_obj_documento.a_int_id_estadoTipoDocumento
+            If l_int_estado = 0 Then l_int_estado = f_int_estadoInicial(CType(p_obj_documento.a_int_id_subtipoDocumento, enu_subTipoDocumento), "")
+            If l_str <> "" OrElse l_int_estado = 0 Then Return l_str
+            Return New Documento().f_str_cambiarEstadoDocumento(p_obj_documento, l_int_estado, p_obj_documento.f_str_getEid, "", p_int_idUsuario, "", "", "", Nothing, False)
+        End Function
+
+        ''' <summary>
+        ''' Las solicitudes de servicio activas hasta la fecha de los parámetros de la solicitud impresa ("Fecha: dd/MM/yyyy" y
+        ''' otros separados por tabulador, Session("rep_solEstado")): número, fecha, cliente, solicitante y estado.
+        ''' </summary>
+        Public Shared Function f_dtt_solicitudesAFecha(ByVal p_str_parametros As String) As DataTable
+            Dim l_dat As Date
+            Date.TryParseExact(Regex.Match(If(p_str_parametros, ""), "Fecha:\s*(\S+)").Groups(1).Value, "dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, l_dat)
+            Return Idae.f_dtt_consultar("select concat(prefijo, '-', documento_numero) as numero, fecha_fh as fecha, ter_tercero_cliente_tercero as cliente, solicitante, " &
+                "doc_estadoTipoDocumento_estadoTipoDocumento as estado from view_doc_documento_solicitud where active = 1 and fecha_fh < @p0 order by fecha_fh, id", l_dat.AddDays(1))
         End Function
 
         ''' <summary>Copia al documento nuevo los ítems activos del documento de origen (los hijos quedan bajo su padre copiado).</summary>

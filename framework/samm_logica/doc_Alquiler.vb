@@ -162,7 +162,7 @@ Namespace samm_logica
             Return f_str_crearDocumento(p_obj_salida, p_obj_alquiler, p_int_idSubtipo, enu_tipoDocumento.salida, p_int_idSucursal, p_str_motivo, p_str_licencia, p_str_eid)
         End Function
 
-        ''' <summary>Inserta un documento hijo del alquiler (subtipo, tipo, cliente, sucursal), le da su número y su primer estado en la historia. "" o el error.</summary>
+        ''' <summary>Inserta un documento hijo del alquiler (subtipo, tipo, cliente, sucursal), el insert le da su número y su primer estado en la historia. "" o el error.</summary>
         Private Shared Function f_str_crearDocumento(ByVal p_obj_doc As doc_documento, ByVal p_obj_alquiler As doc_documento_alquiler, ByVal p_int_idSubtipo As Integer, ByVal p_enu_tipo As enu_tipoDocumento, ByVal p_int_idSucursal As Integer, ByVal p_str_motivo As String, ByVal p_str_licencia As String, ByVal p_str_eid As String) As String
             With p_obj_doc
                 .a_dat_fecha_fh = Now
@@ -175,15 +175,7 @@ Namespace samm_logica
                 .a_int_id_sucursal = p_int_idSucursal
                 .a_str_documento = p_str_motivo
             End With
-            Dim l_str As String = p_obj_doc.f_strInsertar(p_str_licencia, p_str_eid)
-            If l_str <> "" Then Return l_str
-            Dim l_int_num As Integer
-            l_str = Documento.f_str_numerarDocumento(p_obj_doc.a_int_id, l_int_num, p_str_eid)
-            If l_str <> "" OrElse p_obj_doc.a_int_id_estadoTipoDocumento = 0 Then Return l_str
-            Dim l_obj_hist As New doc_documento_estadoTipoDocumento(-1)
-            l_obj_hist.a_int_id_documento = p_obj_doc.a_int_id
-            l_obj_hist.a_int_id_estadoTipoDocumento = p_obj_doc.a_int_id_estadoTipoDocumento
-            Return l_obj_hist.f_strInsertar(p_str_licencia, p_str_eid)
+            Return p_obj_doc.f_strInsertar(p_str_licencia, p_str_eid)
         End Function
 
         ''' <summary>Registra las tarifas de las líneas (alq_tarifa: ítem del alquiler, línea, tipo, horas); la columna error dice por qué no entró cada una.</summary>

@@ -6,7 +6,8 @@
 '   Base64, el del sitio).
 ' - PATCH api/doc/cambiarEstado ({"id", "idEstado"}, lo que manda Documento.f_str_cambiarEstadoDocumentoAPI, p. ej. al
 '   crear las órdenes de las visitas en el cronograma): lleva el documento al estado, si es de su tipo, y deja el
-'   cambio en su historia (doc_documento_estadoTipoDocumento) a nombre del usuario de la sesión.
+'   cambio en su historia (doc_documento_estadoTipoDocumento) a nombre del usuario de la sesión, salvo si la historia ya
+'   termina en ese estado (como f_str_cambiarEstadoDocumento: el insert del documento la empezó).
 ' Escribe en la salida cada petición (método y ruta). Responde JSON {"respuesta": "200" | "400" | "401", "descripcion": "..."}.
 '
 ' Uso: api <puerto> <cadena de conexión MySqlConnector>     (escucha en http://127.0.0.1:<puerto>/)
@@ -105,7 +106,8 @@ Module Program
         l_obj_cmd.Parameters.AddWithValue("@d", p_int_documento)
         If l_obj_cmd.ExecuteNonQuery() = 0 Then Return f_str_respuesta("400", "El estado no es del tipo del documento.")
         l_obj_cmd.CommandText = "insert into doc_documento_estadoTipoDocumento (id_documento, id_estadoTipoDocumento, eid, uid, id_usuario_creo, fecha_creo, active) " &
-                                "select id, @e, eid, uuid(), @u, now(), 1 from doc_documento where id = @d"
+                                "select id, @e, eid, uuid(), @u, now(), 1 from doc_documento where id = @d and coalesce((select h.id_estadoTipoDocumento from doc_documento_estadoTipoDocumento h " &
+                                "where h.id_documento = @d and h.active = 1 order by h.id desc limit 1), 0) <> @e"
         l_obj_cmd.ExecuteNonQuery()
         Return f_str_respuesta("200", "Los datos se actualizaron correctamente.")
     End Function
