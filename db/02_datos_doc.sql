@@ -84,3 +84,10 @@ insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad,
 insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormulario, funcionalidad_codigo, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
 select 'Imprimir solicitud', '../formsImp/doc_documento_solicitud', '', 'imprimir.png', '', '', 2, c.id, 'imprimirSolicitud', 2, '01', uuid(), 1, now()
 from gui_funcionalidad c where c.nombreControl = 'doc_documento_solicitud' and c.id_tipoFuncionalidad = 3;
+
+-- La orden de trabajo hija de la solicitud: botón de su barra con el código del flujo solicitud → orden (gen_ot); abre la
+-- orden nueva con los datos de la solicitud (doc_documento_ot.aspx?nuevo=1&src=<solicitud>).
+insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormulario, funcionalidad_codigo, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
+select 'Generar orden de trabajo', '', '/forms/doc/doc_documento_ot.aspx', 'nuevo.png', '', '', 2, c.id, 'gen_ot', 3, '01', uuid(), 1, now()
+from gui_funcionalidad c where c.nombreControl = 'doc_documento_solicitud' and c.id_tipoFuncionalidad = 3;
+

@@ -73,8 +73,13 @@ select t.config, t.modulo, t.valor, t.descripcion, '01', uuid(), 1, now() from (
   union all select 'CotClientesAsociados', 'documentos', '1', 'El asesor queda como contacto del cliente que crea'
   union all select 'pci_ot_mobile_mostrarControlesCompromisos', 'mobile', '1', 'El reporte móvil pide compromisos'
   union all select 'pci_ot_mobile_mostrarControlesRecomendaciones', 'mobile', '1', 'El reporte móvil pide recomendaciones'
-  union all select 'formatoOT', 'mobile', '', 'Reporte (rep_reporte) con que se imprime la OT en el móvil') t
+  union all select 'formatoOT', 'mobile', '', 'Reporte (rep_reporte) con que se imprimen la OT y la solicitud en el móvil') t
 where not exists (select 1 from gen_config c where c.config = t.config and c.modulo = t.modulo);
+-- Ese reporte es el formato de la semilla (el del reporte técnico, que 02_datos_ort.sql no repite si ya está).
+insert into rep_reporte (reporte, reporte_codigo, esFormato, eid, uid, id_usuario_creo, fecha_creo)
+select 'Reporte técnico', 'formatos/reporteTecnico', 1, '01', uuid(), 1, now() from dual
+where not exists (select 1 from rep_reporte where reporte_codigo = 'formatos/reporteTecnico');
+update gen_config set valor = (select cast(min(id) as char) from rep_reporte where reporte_codigo = 'formatos/reporteTecnico') where config = 'formatoOT' and modulo = 'mobile' and valor = '';
 
 -- Naturalezas de tercero que pide el cliente nuevo del móvil.
 insert into ter_naturalezaTercero (naturalezaTercero, eid, uid, id_usuario_creo, fecha_creo)

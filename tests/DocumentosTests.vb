@@ -129,6 +129,29 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' Orden desde una solicitud sin equipo: el botón "Generar orden de trabajo" de la barra de la solicitud (flujo gen_ot)
+    ' abre la orden nueva con su cliente, sucursal y contacto, y se guarda hija de la solicitud.
+    <Fact>
+    Public Sub ordenTrabajo_DesdeLaBarraDeSolicitudSinEquipo()
+        Dim l_str = f_str_unico()
+        Dim l_intV = f_intV_equipo(l_str)
+        Dim l_int_sol = f_int_insertar("insert into doc_documento (prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_prioridadDocumento, id_tercero_cliente, id_sucursal, solicitante, telefono, eid, uid, active) " &
+                                       "values ('SOL', 0, 1, 1, 1, 1, @t, @s, @c, '555', '01', uuid(), 1)", "@t", l_intV(0), "@s", l_intV(1), "@c", "Luz " & l_str)
+        f_int_ejecutar("insert into [doc_documento.solicitud] (id, eid, uid, active) values (@i, '01', uuid(), 1)", "@i", l_int_sol)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_solicitud.aspx?id=" & l_int_sol))
+            Dim l_str_url = Regex.Match(l_obj.a_str_html, "href=""[^""]*(/forms/doc/doc_documento_ot\.aspx\?nuevo=1&amp;src=" & l_int_sol & ")""").Groups(1).Value
+            Assert.NotEqual("", l_str_url)
+            l_obj = f_obj_ok(l_obj_nav.f_get(l_str_url.Replace("&amp;", "&")))
+            Assert.Contains("*" & l_intV(0), f_strV_opciones(l_obj.a_str_html, "bus_tercero_cliente_drpListado"))
+            Assert.Contains("*" & l_intV(1), f_strV_opciones(l_obj.a_str_html, "bus_sucursal_drpListado"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "bus_subtipoDocumento_drpListado", "2", "bus_prioridadDocumento_drpListado", "3", "txt_documento_ot", "Sin equipo", "rbl_enTaller_1", "0",
+                               "bus_tipoServicio_drpListado", "1", "bus_departamentoSolicitud_drpListado", "1", "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")),
+                               "fec_fechaSugerida_fh_txt_fecha", Now.AddDays(1).ToString("dd/MM/yyyy"))
+            Assert.Equal(l_intV(0) & "|" & l_intV(1) & "|Luz " & l_str, CStr(f_obj_escalar("select concat(id_tercero_cliente, '|', id_sucursal, '|', contacto) from doc_documento where id_documento = @s", "@s", l_int_sol)))
+        End Using
+    End Sub
+
     ' Contrato de la orden: abierta desde una visita fija de un contrato (?vst=), toma el equipo, el tipo de servicio y el
     ' contrato de la visita, y al guardarse queda en la visita; editada, la búsqueda de contratos cambia su contrato.
     <Fact>
@@ -251,8 +274,32 @@ Public Class DocumentosTests
                                "bus_tercero_drpListado", CStr(l_intV(0)), "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")), "rbl_paraVenta_0", "1", "rbl_paraSoporte_0", "1", "rbl_paraAlquiler_1", "0")
             Dim l_int_id = CInt(f_obj_escalar("select id from ter_sucursal where sucursal = @s and id_tercero = @t", "@s", "Norte " & l_str, "@t", l_intV(0)))
             Assert.Contains("window.opener.capturarNuevoID('" & l_int_id & "','s_busquedaAvanzada_" & l_str_nx & "()')", l_obj.a_str_html)
+            Assert.Equal("1|1|0", CStr(f_obj_escalar("select concat(paraVenta, '|', paraSoporte, '|', paraAlquiler) from ter_sucursal where id = @i", "@i", l_int_id)))
             l_obj_ot = f_obj_clic(l_obj_nav, l_obj_ot, "bus_sucursal_bti_busqueda", "bus_sucursal_hdd_nuevo", CStr(l_int_id))
             Assert.Contains("*" & l_int_id, f_strV_opciones(l_obj_ot.a_str_html, "bus_sucursal_drpListado"))
+        End Using
+    End Sub
+
+    ' Sucursal para alquiler: guardada con "Sí" en el formulario de sucursales, el alquiler de su cliente la ofrece al afiliar
+    ' equipos (sin ella decía que el cliente no tiene sucursales para alquiler).
+    <Fact>
+    Public Sub sucursal_ParaAlquilerEnAfiliarEquipos()
+        Dim l_str = f_str_unico()
+        Dim l_int_ter = f_int_insertar("insert into ter_tercero (tercero, tercero_codigo, esCliente, eid, uid, active) values (@t, @t, 1, '01', uuid(), 1)", "@t", "Cliente " & l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=ter_sucursal"))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_tercero_bti_busqueda"), "bus_zona_bti_busqueda")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_sucursal", "Obra " & l_str, "txt_sucursal_codigo", "O" & l_str, "txt_telefono", "555", "txt_Direccion", "Calle 2", "bus_tercero_drpListado", CStr(l_int_ter),
+                               "bus_zona_drpListado", CStr(f_obj_escalar("select min(id) from gen_zona")), "rbl_paraVenta_1", "0", "rbl_paraSoporte_1", "0", "rbl_paraAlquiler_0", "1")
+            Dim l_int_suc = CInt(f_obj_escalar("select id from ter_sucursal where sucursal = @s and paraAlquiler = 1", "@s", "Obra " & l_str))
+            Dim l_int_alq = f_int_insertar("insert into doc_documento (documento, prefijo, documento_numero, id_subtipoDocumento, id_tipodocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, fecha_fh, eid, uid, active) " &
+                                           "values (@d, 'ALQ', 0, 8, 4, 41, @t, @s, now(), '01', uuid(), 1)", "@d", "Alquiler " & l_str, "@t", l_int_ter, "@s", l_int_suc)
+            f_int_ejecutar("insert into [doc_documento.alquiler] (id, fechaFin_ff, eid, uid) values (@a, date_add(curdate(), interval 30 day), '01', uuid())", "@a", l_int_alq)
+            f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_alquiler.aspx?id=" & l_int_alq & "&alq=" & l_int_alq))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/doc/doc_documento_alquiler.aspx?id=" & l_int_alq & "&alq=" & l_int_alq))
+            l_obj = EquiposGastosTests.f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_afiliarEquipos")
+            Assert.DoesNotContain("no tiene sucursales para alquiler", l_obj.a_str_html)
+            Assert.Matches("<input(?![^>]*disabled)[^>]*bti_guardar""", l_obj.a_str_html)
         End Using
     End Sub
 
@@ -278,17 +325,39 @@ Public Class DocumentosTests
         End Using
     End Sub
 
-    ' La solicitud impresa: el botón de la barra de una solicitud abre su formato (015) con el visor del informe.
+    ' La solicitud impresa: el botón de la barra de una solicitud abre su formato (015); Imprimir con una fecha muestra las
+    ' solicitudes hasta ese día y no las siguientes.
     <Fact>
-    Public Sub solicitud_ImprimeDesdeLaBarra()
-        f_int_ejecutar("insert into doc_documento (prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, eid, uid, active) values ('SOL', 0, 1, 1, 1, '01', uuid(), 1)")
-        Dim l_int_id = CInt(f_obj_escalar("select max(id) from doc_documento"))
-        f_int_ejecutar("insert into [doc_documento.solicitud] (id, eid, uid, active) values (@i, '01', uuid(), 1)", "@i", l_int_id)
+    Public Sub solicitud_ImprimeHastaLaFecha()
+        Dim l_str = f_str_unico()
+        Dim l_int_id = 0
+        For Each l_str_fecha In {"2031-03-01", "2031-03-05"}
+            l_int_id = f_int_insertar("insert into doc_documento (prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, fecha_fh, solicitante, eid, uid, active) values ('SOL', 0, 1, 1, 1, @f, @s, '01', uuid(), 1)", "@f", l_str_fecha, "@s", l_str & l_str_fecha)
+            f_int_ejecutar("insert into [doc_documento.solicitud] (id, eid, uid, active) values (@i, '01', uuid(), 1)", "@i", l_int_id)
+        Next
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_solicitud.aspx?id=" & l_int_id))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_imprimirSolicitud")
-            Assert.NotNull(Navegador.f_str_nombre(l_obj.a_str_html, "ctl_popup_fecDesde_txt_fecha"))
-            Assert.Contains("ctl_popup_rpvReporte", l_obj.a_str_html)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_imbGuardar", "ctl_popup_fecDesde_txt_fecha", "03/03/2031")
+            Dim l_str_informe = Regex.Match(l_obj.a_str_html, "class=""rpt_informe"".*?</table></div>", RegexOptions.Singleline).Value
+            Assert.Contains(l_str & "2031-03-01", l_str_informe)
+            Assert.DoesNotContain(l_str & "2031-03-05", l_str_informe)
+        End Using
+    End Sub
+
+    ' Numeración en todo camino que crea un documento: dos salidas guardadas con el formulario genérico nacen con el prefijo
+    ' de su subtipo, números seguidos, el estado inicial y la primera fila de su historia.
+    <Fact>
+    Public Sub numeracion_SalidasDelFormularioGenerico()
+        Dim l_str = f_str_unico()
+        Dim l_int_ultimo = CInt(f_obj_escalar("select coalesce(max(documento_numero), 0) from doc_documento where prefijo = 'SAL'"))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_salida.aspx"))
+            For Each l_str_n In {"1", "2"}
+                l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbNuevo"), "imbGuardar", "fld_documento", l_str & l_str_n, "fld_id_subtipoDocumento", "3")
+            Next
+            Dim l_dtt = f_dtt_consulta("select concat(prefijo, '|', documento_numero, '|', id_estadoTipoDocumento, '|', (select count(*) from doc_documento_estadoTipoDocumento h where h.id_documento = d.id)) from doc_documento d where documento like @d order by id", "@d", l_str & "%")
+            Assert.Equal({"SAL|" & (l_int_ultimo + 1) & "|6|1", "SAL|" & (l_int_ultimo + 2) & "|6|1"}, l_dtt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)
         End Using
     End Sub
 

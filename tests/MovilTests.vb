@@ -195,6 +195,8 @@ Public Class MovilTests
             Assert.Equal(2, CInt(l_dtt.Rows(0)("id_tipodocumento")))
             Assert.Equal(CInt(f_obj_escalar("select id from doc_estadoTipoDocumento where id_tipoDocumento = 2 and active = 1 order by orden, id limit 1")), CInt(l_dtt.Rows(0)("id_estadoTipoDocumento")))
             Assert.Equal("No enciende", CStr(f_obj_escalar("select diagnosticoInicial from [doc_documento.ot] where id = @i", "@i", l_dtt.Rows(0)("id"))))
+            Assert.Equal("OT - " & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @i and documento_numero > 0 and (select count(*) from doc_documento_estadoTipoDocumento h where h.id_documento = @i) = 1", "@i", l_dtt.Rows(0)("id"))),
+                         Navegador.f_str_texto(l_obj.a_str_html, "lbl_nuevaOT"))
             Assert.Contains(f_lst_esperar_correos(), Function(c) c.a_str_para.Contains("cliente@ejemplo.com"))
         End Using
     End Sub
@@ -254,6 +256,51 @@ Public Class MovilTests
             Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_reporteTecnico where [id_documento.ot] = @o", "@o", l_int_ot)))
         End Using
     End Sub
+    ' Imprimir la solicitud y la OT: sus enlaces llevan el formato de la semilla (formatoOT) y dan el PDF del documento.
+    <Fact>
+    Public Sub imprimir_SolicitudYOTConElFormato()
+        Dim l_int_ot = f_int_ot(False)
+        Dim l_int_sol = CInt(f_obj_escalar("select id_documento from doc_documento where id = @o", "@o", l_int_ot))
+        Dim l_str_r = CStr(f_obj_escalar("select id from rep_reporte where reporte_codigo = 'formatos/reporteTecnico'"))
+        Using l_obj_nav As New Navegador()
+            For Each l_str_url In {"/mob/srv/sol.aspx?id=" & l_int_sol, "/mob/srv/OT.aspx?id=" & l_int_ot}
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, l_str_url, INT_TECNICO))
+                Dim l_grp = Regex.Match(l_obj.a_str_html, "href=""\.\./\.\./(forms/rep/exportarReporte\.aspx\?r=(\w*)&amp;[^""]*)""").Groups
+                Assert.Equal(l_str_r, l_grp(2).Value)
+                Assert.StartsWith("%PDF", f_obj_ok(l_obj_nav.f_get("/" & l_grp(1).Value.Replace("&amp;", "&"))).a_str_html)
+            Next
+        End Using
+    End Sub
+
+    ' El reporte paso a paso de una OT sin equipo creada en el móvil: rep_1 la abre, los pasos siguen hasta la lista de chequeo
+    ' (rep_6) y el estado la cierra.
+    <Fact>
+    Public Sub reporte_OTSinEquipo()
+        Dim l_intV = f_intV_cliente("Cliente " & f_str_unico())
+        Dim l_int_sol = f_int_documento(1, "NUE", l_intV, 0)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_boton(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/OT.aspx?sol=" & l_int_sol, INT_TECNICO)), "btnCrear", "txtDiagnostico", "Sin equipo")
+            Dim l_int_ot = CInt(f_obj_escalar("select id from doc_documento where id_documento = @s", "@s", l_int_sol))
+            f_int_ejecutar("insert into ort_programacion ([id_documento.ot], id_usuario, id_tipoProgramacion, desde_fh, duracion, eid, uid, id_usuario_creo, fecha_creo, active) " &
+                           "values (@o, @u, 3, date_add(now(), interval -3 hour), 2, '01', uuid(), 1, now(), 1)", "@o", l_int_ot, "@u", INT_TECNICO)
+            l_obj = f_obj_ok(f_obj_paso1(l_obj_nav, l_int_ot, f_int_actividad("Visita " & l_int_ot)))
+            Dim l_int_r = CInt(f_obj_escalar("select id from ort_reporteTecnico where [id_documento.ot] = @o", "@o", l_int_ot))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar", "grvTiempos$ctl02$txtCantidad", "09:30")
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar")
+            s_en(l_obj, "rep_4.aspx?r=" & l_int_r)
+            Assert.Contains("rep_6.aspx?r=" & l_int_r, l_obj.a_str_html)
+            Dim l_int_lista = f_int_insertar("insert into cat_pruebaCheckList (pruebaCheckList, eid, uid, id_usuario_creo, fecha_creo) values ('Visita', '01', uuid(), 1, now())")
+            f_int_ejecutar("insert into cat_pruebaCheckList_atributo (id_atributo, id_pruebaCheckList, eid, uid, id_usuario_creo, fecha_creo) values (@a, @l, '01', uuid(), 1, now())", "@l", l_int_lista,
+                           "@a", f_int_insertar("insert into cat_atributo (atributo, id_tipoAtributo, id_seccionAtributo, eid, uid, id_usuario_creo, fecha_creo) values ('Aseo', 1, 1, '01', uuid(), 1, now())"))
+            l_obj = f_obj_elegir(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/mob/srv/rep_6.aspx?r=" & l_int_r)), "drp_checkList", CStr(l_int_lista))
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, "gri_check", Nothing, "Select$0"))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar", "dtlDatos$ctl01$txtValor", "Bien")
+            s_en(l_obj, "estado.aspx?r=" & l_int_r)
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnAceptar", "drpEstado", CStr(f_int_estado(2, "CER")), "txt_notas", "Atendida")
+            Assert.Equal(f_int_estado(2, "CER"), CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @o", "@o", l_int_ot)))
+        End Using
+    End Sub
+
     ' Buscar un serial que no está ofrece crear el equipo; el equipo nuevo (sucursal y modelo de sus búsquedas, horómetro y fecha
     ' de lectura) queda en la OT y en su trazabilidad.
     <Fact>
@@ -296,7 +343,7 @@ Public Class MovilTests
                                 "txt_encabezado", "Según su solicitud", "txt_notas", "Validez 30 días")
             Dim l_int_cot = CInt(f_obj_escalar("select id from doc_documento where id_tercero_cliente = @t", "@t", l_intV(0)))
             s_en(l_obj, "nuevoItem.aspx?doc=" & l_int_cot)
-            Assert.Equal(4, CInt(f_obj_escalar("select id_tipodocumento from doc_documento where id = @d", "@d", l_int_cot)))
+            Assert.Equal("4|1", CStr(f_obj_escalar("select concat(id_tipodocumento, '|', documento_numero > 0) from doc_documento where id = @d", "@d", l_int_cot)))
             Assert.Equal("Según su solicitud", CStr(f_obj_escalar("select encabezado from [doc_documento.cotizacion] where id = @d", "@d", l_int_cot)))
             Assert.Contains(f_lst_esperar_correos(), Function(c) c.a_str_para.Contains("cliente@ejemplo.com"))
             ' Agregar el elemento buscado.

@@ -385,7 +385,7 @@ Partial Public Class controles_seg_ter_sucursal
             If a_int_idRegistroSeleccionado = 0 Then
                 ' A parent selector value of 0 or less, including -1 for no selection, is sent as
                 ' 0.
-                v_str_retorno = t_obj_sucursal.f_str_sucursal(0, IIf((bus_sucursal.ValorSeleccionado > 0), bus_sucursal.ValorSeleccionado, 0), bus_tercero.ValorSeleccionado, bus_zona.ValorSeleccionado, 0, bus_estadoTercero.ValorSeleccionado, txt_sucursal.Text, txt_sucursal_codigo.Text, txt_contacto.Text, txt_telefono.Text, txt_Fax.Text, txt_Email.Text, txt_Direccion.Text, False, False, False, bus_usuario_asesor.ValorSeleccionado, bus_usuario_tecnico.ValorSeleccionado)
+                v_str_retorno = t_obj_sucursal.f_str_sucursal(0, IIf((bus_sucursal.ValorSeleccionado > 0), bus_sucursal.ValorSeleccionado, 0), bus_tercero.ValorSeleccionado, bus_zona.ValorSeleccionado, 0, bus_estadoTercero.ValorSeleccionado, txt_sucursal.Text, txt_sucursal_codigo.Text, txt_contacto.Text, txt_telefono.Text, txt_Fax.Text, txt_Email.Text, txt_Direccion.Text, .a_bol_paraVenta, .a_bol_paraSoporte, .a_bol_paraAlquiler, bus_usuario_asesor.ValorSeleccionado, bus_usuario_tecnico.ValorSeleccionado)
                 If v_str_retorno.Contains(respuesta.ok.ToString) Then
                     ' The second "|"-separated field of the return becomes the new id. For
                     ' example, a second field of 57 sets a_int_idRegistroSeleccionado to 57. A
@@ -403,7 +403,7 @@ Partial Public Class controles_seg_ter_sucursal
                 End If
                 ' This result replaces the one from the price-list call above, so the error check
                 ' after this block tests only the save of the branch.
-                v_str_retorno = t_obj_sucursal.f_str_sucursal(a_int_idRegistroSeleccionado, IIf((bus_sucursal.ValorSeleccionado > 0), bus_sucursal.ValorSeleccionado, 0), bus_tercero.ValorSeleccionado, bus_zona.ValorSeleccionado, 0, bus_estadoTercero.ValorSeleccionado, txt_sucursal.Text, txt_sucursal_codigo.Text, txt_contacto.Text, txt_telefono.Text, txt_Fax.Text, txt_Email.Text, txt_Direccion.Text, False, False, False, bus_usuario_asesor.ValorSeleccionado, bus_usuario_tecnico.ValorSeleccionado)
+                v_str_retorno = t_obj_sucursal.f_str_sucursal(a_int_idRegistroSeleccionado, IIf((bus_sucursal.ValorSeleccionado > 0), bus_sucursal.ValorSeleccionado, 0), bus_tercero.ValorSeleccionado, bus_zona.ValorSeleccionado, 0, bus_estadoTercero.ValorSeleccionado, txt_sucursal.Text, txt_sucursal_codigo.Text, txt_contacto.Text, txt_telefono.Text, txt_Fax.Text, txt_Email.Text, txt_Direccion.Text, .a_bol_paraVenta, .a_bol_paraSoporte, .a_bol_paraAlquiler, bus_usuario_asesor.ValorSeleccionado, bus_usuario_tecnico.ValorSeleccionado)
             End If
             ' Throwing here skips the closing script and the state change below. It also skips the
             ' grid refresh in imbGuardar_Click.

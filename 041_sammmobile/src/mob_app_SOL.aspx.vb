@@ -156,9 +156,9 @@ Partial Class mob_app_SOL
         ' this page.
         hyp_nuevaOT.NavigateUrl = "OT.aspx?sol=" & ob_sol.a_int_id
         hyp_imprimir.Visible = True
-        ' The report format comes from the general parameter "formatOT" in the "mobile" section
-        ' for the current company.
-        hyp_imprimir.NavigateUrl = "../../forms/rep/exportarReporte.aspx?r=" & Aplicacion.f_str_parametroGeneral("formatOT", "mobile", web.f_str_empresaActual("gen_config")) & "&acep=1&t=doc_documento_solicitud&key=rfi&id=" & ob_sol.a_int_id & "&exportPDF=1"
+        ' The report format comes from the general parameter "formatoOT" in the "mobile" section
+        ' for the current company, the same one the OT page prints with.
+        hyp_imprimir.NavigateUrl = "../../forms/rep/exportarReporte.aspx?r=" & Aplicacion.f_str_parametroGeneral("formatoOT", "mobile", web.f_str_empresaActual("gen_config")) & "&acep=1&t=doc_documento_solicitud&key=rfi&id=" & ob_sol.a_int_id & "&exportPDF=1"
     End Sub
 
     Public Function f_str_urlLink(ByVal p_int_idSOL As Integer) As String

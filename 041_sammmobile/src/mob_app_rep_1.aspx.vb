@@ -105,7 +105,7 @@ Partial Public Class mob_app_rep_1
             'titulos
 
             lblOT.Text = t_dtt_ot.Rows(0)("doc_documento_ot_doc_subtipodocumento_prefijo") & "-" & t_dtt_ot.Rows(0)("doc_documento_ot_documento_numero")
-            lblEquipo.Text = t_dtt_ot.Rows(0)("equ_equipo_equipo")
+            lblEquipo.Text = Convert.ToString(t_dtt_ot.Rows(0)("equ_equipo_equipo"))
             lblCliente.Text = t_dtt_ot.Rows(0)("doc_documento_ot_ter_tercero_cliente_tercero")
 
 

@@ -53,6 +53,9 @@ Namespace samcore
                 .a_str_Direccion = p_str_direccion
                 .a_int_id_usuario_asesor = p_int_idAsesor
                 .a_int_id_usuario_tecnico = p_int_idTecnico
+                .a_bol_paraVenta = p_bol_paraVenta
+                .a_bol_paraSoporte = p_bol_paraSoporte
+                .a_bol_paraAlquiler = p_bol_paraAlquiler
             End With
             Dim l_str As String = If(p_int_id = 0, l_obj.f_strInsertar("", m_str_eid), l_obj.f_strActualizar())
             If l_str <> "" Then Return respuesta.error.ToString & "|" & l_str

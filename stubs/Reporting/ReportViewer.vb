@@ -28,6 +28,8 @@ Namespace Microsoft.Reporting.WebForms
     Public Class ReportDataSource
         Public Property Name As String
         Public Property Value As Object
+        ''' <summary>Id del origen de datos de la página (ObjectDataSource…) que da Value al dibujarse, como en el marcado.</summary>
+        Public Property DataSourceId As String = ""
 
         Public Sub New()
         End Sub
@@ -264,6 +266,10 @@ Namespace Microsoft.Reporting.WebForms
         End Sub
 
         Protected Overrides Sub RenderContents(ByVal writer As HtmlTextWriter)
+            For Each l_ds As ReportDataSource In LocalReport.DataSources
+                Dim l_ids As IDataSource = If(l_ds.Value Is Nothing AndAlso l_ds.DataSourceId <> "", TryCast(NamingContainer.FindControl(l_ds.DataSourceId), IDataSource), Nothing)
+                If l_ids IsNot Nothing Then l_ids.GetView("").Select(DataSourceSelectArguments.Empty, Sub(d) l_ds.Value = d)
+            Next
             writer.Write(LocalReport.f_str_html())
         End Sub
     End Class

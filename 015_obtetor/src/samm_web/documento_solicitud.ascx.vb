@@ -31,7 +31,7 @@ Partial Class controles_formsImp_doc_documento_solicitud
     Public Sub nada()
         Dim lst_parametros As New List(Of ReportParameter)
         lst_parametros.Add(New ReportParameter("p_id_perfil", "1"))
-        rpvReporte.LocalReport.ReportPath = Server.MapPath("../../controles/formsImp") & "\report1.rdlc"
+        rpvReporte.LocalReport.ReportPath = IO.Path.Combine(Server.MapPath("../../controles/formsImp"), "report1.rdlc")
         rpvReporte.LocalReport.SetParameters(lst_parametros)
     End Sub
 
@@ -41,6 +41,12 @@ Partial Class controles_formsImp_doc_documento_solicitud
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    End Sub
+
+    ' Imprimir: la fecha elegida (en Init aún no llega) pasa a los parámetros y el visor toma su informe.
+    Protected Sub imbGuardar_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles imbGuardar.Click
+        s_establecerParametros()
+        nada()
     End Sub
 
 End Class
