@@ -91,3 +91,12 @@ insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, urlFormula
 select 'Generar orden de trabajo', '', '/forms/doc/doc_documento_ot.aspx', 'nuevo.png', '', '', 2, c.id, 'gen_ot', 3, '01', uuid(), 1, now()
 from gui_funcionalidad c where c.nombreControl = 'doc_documento_solicitud' and c.id_tipoFuncionalidad = 3;
 
+-- Bloque de inicio de los elementos sugeridos pendientes (controles/paginainicio/sugeridos.ascx, que abre
+-- doc/pop_documentosSugeridos.ascx) para el perfil 1; al crear documentos con ellos, cada documento de origen da uno
+-- nuevo, hijo suyo (EnlazarSugeridosOTOrigen).
+insert into gui_bloqueHome (bloqueHome, nombreControl, urlBusqueda, urlNuevo, colorModulo, filtro, esGenerico, orden, eid, uid, id_usuario_creo, fecha_creo)
+values ('Elementos sugeridos', 'sugeridos', '#', '#', 'verde', '', 0, 3, '01', uuid(), 1, now());
+insert into seg_perfil_bloqueHome (id_perfil, id_bloqueHome, eid, uid, id_usuario_creo, fecha_creo)
+select 1, id, '01', uuid(), 1, now() from gui_bloqueHome where nombreControl = 'sugeridos';
+insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo) values
+('EnlazarSugeridosOTOrigen', 'ots', '1', 'Los documentos creados con sugeridos: uno por documento de origen, hijo suyo (1), o uno solo sin origen (0)', '01', uuid(), 1, now());

@@ -1,5 +1,5 @@
-' Los controles de 008, 029 y 038 en páginas de solo-prueba: el cargue, unificar y sugeridos alojados en
-' pruebas/seccion3/controles.aspx (la barra de herramientas se prueba en la página de gastos, EquiposGastosTests).
+' Los controles de 008 y 038 en la página de solo-prueba pruebas/seccion3/controles.aspx: el cargue y unificar (la barra de
+' herramientas se prueba en la página de gastos, EquiposGastosTests; sugeridos, en su ventana del inicio, DocumentosTests).
 ' Las zonas de estas pruebas no se llaman "Zona…": las de DatosTests cuentan ésas.
 
 Imports System.Net.Http.Headers
@@ -50,37 +50,6 @@ Public Class ControlesSeccion3Tests
             Assert.Equal(0, f_int("select active from gen_zona where id = @o", "@o", l_int_origen))
         End Using
     End Sub
-
-    ' Sugeridos: lista los elementos pendientes del tipo de documento, descarta uno y lleva el otro al documento destino.
-    <Fact>
-    Public Sub sugeridos_ListaDescartaYAgrega()
-        f_int_ejecutar("insert into doc_tipoDocumento (id, tipoDocumento, tipoDocumento_codigo, eid, uid, id_usuario_creo, fecha_creo) values (2, 'Orden de trabajo', 'doc_documento_ot', '01', uuid(), 1, now()), (3, 'Cotización', 'doc_documento_cotizacion', '01', uuid(), 1, now()) on duplicate key update tipoDocumento = values(tipoDocumento)")
-        f_int_ejecutar("insert into doc_subtipoDocumento (subtipoDocumento, prefijo, id_tipoDocumento, eid, uid, id_usuario_creo, fecha_creo) values ('OT sugeridos', 'OTS', 2, '01', uuid(), 1, now())")
-        Dim l_int_subtipo = f_int("select max(id) from doc_subtipoDocumento where prefijo = 'OTS'")
-        f_int_ejecutar("insert into doc_documento (documento, prefijo, documento_numero, id_subtipoDocumento, eid, uid, id_usuario_creo, fecha_creo) values ('OT de origen', 'OTS', 7, @s, '01', uuid(), 1, now()), ('Cotización destino', 'COS', 1, 0, '01', uuid(), 1, now())", "@s", l_int_subtipo)
-        Dim l_int_origen = f_int("select max(id) from doc_documento where documento = 'OT de origen'")
-        Dim l_int_destino = f_int("select max(id) from doc_documento where documento = 'Cotización destino'")
-        f_int_ejecutar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Filtro sugerido', '01', uuid(), 1, now()), ('Correa sugerida', '01', uuid(), 1, now())")
-        f_int_ejecutar("insert into doc_pendienteDocumento (id_tipoDocumento, id_documento, id_catalogo, cantidad, cat_tipocatalogo_tipocatalogo, eid, uid, id_usuario_creo, fecha_creo) " &
-                       "select 3, @o, id, 2, 'Repuestos', '01', uuid(), 1, now() from cat_catalogo where catalogo in ('Filtro sugerido', 'Correa sugerida') order by catalogo", "@o", l_int_origen)
-        Using l_obj_nav As New Navegador()
-            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/seccion3/controles.aspx?c=sugeridos&v=" & Uri.EscapeDataString("Cotización|0|") & "&id=" & l_int_destino))
-            Assert.Contains("Filtro sugerido", l_str)
-            Assert.Contains("OTS - 7</a>", l_str)
-            Dim l_dic As New Dictionary(Of String, String) From {{f_str_casilla(l_str, "Correa sugerida", "chb_seleccionarElim"), "on"}, {f_str_casilla(l_str, "Filtro sugerido", "chb_seleccionar"), "on"}}
-            l_str = f_str_html(l_obj_nav.f_clic_boton(l_str, l_obj_nav.a_obj_ultima.a_str_url, "btn_ejecutar", l_dic))
-            Assert.Equal(1, f_int("select count(*) from doc_itemDocumento i join cat_catalogo c on c.id = i.id_catalogo where i.id_documento = @d and c.catalogo = 'Filtro sugerido' and i.cantidadPlaneado = 2", "@d", l_int_destino))
-            Assert.Equal(1, f_int("select count(*) from doc_pendienteDocumento p join cat_catalogo c on c.id = p.id_catalogo where c.catalogo = 'Correa sugerida' and p.olvidar = 1"))
-            Assert.DoesNotContain("Correa sugerida", l_str)
-            Assert.Contains("COS - 1</a>", l_str)
-        End Using
-    End Sub
-
-    ' El name de la casilla p_str_id de la fila de la grilla que muestra p_str_texto.
-    Private Function f_str_casilla(p_str_html As String, p_str_texto As String, p_str_id As String) As String
-        Dim l_str_fila = Regex.Matches(p_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains(p_str_texto)).Value
-        Return Regex.Match(l_str_fila, "name=""([^""]*\$" & p_str_id & ")""").Groups(1).Value
-    End Function
 
     ' Postback multipart con un archivo en el FileUpload (id que termina en p_str_campo) y un ImageButton pulsado.
     Private Function f_obj_subir(p_obj_nav As Navegador, p_str_html As String, p_str_url As String, p_str_campo As String, p_str_archivo As String, p_str_contenido As String, p_str_boton As String) As Respuesta

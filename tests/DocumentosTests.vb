@@ -303,6 +303,39 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' Sugeridos desde el bloque de inicio: "Ver" en la fila del cliente abre sus pendientes (doc/pop_documentosSugeridos.ascx);
+    ' uno se descarta y con los otros dos se crea una orden de trabajo, hija del origen, que la ventana enlaza.
+    <Fact>
+    Public Sub sugeridos_DescartaYCreaDocumento()
+        Dim l_str = f_str_unico()
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("update ter_tercero set direccion = 'Calle 3', telefono = '555' where id = @t", "@t", l_intV(0))
+        Dim l_int_origen = f_int_insertar("insert into doc_documento (documento, prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, eid, uid, active) values ('OT-0', 'OT', 0, 2, 2, 3, @t, @s, '01', uuid(), 1)", "@t", l_intV(0), "@s", l_intV(1))
+        For Each l_str_item In {"Filtro", "Correa", "Banda"}
+            f_int_ejecutar("insert into doc_pendienteDocumento (id_tipoDocumento, id_documento, id_catalogo, cantidad, cat_tipocatalogo_tipocatalogo, eid, uid, active) values (2, @o, @c, 2, 'Repuestos', '01', uuid(), 1)",
+                           "@o", l_int_origen, "@c", f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", l_str_item & " " & l_str))
+        Next
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            Dim l_str_ver = Regex.Match(f_str_fila(l_obj.a_str_html, "Cliente " & l_str), "__doPostBack\(&#39;([^&]*)&#39;").Groups(1).Value
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_ver))
+            Dim l_dic As New Dictionary(Of String, String)
+            For Each l_strV In {({"Banda", "chb_seleccionarElim"}), ({"Filtro", "chb_seleccionar"}), ({"Correa", "chb_seleccionar"})}
+                l_dic(Regex.Match(f_str_fila(l_obj.a_str_html, l_strV(0) & " " & l_str), "name=""([^""]*\$" & l_strV(1) & ")""").Groups(1).Value) = "on"
+            Next
+            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_ejecutar", l_dic))
+            Dim l_int_nueva = CInt(f_obj_escalar("select id from doc_documento where id_documento = @o", "@o", l_int_origen))
+            Assert.Equal(2, CInt(f_obj_escalar("select count(*) from doc_itemDocumento where id_documento = @d and cantidadPlaneado = 2", "@d", l_int_nueva)))
+            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_pendienteDocumento p join cat_catalogo c on c.id = p.id_catalogo where c.catalogo = @c and p.olvidar = 1", "@c", "Banda " & l_str)))
+            Assert.Contains("doc_documento_ot.aspx?id=" & l_int_nueva, l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' La fila de una grilla que muestra p_str_texto.
+    Private Shared Function f_str_fila(p_str_html As String, p_str_texto As String) As String
+        Return Regex.Matches(p_str_html, "<tr\b(?:(?!<tr\b).)*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains(p_str_texto)).Value
+    End Function
+
     ' Evaluaciones: la ventana de una pregunta nueva con su evaluación fija (formNuevo.aspx?nc=doc_pregunta&tid=) la guarda
     ' en ella; en la página de preguntas, buscar por evaluación trae sólo las suyas.
     <Fact>
