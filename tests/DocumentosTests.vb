@@ -319,6 +319,9 @@ Public Class DocumentosTests
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
             Dim l_str_ver = Regex.Match(f_str_fila(l_obj.a_str_html, "Cliente " & l_str), "__doPostBack\(&#39;([^&]*)&#39;").Groups(1).Value
             l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_ver))
+            ' Sin nada marcado, Ejecutar no crea nada y la lista sigue.
+            Assert.Contains("Correa " & l_str, f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_ejecutar", New Dictionary(Of String, String))).a_str_html)
+            Assert.Equal(0, CInt(f_obj_escalar("select count(*) from doc_documento where id_documento = @o", "@o", l_int_origen)))
             Dim l_dic As New Dictionary(Of String, String)
             For Each l_strV In {({"Banda", "chb_seleccionarElim"}), ({"Filtro", "chb_seleccionar"}), ({"Correa", "chb_seleccionar"})}
                 l_dic(Regex.Match(f_str_fila(l_obj.a_str_html, l_strV(0) & " " & l_str), "name=""([^""]*\$" & l_strV(1) & ")""").Groups(1).Value) = "on"
