@@ -1,6 +1,6 @@
 ' Documentos: la página de órdenes de trabajo y la de solicitudes de servicio (samm_web.FormularioDocumento con los
-' formularios de 037 y 028), sus ítems (001), el cambio de estado, la solicitud impresa (015) y los formularios de su
-' configuración.
+' formularios de 037 y 028), sus ítems (001), el cambio de estado, la solicitud impresa (015), la numeración de todo
+' documento nuevo, la sucursal para alquiler, los sugeridos (038) y los formularios de su configuración.
 
 Public Class DocumentosTests
 
