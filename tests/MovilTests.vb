@@ -1,7 +1,7 @@
 ' Sitio móvil (041, 042, 045, 046) para el técnico de la semilla (usuario 2), detrás de la licencia: el menú, la programación
 ' del día, la OT desde la solicitud, el reporte paso a paso, programar técnicos, buscar y crear equipos, la cotización con sus
-' ítems y su correo, el cliente nuevo, imprimir la solicitud y la OT, el reporte de una OT sin equipo y el cambio de estado; luego las reglas: reportar sin técnico, ítem sin cantidad,
-' serial desconocido y el estado que sus reglas niegan.
+' ítems y su correo, el cliente nuevo, imprimir la solicitud y la OT, el reporte de una OT sin equipo y el cambio de
+' estado; luego las reglas: reportar sin técnico, ítem sin cantidad, serial desconocido y el estado que sus reglas niegan.
 
 Public Class MovilTests
 
