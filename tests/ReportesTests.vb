@@ -47,14 +47,12 @@ Public Class ReportesTests
 
             l_obj = f_obj_clic(l_obj_nav, f_obj_pestana(l_obj_nav, l_obj, "inc_origenDato"), "bti_nuevo")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "select usuario, nombre from seg_usuario", "txt_duracion", "30")
-            IO.File.WriteAllText("/tmp/h15/ori.html", l_obj.a_str_html)
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from rep_origenDato where id_reporte = @r and active = 1", "@r", l_int)))
             Assert.Contains("select usuario, nombre from seg_usuario", Navegador.f_str_texto(l_obj.a_str_html, "gri_origen"))
 
             l_obj = f_obj_clic(l_obj_nav, f_obj_pestana(l_obj_nav, l_obj, "inc_campoReporte"), "bti_nuevo")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_campoReporte", "usuario", "bus_tipoCampo_drpListado", "1", "txt_tabla", "seg_usuario",
                                "txt_carpoReporteCodigo", "usuario", "rbl_esParamtero_0", "1", "rbl_esSerie_1", "0")
-            IO.File.WriteAllText("/tmp/h15/campo.html", l_obj.a_str_html)
             Assert.Contains("Texto", Navegador.f_str_texto(l_obj.a_str_html, "gri_campos"))
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from rep_campoReporte where id_reporte = @r and campoReporte = 'usuario' and id_tipoCampoReporte = 1 and esParametro = 1", "@r", l_int)))
 
@@ -190,6 +188,18 @@ Public Class ReportesTests
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from information_schema.routines where routine_schema = database() and routine_name = @n", "@n", "p_" & l_str)))
             l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_EditarSP")
             Assert.Equal("select usuario from seg_usuario", Navegador.f_str_texto(l_obj.a_str_html, "txt_origenDato"))
+        End Using
+    End Sub
+
+    ' Texto multilínea: un origen (nombre de tabla) guardado tal como el navegador devuelve su textarea (sin el primer
+    ' salto de línea) queda igual.
+    <Fact>
+    Public Sub textoMultilinea_VuelveIgualAlGuardar()
+        Dim l_int = f_int_reporte("Multilinea " & Guid.NewGuid().ToString("N").Substring(0, 8), "seg_usuario", 0)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_CONFIGURACION & "?id=" & l_int)), "inc_origenDato")
+            f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_editar"), "bti_guardar")
+            Assert.Equal("seg_usuario", CStr(f_obj_escalar("select origenDato from rep_origenDato where id_reporte = @r", "@r", l_int)))
         End Using
     End Sub
 
