@@ -102,18 +102,14 @@ Public Class ReportesTests
     End Sub
 
     ' Barra del reporte elegido: "Diseño del reporte" abre formNuevo t=rdlReporte con su id; "Encabezado y pie" lleva los del
-    ' .rdlc del reporte a los .rdlc de reportes/<módulo>, en copias bajo plantillas/reportes y en plantillas/reportes.zip.
+    ' .rdlc del reporte a los .rdlc de reportes/<módulo>, en copias bajo plantillas/reportes y en plantillas/reportes.zip (las carpetas de reportes y plantillas/reportes vienen con el sitio).
     <Fact>
     Public Sub barra_DisenoYEncabezadoPie()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
         Dim l_str_rdlc = "<?xml version=""1.0"" encoding=""utf-8""?><Report xmlns=""http://schemas.microsoft.com/sqlserver/reporting/2008/01/reportdefinition"">" &
                          "<Body /><PageHeader><Height>1cm</Height><ReportItems><Textbox Name=""enc""><Value>{0}</Value></Textbox></ReportItems></PageHeader></Report>"
         Dim l_str_reportes = Path.Combine(a_str_sitio, "reportes")
-        Dim l_lst_archivos As New List(Of String) From {Path.Combine(l_str_reportes, "enc" & l_str & ".rdlc")}
-        For Each l_str_carpeta In {"cat", "cnt", "doc", "equ", "formatos", "ort", "ter"}
-            Directory.CreateDirectory(Path.Combine(l_str_reportes, l_str_carpeta))
-            l_lst_archivos.Add(Path.Combine(l_str_reportes, l_str_carpeta, "r" & l_str & ".rdlc"))
-        Next
+        Dim l_lst_archivos As New List(Of String) From {Path.Combine(l_str_reportes, "enc" & l_str & ".rdlc"), Path.Combine(l_str_reportes, "ort", "r" & l_str & ".rdlc")}
         For Each l_str_archivo In l_lst_archivos
             File.WriteAllText(l_str_archivo, String.Format(l_str_rdlc, If(l_str_archivo = l_lst_archivos(0), "Empresa " & l_str, "Viejo")))
         Next
@@ -132,7 +128,7 @@ Public Class ReportesTests
                 Assert.Equal("../../plantillas/reportes.zip", Navegador.f_dic_elemento(l_obj.a_str_html, "hyp_link")("href"))
                 Dim l_str_copia = Path.Combine(a_str_sitio, "plantillas", "reportes", "ort", "r" & l_str & ".rdlc")
                 Assert.Contains("Empresa " & l_str, File.ReadAllText(l_str_copia))
-                Assert.Contains("Viejo", File.ReadAllText(l_lst_archivos(6)))
+                Assert.Contains("Viejo", File.ReadAllText(l_lst_archivos(1)))
                 Using l_obj_zip = IO.Compression.ZipFile.OpenRead(Path.Combine(a_str_sitio, "plantillas", "reportes.zip"))
                     Assert.Contains("reportes/ort/r" & l_str & ".rdlc", l_obj_zip.Entries.Select(Function(e) e.FullName))
                 End Using
