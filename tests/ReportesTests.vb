@@ -281,4 +281,19 @@ Public Class ReportesTests
         End Using
     End Sub
 
+    ' Visor de un reporte con indicador: "Texto del indicador" abre formNuevo nc=rep_indicador con su título y su descripción.
+    <Fact>
+    Public Sub reportView_TextoDelIndicador()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_int = f_int_reporte("Indicador " & l_str, "select usuario, nombre from seg_usuario", f_int_categoria("Categoria " & l_str))
+        f_int_ejecutar("insert into rep_indicador (id_reporte, indicador, titulo, descripcion, eid, uid, id_usuario_creo, fecha_creo) values (@r, 'Usuarios', @t, 'Usuarios por nombre', '01', uuid(), 1, now())", "@r", l_int, "@t", "Titulo " & l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?r=" & l_int & "&acep=1")).a_str_html
+            Dim l_grp = Regex.Match(WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_str_html, "lnk_textoIndicador")("onclick")), "popup_ventanaNuevo\(""([^""]*)"".*""(&[^""]*)""\)").Groups
+            l_str_html = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=" & l_grp(1).Value & l_grp(2).Value)).a_str_html
+            Assert.Equal("Titulo " & l_str, Navegador.f_str_texto(l_str_html, "lbl_tituloIndicador"))
+            Assert.Equal("Usuarios por nombre", Navegador.f_str_texto(l_str_html, "lbl_textoIndicador"))
+        End Using
+    End Sub
+
 End Class
