@@ -168,22 +168,29 @@ Public Class ReportesTests
         End Using
     End Sub
 
-    ' Procedimiento de un origen: sin procedimiento lo avisa y el texto dado lo crea (y luego muestra su cuerpo); un texto
-    ' que borra (drop, delete, update) no se ejecuta.
+    ' Procedimiento de un origen: sin procedimiento lo avisa y el texto dado lo crea; luego lo muestra entero como ALTER
+    ' PROCEDURE, se edita y el reporte muestra sus filas. Un texto que borra (drop, delete, update) o, con procedimiento,
+    ' sin su ALTER PROCEDURE no se ejecuta.
     <Fact>
     Public Sub origenDato_ProcedimientoDelOrigen()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
-        Dim l_int = f_int_reporte("Procedimiento " & l_str, "p_" & l_str, 0)
+        Dim l_int = f_int_reporte("Procedimiento " & l_str, "p_" & l_str, f_int_categoria("Categoria " & l_str))
+        Dim l_str_sp = "ALTER PROCEDURE [dbo].[p_" & l_str & "] AS select usuario"
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_CONFIGURACION & "?id=" & l_int)), "inc_origenDato")
             l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_EditarSP")
             Assert.Equal("No hay un procedimiento almacenado con el nombre del origen de datos.", Navegador.f_str_texto(l_obj.a_str_html, "txt_origenDato"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "drop table rep_reporte")
             Assert.StartsWith("El texto no es válido", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "create procedure p_" & l_str & "() select usuario from seg_usuario")
-            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from information_schema.routines where routine_schema = database() and routine_name = @n", "@n", "p_" & l_str)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "CREATE PROCEDURE [dbo].[p_" & l_str & "]" & vbCrLf & "AS" & vbCrLf & "select usuario from seg_usuario")
             l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_EditarSP")
-            Assert.Equal("select usuario from seg_usuario", Navegador.f_str_texto(l_obj.a_str_html, "txt_origenDato"))
+            Assert.Equal(l_str_sp & " from seg_usuario", Navegador.f_str_texto(l_obj.a_str_html, "txt_origenDato"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "select usuario, nombre from seg_usuario")
+            Assert.StartsWith("El texto no es válido", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", l_str_sp & ", nombre from seg_usuario where usuario = 'tecnico'")
+            Dim l_str_html = f_obj_ok(l_obj_nav.f_get(STR_PAGINA & "?r=" & l_int & "&acep=1")).a_str_html
+            Assert.Contains("<td>tecnico</td>", l_str_html)
+            Assert.DoesNotContain("<td>admin</td>", l_str_html)
         End Using
     End Sub
 

@@ -87,6 +87,11 @@ Namespace capadatos
             Const l_str_i As RegexOptions = RegexOptions.IgnoreCase
             Dim l_str As String = Regex.Replace(p_str_sql, "\bdbo\.", "", l_str_i)
             l_str = Regex.Replace(l_str, "^\s*exec\s+([\w.]+)\s*(.*?)\s*$", "call $1($2)", l_str_i Or RegexOptions.Singleline)
+            ' Un procedimiento de SQL Server, "CREATE|ALTER PROCEDURE [dbo].[x] @a int AS cuerpo" (también con sus parámetros
+            ' entre paréntesis), es en MariaDB "create or replace procedure x(a int) cuerpo".
+            l_str = Regex.Replace(l_str, "^\s*(?:create|alter)\s+proc(?:edure)?\s+(?:\[dbo\]\.)?\[?(\w+)\]?\s*(\(\s*@.*?\)|@.*?)?\s+as\s+",
+                                  Function(m) "create or replace procedure " & m.Groups(1).Value & "(" & Regex.Replace(m.Groups(2).Value, "^\((.*)\)$", "$1", RegexOptions.Singleline).Replace("@", "") & ") ",
+                                  l_str_i Or RegexOptions.Singleline)
             l_str = f_str_reemplazarLlamadas(l_str, "convert", AddressOf f_str_convert)
             l_str = f_str_reemplazarLlamadas(l_str, "dateadd", Function(a) "date_add(" & a(2) & ", interval (" & a(1) & ") " & f_str_unidad(a(0)) & ")")
             l_str = f_str_reemplazarLlamadas(l_str, "datediff", Function(a) "timestampdiff(" & f_str_unidad(a(0)) & ", " & a(1) & ", " & a(2) & ")")

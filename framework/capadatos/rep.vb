@@ -344,13 +344,18 @@ Namespace capadatos.samm_datos
             Return f_dtt_leer("rep_reporte", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
         ''' <summary>
-        ''' Lee el origen de datos (nombre de una tabla o vista, o un select) con los filtros del reporte: cada
+        ''' Lee el origen de datos (nombre de una tabla, vista o procedimiento, o un select) con los filtros del reporte: cada
         ''' rep_campoReporte con valor filtra su columna (campo_b es el límite superior, exclusivo, de campo); los que
         ''' no son columnas del origen se omiten. p_int_duracion son los segundos de espera; p_str_eid "#N/A#" no limita
         ''' por empresa. Deja las filas en p_dtt y devuelve "" o el error.
         ''' </summary>
         Public Shared Function f_str_ejecutarOrigen(ByRef p_dtt As DataTable, ByVal p_str_origen As String, ByVal p_arr_filtros As ArrayList, ByVal p_int_duracion As Integer, ByVal p_str_eid As String) As String
             Try
+                ' El nombre de un procedimiento almacenado (view_sys_objects de tipo P) se ejecuta y da sus filas, sin filtros.
+                If CInt(Idae.f_dtt_consultar("select count(*) from view_sys_objects where object_id = @p0 and type = 'P'", p_str_origen.Trim).Rows(0)(0)) > 0 Then
+                    p_dtt = Idae.f_dtt_consultar("exec " & p_str_origen.Trim)
+                    Return ""
+                End If
                 Dim l_str_origen As String = If(p_str_origen.TrimStart.StartsWith("select", StringComparison.OrdinalIgnoreCase), "(" & p_str_origen & ")", "[" & p_str_origen & "]")
                 Dim l_hst As New HashSet(Of String)(Idae.f_dtt_consultar("select * from " & l_str_origen & " o where 1 = 0").Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName), StringComparer.OrdinalIgnoreCase)
                 Dim l_str_sql As String = "select * from " & l_str_origen & " o where 1 = 1"
