@@ -87,11 +87,7 @@ Namespace capadatos
             Const l_str_i As RegexOptions = RegexOptions.IgnoreCase
             Dim l_str As String = Regex.Replace(p_str_sql, "\bdbo\.", "", l_str_i)
             l_str = Regex.Replace(l_str, "^\s*exec\s+([\w.]+)\s*(.*?)\s*$", "call $1($2)", l_str_i Or RegexOptions.Singleline)
-            ' Un procedimiento de SQL Server, "CREATE|ALTER PROCEDURE [dbo].[x] @a int AS cuerpo" (también con sus parámetros
-            ' entre paréntesis), es en MariaDB "create or replace procedure x(a int) cuerpo".
-            l_str = Regex.Replace(l_str, "^\s*(?:create|alter)\s+proc(?:edure)?\s+(?:\[dbo\]\.)?\[?(\w+)\]?\s*(\(\s*@.*?\)|@.*?)?\s+as\s+",
-                                  Function(m) "create or replace procedure " & m.Groups(1).Value & "(" & Regex.Replace(m.Groups(2).Value, "^\((.*)\)$", "$1", RegexOptions.Singleline).Replace("@", "") & ") ",
-                                  l_str_i Or RegexOptions.Singleline)
+            l_str = Regex.Replace(l_str, "^\s*(?:create|alter)\s+proc(?:edure)?\s+(?:\[dbo\]\.)?\[?(\w+)\]?\s*(\(\s*@.*?\)|@.*?)?\s+as\s+(.*)$", AddressOf f_str_procedimiento, l_str_i Or RegexOptions.Singleline)
             l_str = f_str_reemplazarLlamadas(l_str, "convert", AddressOf f_str_convert)
             l_str = f_str_reemplazarLlamadas(l_str, "dateadd", Function(a) "date_add(" & a(2) & ", interval (" & a(1) & ") " & f_str_unidad(a(0)) & ")")
             l_str = f_str_reemplazarLlamadas(l_str, "datediff", Function(a) "timestampdiff(" & f_str_unidad(a(0)) & ", " & a(1) & ", " & a(2) & ")")
@@ -114,6 +110,19 @@ Namespace capadatos
             ' En MariaDB "#" abre un comentario también dentro de corchetes: el alias [#] va entre comillas invertidas.
             l_str = l_str.Replace("[#]", "`#`")
             Return Regex.Replace(l_str, "\[[^\]]{65,}\]|\b[A-Za-z_]\w{64,}", Function(m) If(m.Value.StartsWith("["), "[" & f_str_nombreCorto(m.Value.Trim("["c, "]"c)) & "]", f_str_nombreCorto(m.Value)))
+        End Function
+
+        ''' <summary>
+        ''' Un procedimiento de SQL Server, "CREATE|ALTER PROCEDURE [dbo].[x] @a int AS cuerpo" (también con sus parámetros
+        ''' entre paréntesis), es en MariaDB "create or replace procedure x(a int) cuerpo": los parámetros pierden su @, también
+        ''' en el cuerpo.
+        ''' </summary>
+        Private Shared Function f_str_procedimiento(ByVal p_obj_m As Match) As String
+            Dim l_str_parametros As String = Regex.Replace(p_obj_m.Groups(2).Value, "^\((.*)\)$", "$1", RegexOptions.Singleline)
+            Dim l_str_cuerpo As String = p_obj_m.Groups(3).Value
+            Dim l_strV_nombres As String() = Regex.Matches(l_str_parametros, "@(\w+)").Cast(Of Match).Select(Function(m) m.Groups(1).Value).ToArray
+            If l_strV_nombres.Length > 0 Then l_str_cuerpo = Regex.Replace(l_str_cuerpo, "@(" & String.Join("|", l_strV_nombres) & ")\b", "$1", RegexOptions.IgnoreCase)
+            Return "create or replace procedure " & p_obj_m.Groups(1).Value & "(" & l_str_parametros.Replace("@", "") & ") " & l_str_cuerpo
         End Function
 
         ''' <summary>MariaDB no admite nombres de columna de más de 64 caracteres: las vistas los acortan así.</summary>
