@@ -102,18 +102,14 @@ Public Class ReportesTests
     End Sub
 
     ' Barra del reporte elegido: "Diseño del reporte" abre formNuevo t=rdlReporte con su id; "Encabezado y pie" lleva los del
-    ' .rdlc del reporte a los .rdlc de reportes/<módulo>, en copias bajo plantillas/reportes y en plantillas/reportes.zip.
+    ' .rdlc del reporte a los .rdlc de reportes/<módulo>, en copias bajo plantillas/reportes y en plantillas/reportes.zip (las carpetas de reportes y plantillas/reportes vienen con el sitio).
     <Fact>
     Public Sub barra_DisenoYEncabezadoPie()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
         Dim l_str_rdlc = "<?xml version=""1.0"" encoding=""utf-8""?><Report xmlns=""http://schemas.microsoft.com/sqlserver/reporting/2008/01/reportdefinition"">" &
                          "<Body /><PageHeader><Height>1cm</Height><ReportItems><Textbox Name=""enc""><Value>{0}</Value></Textbox></ReportItems></PageHeader></Report>"
         Dim l_str_reportes = Path.Combine(a_str_sitio, "reportes")
-        Dim l_lst_archivos As New List(Of String) From {Path.Combine(l_str_reportes, "enc" & l_str & ".rdlc")}
-        For Each l_str_carpeta In {"cat", "cnt", "doc", "equ", "formatos", "ort", "ter"}
-            Directory.CreateDirectory(Path.Combine(l_str_reportes, l_str_carpeta))
-            l_lst_archivos.Add(Path.Combine(l_str_reportes, l_str_carpeta, "r" & l_str & ".rdlc"))
-        Next
+        Dim l_lst_archivos As New List(Of String) From {Path.Combine(l_str_reportes, "enc" & l_str & ".rdlc"), Path.Combine(l_str_reportes, "ort", "r" & l_str & ".rdlc")}
         For Each l_str_archivo In l_lst_archivos
             File.WriteAllText(l_str_archivo, String.Format(l_str_rdlc, If(l_str_archivo = l_lst_archivos(0), "Empresa " & l_str, "Viejo")))
         Next
@@ -132,7 +128,7 @@ Public Class ReportesTests
                 Assert.Equal("../../plantillas/reportes.zip", Navegador.f_dic_elemento(l_obj.a_str_html, "hyp_link")("href"))
                 Dim l_str_copia = Path.Combine(a_str_sitio, "plantillas", "reportes", "ort", "r" & l_str & ".rdlc")
                 Assert.Contains("Empresa " & l_str, File.ReadAllText(l_str_copia))
-                Assert.Contains("Viejo", File.ReadAllText(l_lst_archivos(6)))
+                Assert.Contains("Viejo", File.ReadAllText(l_lst_archivos(1)))
                 Using l_obj_zip = IO.Compression.ZipFile.OpenRead(Path.Combine(a_str_sitio, "plantillas", "reportes.zip"))
                     Assert.Contains("reportes/ort/r" & l_str & ".rdlc", l_obj_zip.Entries.Select(Function(e) e.FullName))
                 End Using
@@ -172,22 +168,41 @@ Public Class ReportesTests
         End Using
     End Sub
 
-    ' Procedimiento de un origen: sin procedimiento lo avisa y el texto dado lo crea (y luego muestra su cuerpo); un texto
-    ' que borra (drop, delete, update) no se ejecuta.
+    ' Procedimiento de un origen: sin procedimiento lo avisa y el texto dado lo crea; luego lo muestra entero como ALTER
+    ' PROCEDURE, se edita y el reporte muestra sus filas. Un texto que borra (drop, delete, update) o, con procedimiento,
+    ' sin su ALTER PROCEDURE no se ejecuta.
     <Fact>
     Public Sub origenDato_ProcedimientoDelOrigen()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
-        Dim l_int = f_int_reporte("Procedimiento " & l_str, "p_" & l_str, 0)
+        Dim l_int = f_int_reporte("Procedimiento " & l_str, "p_" & l_str, f_int_categoria("Categoria " & l_str))
+        Dim l_str_sp = "ALTER PROCEDURE [dbo].[p_" & l_str & "] AS select usuario"
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_CONFIGURACION & "?id=" & l_int)), "inc_origenDato")
             l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_EditarSP")
             Assert.Equal("No hay un procedimiento almacenado con el nombre del origen de datos.", Navegador.f_str_texto(l_obj.a_str_html, "txt_origenDato"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "drop table rep_reporte")
             Assert.StartsWith("El texto no es válido", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "create procedure p_" & l_str & "() select usuario from seg_usuario")
-            Assert.Equal(1, CInt(f_obj_escalar("select count(*) from information_schema.routines where routine_schema = database() and routine_name = @n", "@n", "p_" & l_str)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "CREATE PROCEDURE [dbo].[p_" & l_str & "]" & vbCrLf & "AS" & vbCrLf & "select usuario from seg_usuario")
             l_obj = f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_EditarSP")
-            Assert.Equal("select usuario from seg_usuario", Navegador.f_str_texto(l_obj.a_str_html, "txt_origenDato"))
+            Assert.Equal(l_str_sp & " from seg_usuario", Navegador.f_str_texto(l_obj.a_str_html, "txt_origenDato"))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "select usuario, nombre from seg_usuario")
+            Assert.StartsWith("El texto no es válido", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", l_str_sp & ", nombre from seg_usuario where usuario = 'tecnico'")
+            Dim l_str_html = f_obj_ok(l_obj_nav.f_get(STR_PAGINA & "?r=" & l_int & "&acep=1")).a_str_html
+            Assert.Contains("<td>tecnico</td>", l_str_html)
+            Assert.DoesNotContain("<td>admin</td>", l_str_html)
+        End Using
+    End Sub
+
+    ' Texto multilínea: un origen (nombre de tabla) guardado tal como el navegador devuelve su textarea (sin el primer
+    ' salto de línea) queda igual.
+    <Fact>
+    Public Sub textoMultilinea_VuelveIgualAlGuardar()
+        Dim l_int = f_int_reporte("Multilinea " & Guid.NewGuid().ToString("N").Substring(0, 8), "seg_usuario", 0)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_CONFIGURACION & "?id=" & l_int)), "inc_origenDato")
+            f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, f_obj_fila(l_obj_nav, l_obj, "gri_origen", 0), "bti_editar"), "bti_guardar")
+            Assert.Equal("seg_usuario", CStr(f_obj_escalar("select origenDato from rep_origenDato where id_reporte = @r", "@r", l_int)))
         End Using
     End Sub
 
@@ -270,6 +285,21 @@ Public Class ReportesTests
             Dim l_obj = l_obj_nav.f_get(New Uri(New Uri(f_str_url(STR_PAGINA)), WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_str_html, "rpv_btn_exportarPDF")("href"))).ToString())
             Assert.Equal(200, l_obj.a_int_estado)
             Assert.StartsWith("%PDF", l_obj.a_str_html)
+        End Using
+    End Sub
+
+    ' Visor de un reporte con indicador: "Texto del indicador" abre formNuevo nc=rep_indicador con su título y su descripción.
+    <Fact>
+    Public Sub reportView_TextoDelIndicador()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim l_int = f_int_reporte("Indicador " & l_str, "select usuario, nombre from seg_usuario", f_int_categoria("Categoria " & l_str))
+        f_int_ejecutar("insert into rep_indicador (id_reporte, indicador, titulo, descripcion, eid, uid, id_usuario_creo, fecha_creo) values (@r, 'Usuarios', @t, 'Usuarios por nombre', '01', uuid(), 1, now())", "@r", l_int, "@t", "Titulo " & l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?r=" & l_int & "&acep=1")).a_str_html
+            Dim l_grp = Regex.Match(WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_str_html, "lnk_textoIndicador")("onclick")), "popup_ventanaNuevo\(""([^""]*)"".*""(&[^""]*)""\)").Groups
+            l_str_html = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=" & l_grp(1).Value & l_grp(2).Value)).a_str_html
+            Assert.Equal("Titulo " & l_str, Navegador.f_str_texto(l_str_html, "lbl_tituloIndicador"))
+            Assert.Equal("Usuarios por nombre", Navegador.f_str_texto(l_str_html, "lbl_textoIndicador"))
         End Using
     End Sub
 
