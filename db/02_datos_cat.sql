@@ -105,3 +105,20 @@ where not exists (select 1 from cat_tipoCatalogo c where c.tipocatalogo = t.nomb
 insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario_creo, fecha_creo)
 select 'num_decimales_mostrar', 'general', '2', 'Decimales con que se muestran los precios de las listas', '01', uuid(), 1, now() from dual
 where not exists (select 1 from gen_config where config = 'num_decimales_mostrar' and modulo = 'general');
+
+-- Subtipos de catálogo (cat_subtipoCatalogo, datos de instalación) con los ids que nombra el código: 1 repuesto
+-- (enu_subTipoCatalogo), 3 repuesto nacional (los que crean las interfaces de inventario); los de tipo 6 son los tipos de
+-- gasto del registro de gastos y de los gastos del reporte técnico.
+insert into cat_subtipoCatalogo (id, subtipoCatalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo)
+select s.id, s.nombre, s.tipo, '01', uuid(), 1, now() from (
+  select 1 as id, 'Repuesto' as nombre, 1 as tipo union all select 2, 'Modelo de equipo', 2 union all select 3, 'Repuesto nacional', 1
+  union all select 4, 'Actividad', 3 union all select 5, 'Tempario', 4 union all select 6, 'Producto', 5
+  union all select 7, 'Transporte', 6 union all select 8, 'Alimentación', 6 union all select 9, 'Hospedaje', 6) s
+where not exists (select 1 from cat_subtipoCatalogo c where c.id = s.id);
+
+-- Tipos de atributo (equ_tipoAtributo) con los ids que nombra el código (enu_tipoAtributo, enu_catAtributoTipo).
+insert into equ_tipoAtributo (id, tipoAtributo, eid, uid, id_usuario_creo, fecha_creo)
+select t.id, t.nombre, '01', uuid(), 1, now() from (
+  select 1 as id, 'Texto' as nombre union all select 2, 'Número' union all select 3, 'Fecha' union all select 4, 'Opción'
+  union all select 5, 'Varias opciones' union all select 6, 'PDC' union all select 7, 'Variable') t
+where not exists (select 1 from equ_tipoAtributo c where c.id = t.id);

@@ -12,6 +12,22 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_str_atributo As String
+            Get
+                Return f_str("atributo")
+            End Get
+            Set(ByVal value As String)
+                s_valor("atributo", value)
+            End Set
+        End Property
+        Public Property a_str_atributo_codigo As String
+            Get
+                Return f_str("atributo_codigo")
+            End Get
+            Set(ByVal value As String)
+                s_valor("atributo_codigo", value)
+            End Set
+        End Property
         Public Property a_bol_esObligatorio As Boolean
             Get
                 Return f_bol("esObligatorio")
@@ -58,6 +74,22 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_int_id_subTipoCatalogo As Integer
+            Get
+                Return f_int("id_subTipoCatalogo")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_subTipoCatalogo", value)
+            End Set
+        End Property
+        Public Property a_str_catalogo_codigo As String
+            Get
+                Return f_str("catalogo_codigo")
+            End Get
+            Set(ByVal value As String)
+                s_valor("catalogo_codigo", value)
+            End Set
+        End Property
         Public Property a_bol_bloquearCostear As Boolean
             Get
                 Return f_bol("bloquearCostear")
@@ -603,6 +635,14 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_str_pruebachecklist_codigo As String
+            Get
+                Return f_str("pruebachecklist_codigo")
+            End Get
+            Set(ByVal value As String)
+                s_valor("pruebachecklist_codigo", value)
+            End Set
+        End Property
         Public Property a_str_pruebaCheckList As String
             Get
                 Return f_str("pruebaCheckList")
@@ -845,6 +885,14 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_int_id_tipoCatalogo As Integer
+            Get
+                Return f_int("id_tipoCatalogo")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_tipoCatalogo", value)
+            End Set
+        End Property
         Public Property a_str_subtipoCatalogo As String
             Get
                 Return f_str("subtipoCatalogo")
@@ -1092,6 +1140,14 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_str_garantiameses As String
+            Get
+                Return f_str("garantiameses")
+            End Get
+            Set(ByVal value As String)
+                s_valor("garantiameses", value)
+            End Set
+        End Property
         Public Property a_bol_manejaHorometro As Boolean
             Get
                 Return f_bol("manejaHorometro")
@@ -1193,36 +1249,12 @@ Namespace capadatos.samm_datos
                 s_valor("esNacional", value)
             End Set
         End Property
-        Public Property a_int_id_subTipoCatalogo As Integer
-            Get
-                Return f_int("id_subTipoCatalogo")
-            End Get
-            Set(ByVal value As Integer)
-                s_valor("id_subTipoCatalogo", value)
-            End Set
-        End Property
-        Public Property a_str_catalogo_codigo As String
-            Get
-                Return f_str("catalogo_codigo")
-            End Get
-            Set(ByVal value As String)
-                s_valor("catalogo_codigo", value)
-            End Set
-        End Property
         Public Property a_str_catalogo_repuesto As String
             Get
                 Return f_str("catalogo.repuesto")
             End Get
             Set(ByVal value As String)
                 s_valor("catalogo.repuesto", value)
-            End Set
-        End Property
-        Public Property a_str_codigoInventario As String
-            Get
-                Return f_str("codigoInventario")
-            End Get
-            Set(ByVal value As String)
-                s_valor("codigoInventario", value)
             End Set
         End Property
         Public Shared Function f_dttcat_catalogo_repuestos(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
@@ -1244,6 +1276,70 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_str_duracionEstimada As String
+            Get
+                Return f_str("duracionEstimada")
+            End Get
+            Set(ByVal value As String)
+                s_valor("duracionEstimada", value)
+            End Set
+        End Property
+        Public Property a_bol_esCiclico As Boolean
+            Get
+                Return f_bol("esCiclico")
+            End Get
+            Set(ByVal value As Boolean)
+                s_valor("esCiclico", value)
+            End Set
+        End Property
+        Public Property a_str_detieneEquipos As String
+            Get
+                Return f_str("detieneEquipos")
+            End Get
+            Set(ByVal value As String)
+                s_valor("detieneEquipos", value)
+            End Set
+        End Property
+        Public Property a_str_horasDetencion As String
+            Get
+                Return f_str("horasDetencion")
+            End Get
+            Set(ByVal value As String)
+                s_valor("horasDetencion", value)
+            End Set
+        End Property
+        Public Property a_str_periodoHoras As String
+            Get
+                Return f_str("periodoHoras")
+            End Get
+            Set(ByVal value As String)
+                s_valor("periodoHoras", value)
+            End Set
+        End Property
+        Public Property a_str_facturaTodo As String
+            Get
+                Return f_str("facturaTodo")
+            End Get
+            Set(ByVal value As String)
+                s_valor("facturaTodo", value)
+            End Set
+        End Property
+        Public Property a_str_periodoDias As String
+            Get
+                Return f_str("periodoDias")
+            End Get
+            Set(ByVal value As String)
+                s_valor("periodoDias", value)
+            End Set
+        End Property
+        Public Property a_str_porcGarantia As String
+            Get
+                Return f_str("porcGarantia")
+            End Get
+            Set(ByVal value As String)
+                s_valor("porcGarantia", value)
+            End Set
+        End Property
         Public Property a_dbl_porcTropicalizacion As Double
             Get
                 Return f_dbl("porcTropicalizacion")

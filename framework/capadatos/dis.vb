@@ -12,6 +12,22 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_int_id_falla As Integer
+            Get
+                Return f_int("id_falla")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_falla", value)
+            End Set
+        End Property
+        Public Property a_str_notas As String
+            Get
+                Return f_str("notas")
+            End Get
+            Set(ByVal value As String)
+                s_valor("notas", value)
+            End Set
+        End Property
         Public Property a_dat_duracion_hh As Date
             Get
                 Return f_dat("duracion_hh")

@@ -185,6 +185,22 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_int_id_tercero_comprador As Integer
+            Get
+                Return f_int("id_tercero_comprador")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_tercero_comprador", value)
+            End Set
+        End Property
+        Public Property a_int_id_centroCosto As Integer
+            Get
+                Return f_int("id_centroCosto")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_centroCosto", value)
+            End Set
+        End Property
         Public Property a_dat_fechaPuestaMarcha_fh As Date
             Get
                 Return f_dat("fechaPuestaMarcha_fh")

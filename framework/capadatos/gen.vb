@@ -82,6 +82,14 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_int_id_sucursal As Integer
+            Get
+                Return f_int("id_sucursal")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_sucursal", value)
+            End Set
+        End Property
         Public Property a_bol_usaLocalizacion As Boolean
             Get
                 Return f_bol("usaLocalizacion")
@@ -210,6 +218,14 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_dat_fecha_ff As Date
+            Get
+                Return f_dat("fecha_ff")
+            End Get
+            Set(ByVal value As Date)
+                s_valor("fecha_ff", value)
+            End Set
+        End Property
         Public Property a_str_diaFestivo As String
             Get
                 Return f_str("diaFestivo")
@@ -430,6 +446,14 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_str_tipoServicio As String
+            Get
+                Return f_str("tipoServicio")
+            End Get
+            Set(ByVal value As String)
+                s_valor("tipoServicio", value)
+            End Set
+        End Property
         Public Shared Function f_dttgen_tipoServicios(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("gen_tipoServicio", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function
@@ -462,6 +486,14 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_int_id_zona As Integer
+            Get
+                Return f_int("id_zona")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_zona", value)
+            End Set
+        End Property
         Public Property a_dbl_tiempoDesplazamiento As Double
             Get
                 Return f_dbl("tiempoDesplazamiento")

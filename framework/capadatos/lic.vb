@@ -114,6 +114,22 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_str_parametro As String
+            Get
+                Return f_str("parametro")
+            End Get
+            Set(ByVal value As String)
+                s_valor("parametro", value)
+            End Set
+        End Property
+        Public Property a_str_parametro_codigo As String
+            Get
+                Return f_str("parametro_codigo")
+            End Get
+            Set(ByVal value As String)
+                s_valor("parametro_codigo", value)
+            End Set
+        End Property
         Public Shared Function f_dttlic_parametros(Optional ByVal p_str_filtro As String = "", Optional ByVal p_str_orden As String = "", Optional ByVal p_str_columnas As String = "", Optional ByVal p_str_eid As String = "") As DataTable
             Return f_dtt_leer("lic_parametro", p_str_filtro, p_str_orden, p_str_columnas, p_str_eid)
         End Function

@@ -316,6 +316,38 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_bol_tieneGraficos As Boolean
+            Get
+                Return f_bol("tieneGraficos")
+            End Get
+            Set(ByVal value As Boolean)
+                s_valor("tieneGraficos", value)
+            End Set
+        End Property
+        Public Property a_bol_basica As Boolean
+            Get
+                Return f_bol("basica")
+            End Get
+            Set(ByVal value As Boolean)
+                s_valor("basica", value)
+            End Set
+        End Property
+        Public Property a_int_orden As Integer
+            Get
+                Return f_int("orden")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("orden", value)
+            End Set
+        End Property
+        Public Property a_int_id_funcionalidad As Integer
+            Get
+                Return f_int("id_funcionalidad")
+            End Get
+            Set(ByVal value As Integer)
+                s_valor("id_funcionalidad", value)
+            End Set
+        End Property
         Public Property a_bol_esFormato As Boolean
             Get
                 Return f_bol("esFormato")

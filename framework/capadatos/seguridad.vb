@@ -12,6 +12,22 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        Public Property a_bol_esCoordinador As Boolean
+            Get
+                Return f_bol("esCoordinador")
+            End Get
+            Set(ByVal value As Boolean)
+                s_valor("esCoordinador", value)
+            End Set
+        End Property
+        Public Property a_bol_esComercial As Boolean
+            Get
+                Return f_bol("esComercial")
+            End Get
+            Set(ByVal value As Boolean)
+                s_valor("esComercial", value)
+            End Set
+        End Property
         Public Property a_bol_esTecnico As Boolean
             Get
                 Return f_bol("esTecnico")

@@ -9,14 +9,14 @@ Namespace samm_web
     ''' hereda de éste): un campo por columna de su clase de la capa de datos (propiedades a_&lt;tipo&gt;_&lt;columna&gt;; las
     ''' claves id_&lt;x&gt; eligen de la tabla &lt;módulo&gt;_&lt;x&gt;, los sí/no de una lista), carga el registro elegido, arma el
     ''' filtro de la búsqueda, inserta y actualiza con los mensajes de la capa de datos y avisa ActualizaGrilla.
-    ''' El nombre del registro (la columna que se llama como la tabla sin prefijo) es obligatorio.
+    ''' El nombre del registro (la columna que se llama como la tabla sin prefijo; en un subtipo también la de su raíz) es obligatorio.
     ''' </summary>
     Public Class formularioGenerico
         Inherits formularioASCX
 
         Private ReadOnly m_dic_campos As New Dictionary(Of String, WebControl)(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly m_lst_propiedades As New List(Of PropertyInfo)
-        Private m_rfv_nombre As RequiredFieldValidator
+        Private ReadOnly m_lst_rfvNombres As New List(Of RequiredFieldValidator)
         Protected WithEvents imbGuardar As controles.BotonImagen
         Protected lbl_mensaje As Label
 
@@ -54,6 +54,13 @@ Namespace samm_web
                 l_hst_columnas.UnionWith(samm_datos.tabla.f_hst_columnas(samm_datos.tabla.f_str_nombreBD(l_tip.Name)).Select(Function(c) c.Replace(".", "_")))
                 l_tip = l_tip.BaseType
             End While
+            ' Los nombres obligatorios: el de la tabla sin prefijo y, en un subtipo, el de su raíz (catalogo en cat_catalogo_tempario).
+            Dim l_hst_nombres As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {a_str_tabla.Substring(a_str_tabla.IndexOf("_"c) + 1)}
+            l_tip = a_tip_clase
+            While l_tip.BaseType IsNot GetType(samm_datos.tabla)
+                l_tip = l_tip.BaseType
+            End While
+            l_hst_nombres.Add(l_tip.Name.Substring(l_tip.Name.IndexOf("_"c) + 1))
             Dim l_tbl As New Table With {.CssClass = "tbl_formulario"}
             For Each l_pri As PropertyInfo In a_tip_clase.GetProperties(BindingFlags.Public Or BindingFlags.Instance)
                 If Not Regex.IsMatch(l_pri.Name, "^a_(str|int|lng|dbl|dec|bol|dat)_") OrElse Not l_pri.CanWrite OrElse Not l_hst_columnas.Contains(f_str_columna(l_pri)) OrElse l_pri.Name = "a_int_id" OrElse l_pri.Name = "a_bol_active" Then Continue For
@@ -67,9 +74,10 @@ Namespace samm_web
                 l_tbr.Cells.Add(New TableCell With {.Text = HttpUtility.HtmlEncode(If(l_str_etiqueta = a_str_tabla & "_" & l_str_columna, l_str_columna, l_str_etiqueta)), .CssClass = "td_etiqueta"})
                 Dim l_tbc As New TableCell
                 l_tbc.Controls.Add(l_ctl)
-                If l_str_columna.Equals(a_str_tabla.Substring(a_str_tabla.IndexOf("_"c) + 1), StringComparison.OrdinalIgnoreCase) Then
-                    m_rfv_nombre = New RequiredFieldValidator With {.ID = "rfv_" & l_str_columna, .ControlToValidate = l_ctl.ID, .Text = "*", .ValidationGroup = "form", .Display = ValidatorDisplay.Dynamic}
-                    l_tbc.Controls.Add(m_rfv_nombre)
+                If l_hst_nombres.Contains(l_str_columna) Then
+                    Dim l_rfv As New RequiredFieldValidator With {.ID = "rfv_" & l_str_columna, .ControlToValidate = l_ctl.ID, .Text = "*", .ValidationGroup = "form", .Display = ValidatorDisplay.Dynamic}
+                    m_lst_rfvNombres.Add(l_rfv)
+                    l_tbc.Controls.Add(l_rfv)
                 End If
                 l_tbr.Cells.Add(l_tbc)
                 l_tbl.Rows.Add(l_tbr)
@@ -81,7 +89,7 @@ Namespace samm_web
             Controls.Add(lbl_mensaje)
         End Sub
 
-        ''' <summary>Sí/no: lista; clave foránea con tabla conocida: lista de esa tabla; lo demás: caja de texto.</summary>
+        ''' <summary>Sí/no: lista; clave foránea con vista conocida: lista de esa vista; lo demás: caja de texto.</summary>
         Private Function f_ctl_campo(ByVal p_pri As PropertyInfo) As WebControl
             Dim l_str_columna As String = f_str_columna(p_pri)
             If p_pri.PropertyType Is GetType(Boolean) Then
@@ -91,23 +99,31 @@ Namespace samm_web
                 l_ddl.Items.Add(New ListItem(web.f_str_textoDesdeArchivoRecurso("res_etiquetas", "no"), "0"))
                 Return l_ddl
             End If
-            Dim l_str_referida As String = If(l_str_columna.StartsWith("id_") AndAlso p_pri.PropertyType Is GetType(Integer), f_str_tablaReferida(l_str_columna.Substring(3)), "")
-            If l_str_referida = "" Then Return New TextBox With {.CssClass = "txt_formulario"}
-            Dim l_str_nombre As String = l_str_referida.Substring(l_str_referida.IndexOf("_"c) + 1)
+            Dim l_strV_referida As String() = If(l_str_columna.StartsWith("id_") AndAlso p_pri.PropertyType Is GetType(Integer), f_strV_listaReferida(l_str_columna.Substring(3)), Nothing)
+            If l_strV_referida Is Nothing Then Return New TextBox With {.CssClass = "txt_formulario"}
             Dim l_ddl_clave As New DropDownList With {.DataValueField = "id", .DataTextField = "texto"}
-            l_ddl_clave.DataSource = Idae.f_dtt_consultar("select id, [" & l_str_nombre & "] as texto from [" & l_str_referida & "] where active = 1 order by 2")
+            l_ddl_clave.DataSource = Idae.f_dtt_consultar("select id, " & l_strV_referida(1) & " as texto from [" & l_strV_referida(0) & "] where active = 1 order by 2")
             l_ddl_clave.DataBind()
             l_ddl_clave.Items.Insert(0, New ListItem("", ""))
             Return l_ddl_clave
         End Function
 
-        ''' <summary>La tabla de una clave id_&lt;x&gt;[_rol]: la que se llama &lt;prefijo&gt;_&lt;x&gt; y tiene la columna &lt;x&gt;, quitando roles del final.</summary>
-        Private Shared Function f_str_tablaReferida(ByVal p_str_nombre As String) As String
+        ''' <summary>La lista de una clave id_&lt;x&gt;[_rol]: {vista, texto}. La vista view_&lt;prefijo&gt;_&lt;x&gt; con la columna &lt;x&gt;
+        ''' ("." por "_": catalogo.repuesto de view_cat_catalogo_repuesto), quitando roles del final; la vista de una clave
+        ''' compuesta sin esa columna (view_cat_catalogo_bodega) da sus textos (columnas _aux) unidos. Nothing si no hay.</summary>
+        Private Shared Function f_strV_listaReferida(ByVal p_str_nombre As String) As String()
+            Dim l_bln_completo As Boolean = True
             Do
-                Dim l_dtt As DataTable = Idae.f_dtt_consultar("select t.table_name from information_schema.tables t join information_schema.columns c on c.table_schema = t.table_schema and c.table_name = t.table_name and c.column_name = @p0 where t.table_schema = database() and t.table_type = 'BASE TABLE' and t.table_name like @p1", p_str_nombre, "%\_" & p_str_nombre)
-                If l_dtt.Rows.Count > 0 Then Return CStr(l_dtt.Rows(0)(0))
-                If Not p_str_nombre.Contains("_") Then Return ""
+                Dim l_dtt As DataTable = Idae.f_dtt_consultar("select t.table_name, c.column_name from information_schema.tables t left join information_schema.columns c on c.table_schema = t.table_schema and c.table_name = t.table_name and (c.column_name like @p0 or c.column_name like '%\_aux') " &
+                    "where t.table_schema = database() and t.table_type = 'VIEW' and t.table_name like @p1 order by c.column_name is null, c.column_name not like @p0, length(t.table_name), c.ordinal_position", p_str_nombre, "view\_%\_" & p_str_nombre)
+                If l_dtt.Rows.Count > 0 AndAlso Not IsDBNull(l_dtt.Rows(0)(1)) Then
+                    Dim l_str_vista As String = CStr(l_dtt.Rows(0)(0))
+                    If Not CStr(l_dtt.Rows(0)(1)).EndsWith("_aux") Then Return {l_str_vista, "[" & CStr(l_dtt.Rows(0)(1)) & "]"}
+                    If l_bln_completo AndAlso p_str_nombre.Contains("_") Then Return {l_str_vista, "concat_ws(' - ', " & String.Join(", ", l_dtt.Rows.Cast(Of DataRow).Where(Function(r) CStr(r(0)) = l_str_vista).Select(Function(r) "[" & CStr(r(1)) & "]")) & ")"}
+                End If
+                If Not p_str_nombre.Contains("_") Then Return Nothing
                 p_str_nombre = p_str_nombre.Substring(0, p_str_nombre.LastIndexOf("_"c))
+                l_bln_completo = False
             Loop
         End Function
 
@@ -160,7 +176,7 @@ Namespace samm_web
             For Each l_ctl As WebControl In m_dic_campos.Values
                 If TypeOf l_ctl Is TextBox Then CType(l_ctl, TextBox).ReadOnly = Not (a_bln_edita OrElse l_bln_busqueda) Else l_ctl.Enabled = a_bln_edita OrElse l_bln_busqueda
             Next
-            If m_rfv_nombre IsNot Nothing Then m_rfv_nombre.Enabled = a_bln_edita
+            m_lst_rfvNombres.ForEach(Sub(v) v.Enabled = a_bln_edita)
             imbGuardar.Visible = a_bln_edita OrElse l_bln_busqueda
             imbGuardar.ToolTip = web.f_str_textoDesdeArchivoRecurso("res_controles", If(l_bln_busqueda, "buscar", "guardar"))
             If a_bln_edita AndAlso a_int_idRegistroSeleccionado = 0 AndAlso a_enu_estadoFormulario <> enu_estadoFormulario.duplicar Then s_limpiarControles()
