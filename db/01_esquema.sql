@@ -2451,7 +2451,7 @@ create table [dis_obra_catalogo] (
   [valorMaximo] decimal(18,4) not null default 0,
   [valorMinimo] decimal(18,4) not null default 0,
   [valorUnitario] decimal(18,4) not null default 0,
-  [total] decimal(18,4) not null default 0,
+  [total] decimal(18,4) as (cantidad * valorUnitario) stored,
   [eid] varchar(10),
   [uid] varchar(64),
   [id_usuario_creo] int,

@@ -47,7 +47,9 @@ select t.nombre, t.control, '', 1, f.id, t.orden, '01', uuid(), 1, now() from (
   union all select 'gen_tipoServicio', 'Tipo de servicio', 'gen_tipoServicio', 1
   union all select 'gen_tipoServicio', 'Actividades', 'inc_actividades', 2
   union all select 'lic_licencia', 'Licencia', 'lic_licencia', 1
-  union all select 'lic_licencia', 'Parámetros', 'inc_parametros', 2) t
+  union all select 'lic_licencia', 'Parámetros', 'inc_parametros', 2
+  union all select 'lic_parametro', 'Parámetro', 'lic_parametro', 1
+  union all select 'lic_parametro', 'Elementos del catálogo', 'inc_planMantenimiento', 2) t
 join gui_funcionalidad f on f.nombreControl = t.pagina and f.id_tipoFuncionalidad = 1 and f.url <> ''
 where not exists (select 1 from gui_funcionalidad h where h.id_padre = f.id and h.nombreControl = t.control and h.id_tipoFuncionalidad = 1);
 

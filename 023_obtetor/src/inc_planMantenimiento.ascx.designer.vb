@@ -2,7 +2,7 @@ Option Strict On
 Option Explicit On
 
 
-Partial Public Class controles_cat_inc_planMantenimiento
+Partial Public Class controles_lic_inc_planMantenimiento
 
     '''<summary>
     '''lblInfo control.

@@ -5,7 +5,7 @@ Imports samm_controles
 Imports samm_logica
 
 
-Public Class controles_cat_inc_planMantenimiento
+Public Class controles_lic_inc_planMantenimiento
 
     Inherits Componente
 
