@@ -2643,7 +2643,7 @@ create view view_cat_atributo as
   left join [cat_seccionAtributo] j1 on j1.id = t.[id_seccionAtributo]
   left join [equ_tipoAtributo] j2 on j2.id = t.[id_tipoAtributo];
 create view view_cat_catalogo as
-  select t.*, j1.[valor] as [gen_impuesto_valor], j1.[impuesto_codigo] as [gen_impuesto_impuesto_codigo], j2.[tipocatalogo] as [cat_tipoCatalogo_tipocatalogo], j2.[tipocatalogo] as [tipoCatalogo_aux], j3.[unidad] as [gen_unidad_unidad], j3.[unidad_codigo] as [gen_unidad_unidad_codigo], j3.[unidad] as [unidad_aux], j4.[subtipoCatalogo] as [cat_subtipoCatalogo_subtipoCatalogo], j4.[id_tipoCatalogo] as [cat_subtipoCatalogo_id_tipoCatalogo], j4.[subtipoCatalogo] as [subtipocatalogo_aux]
+  select t.*, j1.[valor] as [gen_impuesto_valor], j1.[impuesto_codigo] as [gen_impuesto_impuesto_codigo], j2.[tipocatalogo] as [cat_tipoCatalogo_tipocatalogo], j2.[tipocatalogo] as [tipoCatalogo_aux], j3.[unidad] as [gen_unidad_unidad], j3.[unidad_codigo] as [gen_unidad_unidad_codigo], j3.[unidad] as [unidad_aux], j4.[subtipoCatalogo] as [cat_subtipoCatalogo_subtipoCatalogo], coalesce(j4.[id_tipoCatalogo], 0) as [cat_subtipoCatalogo_id_tipoCatalogo], j4.[subtipoCatalogo] as [subtipocatalogo_aux]
   from [cat_catalogo] t
   left join [gen_impuesto] j1 on j1.id = t.[id_impuesto]
   left join [cat_tipoCatalogo] j2 on j2.id = t.[id_tipoCatalogo]

@@ -51,6 +51,41 @@ Public Class PaginasTablaTests
         End Using
     End Sub
 
+    ' Tablas del menú con el formulario genérico: cada una crea dos registros con los campos que el usuario llena (nombre,
+    ' código, fecha, padre, clave a otra tabla con su lista, subtipo del elemento), edita uno y no guarda uno sin nombre
+    ' (en un subtipo del catálogo, el de cat_catalogo). {página, nombre, expresión de su vista, su valor, campos …}.
+    <Fact>
+    Public Sub tablasGenericas_CamposListasYNombre()
+        Dim l_str = f_str_unico()
+        Dim l_int_item = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", "Ítem " & l_str)
+        Dim l_str_bodega = CStr(f_int_insertar("insert into gen_bodega (bodega, eid, uid, id_usuario_creo, fecha_creo) values ('Central', '01', uuid(), 1, now()); " &
+            "insert into cat_catalogo_bodega (id_catalogo, id_bodega, eid, uid, id_usuario_creo, fecha_creo) values (@c, last_insert_id(), '01', uuid(), 1, now())", "@c", l_int_item))
+        Dim l_str_zona = CStr(f_obj_escalar("select min(id) from gen_zona where zona = 'General'"))
+        Using l_obj_nav As New Navegador()
+            f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            For Each l_strV As String() In {({"gen/gen_tipoServicio", "tipoServicio", "1", "1"}), ({"lic/lic_parametro", "parametro", "parametro_codigo", "6", "fld_parametro_codigo", "6"}),
+                    ({"gen/gen_diaFestivo", "diaFestivo", "date_format(fecha_ff, '%d/%m/%Y')", "25/12/2027", "fld_fecha_ff", "25/12/2027"}),
+                    ({"gen/gen_zona", "zona", "id_zona", l_str_zona, "fld_id_zona", l_str_zona}),
+                    ({"cat/cat_atributo", "atributo", "concat(atributo_codigo, tipoAtributo_aux)", "A1Opción", "fld_atributo_codigo", "A1", "fld_id_tipoAtributo", "4"}),
+                    ({"cat/cat_catalogo_tempario", "catalogo", "concat(catalogo_codigo, duracionEstimada)", "T12", "fld_catalogo_codigo", "T1", "fld_duracionEstimada", "2"}),
+                    ({"cat/cat_catalogo_otro", "catalogo", "subtipocatalogo_aux", "Transporte", "fld_id_subTipoCatalogo", CStr(f_obj_escalar("select id from cat_subtipoCatalogo where subtipoCatalogo = 'Transporte'"))}),
+                    ({"gen/gen_localizacion", "localizacion", "id_catalogo_bodega", l_str_bodega, "fld_id_catalogo_bodega", l_str_bodega})}
+                Dim l_str_vista = "view_" & Path.GetFileName(l_strV(0))
+                Dim l_int_antes = CInt(f_obj_escalar("select count(*) from " & l_str_vista))
+                Dim l_obj = f_obj_ok(l_obj_nav.f_get("/forms/" & l_strV(0) & ".aspx"))
+                For Each l_str_nombre In {"Uno " & l_str, "Dos " & l_str}
+                    l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbNuevo"), "imbGuardar", {"fld_" & l_strV(1), l_str_nombre}.Concat(l_strV.Skip(4)).ToArray)
+                    Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+                Next
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_" & l_strV(1), "Otro " & l_str)
+                If l_strV(1) = "localizacion" Then Assert.Contains(">Central - Ítem " & l_str & "<", WebUtility.HtmlDecode(l_obj.a_str_html))
+                f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbNuevo"), "imbGuardar", l_strV.Skip(4).ToArray)
+                Assert.Equal(l_int_antes + 2, CInt(f_obj_escalar("select count(*) from " & l_str_vista)))
+                Assert.True(2 = CInt(f_obj_escalar("select count(*) from " & l_str_vista & " where [" & l_strV(1) & "] in (@a, @b) and " & l_strV(2) & " = @v", "@a", "Uno " & l_str, "@b", "Otro " & l_str, "@v", l_strV(3))), l_strV(0))
+            Next
+        End Using
+    End Sub
+
     ' Girar pasa el formulario al lado de la grilla (cookie samm_disposicionPantalla) y de vuelta debajo.
     <Fact>
     Public Sub tablaGenerica_GirarCambiaLaDisposicion()
