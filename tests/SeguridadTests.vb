@@ -392,19 +392,29 @@ Public Class SeguridadTests
         Assert.Equal("Fiesta patria", CStr(f_obj_escalar("select diaFestivo from gen_diaFestivo where id = @d", "@d", l_int_dia)))
     End Sub
 
-    ' Parámetros de la licencia: un valor más corto que la longitud del código numérico se completa con ceros. El serial se
-    ' genera con los parámetros que son parte del serial y muestra, sin ejecutarlas, las sentencias de las claves; la licencia
-    ' de la instalación no cambia (el servidor de licencias sigue rechazando).
+    ' Parámetros de la licencia, por uso: dos parámetros (página Parámetros de licencia) con el elemento de la licencia en su
+    ' pestaña de elementos, y la licencia de ese elemento. Un valor más corto que la longitud del código numérico se completa
+    ' con ceros. El serial se genera con los parámetros que son parte del serial y muestra, sin ejecutarlas, las sentencias
+    ' de las claves; la licencia de la instalación no cambia (el servidor de licencias sigue rechazando).
     <Fact>
     Public Sub licencia_ParametrosYSerial()
-        Dim l_int_catalogo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values ('Licencia', '01', uuid(), 1, now())")
-        Dim l_int_licencia = f_int_insertar("insert into lic_licencia (clave, id_catalogo, serial, eid, uid, id_usuario_creo, fecha_creo) values ('', @c, '', '01', uuid(), 1, now())", "@c", l_int_catalogo)
-        For Each l_strV In {({"Empresas", "6"}), ({"Número de empresas", "numeroEmpresas"})}
-            Dim l_int_parametro = f_int_insertar("insert into lic_parametro (parametro, parametro_codigo, eid, uid, id_usuario_creo, fecha_creo) values (@p, @c, '01', uuid(), 1, now())", "@p", l_strV(0), "@c", l_strV(1))
-            f_int_ejecutar("insert into lic_catalogo_parametro (id_catalogo, id_parametro, eid, uid, id_usuario_creo, fecha_creo) values (@c, @p, '01', uuid(), 1, now())", "@c", l_int_catalogo, "@p", l_int_parametro)
-        Next
+        Dim l_str_elemento = f_str_unico("Licencia")
+        Dim l_int_catalogo = f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, '01', uuid(), 1, now())", "@c", l_str_elemento)
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_abrir(l_obj_nav, "lic/lic_licencia", l_int_licencia, "inc_parametros")
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/lic/lic_parametro.aspx"))
+            For Each l_strV In {({"Empresas", "6"}), ({"Número de empresas", "numeroEmpresas"})}
+                l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imbNuevo"), "imbGuardar", "fld_parametro", l_strV(0), "fld_parametro_codigo", l_strV(1))
+            Next
+            For Each l_int_parametro In f_dtt_consulta("select id from lic_parametro where parametro in ('Empresas', 'Número de empresas')").Rows.Cast(Of DataRow).Select(Function(r) CInt(r(0)))
+                l_obj = f_obj_abrir(l_obj_nav, "lic/lic_parametro", l_int_parametro, "inc_planMantenimiento")
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_bumElmCata_bti_busqueda", "bus_bumElmCata_txt_busqueda", l_str_elemento)
+                Dim l_strV_casilla = f_strV_marcar(l_obj.a_str_html, l_str_elemento)
+                l_obj = f_obj_postback(l_obj_nav, l_obj, l_strV_casilla(0), "", l_strV_casilla)
+            Next
+            Assert.Equal(2, CInt(f_obj_escalar("select count(*) from lic_catalogo_parametro where id_catalogo = @c and active = 1", "@c", l_int_catalogo)))
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/lic/lic_licencia.aspx")), "imbNuevo"), "imbGuardar", "fld_id_catalogo", CStr(l_int_catalogo))
+            Dim l_int_licencia = CInt(f_obj_escalar("select max(id) from lic_licencia where id_catalogo = @c", "@c", l_int_catalogo))
+            l_obj = f_obj_abrir(l_obj_nav, "lic/lic_licencia", l_int_licencia, "inc_parametros")
             Dim l_str_empresas = f_str_fila(l_obj.a_str_html, "<td>Empresas</td>")
             Dim l_str_numero = f_str_fila(l_obj.a_str_html, "<td>Número de empresas</td>")
             Dim l_fun_campo As Func(Of String, String, String) = Function(f, c) WebUtility.HtmlDecode(Regex.Match(f, "name=""([^""]*" & c & ")""").Groups(1).Value)
