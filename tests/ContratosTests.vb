@@ -216,6 +216,21 @@ Public Class ContratosTests
         End Using
     End Sub
 
+    ' Obra, pestaña Cantidades: el total de un elemento es su cantidad por su valor unitario (5 × 10).
+    <Fact>
+    Public Sub obra_TotalDeLasCantidades()
+        Dim l_str = f_str_unico()
+        Dim l_int_obra = f_int_registro("dis_obra", "obra", "Obra " & l_str)
+        Dim l_int_catalogo = f_int_registro("cat_catalogo", "catalogo,precioVenta", "Arena " & l_str, 10)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/dis/dis_obra.aspx?id=" & l_int_obra)), "inc_cantidades")
+            l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_catalogo", l_int_catalogo)
+            f_obj_clic(l_obj_nav, l_obj, "inc_cantidades_bti_aceptar", f_str_enFila(l_obj.a_str_html, "Arena " & l_str, "txt_cantidad"), "5")
+            l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/dis/dis_obra.aspx?id=" & l_int_obra)), "inc_cantidades")
+            Assert.Matches("Arena " & l_str & "\s*50[.,]0000", Navegador.f_str_texto(l_obj.a_str_html, "grd_catalogo"))
+        End Using
+    End Sub
+
     ' Ajustar el cronograma: las visitas pendientes por trabajo del equipo vuelven a generarse desde hoy con la estrategia de
     ' su visita (cada 30 días desde su inicio); la que se había movido a mano queda fuera.
     <Fact>

@@ -102,12 +102,11 @@ Public Class EquiposGastosTests
             Assert.False(CBool(f_obj_escalar("select active from [gas_documento.ot_detalleGasto] where id_detalleGasto = @d", "@d", l_intV(1))))
         End Using
     End Sub
-    ' El registro de gastos desde el menú: elegido el tipo de gasto salen sus ítems; se guardan sólo las líneas con cantidad
-    ' y valor (la que no tiene valor no se guarda), el gasto queda con su total y se legaliza desde la página.
+    ' El registro de gastos desde el menú: elegido un tipo de gasto de la instalación salen sus ítems; se guardan sólo las
+    ' líneas con cantidad y valor (la que no tiene valor no se guarda), el gasto queda con su total y se legaliza desde la página.
     <Fact>
     Public Sub registroGastos_RegistraTotalizaYLegaliza()
-        Dim l_str_tipo = "Viáticos " & Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim l_int_tipo = f_int_insertar("insert into cat_subtipoCatalogo (subtipoCatalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@s, 6, '01', uuid(), 1, now())", "@s", l_str_tipo)
+        Dim l_int_tipo = CInt(f_obj_escalar("select id from cat_subtipoCatalogo where subtipoCatalogo = 'Alimentación' and id_tipoCatalogo = 6"))
         f_int_ejecutar("insert into cat_catalogo (catalogo, id_tipoCatalogo, id_subtipocatalogo, precioVenta, eid, uid, id_usuario_creo, fecha_creo) values ('Almuerzo', 6, @t, 20000, '01', uuid(), 1, now()), ('Taxi', 6, @t, 0, '01', uuid(), 1, now())", "@t", l_int_tipo)
         Dim l_str_concepto = "Visita " & Guid.NewGuid().ToString("N").Substring(0, 6)
         Using l_obj_nav As New Navegador()

@@ -144,14 +144,14 @@ Public Class TercerosTests
         End Using
     End Sub
 
-    ' Consulta de precios: con la lista elegida, el precio propio del elemento en la lista o, sin él, el descuento de la lista;
-    ' la hoja de Excel lleva las mismas filas. Un texto que no encuentra nada deja la grilla vacía y sin exportar.
+    ' Consulta de precios: con la lista elegida, el precio propio del elemento en la lista o, sin él, el descuento de la lista
+    ' (también para un elemento sin subtipo); la hoja de Excel lleva las mismas filas. Un texto que no encuentra nada deja la grilla vacía y sin exportar.
     <Fact>
     Public Sub consultaPrecio_PrecioDeLaListaExcelYSinResultado()
         Dim l_str = f_str_unico()
         Dim l_int_lista = f_int_insertar("insert into cat_listaPrecio (listaPrecio, porcentajeDescuento, eid, uid, id_usuario_creo, fecha_creo) values (@l, 10, '01', uuid(), 1, now())", "@l", "Lista " & l_str)
         Dim l_int_a = f_int_catalogo("PA" & l_str, 200)
-        f_int_catalogo("PB" & l_str, 80)
+        f_int_ejecutar("update cat_catalogo set id_subtipocatalogo = 0 where id = @c", "@c", f_int_catalogo("PB" & l_str, 80))
         f_int_ejecutar("insert into cat_catalogo_listaPrecio (id_catalogo, id_listaPrecio, PrecioVenta, eid, uid, id_usuario_creo, fecha_creo) values (@c, @l, 150, '01', uuid(), 1, now())", "@c", l_int_a, "@l", l_int_lista)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/cat/consultaPrecio.aspx"))
