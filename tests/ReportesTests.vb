@@ -47,7 +47,6 @@ Public Class ReportesTests
 
             l_obj = f_obj_clic(l_obj_nav, f_obj_pestana(l_obj_nav, l_obj, "inc_origenDato"), "bti_nuevo")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_origenDato", "select usuario, nombre from seg_usuario", "txt_duracion", "30")
-            IO.File.WriteAllText("/tmp/h15/ori.html", l_obj.a_str_html)
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from rep_origenDato where id_reporte = @r and active = 1", "@r", l_int)))
             Assert.Contains("select usuario, nombre from seg_usuario", Navegador.f_str_texto(l_obj.a_str_html, "gri_origen"))
 
