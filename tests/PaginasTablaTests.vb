@@ -68,6 +68,9 @@ Public Class PaginasTablaTests
                     ({"gen/gen_zona", "zona", "id_zona", l_str_zona, "fld_id_zona", l_str_zona}),
                     ({"cat/cat_atributo", "atributo", "concat(atributo_codigo, tipoAtributo_aux)", "A1Opción", "fld_atributo_codigo", "A1", "fld_id_tipoAtributo", "4"}),
                     ({"cat/cat_catalogo_tempario", "catalogo", "concat(catalogo_codigo, duracionEstimada)", "T12", "fld_catalogo_codigo", "T1", "fld_duracionEstimada", "2"}),
+                    ({"cat/cat_catalogo_equipo", "catalogo", "garantiameses", "12", "fld_garantiameses", "12"}),
+                    ({"cat/cat_catalogo_producto", "catalogo", "precioVenta", "5", "fld_precioVenta", "5"}),
+                    ({"cat/cat_catalogo_actividad", "catalogo", "duracionEstimada", "3", "fld_duracionEstimada", "3"}),
                     ({"cat/cat_catalogo_otro", "catalogo", "subtipocatalogo_aux", "Transporte", "fld_id_subTipoCatalogo", CStr(f_obj_escalar("select id from cat_subtipoCatalogo where subtipoCatalogo = 'Transporte'"))}),
                     ({"gen/gen_localizacion", "localizacion", "id_catalogo_bodega", l_str_bodega, "fld_id_catalogo_bodega", l_str_bodega})}
                 Dim l_str_vista = "view_" & Path.GetFileName(l_strV(0))

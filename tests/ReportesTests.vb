@@ -53,7 +53,6 @@ Public Class ReportesTests
             l_obj = f_obj_clic(l_obj_nav, f_obj_pestana(l_obj_nav, l_obj, "inc_campoReporte"), "bti_nuevo")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_campoReporte", "usuario", "bus_tipoCampo_drpListado", "1", "txt_tabla", "seg_usuario",
                                "txt_carpoReporteCodigo", "usuario", "rbl_esParamtero_0", "1", "rbl_esSerie_1", "0")
-            IO.File.WriteAllText("/tmp/h15/campo.html", l_obj.a_str_html)
             Assert.Contains("Texto", Navegador.f_str_texto(l_obj.a_str_html, "gri_campos"))
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from rep_campoReporte where id_reporte = @r and campoReporte = 'usuario' and id_tipoCampoReporte = 1 and esParametro = 1", "@r", l_int)))
 
