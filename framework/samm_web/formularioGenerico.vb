@@ -7,9 +7,9 @@ Namespace samm_web
     ''' <summary>
     ''' Formulario de una tabla sin formulario propio (controles/formsV|formsH|formsN/&lt;tabla&gt;.ascx de una línea que
     ''' hereda de éste): un campo por columna de su clase de la capa de datos (propiedades a_&lt;tipo&gt;_&lt;columna&gt;; las
-    ''' claves id_&lt;x&gt; eligen de la tabla &lt;módulo&gt;_&lt;x&gt;, los sí/no de una lista), carga el registro elegido, arma el
-    ''' filtro de la búsqueda, inserta y actualiza con los mensajes de la capa de datos y avisa ActualizaGrilla.
-    ''' El nombre del registro (la columna que se llama como la tabla sin prefijo; en un subtipo del catálogo también la de su raíz) es obligatorio.
+    ''' claves id_&lt;x&gt; eligen de la vista view_&lt;módulo&gt;_&lt;x&gt;, los sí/no de una lista), carga el registro elegido, arma
+    ''' el filtro de la búsqueda, inserta y actualiza con los mensajes de la capa de datos y avisa ActualizaGrilla. El nombre del
+    ''' registro (la columna que se llama como la tabla sin prefijo; en un subtipo del catálogo también la de su raíz) es obligatorio.
     ''' </summary>
     Public Class formularioGenerico
         Inherits formularioASCX
