@@ -49,19 +49,16 @@ Namespace samm_web
             ' Las columnas de las tablas de la clase (la raíz y el subtipo: cat_catalogo y cat_catalogo.repuesto), con "_" por "."
             ' como en el nombre de su propiedad.
             Dim l_hst_columnas As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
-            Dim l_tip As Type = a_tip_clase
+            Dim l_tip As Type = a_tip_clase, l_tip_raiz As Type = a_tip_clase
             While l_tip IsNot GetType(samm_datos.tabla)
                 l_hst_columnas.UnionWith(samm_datos.tabla.f_hst_columnas(samm_datos.tabla.f_str_nombreBD(l_tip.Name)).Select(Function(c) c.Replace(".", "_")))
+                l_tip_raiz = l_tip
                 l_tip = l_tip.BaseType
             End While
             ' Los nombres obligatorios: el de la tabla sin prefijo y, en un subtipo, el de su raíz (catalogo en cat_catalogo_tempario),
             ' salvo en los documentos, cuyo nombre da la numeración.
             Dim l_hst_nombres As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase) From {a_str_tabla.Substring(a_str_tabla.IndexOf("_"c) + 1)}
-            l_tip = a_tip_clase
-            While l_tip.BaseType IsNot GetType(samm_datos.tabla)
-                l_tip = l_tip.BaseType
-            End While
-            If l_tip IsNot GetType(samm_datos.doc_documento) Then l_hst_nombres.Add(l_tip.Name.Substring(l_tip.Name.IndexOf("_"c) + 1))
+            If l_tip_raiz IsNot GetType(samm_datos.doc_documento) Then l_hst_nombres.Add(l_tip_raiz.Name.Substring(l_tip_raiz.Name.IndexOf("_"c) + 1))
             Dim l_tbl As New Table With {.CssClass = "tbl_formulario"}
             For Each l_pri As PropertyInfo In a_tip_clase.GetProperties(BindingFlags.Public Or BindingFlags.Instance)
                 If Not Regex.IsMatch(l_pri.Name, "^a_(str|int|lng|dbl|dec|bol|dat)_") OrElse Not l_pri.CanWrite OrElse Not l_hst_columnas.Contains(f_str_columna(l_pri)) OrElse l_pri.Name = "a_int_id" OrElse l_pri.Name = "a_bol_active" Then Continue For
