@@ -79,8 +79,9 @@ Public Class AlquileresTests
         Return f_obj_ok(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, l_str_nombre, New Dictionary(Of String, String) From {{l_str_nombre, CStr(p_obj_valor)}}))
     End Function
 
-    ' Afiliar repuestos desde la pestaña: se eligen el repuesto y la bodega con existencia; sin fecha de entrega no se guarda;
-    ' con fecha y cantidad queda la línea del repuesto con esa cantidad y su remisión de salida (RS) hija del alquiler.
+    ' Afiliar repuestos desde la pestaña: se eligen el repuesto y la bodega con existencia (la fila muestra su nombre, código y
+    ' existencia); sin fecha de entrega no se guarda; con fecha y cantidad queda la línea del repuesto con esa cantidad y su
+    ' remisión de salida (RS) hija del alquiler, las dos con el nombre del repuesto.
     <Fact>
     Public Sub afiliarRepuestos_ConFechaYCantidad()
         Dim l_intV = f_intV_alquiler()
@@ -98,14 +99,15 @@ Public Class AlquileresTests
             Dim l_str_rep = f_str_casilla("bus_repuesto", "Manguera " & l_intV(0))
             Dim l_str_bod = f_str_casilla("bus_bodega", "Central " & l_intV(0))
             l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_bod, New Dictionary(Of String, String) From {{l_str_rep, CStr(l_int_cat)}, {l_str_bod, CStr(l_int_bod)}}))
+            Assert.Contains("Manguera " & l_intV(0) & " MAN-1 10", Navegador.f_str_texto(l_obj.a_str_html, "grv_repuestonSinalquiler"))
             Dim l_str_chk = Regex.Matches(l_obj.a_str_html, "name=""([^""]*grv_repuestonSinalquiler[^""]*chb_seleccionar)""").Cast(Of Match).Last.Groups(1).Value
             Dim l_str_cant = Regex.Match(l_obj.a_str_html, "name=""([^""]*grv_repuestonSinalquiler[^""]*txt_cantidad)""").Groups(1).Value
             Dim l_obj_form = l_obj
             l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj_form.a_str_html, l_obj_form.a_str_url, "bti_guardar", New Dictionary(Of String, String) From {{l_str_chk, "on"}, {l_str_cant, "4"}}))
             Assert.Contains("Hay repuestos sin fecha de entrega", f_str_texto(l_obj))
             l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj_form.a_str_html, l_obj_form.a_str_url, "bti_guardar", New Dictionary(Of String, String) From {{l_str_chk, "on"}, {l_str_cant, "4"}, {Navegador.f_str_nombre(l_obj_form.a_str_html, "fec_entrega_txt_fecha"), Today.ToString("dd/MM/yyyy")}}))
-            Assert.Equal(4, CInt(f_obj_escalar("select cantidadSolicitada from equ_detalleAlquiler where [id_documento.alquiler] = @a and id_catalogo = @c", "@a", l_intV(0), "@c", l_int_cat)))
-            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from doc_documento where id_documento = @a and id_subtipoDocumento = 7", "@a", l_intV(0))))
+            Assert.Equal("4|Manguera " & l_intV(0), CStr(f_obj_escalar("select concat(cantidadSolicitada, '|', detalleAlquiler) from equ_detalleAlquiler where [id_documento.alquiler] = @a and id_catalogo = @c", "@a", l_intV(0), "@c", l_int_cat)))
+            Assert.Equal("Manguera " & l_intV(0), CStr(f_obj_escalar("select i.itemDocumento from doc_documento d join doc_itemDocumento i on i.id_documento = d.id where d.id_documento = @a and d.id_subtipoDocumento = 7", "@a", l_intV(0))))
         End Using
     End Sub
 

@@ -22,7 +22,7 @@
     <Columns>
         <asp:TemplateField>
             <HeaderTemplate><asp:CheckBox ID="chb_seleccionar" runat="server" /></HeaderTemplate>
-            <ItemTemplate><asp:CheckBox ID="chb_seleccionar" runat="server" /><asp:Label ID="lbl_id" runat="server" Text='<%# Eval("id") %>' /><asp:Label ID="lbl_id_catalogo" runat="server" Text='<%# Eval("id_catalogo") %>' Visible="false" /><asp:Label ID="lbl_idcatalogo" runat="server" Visible="false" /><asp:Label ID="lbl_id_bodega" runat="server" Text='<%# Eval("id_bodega") %>' Visible="false" /><asp:Label ID="lbl_iditem" runat="server" Visible="false" /></ItemTemplate>
+            <ItemTemplate><asp:CheckBox ID="chb_seleccionar" runat="server" /><asp:Label ID="lbl_id" runat="server" Text='<%# Eval("id") %>' /><asp:Label ID="lbl_id_catalogo" runat="server" Text='<%# Eval("id_catalogo") %>' Visible="false" /><asp:Label ID="lbl_idcatalogo" runat="server" Visible="false" /><asp:Label ID="lbl_id_bodega" runat="server" Text='<%# Eval("id_bodega") %>' Visible="false" /><asp:Label ID="lbl_iditem" runat="server" Visible="false" /> <asp:Label ID="lbl_repuesto" runat="server" Text='<%# Eval("cat_catalogo_catalogo") %>' /> <%# Eval("cat_catalogo_codigoInventario") %> <%# Eval("existencia", "{0:0.##}") %></ItemTemplate>
         </asp:TemplateField>
         <asp:TemplateField><ItemTemplate><asp:TextBox ID="txt_cantidad" runat="server" Width="50px" onkeypress="return pulsaNumero(event);" /> <samtags:BusquedaAvanzada ID="bus_sucursal" runat="server" a_str_tabla="ter_sucursal" a_bol_postBack="false" /></ItemTemplate></asp:TemplateField>
         <asp:TemplateField><ItemTemplate>
