@@ -22,6 +22,11 @@ Public Class PaginasGeneralesTests
 
     ' POST multipart del formulario de la página con un archivo en el campo que termina en p_str_campo.
     Friend Shared Function f_obj_subir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_campo As String, p_str_archivo As String, p_str_contenido As String, p_str_boton As String) As Respuesta
+        Return f_obj_subir(p_obj_nav, p_obj, p_str_campo, p_str_archivo, Encoding.UTF8.GetBytes(p_str_contenido), p_str_boton)
+    End Function
+
+    ' El mismo POST con el contenido binario del archivo (una imagen).
+    Friend Shared Function f_obj_subir(p_obj_nav As Navegador, p_obj As Respuesta, p_str_campo As String, p_str_archivo As String, p_bytV_contenido As Byte(), p_str_boton As String) As Respuesta
         Using l_obj_http As New HttpClient(New HttpClientHandler With {.CookieContainer = p_obj_nav.a_obj_cookies, .AllowAutoRedirect = False})
             Dim l_obj_datos As New MultipartFormDataContent()
             Dim l_str_boton = Navegador.f_str_nombre_o_id(p_obj.a_str_html, p_str_boton)
@@ -30,7 +35,7 @@ Public Class PaginasGeneralesTests
             Next
             l_obj_datos.Add(New StringContent("5"), l_str_boton & ".x")
             l_obj_datos.Add(New StringContent("5"), l_str_boton & ".y")
-            l_obj_datos.Add(New ByteArrayContent(Encoding.UTF8.GetBytes(p_str_contenido)), Navegador.f_str_nombre_o_id(p_obj.a_str_html, p_str_campo), p_str_archivo)
+            l_obj_datos.Add(New ByteArrayContent(p_bytV_contenido), Navegador.f_str_nombre_o_id(p_obj.a_str_html, p_str_campo), p_str_archivo)
             Dim l_obj_resp = l_obj_http.PostAsync(p_obj.a_str_url, l_obj_datos).GetAwaiter().GetResult()
             Return New Respuesta With {.a_int_estado = CInt(l_obj_resp.StatusCode), .a_str_url = p_obj.a_str_url, .a_str_html = l_obj_resp.Content.ReadAsStringAsync().GetAwaiter().GetResult()}
         End Using

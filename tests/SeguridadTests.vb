@@ -435,14 +435,21 @@ Public Class SeguridadTests
         End Using
     End Sub
 
-    ' Logo de la empresa desde la barra de empresas: su botón abre formNuevo t=empresa, la carga del logo.
+    ' Logo de la empresa desde la barra de empresas: su botón abre formNuevo t=empresa, que sube el logo (png, un punto) y la
+    ' imagen de cabecera de los reportes (jpg): cada una reemplaza en el sitio el archivo que trae la instalación.
     <Fact>
     Public Sub empresa_LogoDesdeLaBarra()
+        Dim l_bytV_logo = Convert.FromBase64String("iVBORw0KGgoAAAANSUhEUgAAAAEAAAABCAYAAAAfFcSJAAAADUlEQVR42mP8z8BQDwAEhQGAhKmMIQAAAABJRU5ErkJggg==")
+        Dim l_bytV_cabecera = File.ReadAllBytes(Path.Combine(a_str_sitio, "images", "personajes", "coordinador.jpg"))
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gen/gen_empresa.aspx?id=1"))
             Assert.Contains("popup_ventanaNuevo('gen_empresa','' ,'' ,'' ,'&t=empresa&id=1')", Navegador.f_dic_elemento(l_obj.a_str_html, "lnk_empresa")("href"))
-            Assert.Contains("flu_logo", f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=gen_empresa&t=empresa&id=1")).a_str_html)
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=gen_empresa&t=empresa&id=1"))
+            f_obj_ok(PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "flu_logo", "logo.png", l_bytV_logo, "bti_aceptar"))
+            f_obj_ok(PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "flu_logoReporte", "cabecera.jpg", l_bytV_cabecera, "bti_aceptar"))
         End Using
+        Assert.Equal(l_bytV_logo, File.ReadAllBytes(Path.Combine(a_str_sitio, "images", "interfaz", "logoEmpresa.png")))
+        Assert.Equal(l_bytV_cabecera, File.ReadAllBytes(Path.Combine(a_str_sitio, "images", "reportes", "cabecera.jpg")))
     End Sub
 
 End Class
