@@ -13,6 +13,9 @@ create table [gas_tipogasto] (
   [fechaCreacion] datetime as (fecha_creo) virtual,
   [fechaModificacion] datetime as (fecha_modifico) virtual
 );
+create view view_gas_tipogasto as
+  select t.*
+  from [gas_tipogasto] t;
 
 create trigger gas_gasto_estadoInicial before insert on gas_gasto for each row
 set new.id_estadoTipoDocumento = if(new.id_estadoTipoDocumento > 0, new.id_estadoTipoDocumento,

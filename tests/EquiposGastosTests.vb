@@ -69,12 +69,14 @@ Public Class EquiposGastosTests
             Assert.False(CBool(f_obj_escalar("select active from doc_itemDocumento where id = @i", "@i", l_int_item)))
         End Using
     End Sub
-    ' Un gasto nuevo desde el formulario de la página (nace en estado nuevo) y su eliminación tras confirmarla.
+    ' Un gasto nuevo desde el formulario de la página (el tipo de gasto se elige de la lista de los tipos; nace en estado nuevo)
+    ' y su eliminación tras confirmarla.
     <Fact>
     Public Sub gasto_NuevoDesdeElFormularioYEliminar()
         Dim l_str_gasto = "Caja menor " & Guid.NewGuid().ToString("N").Substring(0, 6)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gas/gas_gasto.aspx")), "imbNuevo")
+            Assert.Equal("Anticipo de fondos Reembolso", Navegador.f_str_texto(l_obj.a_str_html, "fld_id_tipogasto"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_gasto", l_str_gasto, "fld_concepto", "Papelería", "fld_id_tipogasto", "2")
             Dim l_int_gasto = CInt(f_obj_escalar("select id from gas_gasto where gasto = @g", "@g", l_str_gasto))
             Assert.Equal("NUE", f_str_estadoGasto(l_int_gasto))
