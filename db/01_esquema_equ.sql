@@ -24,12 +24,12 @@ set new.id_estadoTipoDocumento = if(new.id_estadoTipoDocumento > 0, new.id_estad
 -- Alquileres de equipos (forms/equ/equ_alquiler.aspx): el alquiler es el documento de alquiler, con su id; su fecha de
 -- compromiso es la de fin. Sus pestañas leen los pagos por id_alquiler y los documentos por [id_documento.alquiler], que
 -- es lo que escribe el cobro: id_alquiler es esa misma columna. Un alquiler nuevo se hace como documento (la vista no
--- acepta uno sin id).
+-- acepta uno sin id). La lista lo muestra con el número, el nombre y el cliente de su documento.
 alter table [equ_pagoAlquiler] drop [id_alquiler], add [id_alquiler] int as ([id_documento.alquiler]) virtual;
 drop table [equ_alquiler];
 create view [equ_alquiler] as
   select id, fechaFin_ff as fechaCompromiso_ff, eid, uid, id_usuario_creo, fecha_creo, id_usuario_modifico, fecha_modifico, active, fechaCreacion, fechaModificacion
   from [doc_documento.alquiler] where id > 0 with check option;
 create or replace view view_equ_alquiler as
-  select t.*
-  from [equ_alquiler] t;
+  select d.[documento_numero], d.[documento], d.[ter_tercero_cliente_tercero], t.*
+  from [equ_alquiler] t left join view_doc_documento_alquiler d on d.id = t.id;

@@ -46,6 +46,11 @@ select t.nombre, t.control, '', 1, p.id, t.orden, '01', uuid(), 1, now() from (
   union all select 'equ_campana', 'Campaña', 'equ_campana', 1 union all select 'equ_campana', 'Equipos atendidos', 'inc_atendidosCampana', 2) t
 join gui_funcionalidad p on p.nombreControl = t.pagina and p.id_tipoFuncionalidad = 1 and p.url <> ''
 where not exists (select 1 from gui_funcionalidad f where f.nombreControl = t.control and f.id_padre = p.id);
+-- Alquileres de equipos no ofrece Nuevo ni Duplicar: un alquiler se crea en Alquileres (equ_alquiler es una vista de los
+-- documentos de alquiler). El perfil 1 tiene la página y su formulario sin crear ni duplicar.
+insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
+select 1, f.id, '', 'editar,eliminar,imprimir,exportar,buscar,compartir,adjuntarArchivo', '01', uuid(), 1, now() from gui_funcionalidad f
+where f.nombreControl = 'equ_alquiler' and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 1 and p.id_funcionalidad = f.id);
 
 -- Barras de herramientas: duplicar y desmontar en equipos, devolver en préstamos (popups controles/equ/<nombreControl>.ascx).
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)

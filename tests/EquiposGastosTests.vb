@@ -353,6 +353,24 @@ Public Class EquiposGastosTests
         End Using
     End Sub
 
+    ' Alquileres de equipos: un alquiler creado en Alquileres sale en la lista con su número, su nombre y su cliente; la página
+    ' no ofrece Nuevo (un alquiler se crea en Alquileres).
+    <Fact>
+    Public Sub alquiler_ListaConNumeroNombreYClienteSinNuevo()
+        Dim l_str = "Grúa " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_ter = f_int_insertar("insert into ter_tercero (tercero, tercero_codigo, esCliente, eid, uid, id_usuario_creo, fecha_creo) values (@t, @t, 1, '01', uuid(), 1, now())", "@t", "Cliente " & l_str)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_documento_alquiler.aspx")), "imbNuevo")
+            ' Guardado, la página se vuelve a abrir en el alquiler nuevo.
+            l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar", f_dic_campos(l_obj.a_str_html, "fld_documento_alquiler", l_str, "fld_documento", l_str, "fld_id_subtipoDocumento", "8",
+                                    "fld_id_tercero_cliente", CStr(l_int_ter), "fld_fechaFin_ff", "31/01/2027", "fld_id_estadoTipoDocumento", "41"))
+            Dim l_int_numero = CInt(f_obj_escalar("select documento_numero from doc_documento where documento = @d", "@d", l_str))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/forms/equ/equ_alquiler.aspx"))
+            Assert.Contains(l_int_numero & " " & l_str & " Cliente " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "griPrincipal_grvLista"))
+            Assert.Equal("aspNetDisabled", Navegador.f_dic_elemento(l_obj.a_str_html, "imbNuevo")("class"))
+        End Using
+    End Sub
+
     ' Importar horómetros desde la barra del equipo (formNuevo t=hor): la lectura del archivo queda en el equipo y en su
     ' trazabilidad como lectura de horómetro (tipo 1).
     <Fact>
