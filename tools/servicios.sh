@@ -76,7 +76,11 @@ srv_copiar_sitio() {
     local extra=${1:-}
     mkdir -p "$SRV_SITIO" "$SRV_MAIL" || return 1
     if command -v rsync >/dev/null 2>&1; then
-        rsync -a --delete --filter='P /plantillas/' --filter='P /plantillas/logs/***' "$SRV_REPO/web/" "$SRV_SITIO/" || return 1
+        # Lo que escribe el sitio (adjuntos, ayudas, reportes subidos, logos) sigue de una corrida a otra.
+        rsync -a --delete --filter='P /plantillas/' --filter='P /plantillas/logs/***' --filter='P /archivos/***' \
+            --filter='P /ayuda/***' --filter='P /reportes/***' --exclude=/images/interfaz/logoEmpresa.png \
+            --exclude=/images/reportes/cabecera.jpg "$SRV_REPO/web/" "$SRV_SITIO/" || return 1
+        rsync -a --ignore-existing "$SRV_REPO/web/images/" "$SRV_SITIO/images/" || return 1
     else
         cp -a "$SRV_REPO/web/." "$SRV_SITIO/" || return 1
     fi
