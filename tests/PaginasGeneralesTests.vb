@@ -258,4 +258,33 @@ Public Class PaginasGeneralesTests
         End Using
     End Sub
 
+    ' Textos leídos por nombre de los archivos de recursos: etiquetas, ayudas de campo (casilla de ayuda) y mensajes de la
+    ' sucursal, el subtipo y el estado de documento, los logos de la empresa, el registro de gastos y la pestaña de gastos de
+    ' un reporte nuevo salen como texto y no como su clave.
+    <Fact>
+    Public Sub textos_DeRecursosSinClaves()
+        Dim l_str_todo = ""
+        Using l_obj_nav As New Navegador()
+            For Each l_str_url In {"/forms/general/formNuevo.aspx?nc=ter_sucursal&nx=x", "/forms/doc/doc_subtipoDocumento.aspx", "/forms/doc/doc_estadoTipoDocumento.aspx"}
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, l_str_url))
+                If Not l_str_url.Contains("formNuevo") Then l_obj = f_obj_clic(l_obj_nav, l_obj, "imbNuevo")
+                Dim l_str_ayuda = Navegador.f_str_nombre(l_obj.a_str_html, "chb_ayudaCampo")
+                l_str_todo &= f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_ayuda, New Dictionary(Of String, String) From {{l_str_ayuda, "on"}})).a_str_html
+            Next
+            l_str_todo &= f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=gen_empresa&t=empresa&id=1")).a_str_html & f_obj_ok(l_obj_nav.f_get("/forms/gas/gas_registroGastos.aspx")).a_str_html
+            Dim l_obj_rep = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ort/ort_reporteTecnico.aspx")), "imbNuevo")
+            l_obj_rep = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj_rep.a_str_html, l_obj_rep.a_str_url, "imbGuardar", f_dic_campos(l_obj_rep.a_str_html, "fld_reporteTecnico", "Textos " & f_str_unico()))))
+            l_str_todo &= Navegador.f_str_texto(f_obj_ok(l_obj_nav.f_clic_enlace(l_obj_rep.a_str_html, l_obj_rep.a_str_url, "lnk_inc_gastos")).a_str_html, "upp_detalle")
+        End Using
+        Dim l_str_visto = Navegador.f_str_sin_etiquetas(l_str_todo)
+        For Each l_str In {"Para venta", "Lista de precios", "Prefijo", "Consecutivo", "Permisos del estado", "Motivo obligatorio:", "Imagen del encabezado (png)", "Registro de gastos", "Subtipo", "El reporte no tiene gastos."}
+            Assert.Contains(l_str, l_str_visto)
+        Next
+        Assert.Contains("Prefijo que antecede al número de los documentos de este subtipo.", l_str_todo)
+        For Each l_str In {"ter_sucursal_", "doc_subtipodocumento_", "doc_subtipoDocumento_", "doc_estadotipodocumento_", "estadoPermisos", "imagenCabecera", "forms_gas_registroGastos", "cat_subtipocatalogo_subtipocatalogo", "noGasto", "dupligasto"}
+            Assert.DoesNotContain(l_str, l_str_visto)
+            Assert.DoesNotContain("&#39;" & l_str, l_str_todo)
+        Next
+    End Sub
+
 End Class
