@@ -75,11 +75,16 @@ select t.config, t.modulo, t.valor, t.descripcion, '01', uuid(), 1, now() from (
   union all select 'pci_ot_mobile_mostrarControlesRecomendaciones', 'mobile', '1', 'El reporte móvil pide recomendaciones'
   union all select 'formatoOT', 'mobile', '', 'Reporte (rep_reporte) con que se imprimen la OT y la solicitud en el móvil') t
 where not exists (select 1 from gen_config c where c.config = t.config and c.modulo = t.modulo);
--- Ese reporte es el formato de la semilla (el del reporte técnico, que 02_datos_ort.sql no repite si ya está).
+-- Ese reporte es el formato de documentos de la semilla (reportes/formatos/documento.rdlc): su origen lee el documento del
+-- id del enlace (el visor filtra por él): número, cliente, sucursal, estado y motivo.
 insert into rep_reporte (reporte, reporte_codigo, esFormato, eid, uid, id_usuario_creo, fecha_creo)
-select 'Reporte técnico', 'formatos/reporteTecnico', 1, '01', uuid(), 1, now() from dual
-where not exists (select 1 from rep_reporte where reporte_codigo = 'formatos/reporteTecnico');
-update gen_config set valor = (select cast(min(id) as char) from rep_reporte where reporte_codigo = 'formatos/reporteTecnico') where config = 'formatoOT' and modulo = 'mobile' and valor = '';
+select 'Documento', 'formatos/documento', 1, '01', uuid(), 1, now() from dual
+where not exists (select 1 from rep_reporte where reporte_codigo = 'formatos/documento');
+insert into rep_origenDato (id_reporte, origenDato, origenDato_codigo, eid, uid, id_usuario_creo, fecha_creo)
+select r.id, 'select id, eid, concat(prefijo, ''-'', documento_numero) as documento, tercero_cliente_aux as cliente, sucursal_aux as sucursal, estadoTipoDocumento_aux as estado, motivoServicio as motivo from view_doc_documento',
+  'documento', '01', uuid(), 1, now() from rep_reporte r
+where r.reporte_codigo = 'formatos/documento' and not exists (select 1 from rep_origenDato o where o.id_reporte = r.id);
+update gen_config set valor = (select cast(min(id) as char) from rep_reporte where reporte_codigo = 'formatos/documento') where config = 'formatoOT' and modulo = 'mobile' and valor = '';
 
 -- Naturalezas de tercero que pide el cliente nuevo del móvil.
 insert into ter_naturalezaTercero (naturalezaTercero, eid, uid, id_usuario_creo, fecha_creo)

@@ -256,18 +256,21 @@ Public Class MovilTests
             Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_reporteTecnico where [id_documento.ot] = @o", "@o", l_int_ot)))
         End Using
     End Sub
-    ' Imprimir la solicitud y la OT: sus enlaces llevan el formato de la semilla (formatoOT) y dan el PDF del documento.
+    ' Imprimir la solicitud y la OT: sus enlaces llevan el formato de documentos de la semilla (formatoOT) y dan el PDF con
+    ' los datos de cada documento (su id, número y cliente).
     <Fact>
     Public Sub imprimir_SolicitudYOTConElFormato()
         Dim l_int_ot = f_int_ot(False)
         Dim l_int_sol = CInt(f_obj_escalar("select id_documento from doc_documento where id = @o", "@o", l_int_ot))
-        Dim l_str_r = CStr(f_obj_escalar("select id from rep_reporte where reporte_codigo = 'formatos/reporteTecnico'"))
+        Dim l_str_r = CStr(f_obj_escalar("select id from rep_reporte where reporte_codigo = 'formatos/documento'"))
         Using l_obj_nav As New Navegador()
-            For Each l_str_url In {"/mob/srv/sol.aspx?id=" & l_int_sol, "/mob/srv/OT.aspx?id=" & l_int_ot}
-                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, l_str_url, INT_TECNICO))
+            For Each l_int_doc In {l_int_sol, l_int_ot}
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, If(l_int_doc = l_int_sol, "/mob/srv/sol.aspx?id=", "/mob/srv/OT.aspx?id=") & l_int_doc, INT_TECNICO))
                 Dim l_grp = Regex.Match(l_obj.a_str_html, "href=""\.\./\.\./(forms/rep/exportarReporte\.aspx\?r=(\w*)&amp;[^""]*)""").Groups
                 Assert.Equal(l_str_r, l_grp(2).Value)
-                Assert.StartsWith("%PDF", f_obj_ok(l_obj_nav.f_get("/" & l_grp(1).Value.Replace("&amp;", "&"))).a_str_html)
+                Dim l_str_pdf = f_obj_ok(l_obj_nav.f_get("/" & l_grp(1).Value.Replace("&amp;", "&"))).a_str_html
+                Assert.StartsWith("%PDF", l_str_pdf)
+                Assert.Contains("(" & l_int_doc & " | 01 | " & CStr(f_obj_escalar("select concat(prefijo, '-', documento_numero, ' | ', t.tercero) from doc_documento d join ter_tercero t on t.id = d.id_tercero_cliente where d.id = @d", "@d", l_int_doc)), l_str_pdf)
             Next
         End Using
     End Sub
