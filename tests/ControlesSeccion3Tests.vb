@@ -52,7 +52,7 @@ Public Class ControlesSeccion3Tests
     End Sub
 
     ' Postback multipart con un archivo en el FileUpload (id que termina en p_str_campo) y un ImageButton pulsado.
-    Private Function f_obj_subir(p_obj_nav As Navegador, p_str_html As String, p_str_url As String, p_str_campo As String, p_str_archivo As String, p_str_contenido As String, p_str_boton As String) As Respuesta
+    Friend Shared Function f_obj_subir(p_obj_nav As Navegador, p_str_html As String, p_str_url As String, p_str_campo As String, p_str_archivo As String, p_str_contenido As String, p_str_boton As String) As Respuesta
         Dim l_str_archivo = Navegador.f_str_nombre(p_str_html, p_str_campo)
         Dim l_str_boton = Navegador.f_str_nombre(p_str_html, p_str_boton)
         Using l_obj_cliente As New HttpClient(New HttpClientHandler With {.CookieContainer = p_obj_nav.a_obj_cookies, .AllowAutoRedirect = False}),

@@ -320,7 +320,7 @@ Inherits cargueArchivos
                             End If
                             If int_retorno = -1 And chb_codigoUnico.Checked And (Not str_campoBusqueda.EndsWith("codigo")) Then
                                 Dim str_columnaC As String = "", str_columnaA As String = ""
-                                If m_str_tablaConPunto.Contains("documento.") Then
+                                If m_str_tablaConPunto.Contains("documento.") Or m_str_tablaConPunto = "doc_documento" Then
                                     str_columnaC = m_str_tablaConPunto.Split("_")(1).Split(".")(0) & "_numero"
                                 ElseIf m_str_tablaConPunto.Contains(".") Then
                                     str_columnaC = CStr(m_str_tablaConPunto.Split("_")(1).Split(".")(0) & "_codigo")

@@ -237,7 +237,7 @@ Namespace samm_controles
         Public Function f_int_buscarValor(ByVal p_str_columna As String, ByVal p_obj_valor As Object, ByRef p_str_error As String) As Integer
             Try
                 Dim l_str_columna As String = "[" & p_str_columna.Trim("["c, "]"c).Replace("]", "") & "]"
-                Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id from [view_" & m_str_tablaConPunto & "] where " & l_str_columna & " = @p0 and active = 1 limit 2", Convert.ToString(p_obj_valor).Trim)
+                Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id from [view_" & m_str_tablaConPunto.Replace(".", "_") & "] where " & l_str_columna & " = @p0 and active = 1 limit 2", Convert.ToString(p_obj_valor).Trim)
                 Return If(l_dtt.Rows.Count = 0, -1, If(l_dtt.Rows.Count > 1, -2, CInt(l_dtt.Rows(0)(0))))
             Catch ex As Exception
                 p_str_error = ex.Message
@@ -276,7 +276,10 @@ Namespace samm_controles
             Return l_lst
         End Function
 
-        ''' <summary>Inserta la fila del archivo (en la tabla padre y en la hija si la tabla tiene punto); devuelve el id nuevo o el error.</summary>
+        ''' <summary>
+        ''' Inserta la fila del archivo (en la tabla padre y en la hija si la tabla tiene punto); devuelve el id nuevo o el error. Un
+        ''' documento toma luego, como todo documento nuevo, su número, estado inicial y primera historia (Documento.f_str_alCrearDocumento).
+        ''' </summary>
         Public Function f_str_insertarRegistro(ByVal p_row_archivo As DataRow, ByVal p_dtt_correspondencia As DataTable, ByVal p_str_eid As String) As String
             Dim l_str_error As String = ""
             Dim l_lst_padre = f_lst_valores(p_row_archivo, p_dtt_correspondencia, True, l_str_error)
@@ -286,14 +289,15 @@ Namespace samm_controles
                 Dim l_str_tabla As String = m_str_tablaConPunto.Split("."c)(0)
                 Dim l_lng_id As Long = f_lng_insertar(If(l_lst_hija Is Nothing, m_str_tablaConPunto, l_str_tabla), l_lst_padre, p_str_eid, 0)
                 If l_lst_hija IsNot Nothing Then f_lng_insertar(m_str_tablaConPunto, l_lst_hija, p_str_eid, l_lng_id)
-                Return CStr(l_lng_id)
+                If l_str_tabla = "doc_documento" Then l_str_error = samm_logica.Documento.f_str_alCrearDocumento(New samm_datos.doc_documento(CInt(l_lng_id), samm_web.web.f_int_usuarioActual()), samm_web.web.f_int_usuarioActual())
+                Return If(l_str_error = "", CStr(l_lng_id), l_str_error)
             Catch ex As Exception
                 Return ex.Message
             End Try
         End Function
 
         Private Function f_lng_insertar(ByVal p_str_tabla As String, ByVal p_lst As List(Of KeyValuePair(Of String, Object)), ByVal p_str_eid As String, ByVal p_lng_id As Long) As Long
-            Dim l_lst As New List(Of KeyValuePair(Of String, Object))(p_lst)
+            Dim l_lst As New List(Of KeyValuePair(Of String, Object))(p_lst.Where(Function(k) k.Value IsNot Nothing))
             If p_lng_id > 0 Then l_lst.Insert(0, New KeyValuePair(Of String, Object)("id", p_lng_id))
             l_lst.AddRange({New KeyValuePair(Of String, Object)("eid", p_str_eid), New KeyValuePair(Of String, Object)("uid", Guid.NewGuid.ToString), New KeyValuePair(Of String, Object)("id_usuario_creo", samm_web.web.f_int_usuarioActual()), New KeyValuePair(Of String, Object)("fecha_creo", Now), New KeyValuePair(Of String, Object)("active", True)})
             Dim l_str_sql As String = "insert into [" & p_str_tabla & "] (" & String.Join(", ", l_lst.Select(Function(k) "[" & k.Key & "]")) & ") values (" & String.Join(", ", l_lst.Select(Function(k, i) "@p" & i)) & ")"
@@ -321,9 +325,12 @@ Namespace samm_controles
             Return Idae.f_str_ejecutarComandoSQL("update [" & p_str_tabla & "] set " & String.Join(", ", l_lst.Select(Function(k, i) "[" & k.Key & "] = @p" & i)) & " where id = @p" & l_lst.Count, l_objV.ToArray)
         End Function
 
-        ''' <summary>1 si el archivo trae prefijo de documento (se crea entonces el histórico de estados), si no 0.</summary>
+        ''' <summary>
+        ''' 1 si el archivo trae prefijo de documento (se crea entonces el histórico de estados), si no 0. Los documentos ya tienen
+        ''' su primera fila de historia desde su insert (f_str_insertarRegistro): para ellos 0, así no se repite.
+        ''' </summary>
         Public Function f_str_verificarPrefijo(ByVal p_dtt As DataTable) As Integer
-            Return If(p_dtt.Columns.Cast(Of DataColumn).Any(Function(c) c.ColumnName.ToLower.Contains("prefijo")), 1, 0)
+            Return If(Not m_str_tablaConPunto.StartsWith("doc_documento") AndAlso p_dtt.Columns.Cast(Of DataColumn).Any(Function(c) c.ColumnName.ToLower.Contains("prefijo")), 1, 0)
         End Function
 
         ''' <summary>
