@@ -1,6 +1,7 @@
 ' Documentos: la página de órdenes de trabajo y la de solicitudes de servicio (samm_web.FormularioDocumento con los
 ' formularios de 037 y 028), sus ítems (001), el cambio de estado, la solicitud impresa (015), la numeración de todo
-' documento nuevo, la sucursal para alquiler, los sugeridos (038) y los formularios de su configuración.
+' documento nuevo y del cargue masivo, la sucursal para alquiler, los pendientes del reporte y los sugeridos (038) y los
+' formularios de su configuración.
 
 Public Class DocumentosTests
 
@@ -303,18 +304,30 @@ Public Class DocumentosTests
         End Using
     End Sub
 
-    ' Sugeridos desde el bloque de inicio: "Ver" en la fila del cliente abre sus pendientes (doc/pop_documentosSugeridos.ascx);
-    ' uno se descarta y con los otros dos se crea una orden de trabajo, hija del origen, que la ventana enlaza.
+    ' Pendientes y sugeridos: en la pestaña Pendientes del reporte de una OT se agregan cuatro elementos (una cantidad que no es
+    ' número se avisa) y se quita uno; en el bloque de inicio, "Ver" en la fila del cliente abre sus pendientes
+    ' (doc/pop_documentosSugeridos.ascx): uno se descarta y con los otros dos se crea una orden de trabajo, hija del origen.
     <Fact>
     Public Sub sugeridos_DescartaYCreaDocumento()
         Dim l_str = f_str_unico()
         Dim l_intV = f_intV_equipo(l_str)
         f_int_ejecutar("update ter_tercero set direccion = 'Calle 3', telefono = '555' where id = @t", "@t", l_intV(0))
-        Dim l_int_origen = f_int_insertar("insert into doc_documento (documento, prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, eid, uid, active) values ('OT-0', 'OT', 0, 2, 2, 3, @t, @s, '01', uuid(), 1)", "@t", l_intV(0), "@s", l_intV(1))
-        For Each l_str_item In {"Filtro", "Correa", "Banda"}
-            f_int_ejecutar("insert into doc_pendienteDocumento (id_tipoDocumento, id_documento, id_catalogo, cantidad, cat_tipocatalogo_tipocatalogo, eid, uid, active) values (2, @o, @c, 2, 'Repuestos', '01', uuid(), 1)",
-                           "@o", l_int_origen, "@c", f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", l_str_item & " " & l_str))
-        Next
+        Dim l_dic_cat = {"Filtro", "Correa", "Banda", "Tapa"}.ToDictionary(Function(n) n, Function(n) CStr(f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", n & " " & l_str)))
+        Dim l_int_origen As Integer
+        Using l_obj_nav As New Navegador()
+            f_obj_nuevaOT(l_obj_nav, l_intV, "Revisar " & l_str)
+            l_int_origen = CInt(f_obj_escalar("select max(id) from doc_documento where id_equipo = @e", "@e", l_intV(2)))
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/ort_reporteTecnico.aspx?nuevo=1&ot=" & l_int_origen))
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar", f_dic_campos(l_obj.a_str_html, "fld_reporteTecnico", "Reporte " & l_str))))
+            l_obj = EquiposGastosTests.f_obj_enlace(l_obj_nav, EquiposGastosTests.f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_equipo"), "lnk_pendientes")
+            For Each l_strV In {({"Filtro", "x"}), ({"Filtro", "2"}), ({"Correa", "2"}), ({"Banda", "2"}), ({"Tapa", "1"})}
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_catalogo_bti_busqueda", "bus_catalogo_txt_busqueda", l_strV(0) & " " & l_str)
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_catalogo_drpListado", l_dic_cat(l_strV(0)), "txt_cantidad", l_strV(1), "drp_tipoDocumento", "2")
+                If l_strV(1) = "x" Then Assert.Contains("El valor debe ser un número.", l_obj.a_str_html)
+            Next
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(f_str_fila(l_obj.a_str_html, "Tapa " & l_str), "name=""([^""]*imbEliminar)""").Groups(1).Value, New Dictionary(Of String, String)))
+            Assert.Equal({"Filtro", "Correa", "Banda"}.Select(Function(n) n & " " & l_str & "|2.0000|2").ToArray, f_dtt_consulta("select concat(c.catalogo, '|', p.cantidad, '|', p.id_tipoDocumento) from doc_pendienteDocumento p join cat_catalogo c on c.id = p.id_catalogo where p.id_documento = @o and p.active = 1 order by p.id", "@o", l_int_origen).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)
+        End Using
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
             Dim l_str_ver = Regex.Match(f_str_fila(l_obj.a_str_html, "Cliente " & l_str), "__doPostBack\(&#39;([^&]*)&#39;").Groups(1).Value
