@@ -1,6 +1,7 @@
 ' Documentos: la página de órdenes de trabajo y la de solicitudes de servicio (samm_web.FormularioDocumento con los
 ' formularios de 037 y 028), sus ítems (001), el cambio de estado, la solicitud impresa (015), la numeración de todo
-' documento nuevo, la sucursal para alquiler, los sugeridos (038) y los formularios de su configuración.
+' documento nuevo y del cargue masivo, la sucursal para alquiler, los pendientes del reporte y los sugeridos (038) y los
+' formularios de su configuración.
 
 Public Class DocumentosTests
 
@@ -303,18 +304,30 @@ Public Class DocumentosTests
         End Using
     End Sub
 
-    ' Sugeridos desde el bloque de inicio: "Ver" en la fila del cliente abre sus pendientes (doc/pop_documentosSugeridos.ascx);
-    ' uno se descarta y con los otros dos se crea una orden de trabajo, hija del origen, que la ventana enlaza.
+    ' Pendientes y sugeridos: en la pestaña Pendientes del reporte de una OT se agregan cuatro elementos (una cantidad que no es
+    ' número se avisa) y se quita uno; en el bloque de inicio, "Ver" en la fila del cliente abre sus pendientes
+    ' (doc/pop_documentosSugeridos.ascx): uno se descarta y con los otros dos se crea una orden de trabajo, hija del origen.
     <Fact>
     Public Sub sugeridos_DescartaYCreaDocumento()
         Dim l_str = f_str_unico()
         Dim l_intV = f_intV_equipo(l_str)
         f_int_ejecutar("update ter_tercero set direccion = 'Calle 3', telefono = '555' where id = @t", "@t", l_intV(0))
-        Dim l_int_origen = f_int_insertar("insert into doc_documento (documento, prefijo, documento_numero, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, eid, uid, active) values ('OT-0', 'OT', 0, 2, 2, 3, @t, @s, '01', uuid(), 1)", "@t", l_intV(0), "@s", l_intV(1))
-        For Each l_str_item In {"Filtro", "Correa", "Banda"}
-            f_int_ejecutar("insert into doc_pendienteDocumento (id_tipoDocumento, id_documento, id_catalogo, cantidad, cat_tipocatalogo_tipocatalogo, eid, uid, active) values (2, @o, @c, 2, 'Repuestos', '01', uuid(), 1)",
-                           "@o", l_int_origen, "@c", f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", l_str_item & " " & l_str))
-        Next
+        Dim l_dic_cat = {"Filtro", "Correa", "Banda", "Tapa"}.ToDictionary(Function(n) n, Function(n) CStr(f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", n & " " & l_str)))
+        Dim l_int_origen As Integer
+        Using l_obj_nav As New Navegador()
+            f_obj_nuevaOT(l_obj_nav, l_intV, "Revisar " & l_str)
+            l_int_origen = CInt(f_obj_escalar("select max(id) from doc_documento where id_equipo = @e", "@e", l_intV(2)))
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/ort_reporteTecnico.aspx?nuevo=1&ot=" & l_int_origen))
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar", f_dic_campos(l_obj.a_str_html, "fld_reporteTecnico", "Reporte " & l_str))))
+            l_obj = EquiposGastosTests.f_obj_enlace(l_obj_nav, EquiposGastosTests.f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_equipo"), "lnk_pendientes")
+            For Each l_strV In {({"Filtro", "x"}), ({"Filtro", "2"}), ({"Correa", "2"}), ({"Banda", "2"}), ({"Tapa", "1"})}
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_catalogo_bti_busqueda", "bus_catalogo_txt_busqueda", l_strV(0) & " " & l_str)
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_catalogo_drpListado", l_dic_cat(l_strV(0)), "txt_cantidad", l_strV(1), "drp_tipoDocumento", "2")
+                If l_strV(1) = "x" Then Assert.Contains("El valor debe ser un número.", l_obj.a_str_html)
+            Next
+            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(f_str_fila(l_obj.a_str_html, "Tapa " & l_str), "name=""([^""]*imbEliminar)""").Groups(1).Value, New Dictionary(Of String, String)))
+            Assert.Equal({"Filtro", "Correa", "Banda"}.Select(Function(n) n & " " & l_str & "|2.0000|2").ToArray, f_dtt_consulta("select concat(c.catalogo, '|', p.cantidad, '|', p.id_tipoDocumento) from doc_pendienteDocumento p join cat_catalogo c on c.id = p.id_catalogo where p.id_documento = @o and p.active = 1 order by p.id", "@o", l_int_origen).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)
+        End Using
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
             Dim l_str_ver = Regex.Match(f_str_fila(l_obj.a_str_html, "Cliente " & l_str), "__doPostBack\(&#39;([^&]*)&#39;").Groups(1).Value
@@ -395,6 +408,28 @@ Public Class DocumentosTests
             Dim l_dtt = f_dtt_consulta("select concat(prefijo, '|', documento_numero, '|', id_estadoTipoDocumento, '|', (select count(*) from doc_documento_estadoTipoDocumento h where h.id_documento = d.id)) from doc_documento d where documento like @d order by id", "@d", l_str & "%")
             Assert.Equal({"SAL|" & (l_int_ultimo + 1) & "|6|1", "SAL|" & (l_int_ultimo + 2) & "|6|1"}, l_dtt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)
         End Using
+    End Sub
+
+    ' Cargue masivo (formNuevo t=com) de Salidas y de Documentos: la fila sin número nace numerada por el prefijo de su subtipo,
+    ' la que lo trae lo conserva; cada una en su estado inicial con una sola fila de historia. Un subtipo que no existe no carga.
+    <Fact>
+    Public Sub cargue_SalidasYDocumentosConNumeroEstadoEHistoria()
+        Dim l_str = f_str_unico()
+        Dim l_int_n = 90000 + New Random().Next(9999)
+        For Each l_strV In {({"doc_documento_salida", "Salida de almacén", "SAL", "6"}), ({"doc_documento", "Orden correctiva", "OT", "3"})}
+            Dim l_int_ultimo = CInt(f_obj_escalar("select coalesce(max(documento_numero), 0) from doc_documento where prefijo = @p", "@p", l_strV(2)))
+            Dim l_str_url = "/forms/general/formNuevo.aspx?t=com&nc=" & l_strV(0)
+            Dim l_str_csv = String.Join(vbLf, "documento_numero;id_subtipoDocumento;motivoServicio", ";" & l_strV(1) & ";" & l_str & l_strV(0) & "1",
+                                        (l_int_n + l_strV(0).Length) & ";" & l_strV(1) & ";" & l_str & l_strV(0) & "2", ";Sin subtipo;" & l_str & l_strV(0) & "3")
+            Using l_obj_nav As New Navegador()
+                Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, l_str_url)).a_str_html
+                l_str_html = f_obj_ok(ControlesSeccion3Tests.f_obj_subir(l_obj_nav, l_str_html, l_str_url, "ful_archivo", "documentos.csv", l_str_csv, "imbAceptar")).a_str_html
+                f_obj_ok(l_obj_nav.f_clic_imagen(l_str_html, l_obj_nav.a_obj_ultima.a_str_url, "imbAceptarIniciar"))
+            End Using
+            Dim l_dtt = f_dtt_consulta("select concat(documento_numero, '|', id_estadoTipoDocumento, '|', (select count(*) from doc_documento_estadoTipoDocumento h where h.id_documento = d.id)) from doc_documento d where motivoServicio like @d order by id", "@d", l_str & l_strV(0) & "_")
+            Assert.Equal({(l_int_ultimo + 1) & "|" & l_strV(3) & "|1", (l_int_n + l_strV(0).Length) & "|" & l_strV(3) & "|1"}, l_dtt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)
+            Assert.Contains("Sin subtipo no existe", File.ReadAllText(Path.Combine(a_str_sitio, "plantillas", "temp", "log" & l_strV(0).Substring(4) & "_1.txt")))
+        Next
     End Sub
 
     ' Campos que pide gen_config CamposSolicitud: con el 12, el horómetro de un equipo que lo maneja es obligatorio; sin él
