@@ -122,9 +122,13 @@ Namespace samm_logica
             Return ""
         End Function
 
-        ''' <summary>Quita la OT del reporte (sus filas quedan inactivas); "" o el error.</summary>
+        ''' <summary>
+        ''' Quita la OT del reporte: sus filas salen del reporte (las pestañas leen todas las filas del reporte, activas o no);
+        ''' si es la última (p_bol_ultima), sus filas quedan como las de un reporte sin OT (0). "" o el error.
+        ''' </summary>
         Public Shared Function f_str_EliminarOTenREporte(ByVal p_int_idReporte As Integer, ByVal p_int_idOT As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_bol_ultima As Boolean) As String
-            Return Idae.f_str_ejecutarComandoSQL("update ort_programacion set active = 0, id_usuario_modifico = @p2, fecha_modifico = now() where id_reporteTecnico = @p0 and [id_documento.ot] = @p1", p_int_idReporte, p_int_idOT, p_int_idUsuario)
+            If p_bol_ultima Then Return Idae.f_str_ejecutarComandoSQL("update ort_programacion set [id_documento.ot] = 0, id_usuario_modifico = @p2, fecha_modifico = now() where id_reporteTecnico = @p0 and [id_documento.ot] = @p1", p_int_idReporte, p_int_idOT, p_int_idUsuario)
+            Return Idae.f_str_ejecutarComandoSQL("delete from ort_programacion where id_reporteTecnico = @p0 and [id_documento.ot] = @p1", p_int_idReporte, p_int_idOT)
         End Function
 
         ''' <summary>Cambia en el reporte la OT de la programación por otra; "" o el error.</summary>
@@ -209,9 +213,9 @@ Namespace samm_logica
             Return ""
         End Function
 
-        ''' <summary>Quita al técnico del reporte (sus filas quedan inactivas); "" o el error.</summary>
+        ''' <summary>Quita al técnico del reporte: sus filas salen del reporte (la pestaña lee todas, activas o no); "" o el error.</summary>
         Public Shared Function f_str_quitarTecnico(ByVal p_int_idTecnico As Integer, ByVal p_obj_reporte As samm_datos.ort_reporteTecnico, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As String
-            Return Idae.f_str_ejecutarComandoSQL("update ort_programacion set active = 0, id_usuario_modifico = @p2, fecha_modifico = now() where id_reporteTecnico = @p0 and id_usuario = @p1", p_obj_reporte.a_int_id, p_int_idTecnico, p_int_idUsuario)
+            Return Idae.f_str_ejecutarComandoSQL("delete from ort_programacion where id_reporteTecnico = @p0 and id_usuario = @p1", p_obj_reporte.a_int_id, p_int_idTecnico)
         End Function
 
         ''' <summary>
