@@ -253,7 +253,7 @@ Public Class controles_ort_inc_gastos
         ' Only integer tokens reach the SQL text. For example, " 12, x,7" gives "12,7", and
         ' Nothing or "" gives "".
         Dim str_idsGasto As String = f_str_listaEnteros(p_str_gasto)
-        dtt_detalleGasto = capadatos.samm_datos.gas_detalleGasto.f_dttgas_detalleGastos("id_gasto in( " & str_idsGasto & ")", "", "id,detalleGasto as detalle,cat_catalogo_catalogo as catalogo,valor,cantidad,cat_catalogo_codigoInventario as codigoInventario", f_str_empresaActual("gas_detalleGasto"))
+        dtt_detalleGasto = capadatos.samm_datos.gas_detalleGasto.f_dttgas_detalleGastos("active=1 and id_gasto in( " & str_idsGasto & ")", "", "id,detalleGasto as detalle,cat_catalogo_catalogo as catalogo,valor,cantidad,cat_catalogo_codigoInventario as codigoInventario", f_str_empresaActual("gas_detalleGasto"))
         grd_detalleGasto.DataSource = dtt_detalleGasto
         grd_detalleGasto.DataBind()
 
