@@ -378,10 +378,9 @@ Namespace samm_controles
             If l_itm IsNot Nothing Then l_itm.Selected = True
         End Sub
 
-        ''' <summary>Quita la selección, el texto buscado y el filtro temporal.</summary>
+        ''' <summary>Quita la selección y el texto buscado; el filtro temporal queda (quien lo pone antes de limpiar lo conserva).</summary>
         Public Overridable Sub s_limpiar()
             txt_busqueda.Text = ""
-            a_str_filtroTemporal = ""
             a_str_texto = ""
             ViewState("valor") = -1
             a_lst_listado.ClearSelection()
@@ -516,7 +515,6 @@ Namespace samm_controles
 
         Public Overrides Sub s_limpiar()
             txt_busqueda.Text = ""
-            a_str_filtroTemporal = ""
             ViewState("valores") = ""
             cbl_listado.ClearSelection()
         End Sub
