@@ -29,7 +29,7 @@ select t.nombre, t.control, null, 1, e.id, t.orden, '01', uuid(), 1, now() from 
 join (select min(id) as id from gui_funcionalidad where nombreControl = 'inc_equipo' and id_tipoFuncionalidad = 1) e;
 insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
 select b.nombre, b.control, '', b.imagen, 2, c.id, b.comando, b.orden, '01', uuid(), 1, now() from (
-  select 'Seleccionar OT' as nombre, 'inc_seleccionarOT' as control, 'buscar.gif' as imagen, 'buscar' as comando, 5 as orden) b
+  select 'Buscar OT' as nombre, 'pop_busquedaOtReportar' as control, 'buscar.gif' as imagen, 'buscar' as comando, 5 as orden) b
 join gui_funcionalidad c on c.nombreControl = 'ort_reporteTecnico' and c.id_tipoFuncionalidad = 3;
 
 insert into doc_estadoTipoDocumento (estadoTipoDocumento, estadoTipoDocumento_codigo, id_tipoDocumento, orden, editaDocumento, puedeRegresar, eid, uid, id_usuario_creo, fecha_creo)

@@ -808,6 +808,8 @@ Partial Class frm_ort_reporteTecnico
         If Not e Is Nothing AndAlso TypeOf e Is System.Web.UI.WebControls.CommandEventArgs Then
             If CType(e, System.Web.UI.WebControls.CommandEventArgs).CommandName.ToLower = "actualizagrilla" Then
                 m_str_filtro = CType(e, System.Web.UI.WebControls.CommandEventArgs).CommandArgument
+            ElseIf CType(e, System.Web.UI.WebControls.CommandEventArgs).CommandName.ToLower = "filtroavanzado" Then
+                m_str_filtro = "id in(select id_reporteTecnico from ort_programacion where [id_documento.ot] in(select id from [view_doc_documento_ot] where " & CType(e, System.Web.UI.WebControls.CommandEventArgs).CommandArgument & ")and active=1)"
             ElseIf CType(e, System.Web.UI.WebControls.CommandEventArgs).CommandName.ToLower = "guardarregistro" Then
                 If griPrincipal.a_str_filtro = "1=2" Then
                     griPrincipal.a_str_filtro = ""
