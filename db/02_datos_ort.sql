@@ -45,6 +45,16 @@ where not exists (select 1 from doc_estadoTipoDocumento d where d.estadoTipoDocu
 insert into rep_reporte (reporte, reporte_codigo, esFormato, eid, uid, id_usuario_creo, fecha_creo)
 select 'Reporte técnico', 'formatos/reporteTecnico', 1, '01', uuid(), 1, now() from dual
 where not exists (select 1 from rep_reporte where reporte_codigo = 'formatos/reporteTecnico');
+-- Su funcionalidad (la firma, forms/ort/rep_indicador.aspx?r=<formato>, la pide al perfil), que tiene el técnico (perfil 2): así
+-- firma desde el sitio móvil (mob/srv/estado.aspx).
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, eid, uid, id_usuario_creo, fecha_creo)
+select 'Formato del reporte técnico', 'formatos/reporteTecnico', '', 5, 0, '01', uuid(), 1, now() from dual
+where not exists (select 1 from gui_funcionalidad where nombreControl = 'formatos/reporteTecnico');
+update rep_reporte set id_funcionalidad = (select min(id) from gui_funcionalidad where nombreControl = 'formatos/reporteTecnico')
+where reporte_codigo = 'formatos/reporteTecnico' and id_funcionalidad = 0;
+insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
+select 2, f.id, '', 'imprimir', '01', uuid(), 1, now() from gui_funcionalidad f
+where f.nombreControl = 'formatos/reporteTecnico' and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 2 and p.id_funcionalidad = f.id);
 
 -- La estrategia de correo del reporte técnico firmado (código 5_…, tabla ort_programacion): con ella la firma ofrece
 -- enviar el reporte por correo (ort/pop_correoReporte.ascx).

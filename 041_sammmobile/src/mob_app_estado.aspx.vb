@@ -34,7 +34,7 @@ Partial Class mob_app_estado
             Dim i_int_id As Integer
             i_int_id = reportes.samm_logica.RFI.f_int_idReporteXRDL("formatos/reporteTecnico", f_str_empresaActual("rep_reporte"))
             hyp_firmar.Text = "[" & f_str_textoDesdeArchivoRecurso("res_etiquetas_mobile", "firmar") & "]"
-            hyp_firmar.NavigateUrl = "../../forms/ort/rep_indicador.aspx?t=" & Request.QueryString("nc") & _
+            hyp_firmar.NavigateUrl = "../../forms/ort/rep_indicador.aspx?t=" & If(Request.QueryString("nc"), "ort_reporteTecnico") & _
                  "&key=f&r=" & i_int_id & "&id=" & Request.QueryString("r") & "&acep=1"
             Dim userAgent As String
             userAgent = HttpContext.Current.Request.ServerVariables("HTTP_USER_AGENT")
