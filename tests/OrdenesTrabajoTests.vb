@@ -1,6 +1,6 @@
 ' Órdenes de trabajo: la página del reporte técnico (forms/ort/ort_reporteTecnico.aspx) con su grilla, barra, formulario,
 ' pestañas (equipos con tiempos, variables y fallas; técnicos; gastos) y búsquedas de OT; las páginas de motivos de
-' cancelación y departamentos de solicitud, y la firma del reporte (forms/ort/rep_indicador.aspx).
+' cancelación y departamentos de solicitud, y la firma del reporte (forms/ort/rep_indicador.aspx), también desde el sitio móvil.
 
 Public Class OrdenesTrabajoTests
 
@@ -63,7 +63,7 @@ Public Class OrdenesTrabajoTests
             Assert.Contains("ort/ort_reporteTecnico.aspx", l_obj.a_str_html)
             l_obj = f_obj_equipos(l_obj_nav, l_intV(0))
             Dim l_str = Navegador.f_str_sin_etiquetas(l_obj.a_str_html)
-            Assert.Contains("Seleccionar OT", l_str)
+            Assert.Contains("Buscar OT", l_str)
             Assert.Contains("OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV(1))), Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos"))
             For Each l_str_tab In {"lnk_tiempos", "lnk_variables", "lnk_fallas", "lnk_observaciones", "lnk_pendientes"}
                 Assert.Contains(l_str_tab, l_obj.a_str_html)
@@ -120,6 +120,23 @@ Public Class OrdenesTrabajoTests
             l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_destino)), "bti_eliminar")
             Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where id_reporteTecnico = @r and [id_documento.ot] = @o and active = 1", "@r", l_intV(0), "@o", l_intV2(0))))
             Assert.Equal(2L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
+            Assert.DoesNotContain(l_str_numero & "<", Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos") & "<")
+            Assert.Equal(2, f_int_contar(Navegador.f_str_texto(f_obj_equipos(l_obj_nav, l_intV(0)).a_str_html, "grs_otsEquipos"), "OT-"))
+        End Using
+    End Sub
+
+    ' Crear OT en la pestaña de equipos: la lista de OT del equipo en la pestaña de otro reporte (las de la empresa) ofrece la nueva.
+    <Fact>
+    Public Sub equipos_OTCreadaSeOfreceEnOtroReporte()
+        Dim l_intV = f_intV_reporte()
+        Dim l_intV2 = f_intV_reporte()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_intV3 = f_intV_ot(l_str)
+        Using l_obj_nav As New Navegador()
+            f_obj_clic(l_obj_nav, f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV(0)), "Equipo " & l_str, l_intV3(1)), "bti_crearOT", "drp_ots", "0")
+            Dim l_str_numero = CStr(f_obj_escalar("select documento_numero from doc_documento where id_equipo = @e and id <> @o", "@e", l_intV3(1), "@o", l_intV3(0)))
+            Dim l_obj = f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV2(0)), "Equipo " & l_str, l_intV3(1))
+            Assert.Contains("OT-" & l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "drp_ots"))
         End Using
     End Sub
 
@@ -203,20 +220,46 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
-    ' Técnicos: uno buscado y agregado queda en el reporte con las mismas OT, actividades y horas del primero.
+    ' Un reporte (f_intV_reporte) y, en su pestaña de técnicos, un técnico nuevo (de cargo técnico, de nombre p_str) buscado y
+    ' agregado; devuelve la respuesta, con p_intV = (reporte, técnico).
+    Private Shared Function f_obj_agregarTecnico(p_obj_nav As Navegador, ByRef p_intV As Integer(), ByRef p_str As String) As Respuesta
+        p_str = "tec" & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_cargo = f_int_insertar("insert into seg_cargo (cargo, estecnico, eid, uid, id_usuario_creo, fecha_creo) values ('Técnico de campo', 1, '01', uuid(), 1, now())")
+        p_intV = {f_intV_reporte()(0), f_int_insertar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, id_cargo, habilitado, cambiarClave, eid, uid, id_usuario_creo, fecha_creo) values (@u, '', @u, '', 2, @c, 1, 0, '01', uuid(), 1, now())", "@u", p_str, "@c", l_int_cargo)}
+        Dim l_obj = f_obj_enlace(p_obj_nav, f_obj_ok(f_obj_entrar(p_obj_nav, STR_PAGINA & "?id=" & p_intV(0))), "lnk_inc_tecnicos")
+        l_obj = f_obj_clic(p_obj_nav, l_obj, "busTecnicos_bti_busqueda", "busTecnicos_txt_busqueda", p_str)
+        Dim l_str_casilla = Navegador.f_str_nombre(l_obj.a_str_html, "busTecnicos_cbl_listado_0")
+        Return f_obj_clic(p_obj_nav, l_obj, "bti_agregar", l_str_casilla, Navegador.f_str_valor(l_obj.a_str_html, l_str_casilla))
+    End Function
+
+    ' Técnicos: uno buscado y agregado queda en el reporte con las mismas OT, actividades y horas del primero; la búsqueda no
+    ' ofrece a quien ya está en el reporte ni a quien no es técnico (el administrador).
     <Fact>
     Public Sub tecnicos_AgregaTecnicoBuscado()
-        Dim l_intV = f_intV_reporte()
-        Dim l_str = "tec" & Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim l_int_cargo = f_int_insertar("insert into seg_cargo (cargo, estecnico, eid, uid, id_usuario_creo, fecha_creo) values ('Técnico de campo', 1, '01', uuid(), 1, now())")
-        Dim l_int_tec = f_int_insertar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, id_cargo, habilitado, cambiarClave, eid, uid, id_usuario_creo, fecha_creo) values (@u, '', @u, '', 2, @c, 1, 0, '01', uuid(), 1, now())", "@u", l_str, "@c", l_int_cargo)
+        Dim l_intV As Integer() = Nothing, l_str As String = Nothing
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_intV(0))), "lnk_inc_tecnicos")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "busTecnicos_bti_busqueda", "busTecnicos_txt_busqueda", l_str)
-            Dim l_str_casilla = Navegador.f_str_nombre(l_obj.a_str_html, "busTecnicos_cbl_listado_0")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", l_str_casilla, Navegador.f_str_valor(l_obj.a_str_html, l_str_casilla))
-            Assert.Equal("08:00|2.0000", CStr(f_obj_escalar("select concat(date_format(desde_fh, '%H:%i'), '|', duracion) from ort_programacion where id_reporteTecnico = @r and id_usuario = @u and active = 1", "@r", l_intV(0), "@u", l_int_tec)))
+            Dim l_obj = f_obj_agregarTecnico(l_obj_nav, l_intV, l_str)
+            Assert.Equal("08:00|2.0000", CStr(f_obj_escalar("select concat(date_format(desde_fh, '%H:%i'), '|', duracion) from ort_programacion where id_reporteTecnico = @r and id_usuario = @u and active = 1", "@r", l_intV(0), "@u", l_intV(1))))
             Assert.Contains(l_str, Navegador.f_str_texto(l_obj.a_str_html, "gri_tecnicos_grvLista"))
+            Dim l_str_lista = Navegador.f_str_texto(f_obj_clic(l_obj_nav, l_obj, "busTecnicos_bti_busqueda").a_str_html, "busTecnicos_cbl_listado")
+            Assert.DoesNotContain(l_str, l_str_lista)
+            Assert.DoesNotContain("Superadministrador", l_str_lista)
+        End Using
+    End Sub
+
+    ' Técnicos: de los dos del reporte, el elegido en la grilla y quitado deja de listarse, también al reabrir el reporte.
+    <Fact>
+    Public Sub tecnicos_QuitaTecnico()
+        Dim l_intV As Integer() = Nothing, l_str As String = Nothing
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_agregarTecnico(l_obj_nav, l_intV, l_str)
+            Dim l_str_destino = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*gri_tecnicos\$grvLista)(?:'|&#39;),(?:'|&#39;)(Select\$\d+)(?:'|&#39;)\)"">[^<]*</a></td><td>" & l_intV(1) & "<")
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_destino.Groups(1).Value, Nothing, l_str_destino.Groups(2).Value))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_eliminar")
+            Assert.DoesNotContain(l_str, Navegador.f_str_texto(l_obj.a_str_html, "gri_tecnicos_grvLista"))
+            l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(l_obj_nav.f_get(STR_PAGINA & "?id=" & l_intV(0))), "lnk_inc_tecnicos")
+            Assert.DoesNotContain(l_str, Navegador.f_str_texto(l_obj.a_str_html, "gri_tecnicos_grvLista"))
+            Assert.Contains("Superadministrador", Navegador.f_str_texto(l_obj.a_str_html, "gri_tecnicos_grvLista"))
         End Using
     End Sub
 
@@ -243,6 +286,18 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
+    ' Gastos: la línea eliminada deja de listarse en la pestaña.
+    <Fact>
+    Public Sub gastos_EliminaLinea()
+        Dim l_intV = f_intV_reporte()
+        Dim l_str = "Peaje " & Guid.NewGuid().ToString("N").Substring(0, 6)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_gastoConLinea(l_obj_nav, l_intV(0), l_str), "grd_detalleGasto_ctl02_imbEliminar_0")
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from gas_detalleGasto d join ort_reporteTecnico r on r.id_gasto = d.id_gasto where r.id = @r and d.active = 1", "@r", l_intV(0))))
+            Assert.DoesNotContain(l_str, If(Navegador.f_str_texto(l_obj.a_str_html, "grd_detalleGasto"), ""))
+        End Using
+    End Sub
+
     ' Legalizar desde la pestaña de gastos: la ventana (gas/pop_legalizar) muestra el total y, aceptada, cierra el gasto y
     ' deja su línea como ítem ejecutado de la OT del reporte.
     <Fact>
@@ -259,7 +314,23 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
-    ' Selección de OT (botón buscar de la barra) y su búsqueda de OT a reportar: el filtro por cliente deja en la lista la
+    ' Botón buscar de la barra (búsqueda de OT a reportar): buscadas las OT de un cliente, la grilla lista sólo sus reportes.
+    <Fact>
+    Public Sub buscar_FiltraLosReportesPorCliente()
+        Dim l_intV = f_intV_reporte()
+        Dim l_intV2 = f_intV_reporte()
+        Dim l_int_cliente = CInt(f_obj_escalar("select id_tercero_cliente from doc_documento where id = @o", "@o", l_intV(1)))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA)), "lnk_buscar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tercero_cliente_bti_busqueda", "bus_tercero_cliente_txt_busqueda", CStr(f_obj_escalar("select tercero from ter_tercero where id = @t", "@t", l_int_cliente)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", CStr(l_int_cliente))
+            Dim l_str_grilla = Navegador.f_str_texto(l_obj.a_str_html, "griPrincipal_grvLista")
+            Assert.Contains(CStr(f_obj_escalar("select reporteTecnico from ort_reporteTecnico where id = @r", "@r", l_intV(0))), l_str_grilla)
+            Assert.DoesNotContain(CStr(f_obj_escalar("select reporteTecnico from ort_reporteTecnico where id = @r", "@r", l_intV2(0))), l_str_grilla)
+        End Using
+    End Sub
+
+    ' Selección de OT del tablero de programación y su búsqueda de OT a reportar: el filtro por cliente deja en la lista la
     ' OT abierta de ese cliente; con fechas sin OT la lista queda vacía.
     <Fact>
     Public Sub seleccionOT_BuscaPorClienteYSinResultado()
@@ -267,8 +338,7 @@ Public Class OrdenesTrabajoTests
         Dim l_int_cliente = CInt(f_obj_escalar("select id_tercero_cliente from doc_documento where id = @o", "@o", l_intV(1)))
         Dim l_str = CStr(f_obj_escalar("select tercero from ter_tercero where id = @t", "@t", l_int_cliente))
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA)), "lnk_buscar")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_buscarOT")
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/asignarTurnos.aspx")), "bti_buscarOT")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_tercero_cliente_bti_busqueda", "bus_tercero_cliente_txt_busqueda", l_str)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", CStr(l_int_cliente))
             Dim l_str_numero = CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV(1)))
@@ -315,10 +385,24 @@ Public Class OrdenesTrabajoTests
             l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", f_dic_campos(l_obj.a_str_html, "hdd_image", STR_FIRMA, "txt_nombre", "Cliente", "chk_envioCorreo", "on")))
             Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from gen_firma where idObjeto = @i and tabla = 'ort_reporteTecnico'", "@i", l_intV(0))))
             Assert.NotEmpty(Directory.GetFiles(Path.Combine(a_str_sitio, "archivos", "ort_reporteTecnico", CStr(l_intV(0))), "*.pdf"))
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1_ctl_popup_bti_aceptar")
             Assert.Equal("No hay destinatarios para el correo", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1$ctl_popup$bti_aceptar", "txt_correosAlternativos", "cliente@mantenimiento.local")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "popup1_ctl_popup_bti_aceptar", "txt_correosAlternativos", "cliente@mantenimiento.local")
             Assert.Contains("cliente@mantenimiento.local", f_lst_esperar_correos(1)(0).f_str_encabezado("To"))
+            ' Firmar otra vez el reporte ya firmado muestra su PDF.
+            Assert.Contains("exportPDF=1", f_obj_ok(l_obj_nav.f_get(l_obj.a_str_url)).a_str_html)
+        End Using
+    End Sub
+
+    ' Sitio móvil: el técnico (usuario 2) sigue "Firmar" del estado del reporte (mob/srv/estado.aspx) y firma el reporte.
+    <Fact>
+    Public Sub firmaMovil_ElTecnicoFirma()
+        Dim l_intV = f_intV_reporte()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/estado.aspx?r=" & l_intV(0), 2))
+            l_obj = f_obj_ok(l_obj_nav.f_get_siguiendo("/" & WebUtility.HtmlDecode(Regex.Match(l_obj.a_str_html, "forms/ort/rep_indicador\.aspx\?[^""]+").Value)))
+            f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", f_dic_campos(l_obj.a_str_html, "hdd_image", STR_FIRMA, "txt_nombre", "Cliente"))))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from gen_firma where idObjeto = @i and tabla = 'ort_reporteTecnico'", "@i", l_intV(0))))
         End Using
     End Sub
 
