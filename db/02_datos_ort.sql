@@ -29,7 +29,7 @@ select t.nombre, t.control, null, 1, e.id, t.orden, '01', uuid(), 1, now() from 
 join (select min(id) as id from gui_funcionalidad where nombreControl = 'inc_equipo' and id_tipoFuncionalidad = 1) e;
 insert into gui_funcionalidad (nombre, nombreControl, url, urlImagen, id_tipoFuncionalidad, id_padre, nombreComando, orden, eid, uid, id_usuario_creo, fecha_creo)
 select b.nombre, b.control, '', b.imagen, 2, c.id, b.comando, b.orden, '01', uuid(), 1, now() from (
-  select 'Seleccionar OT' as nombre, 'inc_seleccionarOT' as control, 'buscar.gif' as imagen, 'buscar' as comando, 5 as orden) b
+  select 'Buscar OT' as nombre, 'pop_busquedaOtReportar' as control, 'buscar.gif' as imagen, 'buscar' as comando, 5 as orden) b
 join gui_funcionalidad c on c.nombreControl = 'ort_reporteTecnico' and c.id_tipoFuncionalidad = 3;
 
 insert into doc_estadoTipoDocumento (estadoTipoDocumento, estadoTipoDocumento_codigo, id_tipoDocumento, orden, editaDocumento, puedeRegresar, eid, uid, id_usuario_creo, fecha_creo)
@@ -45,6 +45,16 @@ where not exists (select 1 from doc_estadoTipoDocumento d where d.estadoTipoDocu
 insert into rep_reporte (reporte, reporte_codigo, esFormato, eid, uid, id_usuario_creo, fecha_creo)
 select 'Reporte técnico', 'formatos/reporteTecnico', 1, '01', uuid(), 1, now() from dual
 where not exists (select 1 from rep_reporte where reporte_codigo = 'formatos/reporteTecnico');
+-- Su funcionalidad (la firma, forms/ort/rep_indicador.aspx?r=<formato>, la pide al perfil), que tiene el técnico (perfil 2): así
+-- firma desde el sitio móvil (mob/srv/estado.aspx).
+insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, eid, uid, id_usuario_creo, fecha_creo)
+select 'Formato del reporte técnico', 'formatos/reporteTecnico', '', 5, 0, '01', uuid(), 1, now() from dual
+where not exists (select 1 from gui_funcionalidad where nombreControl = 'formatos/reporteTecnico');
+update rep_reporte set id_funcionalidad = (select min(id) from gui_funcionalidad where nombreControl = 'formatos/reporteTecnico')
+where reporte_codigo = 'formatos/reporteTecnico' and id_funcionalidad = 0;
+insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo)
+select 2, f.id, '', 'imprimir', '01', uuid(), 1, now() from gui_funcionalidad f
+where f.nombreControl = 'formatos/reporteTecnico' and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 2 and p.id_funcionalidad = f.id);
 
 -- La estrategia de correo del reporte técnico firmado (código 5_…, tabla ort_programacion): con ella la firma ofrece
 -- enviar el reporte por correo (ort/pop_correoReporte.ascx).
