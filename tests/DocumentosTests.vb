@@ -416,18 +416,22 @@ Public Class DocumentosTests
     Public Sub cargue_SalidasYDocumentosConNumeroEstadoEHistoria()
         Dim l_str = f_str_unico()
         Dim l_int_n = 90000 + New Random().Next(9999)
+        Dim l_int_cliente = f_intV_equipo(l_str)(0)
         For Each l_strV In {({"doc_documento_salida", "Salida de almacén", "SAL", "6"}), ({"doc_documento", "Orden correctiva", "OT", "3"})}
             Dim l_int_ultimo = CInt(f_obj_escalar("select coalesce(max(documento_numero), 0) from doc_documento where prefijo = @p", "@p", l_strV(2)))
             Dim l_str_url = "/forms/general/formNuevo.aspx?t=com&nc=" & l_strV(0)
-            Dim l_str_csv = String.Join(vbLf, "documento_numero;id_subtipoDocumento;motivoServicio", ";" & l_strV(1) & ";" & l_str & l_strV(0) & "1",
+            Dim l_str_csv = String.Join(vbLf, "documento_numero;id_subtipoDocumento;motivoServicio;id_tercero_cliente", ";" & l_strV(1) & ";" & l_str & l_strV(0) & "1;Cliente " & l_str,
                                         (l_int_n + l_strV(0).Length) & ";" & l_strV(1) & ";" & l_str & l_strV(0) & "2", ";Sin subtipo;" & l_str & l_strV(0) & "3")
             Using l_obj_nav As New Navegador()
                 Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, l_str_url)).a_str_html
                 l_str_html = f_obj_ok(ControlesSeccion3Tests.f_obj_subir(l_obj_nav, l_str_html, l_str_url, "ful_archivo", "documentos.csv", l_str_csv, "imbAceptar")).a_str_html
-                f_obj_ok(l_obj_nav.f_clic_imagen(l_str_html, l_obj_nav.a_obj_ultima.a_str_url, "imbAceptarIniciar"))
+                ' El cliente, por su nombre: la columna traducida ("Cliente:") se elige en la correspondencia.
+                Dim l_str_columna = Regex.Match(l_str_html, ">id_tercero_cliente</span></td><td><select name=""([^""]+)""").Groups(1).Value
+                f_obj_ok(l_obj_nav.f_clic_imagen(l_str_html, l_obj_nav.a_obj_ultima.a_str_url, "imbAceptarIniciar", New Dictionary(Of String, String) From {{l_str_columna, "id_tercero_cliente"}}))
             End Using
             Dim l_dtt = f_dtt_consulta("select concat(documento_numero, '|', id_estadoTipoDocumento, '|', (select count(*) from doc_documento_estadoTipoDocumento h where h.id_documento = d.id)) from doc_documento d where motivoServicio like @d order by id", "@d", l_str & l_strV(0) & "_")
             Assert.Equal({(l_int_ultimo + 1) & "|" & l_strV(3) & "|1", (l_int_n + l_strV(0).Length) & "|" & l_strV(3) & "|1"}, l_dtt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)
+            Assert.Equal(l_int_cliente, CInt(f_obj_escalar("select id_tercero_cliente from doc_documento where motivoServicio = @d", "@d", l_str & l_strV(0) & "1")))
             Assert.Contains("Sin subtipo no existe", File.ReadAllText(Path.Combine(a_str_sitio, "plantillas", "temp", "log" & l_strV(0).Substring(4) & "_1.txt")))
         Next
     End Sub

@@ -125,10 +125,14 @@ Namespace samm_controles
 #End Region
 
 #Region "Tabla y plantillas"
-        ''' <summary>Nombre de la tabla de la base que termina en el sufijo de una llave (sucursal → ter_sucursal).</summary>
+        ''' <summary>
+        ''' Nombre de la tabla de la base que termina en el sufijo de una llave (sucursal → ter_sucursal; con rol, sin él:
+        ''' tercero_cliente → ter_tercero); el sufijo si no hay.
+        ''' </summary>
         Public Shared Function f_str_nombreTabla(ByVal p_str_sufijo As String) As String
-            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select table_name from information_schema.tables where table_schema = database() and table_type = 'BASE TABLE' and (table_name = @p0 or table_name like concat('%\_', @p0)) order by length(table_name)", p_str_sufijo)
-            Return If(l_dtt.Rows.Count = 0, p_str_sufijo, CStr(l_dtt.Rows(0)(0)))
+            Dim l_str As String = samm_logica.Aplicacion.f_str_nombreTabla(p_str_sufijo)
+            If l_str = "" AndAlso p_str_sufijo.Contains("_") Then l_str = samm_logica.Aplicacion.f_str_nombreTabla(p_str_sufijo.Substring(0, p_str_sufijo.LastIndexOf("_"c)))
+            Return If(l_str = "", p_str_sufijo, l_str)
         End Function
 
         ''' <summary>
