@@ -2,8 +2,6 @@
 ' herramientas se prueba en la página de gastos, EquiposGastosTests; sugeridos, en su ventana del inicio, DocumentosTests).
 ' Las zonas de estas pruebas no se llaman "Zona…": las de DatosTests cuentan ésas.
 
-Imports System.Net.Http.Headers
-
 Public Class ControlesSeccion3Tests
 
     ' res_mensajes.actualizacionSatisfactoria
@@ -22,12 +20,12 @@ Public Class ControlesSeccion3Tests
     Public Sub cargueArchivos_ImportaUnCsv()
         Dim l_str_url = "/pruebas/seccion3/controles.aspx?c=cargue&nc=gen_zona"
         Using l_obj_nav As New Navegador()
-            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, l_str_url))
-            Assert.Contains("Importar", Navegador.f_str_texto(l_str, "lbl_titulo"))
+            Dim l_obj = f_obj_entrar(l_obj_nav, l_str_url)
+            Assert.Contains("Importar", Navegador.f_str_texto(f_str_html(l_obj), "lbl_titulo"))
             Dim l_str_csv = "zona_codigo;zona" & vbLf & "ZC1;Región cargada uno" & vbLf & "ZC2;Región cargada dos" & vbLf
-            l_str = f_str_html(f_obj_subir(l_obj_nav, l_str, l_str_url, "ful_archivo", "zonas.csv", l_str_csv, "imbAceptar"))
-            Assert.Matches("<option selected=""selected"" value=""zona_codigo"">", l_str)
-            l_str = f_str_html(l_obj_nav.f_clic_imagen(l_str, l_obj_nav.a_obj_ultima.a_str_url, "imbAceptarIniciar"))
+            l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "zonas.csv", l_str_csv, "imbAceptar")
+            Assert.Matches("<option selected=""selected"" value=""zona_codigo"">", f_str_html(l_obj))
+            Dim l_str = f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar"))
             Assert.Contains(STR_ACTUALIZADO, l_str)
             Assert.Equal(1, f_int("select count(*) from gen_zona where zona_codigo = 'ZC2' and zona = 'Región cargada dos' and active = 1"))
             Assert.Contains("2 registro(s) insertados", File.ReadAllText(Path.Combine(a_str_sitio, "plantillas", "temp", "logzona_1.txt")))
@@ -50,29 +48,5 @@ Public Class ControlesSeccion3Tests
             Assert.Equal(0, f_int("select active from gen_zona where id = @o", "@o", l_int_origen))
         End Using
     End Sub
-
-    ' Postback multipart con un archivo en el FileUpload (id que termina en p_str_campo) y un ImageButton pulsado.
-    Friend Shared Function f_obj_subir(p_obj_nav As Navegador, p_str_html As String, p_str_url As String, p_str_campo As String, p_str_archivo As String, p_str_contenido As String, p_str_boton As String) As Respuesta
-        Dim l_str_archivo = Navegador.f_str_nombre(p_str_html, p_str_campo)
-        Dim l_str_boton = Navegador.f_str_nombre(p_str_html, p_str_boton)
-        Using l_obj_cliente As New HttpClient(New HttpClientHandler With {.CookieContainer = p_obj_nav.a_obj_cookies, .AllowAutoRedirect = False}),
-              l_obj_contenido As New MultipartFormDataContent()
-            For Each l_par In Navegador.f_lst_campos_formulario(p_str_html)
-                If l_par.Key <> l_str_archivo Then l_obj_contenido.Add(New StringContent(If(l_par.Value, "")), l_par.Key)
-            Next
-            l_obj_contenido.Add(New StringContent("5"), l_str_boton & ".x")
-            l_obj_contenido.Add(New StringContent("5"), l_str_boton & ".y")
-            Dim l_obj_archivo As New ByteArrayContent(Encoding.UTF8.GetBytes(p_str_contenido))
-            l_obj_archivo.Headers.ContentType = New MediaTypeHeaderValue("text/csv")
-            l_obj_contenido.Add(l_obj_archivo, l_str_archivo, p_str_archivo)
-            Dim l_str_url = f_str_url(p_str_url)
-            Using l_obj_http = l_obj_cliente.PostAsync(l_str_url, l_obj_contenido).GetAwaiter().GetResult()
-                Dim l_obj As New Respuesta With {.a_int_estado = CInt(l_obj_http.StatusCode), .a_str_url = l_str_url,
-                                                 .a_str_html = l_obj_http.Content.ReadAsStringAsync().GetAwaiter().GetResult()}
-                p_obj_nav.a_obj_ultima = l_obj
-                Return l_obj
-            End Using
-        End Using
-    End Function
 
 End Class
