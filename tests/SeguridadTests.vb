@@ -265,6 +265,27 @@ Public Class SeguridadTests
         Assert.Equal("", CStr(f_obj_escalar("select valor from seg_preferencia where id_usuario_creo = @u and preferencia = 'samm_orden(gen_zona)'", "@u", l_int_usuario)))
     End Sub
 
+    ' Usuarios: Buscar ofrece todos los perfiles (también uno para clientes); Nuevo, sólo los que no son para clientes ni
+    ' proveedores; Buscar después de Nuevo los ofrece todos otra vez y encuentra el de clientes por su nombre.
+    <Fact>
+    Public Sub usuario_BuscarTrasNuevoOfreceTodosLosPerfiles()
+        Dim l_str_perfil = f_str_unico("Portal de clientes")
+        f_int_insertar("insert into seg_perfil (perfil, paraCliente, eid, uid, id_usuario_creo, fecha_creo) values (@n, 1, '01', uuid(), 1, now())", "@n", l_str_perfil)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/seg/seg_usuario.aspx"))
+            Assert.Contains(l_str_perfil, Navegador.f_str_texto(l_obj.a_str_html, "bus_perfil_drpListado"))
+            For Each l_int_vez In {1, 2}
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imbNuevo")
+                Assert.Contains("Técnico", Navegador.f_str_texto(l_obj.a_str_html, "bus_perfil_drpListado"))
+                Assert.DoesNotContain(l_str_perfil, Navegador.f_str_texto(l_obj.a_str_html, "bus_perfil_drpListado"))
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "imbBuscar")
+                Assert.Contains(l_str_perfil, Navegador.f_str_texto(l_obj.a_str_html, "bus_perfil_drpListado"))
+            Next
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_perfil_bti_busqueda", "bus_perfil_txt_busqueda", l_str_perfil)
+            Assert.Equal(l_str_perfil, Navegador.f_str_texto(l_obj.a_str_html, "bus_perfil_drpListado"))
+        End Using
+    End Sub
+
     ' ---------------------------------------------------------------- empresa, zonas, familias
 
     ' El árbol de empresas agrega una empresa hija con código generado y elimina una hoja pasando sus registros a la elegida.

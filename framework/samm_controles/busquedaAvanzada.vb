@@ -100,15 +100,29 @@ Namespace samm_controles
             End Set
         End Property
 
-        ''' <summary>Filtro que se suma a a_str_filtros hasta que se limpia el control.</summary>
+        ''' <summary>
+        ''' Filtro que se suma a a_str_filtros y sigue en las peticiones siguientes hasta que se limpia el control; limpiar
+        ''' conserva el que se puso en la misma petición (quien lo pone y luego limpia lo mantiene).
+        ''' </summary>
         Public Property a_str_filtroTemporal As String
             Get
                 Return f_str("filtroTemporal")
             End Get
             Set(ByVal value As String)
                 ViewState("filtroTemporal") = value
+                m_bln_filtroTemporalPuesto = True
             End Set
         End Property
+
+        ''' <summary>Si a_str_filtroTemporal se puso en esta petición (no va en ViewState).</summary>
+        Private m_bln_filtroTemporalPuesto As Boolean
+
+        ''' <summary>Al limpiar: quita el filtro temporal que viene de una petición anterior y vuelve a llenar la lista sin él.</summary>
+        Protected Sub s_quitarFiltroTemporalAnterior()
+            If m_bln_filtroTemporalPuesto OrElse a_str_filtroTemporal = "" Then Return
+            ViewState.Remove("filtroTemporal")
+            s_enlazar()
+        End Sub
 
         ''' <summary>Parámetros de consulta adicionales (&amp;ter=…) para la ventana de búsqueda.</summary>
         Public Property a_str_parametros As String
@@ -378,12 +392,13 @@ Namespace samm_controles
             If l_itm IsNot Nothing Then l_itm.Selected = True
         End Sub
 
-        ''' <summary>Quita la selección y el texto buscado; el filtro temporal queda (quien lo pone antes de limpiar lo conserva).</summary>
+        ''' <summary>Quita la selección, el texto buscado y el filtro temporal de una petición anterior (el de esta petición queda).</summary>
         Public Overridable Sub s_limpiar()
             txt_busqueda.Text = ""
             a_str_texto = ""
             ViewState("valor") = -1
             a_lst_listado.ClearSelection()
+            s_quitarFiltroTemporalAnterior()
         End Sub
 
         ''' <summary>Corre la búsqueda con el texto escrito, como el botón.</summary>
@@ -517,6 +532,7 @@ Namespace samm_controles
             txt_busqueda.Text = ""
             ViewState("valores") = ""
             cbl_listado.ClearSelection()
+            s_quitarFiltroTemporalAnterior()
         End Sub
 
         Public Sub s_deshabilitar_bti_busqueda()
