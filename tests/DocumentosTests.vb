@@ -244,6 +244,29 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' Subtipos: una fila elegida en la lista abre su nombre, código y prefijo, como ?id=; guardar cambia ese subtipo.
+    <Fact>
+    Public Sub subtipoDocumento_FilaElegidaAbreLlenaYGuarda()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
+        For Each l_str_nombre In {"Preventiva", "Correctiva"}
+            f_int_ejecutar("insert into doc_subtipoDocumento (subtipoDocumento, subtipoDocumento_codigo, prefijo, id_tipoDocumento, eid, uid, fecha_creo, fecha_modifico, active) values (@n, @c, @p, 2, '01', uuid(), now(), now(), 1)",
+                           "@n", l_str_nombre & " " & l_str, "@c", l_str_nombre.Substring(0, 3) & l_str, "@p", l_str_nombre.Substring(0, 1) & l_str)
+        Next
+        Using l_obj_nav As New Navegador()
+            ' La lista muestra primero los modificados hace poco.
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_subtipoDocumento.aspx"))
+            For Each l_str_nombre In {"Preventiva", "Correctiva"}
+                Dim l_str_fila = Regex.Match(l_obj.a_str_html, "Select\$(\d+)&#39;\)"">»</a></td>(?:(?!</tr>).)*?<td>" & l_str_nombre & " " & l_str & "</td>", RegexOptions.Singleline).Groups(1).Value
+                l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, "ctl00$cph_grilla$griPrincipal$grvLista", p_str_event_argument:="Select$" & l_str_fila))
+                Assert.Equal({l_str_nombre & " " & l_str, l_str_nombre.Substring(0, 3) & l_str, l_str_nombre.Substring(0, 1) & l_str},
+                             {"txt_subtipoDocumento", "txt_subtipoDocumento_codigo", "txt_prefijo"}.Select(Function(c) Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, c))))
+            Next
+            f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_subtipoDocumento", "Correctiva mayor " & l_str)
+        End Using
+        Assert.Equal("Correctiva mayor " & l_str & "|Cor" & l_str & "|C" & l_str & "|2", CStr(f_obj_escalar("select concat(subtipoDocumento, '|', subtipoDocumento_codigo, '|', prefijo, '|', id_tipoDocumento) from doc_subtipoDocumento where prefijo = @p", "@p", "C" & l_str)))
+        Assert.Equal("Preventiva " & l_str, CStr(f_obj_escalar("select subtipoDocumento from doc_subtipoDocumento where prefijo = @p", "@p", "P" & l_str)))
+    End Sub
+
     ' Prioridades, preguntas de evaluación y secciones de atributos en sus páginas, y una sucursal nueva en la ventana que
     ' abre la búsqueda de sucursales de la orden (formNuevo.aspx?nc=ter_sucursal&nx=), que le devuelve su id elegido.
     <Fact>

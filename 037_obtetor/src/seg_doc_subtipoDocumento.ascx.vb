@@ -362,9 +362,8 @@ Partial Class controles_seg_doc_subtipoDocumento
     Public Sub s_enlazar(ByVal p_int_idRegistro As Integer)
         If p_int_idRegistro > 0 Then
 
-            ' The record is read using the id query string. p_int_idRegistro only gates this block
-            ' and becomes the selected id.
-            Dim m_doc_subtipoDocumento As samm_datos.doc_subtipoDocumento = New samm_datos.doc_subtipoDocumento(CInt(Request.QueryString("id")), web.f_int_usuarioActual)
+            ' The record is read using p_int_idRegistro, which also becomes the selected id.
+            Dim m_doc_subtipoDocumento As samm_datos.doc_subtipoDocumento = New samm_datos.doc_subtipoDocumento(p_int_idRegistro, web.f_int_usuarioActual)
             tr_tipoCobro.Visible = CInt(m_doc_subtipoDocumento.a_int_id_tipoDocumento) = 5
 
             If m_doc_subtipoDocumento.a_int_id_tipoDocumento = 9 Then
