@@ -39,3 +39,13 @@ from (select 'Mantenimiento preventivo del compresor' as documento, 501 as numer
       union all select 'Reparación de la bomba', 502, 'Fuga en el sello') t;
 insert into [doc_documento.ot] (id, duracionEstimada, eid, uid, id_usuario_creo, fecha_creo)
 select d.id, case d.documento_numero when 501 then 3 else 2 end, '01', uuid(), 1, now() from doc_documento d where d.prefijo = 'OT' and d.documento_numero in (501, 502) and d.id_tipodocumento = 2;
+
+-- El cliente de las dos OT nuevas con su sucursal, como lleva toda OT hecha en el programa (el móvil muestra su cliente al
+-- reportarlas y al programarlas).
+insert into ter_tercero (tercero, tercero_codigo, tercero_nit, direccion, telefono, email, esCliente, eid, uid, id_usuario_creo, fecha_creo)
+values ('Industrias del Valle', 'IVALLE', '900123456', 'Carrera 10 # 20-30', '6015551234', 'mantenimiento@industriasdelvalle.local', 1, '01', uuid(), 1, now());
+insert into ter_sucursal (sucursal, sucursal_codigo, id_tercero, Direccion, telefono, paraSoporte, eid, uid, id_usuario_creo, fecha_creo)
+select 'Planta principal', 'IVALLE-01', id, direccion, telefono, 1, '01', uuid(), 1, now() from ter_tercero where tercero_codigo = 'IVALLE';
+update doc_documento d join ter_sucursal s on s.sucursal_codigo = 'IVALLE-01'
+set d.id_tercero_cliente = s.id_tercero, d.id_sucursal = s.id
+where d.prefijo = 'OT' and d.documento_numero in (501, 502) and d.id_tipodocumento = 2;

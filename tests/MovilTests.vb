@@ -201,6 +201,36 @@ Public Class MovilTests
         End Using
     End Sub
 
+    ' Las dos OT de la semilla tienen cliente y sucursal: desde su página, Programar (con su cliente) programa al técnico y
+    ' Reportar (con su cliente) lleva al paso 1, que crea el reporte.
+    <Fact>
+    Public Sub ot_DeLaSemillaSeProgramaYSeReporta()
+        Dim l_int_actividad = f_int_actividad("Revisión de la semilla")
+        Dim l_dat = Date.Today.AddDays(4)
+        Using l_obj_nav As New Navegador()
+            For Each l_int_numero In {501, 502}
+                Dim l_dtt = f_dtt_consulta("select d.id, t.tercero from doc_documento d join ter_tercero t on t.id = d.id_tercero_cliente join ter_sucursal s on s.id = d.id_sucursal and s.id_tercero = t.id " &
+                                           "where d.prefijo = 'OT' and d.documento_numero = @n and d.id_tipodocumento = 2", "@n", l_int_numero)
+                Dim l_int_ot = CInt(l_dtt.Rows(0)("id"))
+                Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/srv/OT.aspx?id=" & l_int_ot, INT_TECNICO))
+                Assert.Contains("/interfaces/servicio/reporte.aspx?idot=" & l_int_ot & "&amp;type=mob""", l_obj.a_str_html)
+                Assert.Contains("href=""programarOT.aspx?ot=" & l_int_ot & """", l_obj.a_str_html)
+                l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/programarOT.aspx?ot=" & l_int_ot))
+                Assert.Equal(CStr(l_dtt.Rows(0)("tercero")), Navegador.f_str_texto(l_obj.a_str_html, "lblCliente"))
+                Dim l_dic = f_dic_campos(l_obj.a_str_html, "drpDia", CStr(l_dat.Day), "drpMes", CStr(l_dat.Month), "drpAno", CStr(l_dat.Year), "drpHora", CStr(l_int_numero - 487), "drpMinuto", "0",
+                                         "drpHora2", CStr(l_int_numero - 486), "drpMinuto2", "0")
+                l_dic(f_str_casilla(l_obj.a_str_html, "cbl_tecnicos", CStr(INT_TECNICO))) = CStr(INT_TECNICO)
+                f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", l_dic)))
+                Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ort_programacion where [id_documento.ot] = @o and id_usuario = @u and desde_fh = @d", "@o", l_int_ot, "@u", INT_TECNICO, "@d", l_dat.AddHours(l_int_numero - 487))))
+                l_obj = f_obj_ok(l_obj_nav.f_get_siguiendo("/interfaces/servicio/reporte.aspx?idot=" & l_int_ot & "&type=mob"))
+                s_en(l_obj, "rep_1.aspx?ot=" & l_int_ot)
+                Assert.Equal(CStr(l_dtt.Rows(0)("tercero")), Navegador.f_str_texto(l_obj.a_str_html, "lblCliente"))
+                s_en(f_obj_ok(f_obj_paso1(l_obj_nav, l_int_ot, l_int_actividad)), "rep_2.aspx?r=")
+                Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ort_reporteTecnico where [id_documento.ot] = @o", "@o", l_int_ot)))
+            Next
+        End Using
+    End Sub
+
     ' Programar técnicos en la OT deja su programación y su cita en archivos/temp; otra que se cruza se explica y no se guarda.
     <Fact>
     Public Sub ot_ProgramarTecnicos()
