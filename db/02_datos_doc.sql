@@ -23,6 +23,11 @@ insert into doc_prioridadDocumento (id, prioridadDocumento, prioridadDocumento_c
 (2, 'Normal', 'NORMAL', 1, 1, 2, 24, '01', uuid(), 1, now()),
 (3, 'Alta', 'ALTA', 2, 1, 1, 4, '01', uuid(), 1, now()),
 (4, 'Normal', 'NORMAL', 2, 1, 2, 24, '01', uuid(), 1, now());
+-- Una prioridad también para la cotización y la salida (todo tipo de documento de la semilla tiene la suya): los documentos
+-- que se crean desde los elementos sugeridos toman la primera de su tipo.
+insert into doc_prioridadDocumento (id, prioridadDocumento, prioridadDocumento_codigo, id_tipoDocumento, id_estrategiaPrioridad, orden, tiempoRespuesta, eid, uid, id_usuario_creo, fecha_creo) values
+(5, 'Normal', 'NORMAL', 3, 1, 1, 24, '01', uuid(), 1, now()),
+(6, 'Normal', 'NORMAL', 7, 1, 1, 24, '01', uuid(), 1, now());
 insert into doc_medioSolicitud (id, medioSolicitud, eid, uid, id_usuario_creo, fecha_creo) values
 (1, 'Teléfono', '01', uuid(), 1, now()), (2, 'Correo', '01', uuid(), 1, now());
 insert into gen_tipoServicio (id, tipoServicio, eid, uid, id_usuario_creo, fecha_creo) values

@@ -81,7 +81,8 @@ Public Class AlquileresTests
 
     ' Afiliar repuestos desde la pestaña: se eligen el repuesto y la bodega con existencia (la fila muestra su nombre, código y
     ' existencia); sin fecha de entrega no se guarda; con fecha y cantidad queda la línea del repuesto con esa cantidad y su
-    ' remisión de salida (RS) hija del alquiler, las dos con el nombre del repuesto.
+    ' remisión de salida (RS) hija del alquiler, las dos con el nombre del repuesto. Afiliar otra vez el mismo repuesto suma a
+    ' esa línea y al ítem de esa remisión.
     <Fact>
     Public Sub afiliarRepuestos_ConFechaYCantidad()
         Dim l_intV = f_intV_alquiler()
@@ -90,24 +91,34 @@ Public Class AlquileresTests
         Dim l_int_bod = f_int_insertar("insert into gen_bodega (bodega, id_sucursal, eid, uid, id_usuario_creo, fecha_creo) values (@n, @s, '01', uuid(), 1, now())", "@n", "Central " & l_intV(0), "@s", l_intV(1))
         f_int_ejecutar("insert into cat_catalogo_bodega (id_catalogo, id_bodega, existencia, eid, uid, id_usuario_creo, fecha_creo) values (@c, @b, 10, '01', uuid(), 1, now())", "@c", l_int_cat, "@b", l_int_bod)
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
-            l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_afiliarRepuestos")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_repuesto_bti_busqueda")
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_bodega_bti_busqueda")
-            ' Las búsquedas múltiples son listas de casillas: la de cada texto.
-            Dim f_str_casilla = Function(p_str_busqueda As String, p_str_texto As String) Regex.Match(l_obj.a_str_html, "name=""([^""]*" & p_str_busqueda & "\$cbl_listado\$\d+)""[^>]*/><label[^>]*>" & p_str_texto & "<").Groups(1).Value
-            Dim l_str_rep = f_str_casilla("bus_repuesto", "Manguera " & l_intV(0))
-            Dim l_str_bod = f_str_casilla("bus_bodega", "Central " & l_intV(0))
-            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_bod, New Dictionary(Of String, String) From {{l_str_rep, CStr(l_int_cat)}, {l_str_bod, CStr(l_int_bod)}}))
-            Assert.Contains("Manguera " & l_intV(0) & " MAN-1 10", Navegador.f_str_texto(l_obj.a_str_html, "grv_repuestonSinalquiler"))
-            Dim l_str_chk = Regex.Matches(l_obj.a_str_html, "name=""([^""]*grv_repuestonSinalquiler[^""]*chb_seleccionar)""").Cast(Of Match).Last.Groups(1).Value
-            Dim l_str_cant = Regex.Match(l_obj.a_str_html, "name=""([^""]*grv_repuestonSinalquiler[^""]*txt_cantidad)""").Groups(1).Value
-            Dim l_obj_form = l_obj
-            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj_form.a_str_html, l_obj_form.a_str_url, "bti_guardar", New Dictionary(Of String, String) From {{l_str_chk, "on"}, {l_str_cant, "4"}}))
-            Assert.Contains("Hay repuestos sin fecha de entrega", f_str_texto(l_obj))
-            l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj_form.a_str_html, l_obj_form.a_str_url, "bti_guardar", New Dictionary(Of String, String) From {{l_str_chk, "on"}, {l_str_cant, "4"}, {Navegador.f_str_nombre(l_obj_form.a_str_html, "fec_entrega_txt_fecha"), Today.ToString("dd/MM/yyyy")}}))
+            ' La pestaña con el repuesto y la bodega elegidos; las búsquedas múltiples son listas de casillas: la de cada texto.
+            Dim f_obj_form = Function() As Respuesta
+                                 Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_lineas(l_obj_nav, l_intV(0)), "lnk_inc_afiliarRepuestos")
+                                 l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "bus_repuesto_bti_busqueda"), "bus_bodega_bti_busqueda")
+                                 Dim l_str_html = l_obj.a_str_html
+                                 Dim f_str_casilla = Function(p_str_busqueda As String, p_str_texto As String) Regex.Match(l_str_html, "name=""([^""]*" & p_str_busqueda & "\$cbl_listado\$\d+)""[^>]*/><label[^>]*>" & p_str_texto & "<").Groups(1).Value
+                                 Dim l_str_rep = f_str_casilla("bus_repuesto", "Manguera " & l_intV(0))
+                                 Dim l_str_bod = f_str_casilla("bus_bodega", "Central " & l_intV(0))
+                                 Return f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_bod, New Dictionary(Of String, String) From {{l_str_rep, CStr(l_int_cat)}, {l_str_bod, CStr(l_int_bod)}}))
+                             End Function
+            ' Guarda la fila marcada con la cantidad (y la fecha de entrega, si se da).
+            Dim f_obj_guardar = Function(p_obj_form As Respuesta, p_str_cantidad As String, p_str_fecha As String) As Respuesta
+                                    Dim l_dic As New Dictionary(Of String, String) From {
+                                        {Regex.Matches(p_obj_form.a_str_html, "name=""([^""]*grv_repuestonSinalquiler[^""]*chb_seleccionar)""").Cast(Of Match).Last.Groups(1).Value, "on"},
+                                        {Regex.Match(p_obj_form.a_str_html, "name=""([^""]*grv_repuestonSinalquiler[^""]*txt_cantidad)""").Groups(1).Value, p_str_cantidad}}
+                                    If p_str_fecha <> "" Then l_dic(Navegador.f_str_nombre(p_obj_form.a_str_html, "fec_entrega_txt_fecha")) = p_str_fecha
+                                    Return f_obj_ok(l_obj_nav.f_clic_imagen(p_obj_form.a_str_html, p_obj_form.a_str_url, "bti_guardar", l_dic))
+                                End Function
+            Dim l_obj_form = f_obj_form()
+            Assert.Contains("Manguera " & l_intV(0) & " MAN-1 10", Navegador.f_str_texto(l_obj_form.a_str_html, "grv_repuestonSinalquiler"))
+            Assert.Contains("Hay repuestos sin fecha de entrega", f_str_texto(f_obj_guardar(l_obj_form, "4", "")))
+            f_obj_guardar(l_obj_form, "4", Today.ToString("dd/MM/yyyy"))
             Assert.Equal("4|Manguera " & l_intV(0), CStr(f_obj_escalar("select concat(cantidadSolicitada, '|', detalleAlquiler) from equ_detalleAlquiler where [id_documento.alquiler] = @a and id_catalogo = @c", "@a", l_intV(0), "@c", l_int_cat)))
             Assert.Equal("Manguera " & l_intV(0), CStr(f_obj_escalar("select i.itemDocumento from doc_documento d join doc_itemDocumento i on i.id_documento = d.id where d.id_documento = @a and d.id_subtipoDocumento = 7", "@a", l_intV(0))))
+
+            f_obj_guardar(f_obj_form(), "3", Today.ToString("dd/MM/yyyy"))
+            Assert.Equal("1|7", CStr(f_obj_escalar("select concat(count(*), '|', max(cantidadSolicitada)) from equ_detalleAlquiler where [id_documento.alquiler] = @a and id_catalogo = @c", "@a", l_intV(0), "@c", l_int_cat)))
+            Assert.Equal("1|7.0000", CStr(f_obj_escalar("select concat(count(*), '|', max(i.cantidadPlaneado)) from doc_documento d join doc_itemDocumento i on i.id_documento = d.id where d.id_documento = @a and d.id_subtipoDocumento = 7", "@a", l_intV(0))))
         End Using
     End Sub
 
@@ -224,6 +235,9 @@ Public Class AlquileresTests
             l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intL(1) & "_pop_crearCamposOt")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_motivoServicio_txt_texto", "Revisión de la grúa")
             Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from doc_documento d join [doc_documento.ot] o on o.id = d.id where d.id_documento = @a and o.id_equipo = @e", "@a", l_intV(0), "@e", l_intL(0))))
+            ' Su historia empieza con una sola fila, la de su estado inicial.
+            Assert.Equal("1|1", CStr(f_obj_escalar("select concat(count(*), '|', sum(h.id_estadoTipoDocumento = d.id_estadoTipoDocumento)) from doc_documento d join [doc_documento.ot] o on o.id = d.id " &
+                                                   "join doc_documento_estadoTipoDocumento h on h.id_documento = d.id where d.id_documento = @a and o.id_equipo = @e", "@a", l_intV(0), "@e", l_intL(0))))
 
             l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
             l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intL(1) & "_pop_sucursal")

@@ -304,9 +304,42 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' La pestaña Pendientes del reporte técnico de una OT nueva del cliente de p_intV (f_intV_equipo): agrega cada elemento
+    ' ({texto que se busca, id, cantidad, tipo de documento}; una cantidad que no es número se avisa). Deja en p_int_ot la OT.
+    Private Shared Function f_obj_pendientes(p_obj_nav As Navegador, p_intV As Integer(), p_str As String, p_strVV_elementos As String()(), ByRef p_int_ot As Integer) As Respuesta
+        f_obj_nuevaOT(p_obj_nav, p_intV, "Revisar " & p_str)
+        p_int_ot = CInt(f_obj_escalar("select max(id) from doc_documento where id_equipo = @e", "@e", p_intV(2)))
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, "/forms/ort/ort_reporteTecnico.aspx?nuevo=1&ot=" & p_int_ot))
+        l_obj = f_obj_ok(p_obj_nav.f_seguir(p_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar", f_dic_campos(l_obj.a_str_html, "fld_reporteTecnico", "Reporte " & p_str))))
+        l_obj = EquiposGastosTests.f_obj_enlace(p_obj_nav, EquiposGastosTests.f_obj_enlace(p_obj_nav, l_obj, "lnk_inc_equipo"), "lnk_pendientes")
+        For Each l_strV In p_strVV_elementos
+            l_obj = f_obj_clic(p_obj_nav, l_obj, "bus_catalogo_bti_busqueda", "bus_catalogo_txt_busqueda", l_strV(0))
+            l_obj = f_obj_clic(p_obj_nav, l_obj, "bti_agregar", "bus_catalogo_drpListado", l_strV(1), "txt_cantidad", l_strV(2), "drp_tipoDocumento", l_strV(3))
+            If l_strV(2) = "x" Then Assert.Contains("El valor debe ser un número.", l_obj.a_str_html)
+        Next
+        Return l_obj
+    End Function
+
+    ' En el bloque de inicio "Elementos sugeridos", "Ver" en la fila del cliente: su ventana de sugeridos.
+    Private Shared Function f_obj_sugeridos(p_obj_nav As Navegador, p_str_cliente As String) As Respuesta
+        Dim l_obj = f_obj_ok(f_obj_entrar(p_obj_nav, "/forms/general/inicio.aspx"))
+        Dim l_str_ver = Regex.Match(f_str_fila(l_obj.a_str_html, p_str_cliente), "__doPostBack\(&#39;([^&]*)&#39;").Groups(1).Value
+        Return f_obj_ok(p_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_ver))
+    End Function
+
+    ' Ejecutar en la ventana de sugeridos con las casillas de las filas dadas ({texto de la fila, casilla}) y el subtipo.
+    Private Shared Function f_obj_ejecutarSugeridos(p_obj_nav As Navegador, p_obj As Respuesta, p_str_subtipo As String, ParamArray p_strVV_filas As String()()) As Respuesta
+        Dim l_dic As New Dictionary(Of String, String) From {{Navegador.f_str_nombre(p_obj.a_str_html, "drp_subtipoDocumento"), p_str_subtipo}}
+        For Each l_strV In p_strVV_filas
+            l_dic(Regex.Match(f_str_fila(p_obj.a_str_html, l_strV(0)), "name=""([^""]*\$" & l_strV(1) & ")""").Groups(1).Value) = "on"
+        Next
+        Return f_obj_ok(p_obj_nav.f_clic_boton(p_obj.a_str_html, p_obj.a_str_url, "btn_ejecutar", l_dic))
+    End Function
+
     ' Pendientes y sugeridos: en la pestaña Pendientes del reporte de una OT se agregan cuatro elementos (una cantidad que no es
     ' número se avisa) y se quita uno; en el bloque de inicio, "Ver" en la fila del cliente abre sus pendientes
-    ' (doc/pop_documentosSugeridos.ascx): uno se descarta y con los otros dos se crea una orden de trabajo, hija del origen.
+    ' (doc/pop_documentosSugeridos.ascx): uno se descarta y con los otros dos se crea una orden de trabajo, hija del origen,
+    ' numerada como OT (el prefijo de la orden correctiva, el número siguiente); los dos salen de la lista.
     <Fact>
     Public Sub sugeridos_DescartaYCreaDocumento()
         Dim l_str = f_str_unico()
@@ -315,35 +348,50 @@ Public Class DocumentosTests
         Dim l_dic_cat = {"Filtro", "Correa", "Banda", "Tapa"}.ToDictionary(Function(n) n, Function(n) CStr(f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", n & " " & l_str)))
         Dim l_int_origen As Integer
         Using l_obj_nav As New Navegador()
-            f_obj_nuevaOT(l_obj_nav, l_intV, "Revisar " & l_str)
-            l_int_origen = CInt(f_obj_escalar("select max(id) from doc_documento where id_equipo = @e", "@e", l_intV(2)))
-            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/ort/ort_reporteTecnico.aspx?nuevo=1&ot=" & l_int_origen))
-            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGuardar", f_dic_campos(l_obj.a_str_html, "fld_reporteTecnico", "Reporte " & l_str))))
-            l_obj = EquiposGastosTests.f_obj_enlace(l_obj_nav, EquiposGastosTests.f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_equipo"), "lnk_pendientes")
-            For Each l_strV In {({"Filtro", "x"}), ({"Filtro", "2"}), ({"Correa", "2"}), ({"Banda", "2"}), ({"Tapa", "1"})}
-                l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_catalogo_bti_busqueda", "bus_catalogo_txt_busqueda", l_strV(0) & " " & l_str)
-                l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregar", "bus_catalogo_drpListado", l_dic_cat(l_strV(0)), "txt_cantidad", l_strV(1), "drp_tipoDocumento", "2")
-                If l_strV(1) = "x" Then Assert.Contains("El valor debe ser un número.", l_obj.a_str_html)
-            Next
+            Dim l_obj = f_obj_pendientes(l_obj_nav, l_intV, l_str, {({"Filtro", "x"}), ({"Filtro", "2"}), ({"Correa", "2"}), ({"Banda", "2"}), ({"Tapa", "1"})}.
+                                         Select(Function(v) {v(0) & " " & l_str, l_dic_cat(v(0)), v(1), "2"}).ToArray, l_int_origen)
             l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(f_str_fila(l_obj.a_str_html, "Tapa " & l_str), "name=""([^""]*imbEliminar)""").Groups(1).Value, New Dictionary(Of String, String)))
             Assert.Equal({"Filtro", "Correa", "Banda"}.Select(Function(n) n & " " & l_str & "|2.0000|2").ToArray, f_dtt_consulta("select concat(c.catalogo, '|', p.cantidad, '|', p.id_tipoDocumento) from doc_pendienteDocumento p join cat_catalogo c on c.id = p.id_catalogo where p.id_documento = @o and p.active = 1 order by p.id", "@o", l_int_origen).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)
         End Using
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
-            Dim l_str_ver = Regex.Match(f_str_fila(l_obj.a_str_html, "Cliente " & l_str), "__doPostBack\(&#39;([^&]*)&#39;").Groups(1).Value
-            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_ver))
+            Dim l_obj = f_obj_sugeridos(l_obj_nav, "Cliente " & l_str)
             ' Sin nada marcado, Ejecutar no crea nada y la lista sigue.
             Assert.Contains("Correa " & l_str, f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_ejecutar", New Dictionary(Of String, String))).a_str_html)
             Assert.Equal(0, CInt(f_obj_escalar("select count(*) from doc_documento where id_documento = @o", "@o", l_int_origen)))
-            Dim l_dic As New Dictionary(Of String, String)
-            For Each l_strV In {({"Banda", "chb_seleccionarElim"}), ({"Filtro", "chb_seleccionar"}), ({"Correa", "chb_seleccionar"})}
-                l_dic(Regex.Match(f_str_fila(l_obj.a_str_html, l_strV(0) & " " & l_str), "name=""([^""]*\$" & l_strV(1) & ")""").Groups(1).Value) = "on"
-            Next
-            l_obj = f_obj_ok(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btn_ejecutar", l_dic))
+            Dim l_int_ultimo = CInt(f_obj_escalar("select max(documento_numero) from doc_documento where prefijo = 'OT'"))
+            l_obj = f_obj_ejecutarSugeridos(l_obj_nav, l_obj, "2", {"Banda " & l_str, "chb_seleccionarElim"}, {"Filtro " & l_str, "chb_seleccionar"}, {"Correa " & l_str, "chb_seleccionar"})
             Dim l_int_nueva = CInt(f_obj_escalar("select id from doc_documento where id_documento = @o", "@o", l_int_origen))
+            Assert.Equal("OT|" & (l_int_ultimo + 1), CStr(f_obj_escalar("select concat(prefijo, '|', documento_numero) from doc_documento where id = @d", "@d", l_int_nueva)))
             Assert.Equal(2, CInt(f_obj_escalar("select count(*) from doc_itemDocumento where id_documento = @d and cantidadPlaneado = 2", "@d", l_int_nueva)))
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_pendienteDocumento p join cat_catalogo c on c.id = p.id_catalogo where c.catalogo = @c and p.olvidar = 1", "@c", "Banda " & l_str)))
             Assert.Contains("doc_documento_ot.aspx?id=" & l_int_nueva, l_obj.a_str_html)
+            Assert.DoesNotContain("Cliente " & l_str, f_obj_ok(l_obj_nav.f_get("/forms/general/inicio.aspx")).a_str_html)
+        End Using
+    End Sub
+
+    ' Una salida desde los sugeridos: los dos repuestos que trae la sincronización con el ERP (su tipo afecta el inventario, así
+    ' que se pueden agregar) pasan a una salida de almacén, con el proveedor creado en la página de terceros; nace numerada
+    ' por su prefijo, con su prioridad y los dos ítems, y los dos salen de la lista.
+    <Fact>
+    Public Sub sugeridos_SalidaConRepuestosDelERP()
+        Dim l_str = f_str_unico()
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("update ter_tercero set direccion = 'Calle 3', telefono = '555' where id = @t", "@t", l_intV(0))
+        Dim l_int_origen As Integer
+        Using l_obj_nav As New Navegador()
+            f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/interfaces/telrezo/maestros.aspx")), "imbActualizarRepuestos")
+            Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ter/ter_tercero.aspx")), "imbNuevo")
+            f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_tercero", "Proveedor " & l_str, "fld_tercero_nit", "NIT" & l_str, "fld_esProveedor", "1")
+            f_obj_pendientes(l_obj_nav, l_intV, l_str, {"Filtro de aceite", "Filtro de aire"}.Select(Function(n, i) {n, CStr(f_obj_escalar("select min(id) from cat_catalogo where catalogo = @n", "@n", n)), CStr(i + 2), "7"}).ToArray, l_int_origen)
+        End Using
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_sugeridos(l_obj_nav, "Cliente " & l_str)
+            Dim l_int_ultimo = CInt(f_obj_escalar("select coalesce(max(documento_numero), 0) from doc_documento where prefijo = 'SAL'"))
+            l_obj = f_obj_ejecutarSugeridos(l_obj_nav, l_obj, "3", {"Filtro de aceite", "chb_seleccionar"}, {"Filtro de aire", "chb_seleccionar"})
+            Dim l_int_salida = CInt(f_obj_escalar("select id from doc_documento where id_documento = @o", "@o", l_int_origen))
+            Assert.Equal("SAL|" & (l_int_ultimo + 1) & "|7", CStr(f_obj_escalar("select concat(d.prefijo, '|', d.documento_numero, '|', p.id_tipoDocumento) from doc_documento d join doc_prioridadDocumento p on p.id = d.id_prioridadDocumento where d.id = @d", "@d", l_int_salida)))
+            Assert.Equal("Filtro de aceite 2.0000,Filtro de aire 3.0000", CStr(f_obj_escalar("select group_concat(itemDocumento, ' ', cantidadPlaneado order by id) from doc_itemDocumento where id_documento = @d", "@d", l_int_salida)))
+            Assert.DoesNotContain("Cliente " & l_str, f_obj_ok(l_obj_nav.f_get("/forms/general/inicio.aspx")).a_str_html)
         End Using
     End Sub
 

@@ -148,7 +148,7 @@ Public Class InterfacesTests
     End Sub
 
     ' Inventario de la mina: buscar una referencia, ver sus existencias por bodega y sincronizar las de las bodegas
-    ' del sitio (el repuesto que el catálogo no tiene se crea).
+    ' del sitio (el repuesto que el catálogo no tiene se crea, con el tipo de su subtipo: el de los repuestos).
     <Fact>
     Public Sub mina_BuscaYSincroniza()
         Dim l_int_b1 = f_int_bodega("B01")
@@ -163,11 +163,12 @@ Public Class InterfacesTests
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_sincronizar")
             Assert.Equal(12D, CDec(f_obj_escalar("select cb.existencia from cat_catalogo_bodega cb join cat_catalogo c on c.id = cb.id_catalogo where c.codigoInventario = 'FIL-100' and cb.id_bodega = @b", "@b", l_int_b1)))
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from [cat_catalogo.repuesto] where codigoInventario = 'FIL-100'")))
+            Assert.Equal(1, CInt(f_obj_escalar("select id_tipoCatalogo from cat_catalogo where codigoInventario = 'FIL-100'")))
         End Using
     End Sub
 
-    ' Sincronización con el ERP: todo (clientes, equipos con su cliente, repuestos y precios, facturas); otra vez sin
-    ' nada nuevo desde la fecha guardada.
+    ' Sincronización con el ERP: todo (clientes, equipos con su cliente, repuestos con el tipo de su subtipo y precios,
+    ' facturas); otra vez sin nada nuevo desde la fecha guardada.
     <Fact>
     Public Sub maestros_ImportaDelERP()
         f_int_ejecutar("update gen_config set valor = '' where modulo = 'interfaz'")
@@ -178,7 +179,7 @@ Public Class InterfacesTests
             l_obj = f_obj_clic(l_obj_nav, l_obj, "imbActualizarTodo")
             Assert.Equal("Se Crearon: 2 Se Actualizaron: 2", Navegador.f_str_texto(l_obj.a_str_html, "lbl_numClientes"))
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from equ_equipo e join ter_tercero t on t.id = e.id_tercero where e.equipo_serial = 'SER-1001' and t.tercero_codigo = 'C001'")))
-            Assert.Equal(45000D, CDec(f_obj_escalar("select precioVenta from cat_catalogo where codigoInventario = 'FIL-100'")))
+            Assert.Equal("45000.0000|1", CStr(f_obj_escalar("select concat(precioVenta, '|', id_tipoCatalogo) from cat_catalogo where codigoInventario = 'FIL-100'")))
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from doc_documento d join ter_tercero t on t.id = d.id_tercero_cliente where d.prefijo = 'FAC' and d.documento_numero = 5002 and t.tercero_codigo = 'C002'")))
             Assert.Equal(Now.ToString("yyyyMMdd"), Navegador.f_str_texto(l_obj.a_str_html, "lbl_fechaClientes0"))
 

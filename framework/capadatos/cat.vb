@@ -74,6 +74,14 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        ''' <summary>
+        ''' Un elemento que se inserta con subtipo y sin tipo (el repuesto que crea la sincronización del inventario de la mina,
+        ''' 047 invMina) guarda el tipo de su subtipo, como lo guardan los formularios del catálogo. "" o el error.
+        ''' </summary>
+        Protected Overrides Function f_str_alInsertar() As String
+            If a_int_id_tipoCatalogo <> 0 OrElse a_int_id_subTipoCatalogo = 0 Then Return ""
+            Return Idae.f_str_ejecutarComandoSQL("update cat_catalogo set id_tipoCatalogo = (select s.id_tipoCatalogo from cat_subtipoCatalogo s where s.id = @p1) where id = @p0", a_int_id, a_int_id_subTipoCatalogo)
+        End Function
         Public Property a_int_id_subTipoCatalogo As Integer
             Get
                 Return f_int("id_subTipoCatalogo")

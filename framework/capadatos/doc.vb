@@ -402,6 +402,15 @@ Namespace capadatos.samm_datos
         Public Sub New(ByVal p_int_id As Integer, ByVal p_int_idUsuario As Integer)
             MyBase.New(p_int_id, p_int_idUsuario)
         End Sub
+        ''' <summary>
+        ''' La fila de la historia, salvo si la historia del documento ya termina en ese estado: la primera fila la escribe el
+        ''' insert de todo documento (Documento.f_str_alCrearDocumento), y el camino que la escribe otra vez tras él (026
+        ''' crearCamposOT, la OT de una línea del alquiler) no la repite. "" o el error.
+        ''' </summary>
+        Public Shadows Function f_strInsertar(ByVal p_str_licencia As String, ByVal p_str_eid As String, Optional ByVal p_obj_tx As DbTransaction = Nothing) As String
+            If samm_logica.Documento.f_bol_historiaTerminaEn(a_int_id_documento, a_int_id_estadoTipoDocumento) Then Return ""
+            Return MyBase.f_strInsertar(p_str_licencia, p_str_eid, p_obj_tx)
+        End Function
         Public Property a_int_id_documento As Integer
             Get
                 Return f_int("id_documento")

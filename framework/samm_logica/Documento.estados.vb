@@ -38,13 +38,18 @@ Namespace samm_logica
                 If CBool(l_dtt.Rows(0)("observacionesObligatorio")) AndAlso If(p_str_observaciones, "").Trim = "" Then Return Aplicacion.f_str_textoRecurso("res_mensajes", "observacionesObligatorias")
             End If
             ' El mismo estado sin observaciones, cuando la historia ya termina en él (el insert la empezó), no añade nada.
-            If p_int_idEstado = p_obj_documento.a_int_id_estadoTipoDocumento AndAlso If(p_str_observaciones, "") = "" AndAlso Idae.f_dtt_consultar("select id_estadoTipoDocumento from doc_documento_estadoTipoDocumento " &
-                "where id_documento = @p0 and active = 1 order by id desc limit 1", p_obj_documento.a_int_id).Rows.Cast(Of DataRow).Any(Function(r) CInt(r(0)) = p_int_idEstado) Then Return ""
+            If p_int_idEstado = p_obj_documento.a_int_id_estadoTipoDocumento AndAlso If(p_str_observaciones, "") = "" AndAlso f_bol_historiaTerminaEn(p_obj_documento.a_int_id, p_int_idEstado) Then Return ""
             Dim l_str As String = Idae.f_str_ejecutarComandoSQL("update doc_documento set id_estadoTipoDocumento = @p0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p2", p_int_idEstado, p_int_idUsuario, p_obj_documento.a_int_id)
             If l_str <> "" Then Return l_str
             p_obj_documento.a_int_id_estadoTipoDocumento = p_int_idEstado
             Return Idae.f_str_ejecutarComandoSQL("insert into doc_documento_estadoTipoDocumento (id_documento, id_estadoTipoDocumento, notas, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p4, @p2, uuid(), @p3, now(), 1)",
                                                  p_obj_documento.a_int_id, p_int_idEstado, p_str_eid, p_int_idUsuario, If(p_str_observaciones, ""))
+        End Function
+
+        ''' <summary>La historia del documento (doc_documento_estadoTipoDocumento) termina en el estado.</summary>
+        Public Shared Function f_bol_historiaTerminaEn(ByVal p_int_idDocumento As Integer, ByVal p_int_idEstado As Integer) As Boolean
+            Return Idae.f_dtt_consultar("select id_estadoTipoDocumento from doc_documento_estadoTipoDocumento where id_documento = @p0 and active = 1 order by id desc limit 1",
+                                        p_int_idDocumento).Rows.Cast(Of DataRow).Any(Function(r) CInt(r(0)) = p_int_idEstado)
         End Function
 
         ''' <summary>La forma con una marca antes de las observaciones (15 y 16 argumentos): el mismo cambio de estado.</summary>

@@ -86,10 +86,11 @@ Namespace samm_logica
     End Enum
 
 
-    ''' <summary>Subtipos de documento (doc_subtipoDocumento.id) que el código nombra.</summary>
+    ''' <summary>Subtipos de documento (doc_subtipoDocumento.id) que el código nombra, con los ids de la semilla: la orden
+    ''' correctiva (prefijo OT) y la remisión de salida del alquiler (RS, db/02_datos_alq.sql).</summary>
     Public Enum enu_subTipoDocumento
-        subtipoDocumento_solicitudOT = 1
-        RS = 4
+        subtipoDocumento_solicitudOT = 2
+        RS = 7
     End Enum
 
     Partial Public Class Documento
@@ -248,7 +249,8 @@ Namespace samm_logica
 
         ''' <summary>
         ''' Pone en el documento un ítem por cada elemento sugerido de la lista "(12,15)" (doc_pendienteDocumento: su
-        ''' elemento y cantidad) y lo enlaza al sugerido (doc_pendienteDocumento_doc_itemDocumento).
+        ''' elemento y cantidad) y lo enlaza al sugerido (doc_pendienteDocumento_doc_itemDocumento); el sugerido, ya en un
+        ''' documento, deja de estar pendiente (active = 0) y sale de las listas de sugeridos.
         ''' </summary>
         Public Shared Function f_bol_agregarSugeridosADocumento(ByVal p_str_sugeridos As String, ByVal p_int_idDocumento As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As Boolean
             Dim l_bol As Boolean = True
@@ -263,6 +265,7 @@ Namespace samm_logica
                 Dim l_str As String = l_obj_item.f_strInsertar(p_str_licencia, p_str_eid)
                 If l_str = "" Then l_str = Idae.f_str_ejecutarComandoSQL("insert into doc_pendienteDocumento_doc_itemDocumento (id_pendienteDocumento, id_itemDocumento, eid, uid, id_usuario_creo, fecha_creo, active) " &
                                                                        "values (@p0, @p1, @p2, uuid(), @p3, now(), 1)", CInt(l_mat.Value), l_obj_item.a_int_id, p_str_eid, p_int_idUsuario)
+                If l_str = "" Then l_str = Idae.f_str_ejecutarComandoSQL("update doc_pendienteDocumento set active = 0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p0", CInt(l_mat.Value), p_int_idUsuario)
                 If l_str <> "" Then l_bol = False
             Next
             Return l_bol

@@ -80,11 +80,11 @@ Namespace interfaces.QUAVAVAN.interfaces.ASW
             Return True
         End Function
 
-        ''' <summary>Crea los repuestos nuevos (por referencia) en el catálogo con su precio.</summary>
+        ''' <summary>Crea los repuestos nuevos (por referencia) en el catálogo con su precio, su subtipo (3, repuesto nacional) y el tipo de ese subtipo.</summary>
         Public Function f_bln_traerRepuestos(ByVal p_str_sql As String, ByVal p_strV_parametros() As String, ByVal p_str_eid As String, ByVal p_str_eidCatalogo As String, ByVal p_str_eidConfig As String, ByVal p_str_licencia As String) As Boolean
             For Each l_drw As DataRow In f_dtt_datos(p_str_sql, p_strV_parametros).Rows
                 If capadatos.samm_datos.Idae.f_dtt_consultar("select id from cat_catalogo where codigoInventario = @p0 and eid = @p1", l_drw("referencia"), p_str_eidCatalogo).Rows.Count = 0 Then
-                    Dim l_lng_id As Long = capadatos.samm_datos.Idae.f_lng_ejecutar(Nothing, "insert into cat_catalogo (catalogo, codigoInventario, catalogo_codigo, precioVenta, id_subtipocatalogo, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p1, @p2, 3, @p3, uuid(), @p4, now(), 1)",
+                    Dim l_lng_id As Long = capadatos.samm_datos.Idae.f_lng_ejecutar(Nothing, "insert into cat_catalogo (catalogo, codigoInventario, catalogo_codigo, precioVenta, id_subtipocatalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p1, @p2, 3, (select s.id_tipoCatalogo from cat_subtipoCatalogo s where s.id = 3), @p3, uuid(), @p4, now(), 1)",
                         l_drw("descripcion"), l_drw("referencia"), l_drw("precio"), p_str_eidCatalogo, f_int_usuario)
                     capadatos.samm_datos.Idae.f_str_ejecutarComandoSQL("insert into [cat_catalogo.repuesto] (id, [catalogo.repuesto], catalogo_codigo, codigoInventario, esNacional, id_subTipoCatalogo, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p2, @p2, 1, 3, @p3, uuid(), @p4, now(), 1)",
                         l_lng_id, l_drw("descripcion"), l_drw("referencia"), p_str_eidCatalogo, f_int_usuario)
