@@ -8,14 +8,17 @@ insert into doc_tipoDocumento (id, tipoDocumento, tipoDocumento_codigo, eid, uid
 insert into doc_subtipoDocumento (id, subtipoDocumento, subtipoDocumento_codigo, id_tipoDocumento, prefijo, consecutivo, eid, uid, id_usuario_creo, fecha_creo) values
 (1, 'Solicitud de servicio', 'SOL', 1, 'SOL', 1, '01', uuid(), 1, now()),
 (2, 'Orden correctiva', 'OTC', 2, 'OT', 1, '01', uuid(), 1, now()),
-(3, 'Salida de almacén', 'SAL', 7, 'SAL', 1, '01', uuid(), 1, now());
+(3, 'Salida de almacén', 'SAL', 7, 'SAL', 1, '01', uuid(), 1, now()),
+(4, 'Cotización', 'COT', 3, 'COT', 1, '01', uuid(), 1, now());
 insert into doc_estadoTipoDocumento (id, estadoTipoDocumento, estadoTipoDocumento_codigo, id_tipoDocumento, orden, editaDocumento, puedeRegresar, color, eid, uid, id_usuario_creo, fecha_creo) values
 (1, 'Abierta', 'SOL_ABI', 1, 1, 1, 0, '#3366cc', '01', uuid(), 1, now()),
 (2, 'Atendida', 'SOL_ATE', 1, 2, 0, 0, '#339933', '01', uuid(), 1, now()),
 (3, 'Abierta', 'OT_ABI', 2, 1, 1, 0, '#3366cc', '01', uuid(), 1, now()),
 (4, 'En ejecución', 'OT_EJE', 2, 2, 1, 1, '#ff9900', '01', uuid(), 1, now()),
 (5, 'Cerrada', 'OT_CER', 2, 3, 0, 0, '#339933', '01', uuid(), 1, now()),
-(6, 'Abierta', 'SAL_ABI', 7, 1, 1, 0, '#3366cc', '01', uuid(), 1, now());
+(6, 'Abierta', 'SAL_ABI', 7, 1, 1, 0, '#3366cc', '01', uuid(), 1, now()),
+(7, 'Abierta', 'COT_ABI', 3, 1, 1, 0, '#3366cc', '01', uuid(), 1, now()),
+(8, 'Aprobada', 'COT_APR', 3, 2, 0, 0, '#339933', '01', uuid(), 1, now());
 insert into doc_estrategiaPrioridad (id, estrategiaPrioridad, estrategiaPrioridad_codigo, eid, uid, id_usuario_creo, fecha_creo) values
 (1, 'Horas calendario', 'HC', '01', uuid(), 1, now());
 insert into doc_prioridadDocumento (id, prioridadDocumento, prioridadDocumento_codigo, id_tipoDocumento, id_estrategiaPrioridad, orden, tiempoRespuesta, eid, uid, id_usuario_creo, fecha_creo) values
@@ -28,6 +31,8 @@ insert into doc_prioridadDocumento (id, prioridadDocumento, prioridadDocumento_c
 insert into doc_prioridadDocumento (id, prioridadDocumento, prioridadDocumento_codigo, id_tipoDocumento, id_estrategiaPrioridad, orden, tiempoRespuesta, eid, uid, id_usuario_creo, fecha_creo) values
 (5, 'Normal', 'NORMAL', 3, 1, 1, 24, '01', uuid(), 1, now()),
 (6, 'Normal', 'NORMAL', 7, 1, 1, 24, '01', uuid(), 1, now());
+-- La moneda de las cotizaciones y entradas que se crean desde los sugeridos (toman la primera).
+insert into gen_moneda (moneda, abreviatura, eid, uid, id_usuario_creo, fecha_creo) values ('Peso colombiano', 'COP', '01', uuid(), 1, now());
 insert into doc_medioSolicitud (id, medioSolicitud, eid, uid, id_usuario_creo, fecha_creo) values
 (1, 'Teléfono', '01', uuid(), 1, now()), (2, 'Correo', '01', uuid(), 1, now());
 insert into gen_tipoServicio (id, tipoServicio, eid, uid, id_usuario_creo, fecha_creo) values
@@ -48,6 +53,7 @@ insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario
 ('CamposOT', 'param', '1,2,3,4,5,6,7,8,9,10,11,12,13,14,15,16,17,18,19', 'Campos que muestra la orden de trabajo', '01', uuid(), 1, now()),
 ('OcultarCamposSolicitud', 'param', '', 'Filas de la solicitud que se ocultan', '01', uuid(), 1, now()),
 ('PermitirServicioProspecto', 'documentos', 'True', 'Los documentos aceptan prospectos como clientes', '01', uuid(), 1, now()),
+('diasValidezCotizacion', 'documentos', '30', 'Días de validez de una cotización nueva', '01', uuid(), 1, now()),
 ('cantidadRegistros', 'documentos', '10', 'Líneas de documentos anteriores que muestra la consulta de catálogos', '01', uuid(), 1, now());
 
 -- Pantallas de documentos (FormularioDocumento) y de su configuración (página de tablas), con la pestaña del formulario y,

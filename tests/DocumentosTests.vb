@@ -418,6 +418,25 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' Una cotización desde los sugeridos: dos elementos pendientes para cotizar pasan a una cotización (el subtipo COT de la
+    ' semilla), numerada por su prefijo, en su estado inicial y con los dos ítems.
+    <Fact>
+    Public Sub sugeridos_Cotizacion()
+        Dim l_str = f_str_unico()
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("update ter_tercero set direccion = 'Calle 3', telefono = '555' where id = @t", "@t", l_intV(0))
+        Dim l_strVV = {"Junta", "Sello"}.Select(Function(n) {n & " " & l_str, CStr(f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", n & " " & l_str)), "2", "3"}).ToArray
+        Dim l_int_origen As Integer
+        Using l_obj_nav As New Navegador()
+            f_obj_pendientes(l_obj_nav, l_intV, l_str, l_strVV, l_int_origen)
+        End Using
+        Using l_obj_nav As New Navegador()
+            f_obj_ejecutarSugeridos(l_obj_nav, f_obj_sugeridos(l_obj_nav, "Cliente " & l_str), "4", {l_strVV(0)(0), "chb_seleccionar"}, {l_strVV(1)(0), "chb_seleccionar"})
+            Assert.Equal("COT|COT_ABI|2", CStr(f_obj_escalar("select concat(d.prefijo, '|', e.estadoTipoDocumento_codigo, '|', (select count(*) from doc_itemDocumento i where i.id_documento = d.id)) " &
+                                                             "from doc_documento d join doc_estadoTipoDocumento e on e.id = d.id_estadoTipoDocumento where d.id_documento = @o", "@o", l_int_origen)))
+        End Using
+    End Sub
+
     ' La fila de una grilla que muestra p_str_texto.
     Private Shared Function f_str_fila(p_str_html As String, p_str_texto As String) As String
         Return Regex.Matches(p_str_html, "<tr\b(?:(?!<tr\b).)*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains(p_str_texto)).Value
