@@ -239,7 +239,7 @@ Public Class frm_tabla
             Dim l_dtt As DataTable = Idae.f_dtt_consultar("select * from [view_" & m_str_tabla & "] where id = @p0", a_int_idRegistroSeleccionado)
             For Each l_str_columna As String In {l_str_nombre, l_str_nombre & "_codigo"}
                 If l_dtt.Rows.Count > 0 AndAlso l_dtt.Columns.Contains(l_str_columna) Then
-                    l_str_html &= "<span class=""lbl_etiquetaInformacion"">" & HttpUtility.HtmlEncode(web.f_str_textoDesdeArchivoRecurso("res_metadata", m_str_tabla & "_" & l_str_columna)) & ": </span><br/>" &
+                    l_str_html &= "<span class=""lbl_etiquetaInformacion"">" & HttpUtility.HtmlEncode(web.f_str_textoRecurso(l_str_columna, m_str_tabla, False).TrimEnd(":"c)) & ": </span><br/>" &
                         "<span class=""lbl_textoInformacion"">" & HttpUtility.HtmlEncode(Convert.ToString(l_dtt.Rows(0)(l_str_columna))) & "</span><br/>"
                 End If
             Next

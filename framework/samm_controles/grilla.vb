@@ -132,8 +132,26 @@ Namespace samm_controles
             If e.Row.RowType = DataControlRowType.DataRow AndAlso a_bol_mostrarConfirm AndAlso e.Row.Cells(0).Controls.Count > 0 Then
                 Dim l_lnk As LinkButton = TryCast(e.Row.Cells(0).Controls(0), LinkButton)
                 If l_lnk IsNot Nothing Then l_lnk.OnClientClick = "return confirm('" & samm_web.web.f_str_textoDesdeArchivoRecurso("res_mensajes", "confirmarSeleccion").Replace("'", "\'") & "');"
+            ElseIf e.Row.RowType = DataControlRowType.Header Then
+                For Each l_dcc As DataControlFieldCell In e.Row.Cells.OfType(Of DataControlFieldCell)()
+                    Dim l_bfd As BoundField = TryCast(l_dcc.ContainingField, BoundField)
+                    If l_bfd Is Nothing Then Continue For
+                    Dim l_btn As IButtonControl = l_dcc.Controls.OfType(Of IButtonControl)().FirstOrDefault
+                    If l_btn IsNot Nothing Then l_btn.Text = f_str_encabezado(l_bfd.DataField) Else l_dcc.Text = HttpUtility.HtmlEncode(f_str_encabezado(l_bfd.DataField))
+                Next
             End If
         End Sub
+
+        ''' <summary>
+        ''' El encabezado de una columna, como nombra los textos de campos el código: &lt;tabla&gt;_&lt;columna&gt; (la tabla es la de la
+        ''' página, forms/&lt;módulo&gt;/&lt;tabla&gt;.aspx) o, si no está, la columna sola (las columnas unidas de la vista ya se llaman
+        ''' &lt;tabla&gt;_&lt;campo&gt;), en res_campoGrilla o res_metadata; la columna si no hay texto.
+        ''' </summary>
+        Private Function f_str_encabezado(ByVal p_str_columna As String) As String
+            Dim l_str As String = samm_web.web.f_str_textoRecurso(p_str_columna, IO.Path.GetFileNameWithoutExtension(Request.Path), True)
+            If l_str = "" Then l_str = samm_web.web.f_str_textoRecurso(p_str_columna, "", True)
+            Return If(l_str = "", p_str_columna, l_str.TrimEnd(":"c))
+        End Function
 
         Private Sub grvLista_SelectedIndexChanging(ByVal sender As Object, ByVal e As GridViewSelectEventArgs) Handles grvLista.SelectedIndexChanging
             Dim l_dtv As DataView = f_dtt_tabla().DefaultView

@@ -67,9 +67,9 @@ Namespace samm_web
                 Dim l_ctl As WebControl = f_ctl_campo(l_pri)
                 l_ctl.ID = "fld_" & l_str_columna
                 m_dic_campos(l_str_columna) = l_ctl
-                Dim l_str_etiqueta As String = web.f_str_textoDesdeArchivoRecurso("res_metadata", a_str_tabla & "_" & l_str_columna)
+                Dim l_str_etiqueta As String = web.f_str_textoRecurso(l_str_columna, a_str_tabla, False)
                 Dim l_tbr As New TableRow
-                l_tbr.Cells.Add(New TableCell With {.Text = HttpUtility.HtmlEncode(If(l_str_etiqueta = a_str_tabla & "_" & l_str_columna, l_str_columna, l_str_etiqueta)), .CssClass = "td_etiqueta"})
+                l_tbr.Cells.Add(New TableCell With {.Text = HttpUtility.HtmlEncode(If(l_str_etiqueta = "", l_str_columna, l_str_etiqueta)), .CssClass = "td_etiqueta"})
                 Dim l_tbc As New TableCell
                 l_tbc.Controls.Add(l_ctl)
                 If l_hst_nombres.Contains(l_str_columna) Then
