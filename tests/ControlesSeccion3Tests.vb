@@ -24,8 +24,10 @@ Public Class ControlesSeccion3Tests
             Assert.Contains("Importar", Navegador.f_str_texto(f_str_html(l_obj), "lbl_titulo"))
             Dim l_str_csv = "zona_codigo;zona" & vbLf & "ZC1;Región cargada uno" & vbLf & "ZC2;Región cargada dos" & vbLf
             l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "zonas.csv", l_str_csv, "imbAceptar")
-            Assert.Matches("<option selected=""selected"" value=""zona_codigo"">", f_str_html(l_obj))
-            Dim l_str = f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar"))
+            Assert.Matches("<option selected=""selected"" value=""zona"">", f_str_html(l_obj))
+            ' zona_codigo tiene texto ("Código"): su columna se elige en la correspondencia.
+            Dim l_str_columna = Regex.Match(l_obj.a_str_html, ">zona_codigo</span></td><td><select name=""([^""]+)""").Groups(1).Value
+            Dim l_str = f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar", New Dictionary(Of String, String) From {{l_str_columna, "zona_codigo"}}))
             Assert.Contains(STR_ACTUALIZADO, l_str)
             Assert.Equal(1, f_int("select count(*) from gen_zona where zona_codigo = 'ZC2' and zona = 'Región cargada dos' and active = 1"))
             Assert.Contains("2 registro(s) insertados", File.ReadAllText(Path.Combine(a_str_sitio, "plantillas", "temp", "logzona_1.txt")))

@@ -424,9 +424,9 @@ Public Class DocumentosTests
                                         (l_int_n + l_strV(0).Length) & ";" & l_strV(1) & ";" & l_str & l_strV(0) & "2", ";Sin subtipo;" & l_str & l_strV(0) & "3")
             Using l_obj_nav As New Navegador()
                 Dim l_obj = f_obj_ok(PaginasGeneralesTests.f_obj_subir(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, l_str_url)), "ful_archivo", "documentos.csv", l_str_csv, "imbAceptar"))
-                ' El cliente, por su nombre: la columna traducida ("Cliente:") se elige en la correspondencia.
-                Dim l_str_columna = Regex.Match(l_obj.a_str_html, ">id_tercero_cliente</span></td><td><select name=""([^""]+)""").Groups(1).Value
-                f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar", New Dictionary(Of String, String) From {{l_str_columna, "id_tercero_cliente"}}))
+                ' El cliente, por su nombre, y el número: las columnas traducidas ("Cliente:", "Número") se eligen en la correspondencia.
+                Dim l_dic = {"id_tercero_cliente", "documento_numero"}.ToDictionary(Function(c) Regex.Match(l_obj.a_str_html, ">" & c & "</span></td><td><select name=""([^""]+)""").Groups(1).Value, Function(c) c)
+                f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar", l_dic))
             End Using
             Dim l_dtt = f_dtt_consulta("select concat(documento_numero, '|', id_estadoTipoDocumento, '|', (select count(*) from doc_documento_estadoTipoDocumento h where h.id_documento = d.id)) from doc_documento d where motivoServicio like @d order by id", "@d", l_str & l_strV(0) & "_")
             Assert.Equal({(l_int_ultimo + 1) & "|" & l_strV(3) & "|1", (l_int_n + l_strV(0).Length) & "|" & l_strV(3) & "|1"}, l_dtt.Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray)

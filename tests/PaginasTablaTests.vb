@@ -123,6 +123,34 @@ Public Class PaginasTablaTests
         f_int_ejecutar("delete from gui_funcionalidad where url = '' and id_tipoFuncionalidad = 1 and nombreControl in ('gen_zona', 'pruebaPestana')")
     End Sub
 
+    ' Textos de las páginas de tablas: las etiquetas del formulario, las líneas de Información y los encabezados de la lista de
+    ' Zonas, Equipos y Terceros dicen el texto de res_metadata / res_campoGrilla (clave <tabla>_<columna> en minúsculas) y no el
+    ' nombre de la columna ni la clave.
+    <Fact>
+    Public Sub tablas_TextosEnVezDeColumnas()
+        Dim l_str = f_str_unico()
+        Dim l_int_equipo = f_int_insertar("insert into equ_equipo (equipo, equipo_codigo, eid, uid, id_usuario_creo, fecha_creo, active) values (@e, @e, '01', uuid(), 1, now(), 1)", "@e", "Equipo " & l_str)
+        f_int_insertar("insert into ter_tercero (tercero, tercero_codigo, eid, uid, id_usuario_creo, fecha_creo, active) values (@t, @t, '01', uuid(), 1, now(), 1)", "@t", "Tercero " & l_str)
+        Dim l_lst As New List(Of String)
+        Using l_obj_nav As New Navegador()
+            f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
+            For Each l_str_url In {"/forms/gen/gen_zona.aspx?id=" & CInt(f_obj_escalar("select min(id) from gen_zona where zona = 'General'")), "/forms/equ/equ_equipo.aspx?id=" & l_int_equipo, "/forms/ter/ter_tercero.aspx"}
+                Dim l_str_html = f_obj_ok(l_obj_nav.f_get(l_str_url)).a_str_html
+                Dim l_str_textos = Regex.Matches(l_str_html, "<th[^>]*>(.*?)</th>", RegexOptions.Singleline).Cast(Of Match).
+                    Concat(Regex.Matches(l_str_html, "class=""(?:td_etiqueta|lbl_etiquetaInformacion)""[^>]*>(.*?)</(?:td|span)>", RegexOptions.Singleline).Cast(Of Match)).
+                    Select(Function(m) Navegador.f_str_sin_etiquetas(m.Groups(1).Value).TrimEnd(":"c)).Where(Function(t) t <> "").ToList
+                Assert.True(l_str_textos.Count > 20, l_str_url)
+                For Each l_str_texto In l_str_textos
+                    Assert.False(Regex.IsMatch(l_str_texto, "^[a-z]+(_[a-zA-Z_.]+|[A-Z]\w*)$"), l_str_url & ": " & l_str_texto)
+                Next
+                l_lst.AddRange(l_str_textos)
+            Next
+        End Using
+        For Each l_str_texto In {"Tiempo de desplazamiento", "Zona superior", "Horómetro actual", "Garantía cancelada", "Es cliente", "Es proveedor", "Fecha de creación"}
+            Assert.Contains(l_str_texto, l_lst)
+        Next
+    End Sub
+
     Private Const STR_USUARIOS As String = "/forms/seg/seg_usuario.aspx"
 
     ' Llena las listas de cargo y zona del formulario de usuarios (su botón de búsqueda) y devuelve la página.
