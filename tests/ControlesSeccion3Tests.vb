@@ -22,12 +22,15 @@ Public Class ControlesSeccion3Tests
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_entrar(l_obj_nav, l_str_url)
             Assert.Contains("Importar", Navegador.f_str_texto(f_str_html(l_obj), "lbl_titulo"))
-            Dim l_str_csv = "zona_codigo;zona" & vbLf & "ZC1;Región cargada uno" & vbLf & "ZC2;Región cargada dos" & vbLf
+            ' La plantilla que se baja titula cada columna con su texto; el archivo con esos títulos se empareja solo.
+            Dim l_str_plantilla = WebUtility.HtmlDecode(f_str_html(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(l_obj.a_str_html, "__doPostBack\(&#39;([^&]*lnkDescargar)&#39;").Groups(1).Value)))
+            Assert.Contains("<th>Código</th>", l_str_plantilla)
+            Assert.DoesNotContain("<th>zona_codigo</th>", l_str_plantilla)
+            Dim l_str_csv = "Código;Zona" & vbLf & "ZC1;Región cargada uno" & vbLf & "ZC2;Región cargada dos" & vbLf
             l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "zonas.csv", l_str_csv, "imbAceptar")
+            Assert.Matches("<option selected=""selected"" value=""código"">", f_str_html(l_obj))
             Assert.Matches("<option selected=""selected"" value=""zona"">", f_str_html(l_obj))
-            ' zona_codigo tiene texto ("Código"): su columna se elige en la correspondencia.
-            Dim l_str_columna = Regex.Match(l_obj.a_str_html, ">zona_codigo</span></td><td><select name=""([^""]+)""").Groups(1).Value
-            Dim l_str = f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar", New Dictionary(Of String, String) From {{l_str_columna, "zona_codigo"}}))
+            Dim l_str = f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar"))
             Assert.Contains(STR_ACTUALIZADO, l_str)
             Assert.Equal(1, f_int("select count(*) from gen_zona where zona_codigo = 'ZC2' and zona = 'Región cargada dos' and active = 1"))
             Assert.Contains("2 registro(s) insertados", File.ReadAllText(Path.Combine(a_str_sitio, "plantillas", "temp", "logzona_1.txt")))

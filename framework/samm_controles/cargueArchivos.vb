@@ -159,7 +159,10 @@ Namespace samm_controles
             Return l_dtt
         End Function
 
-        ''' <summary>Plantilla para bajar: los títulos de las columnas de la tabla y, con p_bln_conId, el id y los registros activos.</summary>
+        ''' <summary>
+        ''' Plantilla para bajar: los títulos de las columnas de la tabla y, con p_bln_conId, el id y los registros activos. Cada
+        ''' título es el texto de su columna (res_metadata), el que la correspondencia elige al subir el archivo (s_marcarDrops).
+        ''' </summary>
         Public Function f_dtt_plantilla(Optional ByVal p_bln_conPadre As Boolean = True, Optional ByVal p_bln_conId As Boolean = True) As DataTable
             Dim l_bln_hija As Boolean = m_str_tablaConPunto.Contains(".")
             Dim l_lst As List(Of DataRow) = f_dtt_columnasTabla(m_str_tablaConPunto, p_bln_conId).Rows.Cast(Of DataRow).Where(Function(r) p_bln_conPadre OrElse Not l_bln_hija OrElse Not CBool(r("esPadre"))).ToList
@@ -168,11 +171,21 @@ Namespace samm_controles
                 For Each l_row As DataRow In l_lst
                     If Not l_dtt.Columns.Contains(CStr(l_row("columna"))) Then l_dtt.Columns.Add(CStr(l_row("columna")))
                 Next
-                Return l_dtt
+                Return f_dtt_titulosPlantilla(l_dtt)
             End If
             Dim l_str_sql As String = "select " & String.Join(", ", l_lst.Select(Function(r) If(l_bln_hija AndAlso CBool(r("esPadre")), "p.", "t.") & "[" & CStr(r("columna")) & "]")) & " from [" & m_str_tablaConPunto & "] t"
             If l_bln_hija Then l_str_sql &= " join [" & m_str_tablaConPunto.Split("."c)(0) & "] p on p.id = t.id"
-            Return Idae.f_dtt_consultar(l_str_sql & " where t.active = 1")
+            Return f_dtt_titulosPlantilla(Idae.f_dtt_consultar(l_str_sql & " where t.active = 1"))
+        End Function
+
+        ''' <summary>Nombra cada columna con su texto de la tabla o de su tabla padre, como la correspondencia; sin texto, o repetido, queda su nombre.</summary>
+        Private Function f_dtt_titulosPlantilla(ByVal p_dtt As DataTable) As DataTable
+            For Each l_col As DataColumn In p_dtt.Columns
+                Dim l_str As String = f_str_textoRecurso(l_col.ColumnName, m_str_tablaConPunto)
+                If l_str = "" Then l_str = f_str_textoRecurso(l_col.ColumnName, m_str_tablaConPunto.Split("."c)(0))
+                If l_str <> "" AndAlso Not p_dtt.Columns.Contains(l_str) Then l_col.ColumnName = l_str
+            Next
+            Return p_dtt
         End Function
 
         Public Shared Function f_colV_nombreColumnas(ByVal p_colV As DataColumnCollection, ByVal p_str_tabla As String) As DataColumnCollection
