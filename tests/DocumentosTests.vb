@@ -245,11 +245,12 @@ Public Class DocumentosTests
     End Sub
 
     ' Subtipos: una fila elegida en la lista abre su nombre, código y prefijo, como ?id=; guardar cambia ese subtipo.
+    ' (Subtipos de entradas: las listas de subtipos de la OT, ordenadas por nombre, no los ofrecen.)
     <Fact>
     Public Sub subtipoDocumento_FilaElegidaAbreLlenaYGuarda()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
         For Each l_str_nombre In {"Preventiva", "Correctiva"}
-            f_int_ejecutar("insert into doc_subtipoDocumento (subtipoDocumento, subtipoDocumento_codigo, prefijo, id_tipoDocumento, eid, uid, fecha_creo, fecha_modifico, active) values (@n, @c, @p, 2, '01', uuid(), now(), now(), 1)",
+            f_int_ejecutar("insert into doc_subtipoDocumento (subtipoDocumento, subtipoDocumento_codigo, prefijo, id_tipoDocumento, eid, uid, fecha_creo, fecha_modifico, active) values (@n, @c, @p, 6, '01', uuid(), now(), now(), 1)",
                            "@n", l_str_nombre & " " & l_str, "@c", l_str_nombre.Substring(0, 3) & l_str, "@p", l_str_nombre.Substring(0, 1) & l_str)
         Next
         Using l_obj_nav As New Navegador()
@@ -263,7 +264,7 @@ Public Class DocumentosTests
             Next
             f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "txt_subtipoDocumento", "Correctiva mayor " & l_str)
         End Using
-        Assert.Equal("Correctiva mayor " & l_str & "|Cor" & l_str & "|C" & l_str & "|2", CStr(f_obj_escalar("select concat(subtipoDocumento, '|', subtipoDocumento_codigo, '|', prefijo, '|', id_tipoDocumento) from doc_subtipoDocumento where prefijo = @p", "@p", "C" & l_str)))
+        Assert.Equal("Correctiva mayor " & l_str & "|Cor" & l_str & "|C" & l_str & "|6", CStr(f_obj_escalar("select concat(subtipoDocumento, '|', subtipoDocumento_codigo, '|', prefijo, '|', id_tipoDocumento) from doc_subtipoDocumento where prefijo = @p", "@p", "C" & l_str)))
         Assert.Equal("Preventiva " & l_str, CStr(f_obj_escalar("select subtipoDocumento from doc_subtipoDocumento where prefijo = @p", "@p", "P" & l_str)))
     End Sub
 
