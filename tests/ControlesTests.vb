@@ -41,7 +41,9 @@ Public Class ControlesTests
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_entrar(l_obj_nav, STR_PAGINA)
             Assert.Contains(">Superadministrador - admin</option>", l_obj.a_str_html)
-            Assert.Matches("bum_cbl_listado_0""[^>]*checked", l_obj.a_str_html)
+            ' La casilla marcada es la del perfil 1 (otras pruebas crean perfiles que se ordenan antes).
+            Dim l_str_marcada = Regex.Match(l_obj.a_str_html, "id=""(bum_cbl_listado_\d+)""[^>]*checked=""checked""[^>]*value=""1""").Groups(1).Value
+            Assert.NotEqual("", l_str_marcada)
 
             l_obj = l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bus_bti_busqueda", f_dic_campos(l_obj.a_str_html, "bus_txt_busqueda", "zzz-no-existe"))
             Assert.DoesNotContain(">Superadministrador - admin</option>", l_obj.a_str_html)
@@ -50,7 +52,7 @@ Public Class ControlesTests
             l_obj = l_obj_nav.f_postback(l_str_lista, New Dictionary(Of String, String) From {{l_str_lista, "1"}})
             Assert.Equal("seleccionar 1 Superadministrador - admin", f_str_evento(l_obj))
 
-            Dim l_str_casilla = Navegador.f_str_nombre(l_obj.a_str_html, "bum_cbl_listado_0")
+            Dim l_str_casilla = Navegador.f_str_nombre(l_obj.a_str_html, l_str_marcada)
             l_obj = l_obj_nav.f_postback(l_str_casilla, New Dictionary(Of String, String) From {{l_str_casilla, Nothing}})
             Assert.Equal("multiple", f_str_evento(l_obj))
         End Using

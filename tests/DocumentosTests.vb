@@ -406,7 +406,8 @@ Public Class DocumentosTests
             f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/interfaces/telrezo/maestros.aspx")), "imbActualizarRepuestos")
             Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/ter/ter_tercero.aspx")), "imbNuevo")
             f_obj_clic(l_obj_nav, l_obj, "imbGuardar", "fld_tercero", "Proveedor " & l_str, "fld_tercero_nit", "NIT" & l_str, "fld_esProveedor", "1")
-            f_obj_pendientes(l_obj_nav, l_intV, l_str, {"Filtro de aceite", "Filtro de aire"}.Select(Function(n, i) {n, CStr(f_obj_escalar("select min(id) from cat_catalogo where catalogo = @n", "@n", n)), CStr(i + 2), "7"}).ToArray, l_int_origen)
+            ' Los repuestos del ERP (FIL-…): otras pruebas crean repuestos con el mismo nombre.
+            f_obj_pendientes(l_obj_nav, l_intV, l_str, {"Filtro de aceite", "Filtro de aire"}.Select(Function(n, i) {n, CStr(f_obj_escalar("select min(id) from cat_catalogo where catalogo = @n and codigoInventario like 'FIL-%'", "@n", n)), CStr(i + 2), "7"}).ToArray, l_int_origen)
         End Using
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_sugeridos(l_obj_nav, "Cliente " & l_str)
