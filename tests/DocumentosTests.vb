@@ -268,6 +268,26 @@ Public Class DocumentosTests
         Assert.Equal("Preventiva " & l_str, CStr(f_obj_escalar("select subtipoDocumento from doc_subtipoDocumento where prefijo = @p", "@p", "P" & l_str)))
     End Sub
 
+    ' Subtipos: abierta la página, Buscar (el de la barra y el del formulario) halla un subtipo por su nombre y otro por su
+    ' código, sin elegir antes el tipo.
+    <Fact>
+    Public Sub subtipoDocumento_BuscaPorNombreYCodigoAlAbrir()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper
+        For Each l_str_nombre In {"Entrada", "Traslado"}
+            f_int_ejecutar("insert into doc_subtipoDocumento (subtipoDocumento, subtipoDocumento_codigo, prefijo, id_tipoDocumento, eid, uid, fecha_creo, fecha_modifico, active) values (@n, @c, @c, 6, '01', uuid(), now(), now(), 1)",
+                           "@n", l_str_nombre & " " & l_str, "@c", l_str_nombre.Substring(0, 3) & l_str)
+        Next
+        Using l_obj_nav As New Navegador()
+            ' (botón, campo, lo escrito, el subtipo hallado, el otro)
+            For Each l_strV In {({"imbBuscar", "txt_subtipoDocumento", "Entrada " & l_str, "Entrada", "Traslado"}), ({"imbGuardar", "txt_subtipoDocumento_codigo", "Tra" & l_str, "Traslado", "Entrada"})}
+                Dim l_obj = f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/doc/doc_subtipoDocumento.aspx")), l_strV(0), l_strV(1), l_strV(2))
+                Dim l_str_grilla = Navegador.f_str_texto(l_obj.a_str_html, "griPrincipal_grvLista")
+                Assert.Contains(l_strV(3) & " " & l_str, l_str_grilla)
+                Assert.DoesNotContain(l_strV(4) & " " & l_str, l_str_grilla)
+            Next
+        End Using
+    End Sub
+
     ' Prioridades, preguntas de evaluación y secciones de atributos en sus páginas, y una sucursal nueva en la ventana que
     ' abre la búsqueda de sucursales de la orden (formNuevo.aspx?nc=ter_sucursal&nx=), que le devuelve su id elegido.
     <Fact>

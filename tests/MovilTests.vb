@@ -231,6 +231,20 @@ Public Class MovilTests
         End Using
     End Sub
 
+    ' Reportar de la OT lleva al paso 1 en la dirección que el técnico abrió: en 127.0.0.1 y en localhost.
+    <Fact>
+    Public Sub ot_ReportarEnElHostAbierto()
+        Dim l_int_ot = f_int_ot()
+        For Each l_str_sitio In {Sitio.a_str_url, Sitio.a_str_url.Replace("127.0.0.1", "localhost")}
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_ok(l_obj_nav.f_get_siguiendo(l_str_sitio & "/pruebas/entrar.aspx?u=" & INT_TECNICO & "&url=" & Uri.EscapeDataString("/mob/srv/OT.aspx?id=" & l_int_ot)))
+                Dim l_str_reportar = WebUtility.HtmlDecode(Regex.Match(l_obj.a_str_html, "href=""([^""]*/interfaces/servicio/reporte\.aspx[^""]*)""").Groups(1).Value)
+                Assert.StartsWith(l_str_sitio & "/", l_str_reportar)
+                s_en(f_obj_ok(l_obj_nav.f_get_siguiendo(l_str_reportar)), l_str_sitio & "/mob/srv/rep_1.aspx?ot=" & l_int_ot)
+            End Using
+        Next
+    End Sub
+
     ' Programar técnicos en la OT deja su programación y su cita en archivos/temp; otra que se cruza se explica y no se guarda.
     <Fact>
     Public Sub ot_ProgramarTecnicos()

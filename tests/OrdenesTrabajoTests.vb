@@ -263,6 +263,34 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
+    ' Técnicos: dos técnicos con su turno de disponibilidad a la hora del reporte se agregan; uno con una programada que se
+    ' cruza no, y el aviso lo dice.
+    <Fact>
+    Public Sub tecnicos_AgregaTecnicosConTurno()
+        Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
+        Dim l_int_rep = f_intV_reporte()(0)
+        Dim l_int_cargo = f_int_insertar("insert into seg_cargo (cargo, estecnico, eid, uid, id_usuario_creo, fecha_creo) values ('Técnico de campo', 1, '01', uuid(), 1, now())")
+        Dim l_intV = {1, 2, 3}.Select(Function(i) f_int_insertar("insert into seg_usuario (usuario, clave, nombre, email, id_perfil, id_cargo, habilitado, cambiarClave, eid, uid, id_usuario_creo, fecha_creo) values (@u, '', @u, '', 2, @c, 1, 0, '01', uuid(), 1, now())", "@u", "turno" & i & l_str, "@c", l_int_cargo)).ToArray
+        For Each l_int_tecnico In l_intV
+            f_int_ejecutar("insert into ort_programacion (id_usuario, id_tipoProgramacion, desde_fh, duracion, hasta_fh, programacion, eid, uid, id_usuario_creo, fecha_creo) values (@u, 1, '2026-12-01 08:00', 9, '2026-12-01 17:00', 'Turno diurno', '01', uuid(), 1, now())", "@u", l_int_tecnico)
+        Next
+        f_int_ejecutar("insert into ort_programacion (id_usuario, id_tipoProgramacion, desde_fh, duracion, hasta_fh, eid, uid, id_usuario_creo, fecha_creo) values (@u, 3, '2026-12-01 09:00', 2, '2026-12-01 11:00', '01', uuid(), 1, now())", "@u", l_intV(2))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_int_rep)), "lnk_inc_tecnicos")
+            For Each l_intV_marcados In {l_intV.Take(2).ToArray, l_intV.Skip(2).ToArray}
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "busTecnicos_bti_busqueda", "busTecnicos_txt_busqueda", l_str)
+                Dim l_dic = f_dic_campos(l_obj.a_str_html)
+                For Each l_int_tecnico In l_intV_marcados
+                    l_dic(Regex.Match(l_obj.a_str_html, "name=""([^""]*busTecnicos\$cbl_listado\$\d+)""[^>]*value=""" & l_int_tecnico & """").Groups(1).Value) = CStr(l_int_tecnico)
+                Next
+                l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bti_agregar", l_dic))
+            Next
+            Assert.Equal("08:00|2.0000|2", CStr(f_obj_escalar("select concat(min(date_format(desde_fh, '%H:%i')), '|', min(duracion), '|', count(*)) from ort_programacion where id_reporteTecnico = @r and id_usuario in (@a, @b) and active = 1", "@r", l_int_rep, "@a", l_intV(0), "@b", l_intV(1))))
+            Assert.Contains("Se cruza con la programación de turno3" & l_str, l_obj.a_str_html)
+        End Using
+        Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where id_reporteTecnico = @r and id_usuario = @u", "@r", l_int_rep, "@u", l_intV(2))))
+    End Sub
+
     ' Abre la pestaña de gastos del reporte y elige el elemento "otro" p_str (de costo 5000), que crea el gasto con su línea.
     Private Shared Function f_obj_gastoConLinea(p_obj_nav As Navegador, p_int_reporte As Integer, p_str As String) As Respuesta
         Dim l_int_otro = f_int_insertar("insert into cat_catalogo (catalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, 6, '01', uuid(), 1, now())", "@c", p_str)

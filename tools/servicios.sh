@@ -263,6 +263,8 @@ http {
         # La primera petición a una página compila su marcado: puede tardar.
         fastcgi_read_timeout 900s;
         fastcgi_send_timeout 900s;
+        # Las direcciones absolutas del sitio salen de Request.Url: SERVER_NAME lleva el host de la petición (repetido tras
+        # fastcgi_params, Mono toma el último) y SERVER_PORT el puerto.
         location ~ ^/(bin|App_Code|App_Data)/ { return 404; }
         location ~* \.(config|vb|cs|resx|sql)\$ { return 404; }
         location ~* \.(js|css|png|gif|jpe?g|ico|svg|woff2?|ttf|eot|htm|html|txt|xml)\$ {
@@ -271,12 +273,14 @@ http {
         location / {
             fastcgi_pass 127.0.0.1:$SRV_PUERTO_FASTCGI;
             include /etc/nginx/fastcgi_params;
+            fastcgi_param SERVER_NAME \$host;
             fastcgi_param PATH_INFO "";
             fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
         }
         location @mono {
             fastcgi_pass 127.0.0.1:$SRV_PUERTO_FASTCGI;
             include /etc/nginx/fastcgi_params;
+            fastcgi_param SERVER_NAME \$host;
             fastcgi_param PATH_INFO "";
             fastcgi_param SCRIPT_FILENAME \$document_root\$fastcgi_script_name;
         }

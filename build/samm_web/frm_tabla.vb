@@ -229,6 +229,9 @@ Public Class frm_tabla
         barraHerramientas.s_enlazar(False)
 
         If Not IsPostBack Then s_estadoInicial()
+        ' El formulario llena sus controles en su propia primera carga, después de esta; si sigue en búsqueda sin registro
+        ' elegido (ni ?id= ni ?nuevo=1), el estado inicial se pone otra vez tras ella: la búsqueda empieza vacía.
+        If Not IsPostBack Then AddHandler m_obj_formulario.Load, Sub() If m_obj_formulario.a_enu_estadoFormulario = enu_estadoFormulario.buscar AndAlso a_int_idRegistroSeleccionado = 0 Then s_estadoInicial()
     End Sub
 
     ''' <summary>El bloque de información: el nombre y el código del registro (columnas &lt;tabla sin prefijo&gt; y _codigo).</summary>

@@ -195,7 +195,8 @@ Namespace samm_logica
 
         ''' <summary>
         ''' Agrega los técnicos ("1,2") al reporte con las mismas OT, actividades y horas que el primero; si uno ya tiene otra
-        ''' programación a esa hora devuelve el id de la que se cruza (número); "" si queda.
+        ''' programación a esa hora (no disponible, programada o reportada, como en el tablero; su turno de disponibilidad no
+        ''' cuenta) devuelve el id de la que se cruza (número); "" si queda.
         ''' </summary>
         Public Shared Function f_str_agregarTecnico(ByVal p_str_tecnicos As String, ByVal p_obj_reporte As samm_datos.ort_reporteTecnico, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As String
             Dim l_dtt As DataTable = f_dtt_filas(p_obj_reporte.a_int_id)
@@ -204,7 +205,8 @@ Namespace samm_logica
             For Each l_int_tecnico As Integer In Miscelanea.f_intV_crearLista(p_str_tecnicos)
                 If l_dtt.Rows.Cast(Of DataRow).Any(Function(r) CInt(r("id_usuario")) = l_int_tecnico) Then Continue For
                 For Each l_dtr As DataRow In l_dtt.Rows.Cast(Of DataRow).Where(Function(r) CInt(r("id_usuario")) = l_int_primero)
-                    Dim l_dtt_cruce As DataTable = Idae.f_dtt_consultar("select id from ort_programacion where id_usuario = @p0 and active = 1 and id_reporteTecnico <> @p1 and desde_fh < @p3 and hasta_fh > @p2 limit 1", l_int_tecnico, p_obj_reporte.a_int_id, CDate(l_dtr("desde_fh")), CDate(l_dtr("desde_fh")).AddHours(CDbl(l_dtr("duracion"))))
+                    Dim l_dtt_cruce As DataTable = Idae.f_dtt_consultar("select id from ort_programacion where id_usuario = @p0 and active = 1 and id_reporteTecnico <> @p1 and desde_fh < @p3 and hasta_fh > @p2 and id_tipoProgramacion in (@p4, @p5, @p6) limit 1", l_int_tecnico, p_obj_reporte.a_int_id, CDate(l_dtr("desde_fh")), CDate(l_dtr("desde_fh")).AddHours(CDbl(l_dtr("duracion"))),
+                                                                            CInt(enu_tipoProgramacion.NoDisponible), CInt(enu_tipoProgramacion.Programada), CInt(enu_tipoProgramacion.Reportada))
                     If l_dtt_cruce.Rows.Count > 0 Then Return CStr(l_dtt_cruce.Rows(0)(0))
                     Dim l_str As String = f_str_insertarFila(p_obj_reporte.a_int_id, CInt(l_dtr("ot")), l_int_tecnico, CInt(l_dtr("actividad")), CDate(l_dtr("desde_fh")), CDbl(l_dtr("duracion")), p_int_idUsuario, p_str_eid)
                     If l_str <> "" Then Return l_str
