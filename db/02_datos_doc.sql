@@ -57,7 +57,8 @@ insert into gen_config (config, modulo, valor, descripcion, eid, uid, id_usuario
 ('cantidadRegistros', 'documentos', '10', 'Líneas de documentos anteriores que muestra la consulta de catálogos', '01', uuid(), 1, now());
 
 -- Pantallas de documentos (FormularioDocumento) y de su configuración (página de tablas), con la pestaña del formulario y,
--- en las órdenes y solicitudes, la de ítems (controles/doc/inc_detalle.ascx).
+-- en las órdenes, solicitudes, salidas, cotizaciones, entradas y requisiciones, la de ítems (controles/doc/inc_detalle.ascx).
+-- Las tres últimas son también las páginas que abre el enlace de los documentos creados desde los elementos sugeridos.
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, orden, eid, uid, id_usuario_creo, fecha_creo) values
 ('Órdenes de trabajo', 'doc_documento_ot', '~/forms/doc/doc_documento_ot.aspx', 1, 20, '01', uuid(), 1, now()),
 ('Solicitudes de servicio', 'doc_documento_solicitud', '~/forms/doc/doc_documento_solicitud.aspx', 1, 21, '01', uuid(), 1, now()),
@@ -67,13 +68,24 @@ insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad,
 ('Prioridades de documentos', 'doc_prioridadDocumento', '~/forms/doc/doc_prioridadDocumento.aspx', 1, 25, '01', uuid(), 1, now()),
 ('Subtipos de documentos', 'doc_subtipoDocumento', '~/forms/doc/doc_subtipoDocumento.aspx', 1, 26, '01', uuid(), 1, now()),
 ('Preguntas de evaluación', 'doc_pregunta', '~/forms/doc/doc_pregunta.aspx', 1, 27, '01', uuid(), 1, now()),
-('Secciones de atributos', 'cat_seccionAtributo', '~/forms/cat/cat_seccionAtributo.aspx', 1, 28, '01', uuid(), 1, now());
+('Secciones de atributos', 'cat_seccionAtributo', '~/forms/cat/cat_seccionAtributo.aspx', 1, 28, '01', uuid(), 1, now()),
+('Cotizaciones', 'doc_documento_cotizacion', '~/forms/doc/doc_documento_cotizacion.aspx', 1, 30, '01', uuid(), 1, now()),
+('Entradas', 'doc_documento_entrada', '~/forms/doc/doc_documento_entrada.aspx', 1, 31, '01', uuid(), 1, now()),
+('Requisiciones', 'doc_documento_requisicion', '~/forms/doc/doc_documento_requisicion.aspx', 1, 32, '01', uuid(), 1, now());
 insert into gui_funcionalidad (nombre, nombreControl, url, id_tipoFuncionalidad, id_padre, orden, eid, uid, id_usuario_creo, fecha_creo)
 select t.nombre, t.control, null, 1, p.id, t.orden, '01', uuid(), 1, now() from (
   select 'doc_documento_ot' as pagina, 'Orden' as nombre, 'doc_documento_ot' as control, 1 as orden
   union all select 'doc_documento_ot', 'Ítems', 'inc_detalle', 2
   union all select 'doc_documento_solicitud', 'Solicitud', 'doc_documento_solicitud', 1
-  union all select 'doc_documento_solicitud', 'Ítems', 'inc_detalle', 2) t
+  union all select 'doc_documento_solicitud', 'Ítems', 'inc_detalle', 2
+  union all select 'doc_documento_salida', 'Salida', 'doc_documento_salida', 1
+  union all select 'doc_documento_salida', 'Ítems', 'inc_detalle', 2
+  union all select 'doc_documento_cotizacion', 'Cotización', 'doc_documento_cotizacion', 1
+  union all select 'doc_documento_cotizacion', 'Ítems', 'inc_detalle', 2
+  union all select 'doc_documento_entrada', 'Entrada', 'doc_documento_entrada', 1
+  union all select 'doc_documento_entrada', 'Ítems', 'inc_detalle', 2
+  union all select 'doc_documento_requisicion', 'Requisición', 'doc_documento_requisicion', 1
+  union all select 'doc_documento_requisicion', 'Ítems', 'inc_detalle', 2) t
 join gui_funcionalidad p on p.nombreControl = t.pagina and p.id_tipoFuncionalidad = 1 and p.url is not null;
 
 -- Estado de equipo activo (las búsquedas de equipos de los documentos muestran sólo los de estado activo).

@@ -32,8 +32,9 @@ select u.id, 2, date_add(date_sub(curdate(), interval weekday(curdate()) - 2 day
        date_add(date_sub(curdate(), interval weekday(curdate()) - 2 day), interval 12 hour), 'Capacitación', 'Curso de seguridad', '01', uuid(), 1, now()
 from seg_usuario u where u.usuario = 'agomez';
 
-insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, fechaSugerida_fh, fechaLimite_fh, motivoServicio, id_tipodocumento, id_estadoTipoDocumento, eid, uid, id_usuario_creo, fecha_creo)
+insert into doc_documento (documento, documento_numero, prefijo, fecha_fh, fechaSugerida_fh, fechaLimite_fh, motivoServicio, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, eid, uid, id_usuario_creo, fecha_creo)
 select t.documento, t.numero, 'OT', now(), curdate(), date_add(curdate(), interval 7 day), t.motivo, 2,
+       (select min(id) from doc_subtipoDocumento where subtipoDocumento_codigo = 'OTC' and id_tipoDocumento = 2),
        (select min(id) from doc_estadoTipoDocumento where estadoTipoDocumento_codigo = 'NUE' and id_tipoDocumento = 2), '01', uuid(), 1, now()
 from (select 'Mantenimiento preventivo del compresor' as documento, 501 as numero, 'Revisión trimestral' as motivo
       union all select 'Reparación de la bomba', 502, 'Fuga en el sello') t;

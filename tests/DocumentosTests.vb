@@ -439,6 +439,47 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' Los sugeridos de las dos OT de la semilla (orden correctiva, como toda OT del programa): un pendiente para requisición en
+    ' cada una (se insertan: otra prueba cuenta los reportes de esas OT) y "Ver" en la fila de su cliente abre la ventana con
+    ' los dos, cada uno con el enlace a su OT.
+    <Fact>
+    Public Sub sugeridos_DeLasOTDeLaSemilla()
+        Dim l_str = f_str_unico()
+        Using l_obj_nav As New Navegador()
+            Dim l_intV_ots = {501, 502}.Select(Function(n) CInt(f_obj_escalar("select id from doc_documento where prefijo = 'OT' and documento_numero = @n and id_tipodocumento = 2", "@n", n))).ToArray
+            For Each l_int_ot In l_intV_ots
+                f_int_ejecutar("insert into doc_pendienteDocumento (id_documento, id_catalogo, cantidad, id_tipoDocumento, eid, uid, active) values (@o, @c, 1, 9, '01', uuid(), 1)", "@o", l_int_ot,
+                               "@c", f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", "Manguera " & l_int_ot & " " & l_str))
+            Next
+            Dim l_obj = f_obj_sugeridos(l_obj_nav, "Industrias del Valle</td><td>Requisici")
+            For Each l_int_ot In l_intV_ots
+                Assert.Contains("doc_documento_ot.aspx?id=" & l_int_ot & "'", f_str_fila(l_obj.a_str_html, "Manguera " & l_int_ot & " " & l_str))
+            Next
+        End Using
+    End Sub
+
+    ' Una cotización y una salida desde los sugeridos (un elemento para cotizar y un repuesto del ERP, con un proveedor): el
+    ' enlace de la ventana abre cada una en su página, y su pestaña Ítems muestra su ítem.
+    <Fact>
+    Public Sub sugeridos_CotizacionYSalidaSeAbrenConSusItems()
+        Dim l_str = f_str_unico()
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("update ter_tercero set direccion = 'Calle 3', telefono = '555' where id = @t", "@t", l_intV(0))
+        f_int_ejecutar("insert into ter_tercero (tercero, tercero_codigo, esProveedor, eid, uid, active) values (@t, @t, 1, '01', uuid(), 1)", "@t", "Proveedor " & l_str)
+        Dim l_int_origen As Integer
+        Using l_obj_nav As New Navegador()
+            f_obj_clic(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/interfaces/telrezo/maestros.aspx")), "imbActualizarRepuestos")
+            f_obj_pendientes(l_obj_nav, l_intV, l_str, {({"Junta " & l_str, CStr(f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", "Junta " & l_str)), "2", "3"}),
+                                                        ({"Filtro de aceite", CStr(f_obj_escalar("select min(id) from cat_catalogo where catalogo = 'Filtro de aceite' and codigoInventario like 'FIL-%'")), "2", "7"})}, l_int_origen)
+            For Each l_strV In {({"Cotizaci", "4", "doc_documento_cotizacion", "Cotizaciones", "Junta " & l_str}), ({"Salida", "3", "doc_documento_salida", "Salidas", "Filtro de aceite"})}
+                Dim l_obj = f_obj_ejecutarSugeridos(l_obj_nav, f_obj_sugeridos(l_obj_nav, "Cliente " & l_str & "</td><td>" & l_strV(0)), l_strV(1), {l_strV(4), "chb_seleccionar"})
+                l_obj = f_obj_ok(l_obj_nav.f_get("/" & Regex.Match(l_obj.a_str_html, "href='\.\./\.\./(forms/doc/" & l_strV(2) & "\.aspx\?id=\d+)'").Groups(1).Value))
+                Assert.Equal(l_strV(3), Navegador.f_str_texto(l_obj.a_str_html, "lbl_tituloPagina"))
+                Assert.Contains(l_strV(4), EquiposGastosTests.f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_detalle").a_str_html)
+            Next
+        End Using
+    End Sub
+
     ' La fila de una grilla que muestra p_str_texto.
     Private Shared Function f_str_fila(p_str_html As String, p_str_texto As String) As String
         Return Regex.Matches(p_str_html, "<tr\b(?:(?!<tr\b).)*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains(p_str_texto)).Value

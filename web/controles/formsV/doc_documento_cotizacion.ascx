@@ -1,0 +1,1 @@
+<%@ Control Language="VB" AutoEventWireup="false" Inherits="samm_web.formularioGenerico" %>
