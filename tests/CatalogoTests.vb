@@ -609,4 +609,21 @@ Public Class CatalogoTests
             Assert.Equal("0-10:5", CStr(f_obj_escalar(l_str_sql, "@t", l_int_tarifa)))
         End Using
     End Sub
+
+    ' Información de las páginas del catálogo: el elemento elegido de cada subtipo muestra su nombre y su código (la vista de
+    ' cada subtipo los llama catalogo y catalogo_codigo).
+    <Fact>
+    Public Sub catalogo_InformacionConNombreYCodigo()
+        Using l_obj_nav As New Navegador()
+            For Each l_str_subtipo In {"repuesto", "actividad", "tempario", "equipo", "producto", "otro"}
+                Dim l_str = f_str_unico("Elemento " & l_str_subtipo)
+                Dim l_int = f_int_elemento(l_str_subtipo, l_str)
+                ' La tabla de repuestos tiene su propio código, el que lee su vista; su formulario lo guarda en las dos.
+                If l_str_subtipo = "repuesto" Then f_int_ejecutar("update [cat_catalogo.repuesto] set catalogo_codigo = @n where id = @i", "@n", l_str, "@i", l_int)
+                Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/cat/cat_catalogo_" & l_str_subtipo & ".aspx?id=" & l_int)).a_str_html
+                Dim l_strV = Regex.Matches(l_str_html, "class=""lbl_(?:etiqueta|texto)Informacion"">([^<]*)<").Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).Take(4).ToArray
+                Assert.Equal({"Nombre en el catálogo: ", l_str, "Código: ", l_str}, l_strV)
+            Next
+        End Using
+    End Sub
 End Class

@@ -37,6 +37,26 @@ Public Class ControlesSeccion3Tests
         End Using
     End Sub
 
+    ' Zonas → Compartir: la plantilla titula cada columna con su texto (también Nivel, Zona y las fechas de todas las tablas); el
+    ' archivo llenado con esos títulos se empareja columna por columna y carga sus dos filas con sus valores.
+    <Fact>
+    Public Sub cargueArchivos_PlantillaDeZonasSeEmparejaSola()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=gen_zona&t=com")
+            Dim l_str_plantilla = WebUtility.HtmlDecode(f_str_html(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(l_obj.a_str_html, "__doPostBack\(&#39;([^&]*lnkDescargar)&#39;").Groups(1).Value)))
+            Dim l_strV = Regex.Matches(l_str_plantilla, "<th>([^<]*)</th>").Select(Function(m) m.Groups(1).Value).ToArray
+            Assert.Equal({"Nivel", "Tiempo de desplazamiento", "Zona", "Código", "Zona superior", "Fecha de creación", "Fecha de modificación"}, l_strV)
+            Dim l_str_csv = String.Join(";", l_strV) & vbLf & "1;2;Región plantilla uno;ZP1;;;" & vbLf & "2;3;Región plantilla dos;ZP2;Región plantilla uno;;" & vbLf
+            l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "zonas.csv", l_str_csv, "imbAceptar")
+            Assert.Contains(">Identificador</span>", f_str_html(l_obj))
+            For Each l_str In l_strV
+                Assert.Contains("<option selected=""selected"" value=""" & l_str.ToLower.Replace(" ", "") & """>", WebUtility.HtmlDecode(l_obj.a_str_html))
+            Next
+            Assert.Contains(STR_ACTUALIZADO, f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar")))
+            Assert.Equal(1, f_int("select count(*) from gen_zona z join gen_zona p on p.id = z.id_zona where z.zona_codigo = 'ZP2' and z.nivel = 2 and z.tiempoDesplazamiento = 3 and p.zona_codigo = 'ZP1' and p.tiempoDesplazamiento = 2"))
+        End Using
+    End Sub
+
     ' Unificar: lo que apuntaba a la zona origen pasa a la destino y el origen queda inactivo.
     <Fact>
     Public Sub unificar_UneDosRegistros()

@@ -516,8 +516,9 @@ Public Class DocumentosTests
                                         (l_int_n + l_strV(0).Length) & ";" & l_strV(1) & ";" & l_str & l_strV(0) & "2", ";Sin subtipo;" & l_str & l_strV(0) & "3")
             Using l_obj_nav As New Navegador()
                 Dim l_obj = f_obj_ok(PaginasGeneralesTests.f_obj_subir(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, l_str_url)), "ful_archivo", "documentos.csv", l_str_csv, "imbAceptar"))
-                ' El cliente, por su nombre, y el número: las columnas traducidas ("Cliente:", "Número") se eligen en la correspondencia.
-                Dim l_dic = {"id_tercero_cliente", "documento_numero"}.ToDictionary(Function(c) Regex.Match(l_obj.a_str_html, ">" & c & "</span></td><td><select name=""([^""]+)""").Groups(1).Value, Function(c) c)
+                ' El archivo trae los nombres de las columnas, no sus textos ("Cliente:", "Número", "Subtipo:" …): se eligen en la
+                ' correspondencia (el cliente, por su nombre).
+                Dim l_dic = {"id_tercero_cliente", "documento_numero", "id_subtipoDocumento", "motivoServicio"}.ToDictionary(Function(c) Regex.Match(l_obj.a_str_html, ">" & c & "</span></td><td><select name=""([^""]+)""").Groups(1).Value, Function(c) c.ToLower)
                 f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar", l_dic))
             End Using
             Dim l_dtt = f_dtt_consulta("select concat(documento_numero, '|', id_estadoTipoDocumento, '|', (select count(*) from doc_documento_estadoTipoDocumento h where h.id_documento = d.id)) from doc_documento d where motivoServicio like @d order by id", "@d", l_str & l_strV(0) & "_")

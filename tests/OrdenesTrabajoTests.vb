@@ -91,6 +91,19 @@ Public Class OrdenesTrabajoTests
         End Using
     End Sub
 
+    ' Información del reporte: la fecha y la OT se rotulan "Fecha:" y "Orden de trabajo:", con un solo dos puntos.
+    <Fact>
+    Public Sub reporteTecnico_InformacionRotulaFechaYOT()
+        Dim l_intV = f_intV_reporte()
+        Using l_obj_nav As New Navegador()
+            Dim l_str_html = f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA & "?id=" & l_intV(0))).a_str_html
+            Dim l_lst = Regex.Matches(l_str_html, "class=""lbl_etiquetaInformacion""[^>]*>([^<]*)<").Select(Function(m) m.Groups(1).Value.Trim).ToList
+            Assert.Contains("Fecha:", l_lst)
+            Assert.Contains("Orden de trabajo:", l_lst)
+            Assert.DoesNotContain(l_lst, Function(l_str) l_str.Contains("::"))
+        End Using
+    End Sub
+
     ' Busca el equipo de nombre p_str en la pestaña de equipos y lo elige (la lista de sus OT abiertas más "crear OT").
     Private Shared Function f_obj_elegirEquipo(p_obj_nav As Navegador, p_obj As Respuesta, p_str As String, p_int_equipo As Integer) As Respuesta
         Dim l_obj = f_obj_clic(p_obj_nav, p_obj, "bus_equipo_bti_busqueda", "bus_equipo_txt_busqueda", p_str)

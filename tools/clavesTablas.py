@@ -44,7 +44,7 @@ for (url,) in sql("select url from gui_funcionalidad where active = 1 and id_tip
     paginas.append((pagina, tabla, marcado, re.search(r'Inherits="(?:\w+\.)*(\w+)"', marcado)[1], cols.get(f'view_{tabla}'.lower(), []), clases, columnas))
 for pagina, tabla, marcado, clase, vista, clases, columnas in paginas:
     if clase in hijas:  # Información: el nombre y el código del registro
-        nombre = tabla.split('_', 1)[1]
+        nombre = 'catalogo' if 'cat_catalogo' in clases[1:] else tabla.split('_', 1)[1]  # los subtipos del catálogo: catalogo, catalogo_codigo
         for c in (nombre, nombre + '_codigo'):
             if c.lower() in map(str.lower, vista) and not tiene(metadata, f'{tabla}_{c}'): pedir('res_metadata', f'{tabla}_{c}', pagina)
     ascx = f'{raiz}/web/controles/formsV/{tabla}.ascx'

@@ -231,11 +231,14 @@ Public Class frm_tabla
         If Not IsPostBack Then s_estadoInicial()
     End Sub
 
-    ''' <summary>El bloque de información: el nombre y el código del registro (columnas &lt;tabla sin prefijo&gt; y _codigo).</summary>
+    ''' <summary>
+    ''' El bloque de información: el nombre y el código del registro (columnas &lt;tabla sin prefijo&gt; y _codigo; en los
+    ''' subtipos del catálogo, cuya vista los nombra como su raíz, catalogo y catalogo_codigo).
+    ''' </summary>
     Public Sub s_llenarInformacion()
         Dim l_str_html As String = ""
         If a_int_idRegistroSeleccionado > 0 Then
-            Dim l_str_nombre As String = m_str_tabla.Substring(m_str_tabla.IndexOf("_"c) + 1)
+            Dim l_str_nombre As String = If(a_tip_clase.IsSubclassOf(GetType(samm_datos.cat_catalogo)), "catalogo", m_str_tabla.Substring(m_str_tabla.IndexOf("_"c) + 1))
             Dim l_dtt As DataTable = Idae.f_dtt_consultar("select * from [view_" & m_str_tabla & "] where id = @p0", a_int_idRegistroSeleccionado)
             For Each l_str_columna As String In {l_str_nombre, l_str_nombre & "_codigo"}
                 If l_dtt.Rows.Count > 0 AndAlso l_dtt.Columns.Contains(l_str_columna) Then

@@ -183,7 +183,7 @@ Namespace samm_controles
             For Each l_col As DataColumn In p_dtt.Columns
                 Dim l_str As String = f_str_textoRecurso(l_col.ColumnName, m_str_tablaConPunto)
                 If l_str = "" Then l_str = f_str_textoRecurso(l_col.ColumnName, m_str_tablaConPunto.Split("."c)(0))
-                If l_str <> "" AndAlso Not p_dtt.Columns.Contains(l_str) Then l_col.ColumnName = l_str
+                If l_str <> "" AndAlso (Not p_dtt.Columns.Contains(l_str) OrElse p_dtt.Columns(l_str) Is l_col) Then l_col.ColumnName = l_str
             Next
             Return p_dtt
         End Function
@@ -197,12 +197,17 @@ Namespace samm_controles
             Return Idae.f_dtt_consultar("select " & If(p_str_columnas = "", "*", p_str_columnas) & " from [view_" & p_str_tabla & "] where " & If(p_str_filtro = "", "1 = 1", p_str_filtro))
         End Function
 
-        ''' <summary>Texto de un recurso: (archivo res_*, clave), o el nombre de un campo de la tabla (res_metadata &lt;tabla&gt;_&lt;campo&gt;, "" si no está).</summary>
+        ''' <summary>
+        ''' Texto de un recurso: (archivo res_*, clave), o el nombre de un campo de la tabla, sin distinguir mayúsculas: el del
+        ''' formulario (res_metadata &lt;tabla&gt;_&lt;campo&gt;, con _ por el punto: id_catalogo_equipo) o, si no está, el del encabezado de
+        ''' la lista (res_campoGrilla &lt;tabla&gt;_&lt;campo&gt;; id, fechaCreacion y fechaModificacion, de todas las tablas, solos). En una
+        ''' tabla con punto no busca el del encabezado: quien llama pide luego el de su tabla padre. "" si no está.
+        ''' </summary>
         Public Shared Function f_str_textoRecurso(ByVal p_str_a As String, ByVal p_str_b As String) As String
             If p_str_a.StartsWith("res_") Then Return samm_web.web.f_str_textoDesdeArchivoRecurso(p_str_a, p_str_b)
-            Dim l_str_clave As String = p_str_b.Replace(".", "_") & "_" & p_str_a
-            Dim l_str As String = samm_web.web.f_str_textoDesdeArchivoRecurso("res_metadata", l_str_clave)
-            Return If(l_str = l_str_clave, "", l_str)
+            Dim l_str As String = samcore.Aplicacion.f_str_textoRecurso(p_str_a.Replace(".", "_"), p_str_b, False)
+            If l_str = "" AndAlso Not p_str_b.Contains(".") Then l_str = samcore.Aplicacion.f_str_textoRecurso(p_str_a, If({"id", "fechacreacion", "fechamodificacion"}.Contains(p_str_a.ToLower), "", p_str_b), True)
+            Return l_str
         End Function
 #End Region
 
@@ -232,11 +237,22 @@ Namespace samm_controles
             Return {"", ""}
         End Function
 
-        ''' <summary>Agrega al archivo las columnas de la correspondencia que no trae (vacías).</summary>
+        ''' <summary>
+        ''' Agrega al archivo las columnas de la correspondencia que no trae (vacías; sus títulos pasan antes a la forma que elige la
+        ''' correspondencia, así "Zona superior" es zonasuperior) y, si el id viene con otro título (su texto, como en la plantilla
+        ''' con id), lo copia a la columna id, la que lee el cargue.
+        ''' </summary>
         Public Sub s_correspondencia(ByVal p_dtt_correspondencia As DataTable)
+            f_str_columnasArchivoExcel(m_dtt_archivo)
             For Each l_row As DataRow In p_dtt_correspondencia.Rows
                 Dim l_str As String = Convert.ToString(l_row("campoArchivo"))
                 If l_str <> "" AndAlso Not m_dtt_archivo.Columns.Contains(l_str) Then m_dtt_archivo.Columns.Add(l_str)
+                If l_str <> "" AndAlso CStr(l_row("columna")) = "id" AndAlso Not m_dtt_archivo.Columns.Contains("id") Then
+                    m_dtt_archivo.Columns.Add("id")
+                    For Each l_row_archivo As DataRow In m_dtt_archivo.Rows
+                        l_row_archivo("id") = l_row_archivo(l_str)
+                    Next
+                End If
             Next
         End Sub
 
