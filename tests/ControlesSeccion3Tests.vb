@@ -57,6 +57,58 @@ Public Class ControlesSeccion3Tests
         End Using
     End Sub
 
+    ' La plantilla que baja el enlace (lnkDescargar, o lnkDescargarIds con ids) de la página de cargue abierta, tal como llega.
+    Private Function f_str_plantilla(p_obj_nav As Navegador, p_obj As Respuesta, p_str_enlace As String) As String
+        Return f_str_html(p_obj_nav.f_postback(p_obj.a_str_html, p_obj.a_str_url, Regex.Match(p_obj.a_str_html, "__doPostBack\(&#39;([^&]*" & p_str_enlace & ")&#39;").Groups(1).Value))
+    End Function
+
+    ' Repuestos y Actividades → Compartir, plantilla sin ids: los registros se hallan por el código de su tabla padre
+    ' (catalogo_codigo); el archivo carga dos de cada una y, cargado otra vez, actualiza el que tiene ese código.
+    <Fact>
+    Public Sub cargueArchivos_CatalogoSinIdsPorSuCodigo()
+        For Each l_str_tabla In {"repuesto", "actividad"}
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=cat_catalogo_" & l_str_tabla & "&t=com")
+                Assert.Contains("<th>Código</th>", WebUtility.HtmlDecode(f_str_plantilla(l_obj_nav, l_obj, "lnkDescargar")))
+                For Each l_str_csv In {"Nombre en el catálogo;Código" & vbLf & "Uno;CS" & l_str_tabla & "1" & vbLf & "Dos;CS" & l_str_tabla & "2", "Nombre en el catálogo;Código" & vbLf & "Dos cambiado;CS" & l_str_tabla & "2"}
+                    l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "catalogo.csv", l_str_csv, "imbAceptar")
+                    l_obj = l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar")
+                    Assert.Contains(STR_ACTUALIZADO, f_str_html(l_obj))
+                Next
+            End Using
+            Assert.Equal("Uno,Dos cambiado", CStr(f_obj_escalar("select group_concat(catalogo order by id) from view_cat_catalogo_" & l_str_tabla & " where catalogo_codigo like @c", "@c", "CS" & l_str_tabla & "_")))
+        Next
+    End Sub
+
+    ' Repuestos → Compartir, plantilla con ids: cada columna lleva su texto; las de la tabla hija que ya da la padre (código, código
+    ' de inventario, subtipo, fechas) no vuelven con su nombre y un 1.
+    <Fact>
+    Public Sub cargueArchivos_PlantillaConIdsDeRepuestosSinColumnasRepetidas()
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=cat_catalogo_repuesto&t=com")
+            Assert.Equal({"Identificador", "Bloquear el costeo", "Nombre en el catálogo", "Código de inventario", "Impuesto", "Tipo de catálogo", "Unidad", "Precio de venta", "Subtipo", "Código", "Fecha de creación", "Fecha de modificación", "Repuesto", "Es nacional"},
+                         Regex.Matches(WebUtility.HtmlDecode(f_str_plantilla(l_obj_nav, l_obj, "lnkDescargarIds")), "<th>([^<]*)</th>").Select(Function(m) m.Groups(1).Value).ToArray)
+        End Using
+    End Sub
+
+    ' Zonas y Terceros → Compartir: la plantilla tal como se baja (tabla HTML con nombre .xls), con dos filas más, se lee como la
+    ' tabla que es: sus títulos se emparejan con las columnas y sus dos filas se cargan.
+    <Fact>
+    Public Sub cargueArchivos_PlantillaBajadaSeCargaTalCual()
+        For Each l_strV In {({"gen_zona", "Zona", "zona_codigo"}), ({"ter_tercero", "Tercero", "tercero_codigo"})}
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=" & l_strV(0) & "&t=com")
+                Dim l_str = f_str_plantilla(l_obj_nav, l_obj, "lnkDescargar")
+                Dim l_strV_titulos = Regex.Matches(l_str, "<th>([^<]*)</th>").Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).ToArray
+                Dim l_str_filas = String.Concat({1, 2}.Select(Function(i) "<tr>" & String.Concat(l_strV_titulos.Select(Function(t) "<td>" & If(t = l_strV(1), l_strV(1) & " tal cual " & i, If(t = "Código", "TC" & l_strV(0) & i, "")) & "</td>")) & "</tr>"))
+                l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", l_strV(0) & ".xls", l_str.Replace("</table>", l_str_filas & "</table>"), "imbAceptar")
+                Assert.Contains("<option selected=""selected"" value=""código"">", WebUtility.HtmlDecode(f_str_html(l_obj)))
+                Assert.Contains(STR_ACTUALIZADO, f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar")))
+            End Using
+            Assert.Equal(2, f_int("select count(*) from " & l_strV(0) & " where " & l_strV(2) & " like @c and active = 1", "@c", "TC" & l_strV(0) & "_"))
+        Next
+    End Sub
+
     ' Unificar: lo que apuntaba a la zona origen pasa a la destino y el origen queda inactivo.
     <Fact>
     Public Sub unificar_UneDosRegistros()

@@ -459,6 +459,29 @@ Public Class DocumentosTests
         End Using
     End Sub
 
+    ' Pendientes de dos OT del cliente marcados juntos para una cotización: con EnlazarSugeridosOTOrigen = 1 (la semilla) nace una
+    ' cotización hija de cada OT, sólo con los elementos de ésta, y cada pendiente queda en un solo documento.
+    <Fact>
+    Public Sub sugeridos_DosOTCadaDocumentoConLosSuyos()
+        Dim l_str = f_str_unico()
+        Dim l_intV = f_intV_equipo(l_str)
+        f_int_ejecutar("update ter_tercero set direccion = 'Calle 3', telefono = '555' where id = @t", "@t", l_intV(0))
+        Dim l_intV_ots(1) As Integer
+        Using l_obj_nav As New Navegador()
+            For l_int_i = 0 To 1
+                Dim l_str_nombre = "Empaque" & l_int_i & " " & l_str
+                f_obj_pendientes(l_obj_nav, l_intV, l_str, {({l_str_nombre, CStr(f_int_insertar("insert into cat_catalogo (catalogo, eid, uid, active) values (@n, '01', uuid(), 1)", "@n", l_str_nombre)), "2", "3"})}, l_intV_ots(l_int_i))
+            Next
+        End Using
+        Using l_obj_nav As New Navegador()
+            f_obj_ejecutarSugeridos(l_obj_nav, f_obj_sugeridos(l_obj_nav, "Cliente " & l_str), "4", {"Empaque0 " & l_str, "chb_seleccionar"}, {"Empaque1 " & l_str, "chb_seleccionar"})
+        End Using
+        For l_int_i = 0 To 1
+            Assert.Equal("Empaque" & l_int_i & " " & l_str, CStr(f_obj_escalar("select group_concat(i.itemDocumento) from doc_documento d join doc_itemDocumento i on i.id_documento = d.id where d.id_documento = @o", "@o", l_intV_ots(l_int_i))))
+        Next
+        Assert.Equal(2, CInt(f_obj_escalar("select count(*) from doc_pendienteDocumento_doc_itemDocumento l join doc_pendienteDocumento p on p.id = l.id_pendienteDocumento where p.id_documento in (@a, @b)", "@a", l_intV_ots(0), "@b", l_intV_ots(1))))
+    End Sub
+
     ' Los sugeridos de las dos OT de la semilla (orden correctiva, como toda OT del programa): un pendiente para requisición en
     ' cada una (se insertan: otra prueba cuenta los reportes de esas OT) y "Ver" en la fila de su cliente abre la ventana con
     ' los dos, cada uno con el enlace a su OT.

@@ -41,7 +41,8 @@ Namespace samm_controles
 
         ''' <summary>
         ''' Lee m_str_nombreArchivo en m_dtt_archivo: libro de Excel (la hoja p_str_hoja, o la primera si no
-        ''' se nombra) o texto separado por comas, punto y coma o tabuladores. La primera fila son los títulos.
+        ''' se nombra), la tabla HTML que baja la plantilla o texto separado por comas, punto y coma o tabuladores. La
+        ''' primera fila son los títulos.
         ''' </summary>
         Public Function f_str_cargarHoja(Optional ByVal p_str_extension As String = "*", Optional ByVal p_str_hoja As String = "") As String
             If Not File.Exists(m_str_nombreArchivo) Then Return samm_web.web.f_str_textoDesdeArchivoRecurso("res_mensajes", "archivoNoEncontrado")
@@ -61,6 +62,11 @@ Namespace samm_controles
                 l_obj_flujo.Read(l_byteV, 0, 4)
                 l_obj_flujo.Position = 0
                 Dim l_bln_excel As Boolean = (l_byteV(0) = &H50 AndAlso l_byteV(1) = &H4B) OrElse (l_byteV(0) = &HD0 AndAlso l_byteV(1) = &HCF)
+                If Not l_bln_excel Then
+                    Dim l_str_texto As String = New StreamReader(l_obj_flujo, Encoding.UTF8, True, 4096, True).ReadToEnd
+                    If l_str_texto.TrimStart.StartsWith("<") AndAlso l_str_texto.IndexOf("<table", StringComparison.OrdinalIgnoreCase) >= 0 Then Return f_dtt_filas(f_lst_filasHtml(l_str_texto))
+                    l_obj_flujo.Position = 0
+                End If
                 Using l_obj_lector As IExcelDataReader = If(l_bln_excel, ExcelReaderFactory.CreateReader(l_obj_flujo), ExcelReaderFactory.CreateCsvReader(l_obj_flujo, New ExcelReaderConfiguration With {.FallbackEncoding = Encoding.UTF8}))
                     Do
                         If Not l_bln_excel OrElse p_str_hoja = "" OrElse String.Equals(l_obj_lector.Name, p_str_hoja, StringComparison.OrdinalIgnoreCase) Then Return f_dtt_hoja(l_obj_lector)
@@ -71,24 +77,43 @@ Namespace samm_controles
         End Function
 
         Private Shared Function f_dtt_hoja(ByVal p_obj_lector As IExcelDataReader) As DataTable
+            Dim l_lst As New List(Of Object())
+            While p_obj_lector.Read()
+                Dim l_objV(p_obj_lector.FieldCount - 1) As Object
+                For l_int_i As Integer = 0 To p_obj_lector.FieldCount - 1
+                    l_objV(l_int_i) = p_obj_lector.GetValue(l_int_i)
+                Next
+                l_lst.Add(l_objV)
+            End While
+            Return f_dtt_filas(l_lst)
+        End Function
+
+        ''' <summary>Las filas de una tabla HTML (la hoja que baja s_exportarExcel): cada &lt;tr&gt;, con el texto de sus &lt;th&gt; o &lt;td&gt;.</summary>
+        Private Shared Function f_lst_filasHtml(ByVal p_str_html As String) As List(Of Object())
+            Const l_enu As RegexOptions = RegexOptions.IgnoreCase Or RegexOptions.Singleline
+            Return Regex.Matches(p_str_html, "<tr(\s[^>]*)?>(.*?)</tr>", l_enu).Cast(Of Match).Select(Function(f) Regex.Matches(f.Groups(2).Value, "<t[hd](\s[^>]*)?>(.*?)</t[hd]>", l_enu).Cast(Of Match).Select(Function(c) CObj(HttpUtility.HtmlDecode(Regex.Replace(c.Groups(2).Value, "<[^>]*>", "")))).ToArray).ToList
+        End Function
+
+        ''' <summary>La tabla de las filas leídas: la primera da los títulos (sin título, columnaN; repetido, con _).</summary>
+        Private Shared Function f_dtt_filas(ByVal p_lst As List(Of Object())) As DataTable
             Dim l_dtt As New DataTable("archivo")
-            If Not p_obj_lector.Read() Then Return l_dtt
-            For l_int_i As Integer = 0 To p_obj_lector.FieldCount - 1
-                Dim l_str As String = Convert.ToString(p_obj_lector.GetValue(l_int_i)).Trim
+            If p_lst.Count = 0 Then Return l_dtt
+            For l_int_i As Integer = 0 To p_lst(0).Length - 1
+                Dim l_str As String = Convert.ToString(p_lst(0)(l_int_i)).Trim
                 If l_str = "" Then l_str = "columna" & (l_int_i + 1)
                 While l_dtt.Columns.Contains(l_str)
                     l_str &= "_"
                 End While
                 l_dtt.Columns.Add(l_str)
             Next
-            While p_obj_lector.Read()
+            For Each l_objV As Object() In p_lst.Skip(1)
                 Dim l_row As DataRow = l_dtt.NewRow
-                For l_int_i As Integer = 0 To Math.Min(p_obj_lector.FieldCount, l_dtt.Columns.Count) - 1
-                    Dim l_obj As Object = p_obj_lector.GetValue(l_int_i)
+                For l_int_i As Integer = 0 To Math.Min(l_objV.Length, l_dtt.Columns.Count) - 1
+                    Dim l_obj As Object = l_objV(l_int_i)
                     l_row(l_int_i) = If(l_obj Is Nothing OrElse Convert.ToString(l_obj).Trim = "", DBNull.Value, CObj(Convert.ToString(If(TypeOf l_obj Is Date, CDate(l_obj).ToString("dd/MM/yyyy HH:mm"), l_obj)).Trim))
                 Next
                 l_dtt.Rows.Add(l_row)
-            End While
+            Next
             Return l_dtt
         End Function
 
@@ -160,12 +185,13 @@ Namespace samm_controles
         End Function
 
         ''' <summary>
-        ''' Plantilla para bajar: los títulos de las columnas de la tabla y, con p_bln_conId, el id y los registros activos. Cada
+        ''' Plantilla para bajar: los títulos de las columnas de la tabla (de una hija, sin las que ya da su padre) y, con p_bln_conId, el id y los registros activos. Cada
         ''' título es el texto de su columna (res_metadata), el que la correspondencia elige al subir el archivo (s_marcarDrops).
         ''' </summary>
         Public Function f_dtt_plantilla(Optional ByVal p_bln_conPadre As Boolean = True, Optional ByVal p_bln_conId As Boolean = True) As DataTable
             Dim l_bln_hija As Boolean = m_str_tablaConPunto.Contains(".")
             Dim l_lst As List(Of DataRow) = f_dtt_columnasTabla(m_str_tablaConPunto, p_bln_conId).Rows.Cast(Of DataRow).Where(Function(r) p_bln_conPadre OrElse Not l_bln_hija OrElse Not CBool(r("esPadre"))).ToList
+            l_lst = l_lst.Where(Function(r) CBool(r("esPadre")) OrElse Not l_lst.Any(Function(p) CBool(p("esPadre")) AndAlso String.Equals(CStr(p("columna")), CStr(r("columna")), StringComparison.OrdinalIgnoreCase))).ToList
             If Not p_bln_conId Then
                 Dim l_dtt As New DataTable(m_str_tabla)
                 For Each l_row As DataRow In l_lst
@@ -222,7 +248,8 @@ Namespace samm_controles
 
         ''' <summary>
         ''' Llave con que se buscan los registros: (0) la columna del archivo y (1) la de la tabla. Es el id, o
-        ''' (código único) codigoInventario, o &lt;nombre&gt;_codigo / codigo / el nombre de la tabla.
+        ''' (código único) codigoInventario, o &lt;nombre&gt;_codigo / codigo / el nombre de la tabla / documento_numero, o el
+        ''' código de su tabla padre (cat_catalogo.repuesto: catalogo_codigo).
         ''' </summary>
         Public Function f_strV_campoBusqueda(ByVal p_dtt_correspondencia As DataTable, ByVal p_bln_codigoUnico As Boolean) As String()
             Dim l_str_nombre As String = m_str_tablaConPunto.Split("."c).Last
@@ -230,6 +257,8 @@ Namespace samm_controles
             Dim l_lst As New List(Of String) From {"id"}
             If p_bln_codigoUnico Then l_lst.Add("codigoInventario")
             l_lst.AddRange({l_str_nombre & "_codigo", "codigo", l_str_nombre, "documento_numero"})
+            Dim l_str_padre As String = m_str_tablaConPunto.Split("."c)(0)
+            If m_str_tablaConPunto.Contains(".") Then l_lst.Add(l_str_padre.Substring(l_str_padre.IndexOf("_"c) + 1) & "_codigo")
             For Each l_str As String In l_lst
                 Dim l_str_archivo As String = f_str_campoEnExcel(p_dtt_correspondencia, l_str)
                 If l_str_archivo <> "" Then Return {l_str_archivo, l_str}

@@ -250,22 +250,28 @@ Namespace samm_logica
         ''' <summary>
         ''' Pone en el documento un ítem por cada elemento sugerido de la lista "(12,15)" (doc_pendienteDocumento: su
         ''' elemento y cantidad) y lo enlaza al sugerido (doc_pendienteDocumento_doc_itemDocumento); el sugerido, ya en un
-        ''' documento, deja de estar pendiente (active = 0) y sale de las listas de sugeridos.
+        ''' documento, deja de estar pendiente (active = 0) y sale de las listas de sugeridos. Toma sólo los que siguen pendientes y,
+        ''' si el documento es hijo de uno de sus orígenes (id_documento), sólo los de ese origen.
         ''' </summary>
         Public Shared Function f_bol_agregarSugeridosADocumento(ByVal p_str_sugeridos As String, ByVal p_int_idDocumento As Integer, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As Boolean
             Dim l_bol As Boolean = True
+            Dim l_lst As New List(Of DataRow)
             For Each l_mat As Match In Regex.Matches(If(p_str_sugeridos, ""), "\d+")
-                Dim l_dtt As DataTable = Idae.f_dtt_consultar("select p.id_catalogo, p.cantidad, c.catalogo from doc_pendienteDocumento p left join cat_catalogo c on c.id = p.id_catalogo where p.id = @p0", CInt(l_mat.Value))
-                If l_dtt.Rows.Count = 0 Then l_bol = False : Continue For
+                Dim l_dtt As DataTable = Idae.f_dtt_consultar("select p.id, p.id_documento, p.id_catalogo, p.cantidad, c.catalogo from doc_pendienteDocumento p left join cat_catalogo c on c.id = p.id_catalogo where p.id = @p0 and p.active = 1", CInt(l_mat.Value))
+                If l_dtt.Rows.Count = 0 Then l_bol = False Else l_lst.Add(l_dtt.Rows(0))
+            Next
+            Dim l_int_origen As Integer = CInt(Idae.f_dtt_consultar("select coalesce((select id_documento from doc_documento where id = @p0), 0)", p_int_idDocumento).Rows(0)(0))
+            If l_lst.Any(Function(r) CInt(r("id_documento")) = l_int_origen) Then l_lst = l_lst.Where(Function(r) CInt(r("id_documento")) = l_int_origen).ToList
+            For Each l_row As DataRow In l_lst
                 Dim l_obj_item As New samm_datos.doc_itemDocumento(p_int_idUsuario)
                 l_obj_item.a_int_id_documento = p_int_idDocumento
-                l_obj_item.a_int_id_catalogo = CInt(l_dtt.Rows(0)("id_catalogo"))
-                l_obj_item.a_dbl_cantidadPlaneado = CDbl(l_dtt.Rows(0)("cantidad"))
-                l_obj_item.a_str_itemDocumento = Convert.ToString(l_dtt.Rows(0)("catalogo"))
+                l_obj_item.a_int_id_catalogo = CInt(l_row("id_catalogo"))
+                l_obj_item.a_dbl_cantidadPlaneado = CDbl(l_row("cantidad"))
+                l_obj_item.a_str_itemDocumento = Convert.ToString(l_row("catalogo"))
                 Dim l_str As String = l_obj_item.f_strInsertar(p_str_licencia, p_str_eid)
                 If l_str = "" Then l_str = Idae.f_str_ejecutarComandoSQL("insert into doc_pendienteDocumento_doc_itemDocumento (id_pendienteDocumento, id_itemDocumento, eid, uid, id_usuario_creo, fecha_creo, active) " &
-                                                                       "values (@p0, @p1, @p2, uuid(), @p3, now(), 1)", CInt(l_mat.Value), l_obj_item.a_int_id, p_str_eid, p_int_idUsuario)
-                If l_str = "" Then l_str = Idae.f_str_ejecutarComandoSQL("update doc_pendienteDocumento set active = 0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p0", CInt(l_mat.Value), p_int_idUsuario)
+                                                                       "values (@p0, @p1, @p2, uuid(), @p3, now(), 1)", CInt(l_row("id")), l_obj_item.a_int_id, p_str_eid, p_int_idUsuario)
+                If l_str = "" Then l_str = Idae.f_str_ejecutarComandoSQL("update doc_pendienteDocumento set active = 0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p0", CInt(l_row("id")), p_int_idUsuario)
                 If l_str <> "" Then l_bol = False
             Next
             Return l_bol
