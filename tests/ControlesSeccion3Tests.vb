@@ -23,7 +23,7 @@ Public Class ControlesSeccion3Tests
             Dim l_obj = f_obj_entrar(l_obj_nav, l_str_url)
             Assert.Contains("Importar", Navegador.f_str_texto(f_str_html(l_obj), "lbl_titulo"))
             ' La plantilla que se baja titula cada columna con su texto; el archivo con esos títulos se empareja solo.
-            Dim l_str_plantilla = WebUtility.HtmlDecode(f_str_html(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(l_obj.a_str_html, "__doPostBack\(&#39;([^&]*lnkDescargar)&#39;").Groups(1).Value)))
+            Dim l_str_plantilla = WebUtility.HtmlDecode(f_str_plantilla(l_obj_nav, l_obj, "lnkDescargar"))
             Assert.Contains("<th>Código</th>", l_str_plantilla)
             Assert.DoesNotContain("<th>zona_codigo</th>", l_str_plantilla)
             Dim l_str_csv = "Código;Zona" & vbLf & "ZC1;Región cargada uno" & vbLf & "ZC2;Región cargada dos" & vbLf
@@ -43,7 +43,7 @@ Public Class ControlesSeccion3Tests
     Public Sub cargueArchivos_PlantillaDeZonasSeEmparejaSola()
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=gen_zona&t=com")
-            Dim l_str_plantilla = WebUtility.HtmlDecode(f_str_html(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(l_obj.a_str_html, "__doPostBack\(&#39;([^&]*lnkDescargar)&#39;").Groups(1).Value)))
+            Dim l_str_plantilla = WebUtility.HtmlDecode(f_str_plantilla(l_obj_nav, l_obj, "lnkDescargar"))
             Dim l_strV = Regex.Matches(l_str_plantilla, "<th>([^<]*)</th>").Select(Function(m) m.Groups(1).Value).ToArray
             Assert.Equal({"Nivel", "Tiempo de desplazamiento", "Zona", "Código", "Zona superior", "Fecha de creación", "Fecha de modificación"}, l_strV)
             Dim l_str_csv = String.Join(";", l_strV) & vbLf & "1;2;Región plantilla uno;ZP1;;;" & vbLf & "2;3;Región plantilla dos;ZP2;Región plantilla uno;;" & vbLf
