@@ -100,7 +100,7 @@ Public Class ControlesSeccion3Tests
                 Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=" & l_strV(0) & "&t=com")
                 Dim l_str = f_str_plantilla(l_obj_nav, l_obj, "lnkDescargar")
                 Dim l_strV_titulos = Regex.Matches(l_str, "<th>([^<]*)</th>").Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).ToArray
-                Dim l_str_filas = String.Concat({1, 2}.Select(Function(i) "<tr>" & String.Concat(l_strV_titulos.Select(Function(t) "<td>" & If(t = l_strV(1), l_strV(1) & " tal cual " & i, If(t = "Código", "TC" & l_strV(0) & i, "")) & "</td>")) & "</tr>"))
+                Dim l_str_filas = String.Concat({1, 2}.Select(Function(i) "<tr>" & String.Concat(l_strV_titulos.Select(Function(t) "<td>" & If(t = l_strV(1), "Tal cual " & i, If(t = "Código", "TC" & l_strV(0) & i, "")) & "</td>")) & "</tr>"))
                 l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", l_strV(0) & ".xls", l_str.Replace("</table>", l_str_filas & "</table>"), "imbAceptar")
                 Assert.Contains("<option selected=""selected"" value=""código"">", WebUtility.HtmlDecode(f_str_html(l_obj)))
                 Assert.Contains(STR_ACTUALIZADO, f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar")))
