@@ -109,6 +109,60 @@ Public Class ControlesSeccion3Tests
         Next
     End Sub
 
+    ' Terceros → Compartir, plantilla con ids cargada otra vez con una fila nueva (Buscar por: id): los sí/no que la plantilla
+    ' sirve como True/False quedan en 1, en los registros servidos y en el nuevo.
+    <Fact>
+    Public Sub cargueArchivos_PlantillaConIdsConservaLosSiNo()
+        Dim l_int_clientes = f_int("select count(*) from ter_tercero where esCliente = 1 and active = 1")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=ter_tercero&t=com")
+            Dim l_str = f_str_plantilla(l_obj_nav, l_obj, "lnkDescargarIds")
+            Dim l_strV_titulos = Regex.Matches(l_str, "<th>([^<]*)</th>").Select(Function(m) WebUtility.HtmlDecode(m.Groups(1).Value)).ToArray
+            Dim l_str_fila = "<tr>" & String.Concat(l_strV_titulos.Select(Function(t) "<td>" & If(t = "Tercero", "Banderas nuevo", If(t = "Código", "BAN1", If(t.StartsWith("Es cliente") OrElse t.StartsWith("Es proveedor"), "True", ""))) & "</td>")) & "</tr>"
+            l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "ter_tercero.xls", l_str.Replace("</table>", l_str_fila & "</table>"), "imbAceptar")
+            Dim l_dic = Navegador.f_lst_campos_formulario(f_str_html(l_obj)).Where(Function(p) p.Key.EndsWith("drpForanea")).ToDictionary(Function(p) p.Key, Function(p) "id")
+            Assert.Contains(STR_ACTUALIZADO, f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar", l_dic)))
+        End Using
+        Assert.Equal(l_int_clientes + 1, f_int("select count(*) from ter_tercero where esCliente = 1 and active = 1"))
+        Assert.Equal(1, f_int("select count(*) from ter_tercero where tercero_codigo = 'BAN1' and esCliente = 1 and esProveedor = 1"))
+    End Sub
+
+    ' Compartir de la tabla: sube el CSV, pulsa Iniciar y devuelve la página que responde.
+    Private Function f_str_cargarCsv(p_str_tabla As String, p_str_csv As String) As String
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=" & p_str_tabla & "&t=com")
+            l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", p_str_tabla & ".csv", p_str_csv, "imbAceptar")
+            Return f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar"))
+        End Using
+    End Function
+
+    ' Actividades → Compartir, plantilla sin ids: la duración escrita con coma decimal (2,5) se guarda como 2.5.
+    <Fact>
+    Public Sub cargueArchivos_NumeroConComaDecimal()
+        Assert.Contains(STR_ACTUALIZADO, f_str_cargarCsv("cat_catalogo_actividad", "Nombre en el catálogo;Código;Duración estimada" & vbLf & "Coma uno;DEC1;2,5" & vbLf & "Coma dos;DEC2;1,25"))
+        Assert.Equal("2.5000,1.2500", CStr(f_obj_escalar("select group_concat(a.duracionEstimada order by c.catalogo_codigo) from cat_catalogo c join [cat_catalogo.actividad] a on a.id = c.id where c.catalogo_codigo like 'DEC_'")))
+    End Sub
+
+    ' Repuestos → Compartir, plantilla sin ids con Impuesto: gen_impuesto no tiene el campo que Buscar por ofrece primero; la fila
+    ' con impuesto queda en el registro del cargue como no hallada y la otra se carga.
+    <Fact>
+    Public Sub cargueArchivos_BusquedaQueLaBaseRechazaEsNoHallada()
+        Assert.Contains(STR_ACTUALIZADO, f_str_cargarCsv("cat_catalogo_repuesto", "Nombre en el catálogo;Código;Impuesto" & vbLf & "Con impuesto;IMP1;19" & vbLf & "Sin impuesto;IMP2;"))
+        Assert.Equal("IMP2", CStr(f_obj_escalar("select group_concat(catalogo_codigo) from cat_catalogo where catalogo_codigo like 'IMP_'")))
+        Assert.Contains("id_impuesto: 19 no existe", File.ReadAllText(Path.Combine(a_str_sitio, "plantillas", "temp", "logcatalogo_repuesto_1.txt")))
+    End Sub
+
+    ' Compartir y Columnas de la barra nombran la página de la tabla (res_tituloPagina forms_<tabla>).
+    <Fact>
+    Public Sub cargueArchivos_TitulosNombranLaPagina()
+        For Each l_strV In {({"gen_zona", "Zonas"}), ({"ter_tercero", "Terceros"}), ({"cat_catalogo_repuesto", "Repuestos"}), ({"cat_catalogo_actividad", "Actividades"})}
+            Using l_obj_nav As New Navegador()
+                Assert.EndsWith(l_strV(1), Navegador.f_str_texto(f_str_html(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=" & l_strV(0) & "&t=com")), "ctl01_lbl_titulo"))
+                Assert.Equal("Columnas: " & l_strV(1), Navegador.f_str_texto(f_str_html(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=" & l_strV(0) & "&t=col")), "ctl01_lbl_titulo"))
+            End Using
+        Next
+    End Sub
+
     ' Unificar: lo que apuntaba a la zona origen pasa a la destino y el origen queda inactivo.
     <Fact>
     Public Sub unificar_UneDosRegistros()

@@ -309,17 +309,33 @@ Namespace samm_controles
 
         ''' <summary>
         ''' Valor de la columna para la base tomado de la fila del archivo (p_str_valor queda con el texto
-        ''' del archivo). En una llave (id_x) con campo foráneo se busca el id en la tabla referida.
+        ''' del archivo), en la forma de su tipo (f_str_valorSegunTipo). En una llave (id_x) con campo foráneo se busca el id en
+        ''' la tabla referida; si la base rechaza la búsqueda (la tabla no tiene ese campo), como si no estuviera: "".
         ''' </summary>
         Public Function f_str_valorRegistro(ByVal p_row_correspondencia As DataRow, ByVal p_row_archivo As DataRow, ByRef p_str_valor As String, Optional ByVal p_enu_tipo As samm_logica.enu_tipoConsulta = samm_logica.enu_tipoConsulta.unicoValor) As String
             Dim l_str_columna As String = CStr(p_row_correspondencia("columna"))
             Dim l_str_archivo As String = Convert.ToString(p_row_correspondencia("campoArchivo"))
             p_str_valor = If(l_str_archivo <> "" AndAlso p_row_archivo.Table.Columns.Contains(l_str_archivo), Convert.ToString(p_row_archivo(l_str_archivo)), "")
             Dim l_str_foranea As String = Convert.ToString(p_row_correspondencia("campoForanea"))
-            If p_str_valor = "" OrElse Not l_str_columna.StartsWith("id_") OrElse l_str_foranea = "" OrElse l_str_foranea = "id" Then Return p_str_valor
+            If p_str_valor = "" OrElse Not l_str_columna.StartsWith("id_") OrElse l_str_foranea = "" OrElse l_str_foranea = "id" Then Return f_str_valorSegunTipo(p_str_valor, If(p_row_correspondencia.Table.Columns.Contains("tipo"), Convert.ToString(p_row_correspondencia("tipo")), ""))
             Dim l_str_tabla As String = f_str_nombreTabla(l_str_columna.Substring(3))
-            Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id from [view_" & l_str_tabla & "] where [" & l_str_foranea.Replace("]", "") & "] = @p0 limit 1", p_str_valor)
-            Return If(l_dtt.Rows.Count = 0, "", Convert.ToString(l_dtt.Rows(0)(0)))
+            Try
+                Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id from [view_" & l_str_tabla & "] where [" & l_str_foranea.Replace("]", "") & "] = @p0 limit 1", p_str_valor)
+                Return If(l_dtt.Rows.Count = 0, "", Convert.ToString(l_dtt.Rows(0)(0)))
+            Catch ex As Exception
+                Return ""
+            End Try
+        End Function
+
+        ''' <summary>
+        ''' El texto del archivo como lo toma la base según el tipo de la columna: un sí o no (True/False, como lo sirve la
+        ''' plantilla) como 1/0 y un número escrito en la cultura del programa (3100,5) con punto; si no se lee así, tal cual.
+        ''' </summary>
+        Private Shared Function f_str_valorSegunTipo(ByVal p_str_valor As String, ByVal p_str_tipo As String) As String
+            Dim l_bln As Boolean, l_dec As Decimal
+            If {"tinyint", "bit"}.Contains(p_str_tipo.ToLower) AndAlso Boolean.TryParse(p_str_valor, l_bln) Then Return If(l_bln, "1", "0")
+            If {"decimal", "double", "float"}.Contains(p_str_tipo.ToLower) AndAlso Decimal.TryParse(p_str_valor, Globalization.NumberStyles.Float, Globalization.CultureInfo.CurrentCulture, l_dec) Then Return l_dec.ToString(Globalization.CultureInfo.InvariantCulture)
+            Return p_str_valor
         End Function
 #End Region
 
