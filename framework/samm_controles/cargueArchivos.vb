@@ -317,7 +317,7 @@ Namespace samm_controles
             Dim l_str_archivo As String = Convert.ToString(p_row_correspondencia("campoArchivo"))
             p_str_valor = If(l_str_archivo <> "" AndAlso p_row_archivo.Table.Columns.Contains(l_str_archivo), Convert.ToString(p_row_archivo(l_str_archivo)), "")
             Dim l_str_foranea As String = Convert.ToString(p_row_correspondencia("campoForanea"))
-            If p_str_valor = "" OrElse Not l_str_columna.StartsWith("id_") OrElse l_str_foranea = "" OrElse l_str_foranea = "id" Then Return f_str_valorSegunTipo(p_str_valor, If(p_row_correspondencia.Table.Columns.Contains("tipo"), Convert.ToString(p_row_correspondencia("tipo")), ""))
+            If p_str_valor = "" OrElse Not l_str_columna.StartsWith("id_") OrElse l_str_foranea = "" OrElse l_str_foranea = "id" Then Return f_str_valorSegunTipo(p_str_valor, Convert.ToString(p_row_correspondencia("tipo")))
             Dim l_str_tabla As String = f_str_nombreTabla(l_str_columna.Substring(3))
             Try
                 Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id from [view_" & l_str_tabla & "] where [" & l_str_foranea.Replace("]", "") & "] = @p0 limit 1", p_str_valor)
