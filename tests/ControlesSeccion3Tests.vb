@@ -155,7 +155,7 @@ Public Class ControlesSeccion3Tests
     ' Compartir y Columnas de la barra nombran la página de la tabla (res_tituloPagina forms_<tabla>).
     <Fact>
     Public Sub cargueArchivos_TitulosNombranLaPagina()
-        For Each l_strV In {({"gen_zona", "Zonas"}), ({"ter_tercero", "Terceros"}), ({"cat_catalogo_repuesto", "Repuestos"}), ({"cat_catalogo_actividad", "Actividades"})}
+        For Each l_strV In {({"gen_zona", "Zonas"}), ({"ter_tercero", "Terceros"}), ({"cat_catalogo_repuesto", "Repuestos"}), ({"cat_catalogo_actividad", "Actividades"}), ({"equ_alquiler", "Alquileres de equipos"})}
             Using l_obj_nav As New Navegador()
                 Assert.EndsWith(l_strV(1), Navegador.f_str_texto(f_str_html(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=" & l_strV(0) & "&t=com")), "ctl01_lbl_titulo"))
                 Assert.Equal("Columnas: " & l_strV(1), Navegador.f_str_texto(f_str_html(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=" & l_strV(0) & "&t=col")), "ctl01_lbl_titulo"))

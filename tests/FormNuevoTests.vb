@@ -16,7 +16,7 @@ Public Class FormNuevoTests
     End Function
 
     ' t=col: se marcan dos columnas con el orden invertido y queda la preferencia samm_orden(<tabla>) en ese orden;
-    ' al volver a abrir, las elegidas van primero. Sin ninguna marcada, el aviso y la preferencia sigue igual.
+    ' al volver a abrir, las elegidas van primero; cada una con el texto de su encabezado en la grilla. Sin ninguna marcada, el aviso y la preferencia sigue igual.
     <Fact>
     Public Sub col_GuardaLasColumnasElegidas()
         Dim l_int = CInt(f_obj_escalar("select id from seg_usuario where usuario = @u", "@u", f_str_crear_usuario("Inicial2026", "c@mantenimiento.local")))
@@ -25,6 +25,9 @@ Public Class FormNuevoTests
             Dim l_dic = f_dic_filasColumnas(l_obj.a_str_html)
             Assert.True(l_dic.ContainsKey("tercero") AndAlso l_dic.ContainsKey("email"), l_obj.a_str_html)
             Assert.False(l_dic.ContainsKey("id"))
+            ' Una columna unida de la vista se nombra como la encabeza la grilla.
+            Dim l_str_fila = Regex.Match(l_obj.a_str_html, "<tr>(?:(?!</tr>).)*value=""gen_zona_zona_codigo""(?:(?!</tr>).)*</tr>", RegexOptions.Singleline).Value
+            Assert.Equal("Código", Navegador.f_str_sin_etiquetas(l_str_fila))
             Dim l_dic_campos As New Dictionary(Of String, String)
             For Each l_par In l_dic
                 l_dic_campos(l_par.Value & "chb_ver") = If(l_par.Key = "tercero" OrElse l_par.Key = "email", "on", Nothing)

@@ -42,17 +42,11 @@ Namespace samm_controles
             l_dtt.Columns.Add("ver", GetType(Boolean))
             l_dtt.Columns.Add("orden", GetType(Integer))
             For Each l_str As String In l_lst_elegidas.Concat(l_lst_todas.Except(l_lst_elegidas))
-                l_dtt.Rows.Add(l_str, f_str_nombreColumna(l_str), l_lst_elegidas.Count = 0 OrElse l_lst_elegidas.Contains(l_str), l_dtt.Rows.Count + 1)
+                l_dtt.Rows.Add(l_str, Grilla.f_str_encabezado(l_str, a_str_tabla), l_lst_elegidas.Count = 0 OrElse l_lst_elegidas.Contains(l_str), l_dtt.Rows.Count + 1)
             Next
             grv_columnas.DataSource = l_dtt
             grv_columnas.DataBind()
         End Sub
-
-        ''' <summary>El nombre de la columna en res_metadata (&lt;tabla&gt;_&lt;columna&gt;), o la columna misma.</summary>
-        Private Function f_str_nombreColumna(ByVal p_str_columna As String) As String
-            Dim l_str As String = cargueArchivos.f_str_textoRecurso(p_str_columna, a_str_tabla)
-            Return If(l_str = "", p_str_columna, l_str)
-        End Function
 
         Protected Sub bti_guardar_Click(ByVal sender As Object, ByVal e As ImageClickEventArgs) Handles bti_guardar.Click
             Dim l_lst As New List(Of Tuple(Of Double, Integer, String))

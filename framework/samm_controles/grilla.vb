@@ -133,11 +133,12 @@ Namespace samm_controles
                 Dim l_lnk As LinkButton = TryCast(e.Row.Cells(0).Controls(0), LinkButton)
                 If l_lnk IsNot Nothing Then l_lnk.OnClientClick = "return confirm('" & samm_web.web.f_str_textoDesdeArchivoRecurso("res_mensajes", "confirmarSeleccion").Replace("'", "\'") & "');"
             ElseIf e.Row.RowType = DataControlRowType.Header Then
+                Dim l_str_tabla As String = IO.Path.GetFileNameWithoutExtension(Request.Path)
                 For Each l_dcc As DataControlFieldCell In e.Row.Cells.OfType(Of DataControlFieldCell)()
                     Dim l_bfd As BoundField = TryCast(l_dcc.ContainingField, BoundField)
                     If l_bfd Is Nothing Then Continue For
                     Dim l_btn As IButtonControl = l_dcc.Controls.OfType(Of IButtonControl)().FirstOrDefault
-                    If l_btn IsNot Nothing Then l_btn.Text = f_str_encabezado(l_bfd.DataField) Else l_dcc.Text = HttpUtility.HtmlEncode(f_str_encabezado(l_bfd.DataField))
+                    If l_btn IsNot Nothing Then l_btn.Text = f_str_encabezado(l_bfd.DataField, l_str_tabla) Else l_dcc.Text = HttpUtility.HtmlEncode(f_str_encabezado(l_bfd.DataField, l_str_tabla))
                 Next
             End If
         End Sub
@@ -145,10 +146,10 @@ Namespace samm_controles
         ''' <summary>
         ''' El encabezado de una columna, como nombra los textos de campos el código: &lt;tabla&gt;_&lt;columna&gt; (la tabla es la de la
         ''' página, forms/&lt;módulo&gt;/&lt;tabla&gt;.aspx) o, si no está, la columna sola (las columnas unidas de la vista ya se llaman
-        ''' &lt;tabla&gt;_&lt;campo&gt;), en res_campoGrilla o res_metadata; la columna si no hay texto.
+        ''' &lt;tabla&gt;_&lt;campo&gt;), en res_campoGrilla o res_metadata; la columna si no hay texto. También nombra las columnas en editarColumnas.
         ''' </summary>
-        Private Function f_str_encabezado(ByVal p_str_columna As String) As String
-            Dim l_str As String = samm_web.web.f_str_textoRecurso(p_str_columna, IO.Path.GetFileNameWithoutExtension(Request.Path), True)
+        Public Shared Function f_str_encabezado(ByVal p_str_columna As String, ByVal p_str_tabla As String) As String
+            Dim l_str As String = samm_web.web.f_str_textoRecurso(p_str_columna, p_str_tabla, True)
             If l_str = "" Then l_str = samm_web.web.f_str_textoRecurso(p_str_columna, "", True)
             Return If(l_str = "", p_str_columna, l_str.TrimEnd(":"c))
         End Function
