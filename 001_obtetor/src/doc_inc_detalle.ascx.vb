@@ -39,9 +39,9 @@ Partial Class controles_doc_inc_detalle
         End Set
     End Property
     ''' <summary>
-    ''' Formats in the current culture, drops the first character as the culture's currency symbol,
+    ''' Formats as a number in the current culture, without the culture's currency symbol,
     ''' and prefixes the document's currency abbreviation. If the culture renders 1234.5 as
-    ''' "$1,234.50", the result is the abbreviation, a space and "1,234.50". Each call reloads the
+    ''' "1,234.50", the result is the abbreviation, a space and "1,234.50". Each call reloads the
     ''' document and its currency and overwrites a_obj_moneda.
     ''' </summary>
     Private Function f_str_AgregarformatoMoneda(ByRef a_str_valor As String, _
@@ -50,8 +50,8 @@ Partial Class controles_doc_inc_detalle
         Dim a_doc_Documento As capadatos.samm_datos.doc_documento
         a_doc_Documento = New capadatos.samm_datos.doc_documento(a_int_idRegistro, web.f_int_usuarioActual)
         a_obj_moneda = New capadatos.samm_datos.gen_moneda(a_doc_Documento.a_int_id_moneda, web.f_int_usuarioActual)
-        Dim resultado As String = FormatCurrency(a_str_valor, p_int_numero_digitos)
-        str_respuesta = resultado.Substring(1)
+        Dim resultado As String = FormatNumber(a_str_valor, p_int_numero_digitos)
+        str_respuesta = resultado
         str_respuesta = a_obj_moneda.a_str_abreviatura & " " & str_respuesta
         Return str_respuesta
     End Function
@@ -87,8 +87,8 @@ Partial Class controles_doc_inc_detalle
         'llena la grilla final
         m_dtt_tableFinal = New DataTable
         ' The columns keep the order of dtt_Items. s_estructuraItemDocumento formats every column
-        ' from the ninth onward as currency, so amounts must stay after the first eight selected
-        ' fields.
+        ' from the ninth onward, except the last three, as currency, so amounts must stay after the
+        ' first eight selected fields and before the last three.
         m_dtt_tableFinal.TableName = dtt_Items.TableName
         For Each columna As DataColumn In dtt_Items.Columns
             m_dtt_tableFinal.Columns.Add(columna.ColumnName, GetType(System.String))
@@ -101,14 +101,14 @@ Partial Class controles_doc_inc_detalle
 
 
         If dtt_Items.Rows.Count > 0 Then
-            ' Pairs each grid row with the row at the same position in dtt_Items.
+            ' Pairs each grid row with the row at the same position in m_dtt_tableFinal.
             Dim row_pos As Integer = 0
             For Each row As GridViewRow In grd_items.Rows
                 Dim str_documentoOrigen As String = ""
                 Dim str_pendienteDocumento As String = ""
-                If dtt_Items.Rows(row_pos).Item("doc_itemDocumento_padre_id_documento") > 0 Then
+                If m_dtt_tableFinal.Rows(row_pos).Item("doc_itemDocumento_padre_id_documento") > 0 Then
                     Dim doc_origen As capadatos.samm_datos.doc_documento
-                    doc_origen = New capadatos.samm_datos.doc_documento(dtt_Items.Rows(row_pos).Item("doc_itemDocumento_padre_id_documento"), web.f_int_usuarioActual)
+                    doc_origen = New capadatos.samm_datos.doc_documento(m_dtt_tableFinal.Rows(row_pos).Item("doc_itemDocumento_padre_id_documento"), web.f_int_usuarioActual)
                     Dim str_tipoDocumento_origen As String
                     If doc_origen.a_int_id_tipodocumento > 0 Then
                         str_tipoDocumento_origen = New capadatos.samm_datos.doc_tipoDocumento(doc_origen.a_int_id_tipodocumento, -1).a_str_tipoDocumento_codigo
@@ -119,11 +119,11 @@ Partial Class controles_doc_inc_detalle
 
                 End If
 
-                If dtt_Items.Rows(row_pos).Item("id_documento") > 0 Then
+                If m_dtt_tableFinal.Rows(row_pos).Item("id_documento") > 0 Then
                     'verificar que exista relación por tabla intermedia
                     Dim dtt_pendiente As DataTable
                     ' Only active links count. When several exist, only the first row is used.
-                    dtt_pendiente = capadatos.samm_datos.doc_pendienteDocumento_doc_itemDocumento.f_dttdoc_pendienteDocumento_doc_itemDocumentos("active = 1 and id_itemDocumento = " & dtt_Items.Rows(row_pos).Item("id"), "", "", web.f_str_empresaActual())
+                    dtt_pendiente = capadatos.samm_datos.doc_pendienteDocumento_doc_itemDocumento.f_dttdoc_pendienteDocumento_doc_itemDocumentos("active = 1 and id_itemDocumento = " & m_dtt_tableFinal.Rows(row_pos).Item("id"), "", "", web.f_str_empresaActual())
                     If dtt_pendiente.Rows.Count > 0 Then
                         'si existe el documento pendiente de donde se sugirió
                         Dim int_doc_pendientedoc As Integer = dtt_pendiente.Rows(0).Item("doc_pendienteDocumento_id_documento")
@@ -217,11 +217,11 @@ Partial Class controles_doc_inc_detalle
         End If
 
         If seguridad.f_bol_tienePermisoItemDocumento(m_obj_documento.a_int_id_tipodocumento, "verValores") = True Then
-            chbValores.Items(2).Attributes.Add("style", "display:block")
-            chbValores.Items(3).Attributes.Add("style", "display:block")
+            chbValores.Items(4).Attributes.Add("style", "display:block")
+            chbValores.Items(5).Attributes.Add("style", "display:block")
         Else
-            chbValores.Items(2).Attributes.Add("style", "display:none")
-            chbValores.Items(3).Attributes.Add("style", "display:none")
+            chbValores.Items(4).Attributes.Add("style", "display:none")
+            chbValores.Items(5).Attributes.Add("style", "display:none")
         End If
         If seguridad.f_bol_tienePermisoItemDocumento(m_obj_documento.a_int_id_tipodocumento, "verCosto") = True Then
             chbValores.Items(6).Attributes.Add("style", "display:block")
@@ -258,11 +258,12 @@ Partial Class controles_doc_inc_detalle
             End If
         Next
 
-        ' With no saved preference, or an empty one, every column is shown.
+        ' With no saved preference, or an empty one, every column the user may see is shown.
         If int_cont = 0 Then
             For col As Integer = 0 To chbValores.Items.Count
                 grd_items.Columns(col).Visible = True
             Next
+            s_permisoVerCostosYValores()
 
         Else
             grd_items.Columns(chbValores.Items.Count).Visible = True
@@ -290,7 +291,7 @@ Partial Class controles_doc_inc_detalle
             dtr_itemActual = m_dtt_tableFinal.NewRow
             Dim contcol As Integer = 0
             For Each columna As DataColumn In dtt_Valores.Columns
-                If contcol >= 8 Then
+                If contcol >= 8 AndAlso contcol < dtt_Valores.Columns.Count - 3 Then
                     'Se le da formato de moneda
 
                     dtr_itemActual.Item(columna.ColumnName) = f_str_AgregarformatoMoneda(dtr_itemPadre.Item(columna.ColumnName), num_decimSeparador)
