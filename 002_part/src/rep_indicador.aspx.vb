@@ -38,7 +38,7 @@ Partial Class servicios_reporte_rep_indicador
         Dim v_str_parametro As String = samm_logica.Aplicacion.f_str_parametroGeneral(enu_config.archivos_en_bd.ToString(), "general", Me.a_str_empresaActual)
         Dim v_str_res As String = ""
 
-        Dim v_str_url As String = samcore.Aplicacion.f_str_textoRecurso("res_etiquetas_gen", "firma") & "_" & Now.ToString("ddMMyyyyhhmm") & ".pdf"
+        Dim v_str_url As String = samcore.Aplicacion.f_str_textoRecurso("res_etiquetas_gen", "firma") & "_" & Now.ToString("ddMMyyyyHHmm") & ".pdf"
         Dim v_by_archivo As Byte() = web.f_by_reporte(p_int_id, Me.a_dic_keyParametros("r"), a_int_idUsuarioActual, Me.a_str_empresaActual)
         If v_str_parametro = "1" Then
             Dim v_gen_archivo As New capadatos.samm_datos.gen_archivo(a_int_idUsuarioActual)
@@ -58,9 +58,10 @@ Partial Class servicios_reporte_rep_indicador
             End If
 
             Dim v_str_rutaSalida As String = HttpContext.Current.Server.MapPath("../../archivos/" & Me.a_dic_keyParametros.Item("t") & "/" & Me.a_dic_keyParametros.Item("id") & "/" & v_str_url)
-            Dim v_fic_imagen As New IO.FileStream(v_str_rutaSalida, FileMode.Create)
-            v_fic_imagen.Write(v_by_archivo, 0, Convert.ToInt32(v_by_archivo.Length))
-            v_fic_imagen.Close()
+            Using v_fic_imagen As New IO.FileStream(v_str_rutaSalida, FileMode.Create)
+                v_fic_imagen.Write(v_by_archivo, 0, Convert.ToInt32(v_by_archivo.Length))
+                v_fic_imagen.Close()
+            End Using
 
         End If
         Return v_str_res
