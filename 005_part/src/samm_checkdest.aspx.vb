@@ -67,7 +67,7 @@ Public Class forms_samm_checkdest
     End Sub
     Public Function ConvertDataTabletoString() As String
         Dim dtt_clientes As DataTable = capadatos.samm_datos.ter_tercero.f_dttter_terceros("escliente = 1 and active = 1", "", "", samm_web.web.f_str_empresaActual)
-        Return Newtonsoft.Json.JsonConvert.SerializeObject(dtt_clientes, Newtonsoft.Json.Formatting.Indented)
+        Return Newtonsoft.Json.JsonConvert.SerializeObject(dtt_clientes, Newtonsoft.Json.Formatting.Indented, New Newtonsoft.Json.JsonSerializerSettings With {.StringEscapeHandling = Newtonsoft.Json.StringEscapeHandling.EscapeHtml})
     End Function
 
     Public Function ConvertDataTabletoMenuString() As String
@@ -75,7 +75,7 @@ Public Class forms_samm_checkdest
         ' Only templates whose code starts with PLA. Each row gives id and a display name named
         ' lista.
         Dim dtt_plantillas As DataTable = capadatos.samm_datos.cat_pruebaCheckList.f_dttcat_pruebaCheckListes("pruebachecklist_codigo like 'PLA%'", "pruebachecklist", "id,pruebachecklist lista", samm_web.web.f_str_empresaActual)
-        Return Newtonsoft.Json.JsonConvert.SerializeObject(dtt_plantillas, Newtonsoft.Json.Formatting.Indented)
+        Return Newtonsoft.Json.JsonConvert.SerializeObject(dtt_plantillas, Newtonsoft.Json.Formatting.Indented, New Newtonsoft.Json.JsonSerializerSettings With {.StringEscapeHandling = Newtonsoft.Json.StringEscapeHandling.EscapeHtml})
     End Function
 
     Public Sub s_enlazaListas()
