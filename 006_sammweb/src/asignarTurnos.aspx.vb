@@ -230,7 +230,7 @@ Partial Class forms_seg_asignarTurnos
                     fila.Cells(I).Text = fila.Cells(I).Text.Substring(0, 1).ToUpper & fila.Cells(I).Text.Substring(1).ToLower & " <span class='diaCalendario'>" & t_dat_fechase.AddDays(Fix(I / 2) - 1).Day & "</span>"
 
                     fila.Cells(I).Style("cursor") = "pointer"
-                    Dim dat_fecha As Date = f_dat_fechaSeleccionada()
+                    Dim dat_fecha As Date = t_dat_fechase
                     Dim d As String = Format(dat_fecha.AddDays(Fix(I / 2) - 1), "dd/MM/yyyy")
                     Dim fecha As Date = CType(IIf(d.Substring(0, 1) = "0", "," & d.Substring(1, d.Length - 1), d).ToString, Date)
 
@@ -302,6 +302,7 @@ Partial Class forms_seg_asignarTurnos
 
         dtt_tecnicos = New Programacion().f_dtt_tecnicosPorSemana(f_dat_fechaSeleccionada(), f_str_empresaActual(), True, f_str_tiposSeleccionados(), Me.f_str_filtroOTs, f_str_filtroUsuarios())
         Dim dtt_tecnicosCompletos As DataTable = f_dtt_agregaTecnicos(dtt_tecnicos)
+        m_dtt_infoTecnicos = dtt_tecnicosCompletos.Copy
         Dim dtt_tecnicoLimpio As New DataTable
         Dim prog As New Programacion()
         m_dtt_infoProgramaciones = prog.f_dtt_infoProgramaciones(f_dat_fechaSeleccionada(), f_str_empresaActual(), True, f_str_tiposSeleccionados(), Me.f_str_filtroOTs, f_str_filtroUsuarios(True))
@@ -860,7 +861,7 @@ Partial Class forms_seg_asignarTurnos
         Dim dat_fechafi As Date
         Dim dat_fechaFin As Date
 
-        If dtt_horarioLaboral.Rows.Count > 0 Then
+        If dtt_horarioLaboral.Rows.Count >= 2 Then
 
             dat_fechafi = CDate(dtt_horarioLaboral.Rows(0)(0))
             dat_fechaFin = CDate(dtt_horarioLaboral.Rows(1)(0))
@@ -1644,7 +1645,10 @@ Partial Class forms_seg_asignarTurnos
         Dim int_id As Integer = 0
         For Each fila As DataRow In DTT_resultado.Copy.Rows
 
-            If TypeOf (fila("item")) Is DBNull Then fila("item") = 0
+            If TypeOf (fila("item")) Is DBNull Then
+                fila("item") = 0
+                DTT_resultado.Rows(i)("item") = 0
+            End If
 
             int_id = CInt(fila("id_tecnico"))
             If Not int_ultimo_id = int_id And fila("item") <> "-1" Then
@@ -1769,6 +1773,7 @@ Partial Class forms_seg_asignarTurnos
         Dim str_muestrtSerial As String = ""
         Dim str_muestrtZona As String = ""
         Dim str_muestraContacto As String = ""
+        Dim str_muestraEstado As String = ""
         Dim str_muestraDireccion As String = ""
         Dim str_muestrtCiudad As String = ""
 
@@ -1801,7 +1806,7 @@ Partial Class forms_seg_asignarTurnos
                     Case f_const_zona
                         str_muestrtZona = "<br/>" & p_dtr_infoProgramacion("zona")
                     Case f_const_estado
-                        str_muestraContacto = "<br/>" & p_dtr_infoProgramacion("estadoTipoDocumento")
+                        str_muestraEstado = "<br/>" & p_dtr_infoProgramacion("estadoTipoDocumento")
                     Case f_const_contacto
                         str_muestraContacto = "<br/>" & p_dtr_infoProgramacion("contacto")
                     Case f_const_direccion
@@ -1813,7 +1818,7 @@ Partial Class forms_seg_asignarTurnos
 
         End If
 
-        str_resultado = str_muestraContacto & str_muestraTipoServicio & str_muestrtCliente & str_muestraSucursal & str_muestrtEquipo & str_muestrtSerial & str_muestrtZona & str_muestraDireccion & str_muestrtCiudad
+        str_resultado = str_muestraEstado & str_muestraContacto & str_muestraTipoServicio & str_muestrtCliente & str_muestraSucursal & str_muestrtEquipo & str_muestrtSerial & str_muestrtZona & str_muestraDireccion & str_muestrtCiudad
 
         Return str_resultado
 
@@ -1934,8 +1939,8 @@ Partial Class forms_seg_asignarTurnos
     Private Function f_dat_fechaSeleccionada(Optional ByVal p_bol_iniciarControles As Boolean = False) As DateTime
         If Session("samm_fechaProgramacion") Is Nothing Then
             If p_bol_iniciarControles Then
-                Dim dat_lunes As Date = Now.Date.AddDays(0 - Now.DayOfWeek + 1)
-                Session("samm_fechaProgramacion") = (Now.Date.AddDays(0 - Now.DayOfWeek + 1))
+                Dim dat_lunes As Date = Now.Date.AddDays(-((CInt(Now.DayOfWeek) + 6) Mod 7))
+                Session("samm_fechaProgramacion") = dat_lunes
                 Return dat_lunes
             Else
                 Return Calendario4meses1.a_dat_fechaSeleccionada
