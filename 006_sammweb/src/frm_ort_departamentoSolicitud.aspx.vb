@@ -28,7 +28,7 @@ Partial Public Class frm_ort_departamentoSolicitud
 #Region "codigo generado por el asistente"
 
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
-        m_str_tabla = Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0)
+        m_str_tabla = Split(Request.Path.Split("/")(Request.Path.Split("/").Length - 1), ".aspx")(0)
         'llama al metodo que inicializa los controles de la forma
         s_inicializarControles()
 
@@ -176,13 +176,13 @@ Partial Public Class frm_ort_departamentoSolicitud
         l_obj_seguridad.s_setPermisos(f_str_rolActual())
 
         'permiso de eliminar
-        m_bln_puedeEliminar = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "eliminar")
+        m_bln_puedeEliminar = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "eliminar")
         'permiso de imprimir
-        imbImprimir.Enabled = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "imprimir")
+        imbImprimir.Enabled = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "imprimir")
         'permiso de exportar
-        imbExportar.Enabled = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "exportar")
+        imbExportar.Enabled = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "exportar")
         'permiso de buscar
-        imbBuscar.Enabled = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "buscar")
+        imbBuscar.Enabled = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "buscar")
         m_obj_formulario.a_bln_puedeBuscar = imbBuscar.Enabled
 
         If Page.IsPostBack = False Then
@@ -192,9 +192,9 @@ Partial Public Class frm_ort_departamentoSolicitud
         If f_bln_empresaActualEsHoja() Then
 
             'permiso de crear
-            imbNuevo.Enabled = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "crear")
+            imbNuevo.Enabled = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "crear")
             'permiso de compartir
-            imbCompartir.Enabled = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "compartir")
+            imbCompartir.Enabled = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "compartir")
 
 
         ElseIf Aplicacion.f_bol_tablaMultiempresa("ort_departamentoSolicitud") Then
@@ -205,14 +205,14 @@ Partial Public Class frm_ort_departamentoSolicitud
         Else
 
             'permiso de nuevo, esToda=true
-            imbNuevo.Enabled = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "crear")
-            imbCompartir.Enabled = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "compartir")
+            imbNuevo.Enabled = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "crear")
+            imbCompartir.Enabled = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "compartir")
         End If
 
         'permiso de duplicar
         imbDuplicar.ToolTip = f_str_textoDesdeArchivoRecurso("res_controles", "duplicar")
 
-        imbDuplicar.Enabled = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "duplicar")
+        imbDuplicar.Enabled = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "duplicar")
         'actualiza la propiedad del formulario que indica si puede o no crear
         m_obj_formulario.a_bln_puedeCrear = imbNuevo.Enabled
 
@@ -221,7 +221,7 @@ Partial Public Class frm_ort_departamentoSolicitud
 
 
         'permiso de editar
-        m_obj_formulario.a_bln_puedeEditar = l_obj_seguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "editar")
+        m_obj_formulario.a_bln_puedeEditar = l_obj_seguridad.f_bln_tienePermiso(m_str_tabla, "editar")
 
         If f_bol_formularioHorizontal() Then
             imbGirar.ImageUrl = "~/images/botones/girarV.gif"
@@ -229,7 +229,7 @@ Partial Public Class frm_ort_departamentoSolicitud
             imbGirar.ImageUrl = "~/images/botones/girarH.gif"
         End If
 
-        imbAyuda.OnClientClick = "window.open('" & f_str_sitioWeb() & "/ayuda/indice/ayuda.aspx?frm=" & Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1).Split("?")(0) & " ','_blank','');return false;"
+        imbAyuda.OnClientClick = "window.open('" & f_str_sitioWeb() & "/ayuda/indice/ayuda.aspx?frm=" & Request.Path.Split("/")(Request.Path.Split("/").Length - 1) & " ','_blank','');return false;"
         imbColumnas.OnClientClick = "javascript: popup_ventanaNuevo('" & m_str_tabla & "','col');return false;"
 
     End Sub
