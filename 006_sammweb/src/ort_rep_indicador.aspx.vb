@@ -27,7 +27,7 @@ Partial Class forms_ort_rep_indicador
     Private Function f_str_guardarregistrofirma(ByVal p_int_id As Integer) As String
         Dim rutaSistema As String = f_str_parametroGeneral(samm_logica.enu_config.general_directorio_archivos_sistema.ToString(), "general", web.f_str_empresaActual)
         Dim l_str_resultado As String = ""
-        Dim l_str_nombreCompletoArchivo As String = samcore.Aplicacion.f_str_textoRecurso("res_etiquetas_gen", "firma") & "_" & Now.ToString("ddMMyyyyhhmm") & ".pdf"
+        Dim l_str_nombreCompletoArchivo As String = samcore.Aplicacion.f_str_textoRecurso("res_etiquetas_gen", "firma") & "_" & Now.ToString("ddMMyyyyHHmm") & ".pdf"
         Dim l_by_PDF() As Byte = web.f_by_reporte(p_int_id, CInt(Request.QueryString("r")))
         ' A setting of "1" stores the PDF as a database record. Any other value writes it under
         ' archivos/t/id.
