@@ -57,8 +57,8 @@ Partial Class frm_ort_reporteTecnico
     ''' </resumen>
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
 
-        Dim m_str_pagina As String() = Request.RawUrl.Split("/")
-        m_str_tabla = Split(m_str_pagina(Request.RawUrl.Split("/").Length - 1), ".aspx")(0)
+        Dim m_str_pagina As String() = Request.RawUrl.Split("?")(0).Split("/")
+        m_str_tabla = Split(m_str_pagina(m_str_pagina.Length - 1), ".aspx")(0)
 
         s_inicializarControles()
         popup = popupInterno
@@ -275,27 +275,27 @@ Partial Class frm_ort_reporteTecnico
     Public Overloads Sub s_inicializarBotones()
         Dim objSeguridad As New Seguridad
         objSeguridad.s_setPermisos(web.f_str_rolActual())
-        m_bln_puedeEliminar = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "eliminar")
-        imbImprimir.Enabled = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "imprimir")
-        imbExportar.Enabled = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "exportar")
-        imbBuscar.Enabled = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "buscar")
+        m_bln_puedeEliminar = objSeguridad.f_bln_tienePermiso(m_str_tabla, "eliminar")
+        imbImprimir.Enabled = objSeguridad.f_bln_tienePermiso(m_str_tabla, "imprimir")
+        imbExportar.Enabled = objSeguridad.f_bln_tienePermiso(m_str_tabla, "exportar")
+        imbBuscar.Enabled = objSeguridad.f_bln_tienePermiso(m_str_tabla, "buscar")
         m_obj_formulario.a_bln_puedeBuscar = imbBuscar.Enabled
 
-        IIf(Not Page.IsPostBack, imbImprimir.OnClientClick = "javascript: popup_ventanaNuevo('" + m_str_tabla + "','imp');return false;", imbImprimir.OnClientClick = imbImprimir.OnClientClick)
+        If Not Page.IsPostBack Then imbImprimir.OnClientClick = "javascript: popup_ventanaNuevo('" + m_str_tabla + "','imp');return false;"
         If web.f_bln_empresaActualEsHoja() Then
-            imbNuevo.Enabled = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "crear")
-            imbCompartir.Enabled = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "compartir")
+            imbNuevo.Enabled = objSeguridad.f_bln_tienePermiso(m_str_tabla, "crear")
+            imbCompartir.Enabled = objSeguridad.f_bln_tienePermiso(m_str_tabla, "compartir")
         ElseIf samm_logica.Aplicacion.f_bol_tablaMultiempresa("ort_reporteTecnico") Then
             imbNuevo.Enabled = False
         Else
-            imbNuevo.Enabled = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "crear")
-            imbCompartir.Enabled = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "compartir")
+            imbNuevo.Enabled = objSeguridad.f_bln_tienePermiso(m_str_tabla, "crear")
+            imbCompartir.Enabled = objSeguridad.f_bln_tienePermiso(m_str_tabla, "compartir")
         End If
         imbDuplicar.ToolTip = web.f_str_textoDesdeArchivoRecurso("res_controles", "duplicar")
-        imbDuplicar.Enabled = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "duplicar")
+        imbDuplicar.Enabled = objSeguridad.f_bln_tienePermiso(m_str_tabla, "duplicar")
         m_obj_formulario.a_bln_puedeCrear = imbNuevo.Enabled
         imbCompartir.OnClientClick = "javascript: popup_ventanaNuevo('" + m_str_tabla + "','com');return false;"
-        m_obj_formulario.a_bln_puedeEditar = objSeguridad.f_bln_tienePermiso(Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0), "editar")
+        m_obj_formulario.a_bln_puedeEditar = objSeguridad.f_bln_tienePermiso(m_str_tabla, "editar")
 
         If web.f_bol_formularioHorizontal Then
             imbGirar.ImageUrl = "~/images/botones/girarV.gif"
@@ -303,7 +303,7 @@ Partial Class frm_ort_reporteTecnico
             imbGirar.ImageUrl = "~/images/botones/girarH.gif"
         End If
 
-        imbAyuda.OnClientClick = "window.open('" & web.f_str_sitioWeb() & "/ayuda/indice/ayuda.aspx?frm=" & Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1).Split("?")(0) & " ','_blank','');return false;"
+        imbAyuda.OnClientClick = "window.open('" & web.f_str_sitioWeb() & "/ayuda/indice/ayuda.aspx?frm=" & Request.Path.Split("/")(Request.Path.Split("/").Length - 1) & " ','_blank','');return false;"
         imbColumnas.OnClientClick = "javascript: popup_ventanaNuevo('" + m_str_tabla + "','col');return false;"
     End Sub
     '''<resumen>
@@ -388,7 +388,7 @@ Partial Class frm_ort_reporteTecnico
 
 
             m_tbr.Controls.Add(m_tbc)
-            If CInt(dtt_programaciones.Rows(0)("tercero")) > 0 Then
+            If Not IsDBNull(dtt_programaciones.Rows(0)("tercero")) AndAlso CInt(dtt_programaciones.Rows(0)("tercero")) > 0 Then
                 m_tbc = New TableCell
                 m_lbl_titulo = New Label
                 m_lbl_detalle = New Label
@@ -537,7 +537,7 @@ Partial Class frm_ort_reporteTecnico
             m_dtt_ubicacion = capadatos.samm_datos.geo_ubicacion.f_dttgeo_ubicaciones("idobjeto=" & a_int_idRegistroSeleccionado & " and tabla='ort_reportetecnico'", "", "id", "")
             m_tbl.Controls.Add(f_str_crearEtiqueta(web.f_str_textoDesdeArchivoRecurso("res_metadata", "ort_reportetecnico_reportetecnico"), m_obj_reporteTecnico.a_str_reporteTecnico))
             m_tbl.Controls.Add(f_str_crearEtiqueta(web.f_str_textoDesdeArchivoRecurso("res_metadata", "ort_reportetecnico_numero") & ": ", m_obj_reporteTecnico.a_str_reporteTecnico_codigo))
-            If CInt(dtt_programaciones.Rows(0)("tercero")) > 0 Then
+            If Not IsDBNull(dtt_programaciones.Rows(0)("tercero")) AndAlso CInt(dtt_programaciones.Rows(0)("tercero")) > 0 Then
                 m_obj_tercero = New capadatos.samm_datos.ter_tercero(CInt(dtt_programaciones.Rows(0)("tercero")), -1)
                 m_tbl.Controls.Add(f_str_crearEtiqueta(web.f_str_textoDesdeArchivoRecurso("res_metadata", "ter_tercero_tercero") & ": ", m_obj_tercero.a_str_tercero))
             End If
@@ -856,6 +856,8 @@ Partial Class frm_ort_reporteTecnico
                     Else
                         m_str_filtro = "id in(select id_reporteTecnico from ort_programacion where [id_documento.ot] in(select id from [view_doc_documento_ot] where doc_documento_ot_id_tercero_cliente=" & m_int_idProveedor & " or doc_documento_ot_id_tercero_proveedor=" & m_int_idProveedor & ")and active=1) "
                     End If
+                Else
+                    m_str_filtro = "id in(select id_reporteTecnico from ort_programacion where [id_documento.ot] in(select id from [view_doc_documento_ot] where doc_documento_ot_id_tercero_cliente=" & m_int_idProveedor & " or doc_documento_ot_id_tercero_proveedor=" & m_int_idProveedor & " )and active=1)"
                 End If
             ElseIf m_bol_esProveedor Then
                 If m_int_idProveedor > 0 Then
