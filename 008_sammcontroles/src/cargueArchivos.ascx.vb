@@ -108,7 +108,7 @@ Inherits cargueArchivos
         ''Nombre: s_inicializarVariables
         ''Descripción: inicializa las variables.
         '''''''''''''''''''''''''''''''''''''''''''''
-        m_str_nombreArchivo = Server.MapPath("../../plantillas/temp/") & Request.QueryString("nc") & "_" & CStr(f_int_usuarioActual()) & ".xls"
+        m_str_nombreArchivo = Server.MapPath("../../plantillas/temp/") & System.IO.Path.GetFileName(Request.QueryString("nc")) & "_" & CStr(f_int_usuarioActual()) & ".xls"
         m_str_tabla = Request.QueryString("nc")
         If m_str_tabla.StartsWith("cat_catalogo_") Then
             m_str_tablaConPunto = m_str_tabla.Replace("catalogo_", "catalogo.")
@@ -294,11 +294,12 @@ Inherits cargueArchivos
                 End If
                 For Each ldr_archivoEXC As DataRow In m_dtt_archivo.Rows
                     str_registrosActualizados = ""
+                    str_observacionesDoc = ""
                     Dim int_retorno As Integer = -1
                     str_error = ""
                     'BUSCAR LA ENTIDAD PADRE
                     If m_dtt_archivo.Columns.Contains("id") Then
-                        If ldr_archivoEXC("id").GetType.ToString <> "System.DBNull" AndAlso IsNumeric(ldr_archivoEXC("id")) Then
+                        If ldr_archivoEXC("id").GetType.ToString <> "System.DBNull" Then
                             If IsNumeric(ldr_archivoEXC("id")) Then
                                 int_retorno = CInt(ldr_archivoEXC("id"))
                             Else
@@ -640,7 +641,7 @@ Inherits cargueArchivos
                                             Dim ldt_equipo_atributos As DataTable = samm_datos.equ_equipoAtributo.f_dttequ_equipoAtributos("id_atributo = " & ldt_atributos.Rows(0).Item("id_atributo") & " and id_equipo ='" & l_equipo.a_int_id & "'")
                                             If ldt_equipo_atributos.Rows.Count > 0 Then
                                                 'metodo para variar entidad
-                                                Dim lequ_equipoAtributo As samm_datos.equ_equipoAtributo = New samm_datos.equ_equipoAtributo(ldt_atributos.Rows(0).Item("id"), f_int_usuarioActual)
+                                                Dim lequ_equipoAtributo As samm_datos.equ_equipoAtributo = New samm_datos.equ_equipoAtributo(ldt_equipo_atributos.Rows(0).Item("id"), f_int_usuarioActual)
                                                 Dim lcat_atributo As samm_datos.cat_atributo = New samm_datos.cat_atributo(ldt_atributos.Rows(0).Item("id_atributo"), f_int_usuarioActual)
                                                 If lcat_atributo.a_int_id_tipoAtributo = 4 Or lcat_atributo.a_int_id_tipoAtributo = 9 Or lcat_atributo.a_int_id_tipoAtributo = 10 Then
                                                     Dim ldt_opcionAtributo As DataTable = samm_datos.equ_opcionAtributo.f_dttequ_opcionAtributos("id_atributo = " & lcat_atributo.a_int_id & " and  opcionAtributo='" & ldr_archivoEXC.Item(str_nombre).ToString.Replace("'", "''") & "'", "id")
@@ -691,7 +692,7 @@ Inherits cargueArchivos
             CStr(int_registrosActualizados) + " registro(s) actualizados" + vbCrLf + _
             CStr(int_registrosDuplicados) + " registro(s) duplicados en Archivo (no se actualizaron)" + vbCrLf + str_log
 
-            txtLog.Text = f_str_guardarArchivoPlano(Server.MapPath("../../plantillas/temp") & "/log" & Right(m_str_tabla, m_str_tabla.Length - 4) & _
+            txtLog.Text = f_str_guardarArchivoPlano(Server.MapPath("../../plantillas/temp") & "/log" & System.IO.Path.GetFileName(Right(m_str_tabla, m_str_tabla.Length - 4)) & _
                                                     "_" & CStr(f_int_usuarioActual()) & ".txt", str_log)
             If txtLog.Text = "" Then
                 txtLog.Text = res_mensajes.actualizacionSatisfactoria
