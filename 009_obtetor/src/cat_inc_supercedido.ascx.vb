@@ -50,6 +50,7 @@ Partial Class controles_cat_inc_supercedido
 
     Private Sub s_mostrarControles()
         Me.gri_supercedidos.Visible = True
+        Me.gri_supercede.Visible = True
         Me.bti_editar_supercede.Visible = True
         Me.bti_nuevo_supercede.Visible = True
 
@@ -59,10 +60,11 @@ Partial Class controles_cat_inc_supercedido
 
     Private Sub s_ocultarControles()
         Me.gri_supercedidos.Visible = False
+        Me.gri_supercede.Visible = False
         Me.bti_editar_supercede.Visible = False
         Me.bti_nuevo_supercede.Visible = False
-        Me.bti_editar_supercedido.Visible = True
-        Me.bti_nuevo_supercedido.Visible = True
+        Me.bti_editar_supercedido.Visible = False
+        Me.bti_nuevo_supercedido.Visible = False
     End Sub
 
     Private Sub s_enlazarGrilla()
