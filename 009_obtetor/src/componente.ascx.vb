@@ -101,6 +101,10 @@ Partial Class controles_seguridad_inc_componente
     Private Sub s_limpiarControles()
         bus_componentes.ValorSeleccionado = ""
     End Sub
+
+    Private Sub s_mostrarMensaje(ByVal p_str_mensaje As String)
+        ScriptManager.RegisterStartupScript(Me, Me.GetType(), "mensaje_componente", "alert('" & System.Web.HttpUtility.JavaScriptStringEncode(p_str_mensaje) & "');", True)
+    End Sub
     Public Overrides Sub s_enlazar(p_int_idRegistro As Integer)
         MyBase.s_enlazar(p_int_idRegistro)
 
@@ -128,6 +132,9 @@ Partial Class controles_seguridad_inc_componente
 
         If bus_componentes.ValorSeleccionado > 0 Then
             strResultado = f_str_insertar(bus_componentes.ValorSeleccionado)
+            If strResultado <> "Registro insertado" Then
+                s_mostrarMensaje(strResultado)
+            End If
 
             bus_componentes.a_str_texto = ""
             bus_componentes.ValorSeleccionado = -1
@@ -185,7 +192,10 @@ Partial Class controles_seguridad_inc_componente
         Return strResultado
     End Function
     Protected Sub btn_actualizar_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btn_actualizar.Click
-        f_str_Actualizar()
+        Dim strResultado As String = f_str_Actualizar()
+        If strResultado <> "" Then
+            s_mostrarMensaje(strResultado)
+        End If
         bus_componentes.a_str_texto = ""
         bus_componentes.ValorSeleccionado = -1
         s_enlazarC()
