@@ -113,7 +113,7 @@ Partial Class controles_cat_inc_descuento
                 mdat_descuentoPorcentaje.f_strInsertar(f_str_licencia(True), f_str_empresaActual("cat_tipocatalogo"), Nothing)
             Next
 
-            m_bol_primeraVez = False
+            s_enlazarGrilla()
         Else
             Dim mdat_descuento As cat_tipoCatalogo_listaPrecio
             Dim mstr_porcentajeUpdate As String
