@@ -119,6 +119,7 @@ Partial Class controles_cat_inc_tarifasRango
         mdtt_rangos = cat_tarifaRango.f_dttcat_tarifaRangos("id_tarifa=" & a_int_idRegistro, "", "id,rangoInicio,rangoFin,precio", web.f_str_empresaActual("cat_tarifa"))
         grd_tarifas.DataSource = mdtt_rangos
         grd_tarifas.DataBind()
+        s_validarCaracteres()
 
     End Sub
 
