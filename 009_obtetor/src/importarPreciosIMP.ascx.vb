@@ -97,10 +97,14 @@ Partial Class controles_cat_pop_importarPreciosIMP
         ' A value of 0 means no price list was chosen, and the product's own sale price is updated
         ' instead.
         Dim p_int_listaPrecio As Integer = Me.bus_listaPrecio.ValorSeleccionado
-        Me.txtLog.Text += Me.f_str_cargarHoja("*", Me.txt_hoja.Text)
+        Me.txtLog.Text = Me.f_str_cargarHoja("*", Me.txt_hoja.Text)
         If Me.m_dtt_archivo IsNot Nothing Then
             ' The import runs only if the log is still empty after the sheet is reloaded.
             If Me.txtLog.Text = "" Then
+                If Me.f_int_valorSeleccionadoDRP(Me.drp_catalogo_codigo) = -1 OrElse Me.f_int_valorSeleccionadoDRP(Me.drp_precioVenta) = -1 Then
+                    Me.txtLog.Text += Resources.res_mensajes.errorGuardar
+                    Exit Sub
+                End If
                 Me.s_removerFilasVacias()
                 ' The lookup views are loaded once per import and then filtered per row through
                 ' RowFilter.
@@ -120,7 +124,7 @@ Partial Class controles_cat_pop_importarPreciosIMP
                         If p_int_listaPrecio = 0 Then
                             ' Rows are matched on codigoInventario, not on catalogo_codigo. When
                             ' several products match, only the first one is used.
-                            p_dtv_catalogo.RowFilter = "codigoInventario='" & p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_catalogo_codigo)) & "'"
+                            p_dtv_catalogo.RowFilter = "codigoInventario='" & CStr(p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_catalogo_codigo))).Replace("'", "''") & "'"
                             If p_dtv_catalogo.ToTable.Rows.Count > 0 Then
                                 p_obj_catalogo = New cat_catalogo(CInt(p_dtv_catalogo.ToTable.Rows(0)("id")), f_int_usuarioActual)
                                 p_obj_catalogo.a_dbl_precioVenta = CDbl(p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_precioVenta)))
@@ -144,7 +148,7 @@ Partial Class controles_cat_pop_importarPreciosIMP
                                 p_str_noEncontrados &= p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_catalogo_codigo)) & vbCrLf
                             End If
                         Else
-                            p_dtv_listaPrecio.RowFilter = "codigoInventario='" & p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_catalogo_codigo)) & "'"
+                            p_dtv_listaPrecio.RowFilter = "codigoInventario='" & CStr(p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_catalogo_codigo))).Replace("'", "''") & "'"
                             If p_dtv_listaPrecio.ToTable.Rows.Count > 0 Then
                                 p_obj_listaPrecio = New cat_catalogo_listaPrecio(CInt(p_dtv_listaPrecio.ToTable.Rows(0)("id")), f_int_usuarioActual)
                                 p_obj_listaPrecio.a_dbl_PrecioVenta = CDbl(p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_precioVenta)))
@@ -153,7 +157,7 @@ Partial Class controles_cat_pop_importarPreciosIMP
                             Else
                                 ' The code is not in the chosen list yet, so the product is looked
                                 ' up in the catalogue and a new list entry is inserted.
-                                p_dtv_catalogo.RowFilter = "codigoInventario='" & p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_catalogo_codigo)) & "'"
+                                p_dtv_catalogo.RowFilter = "codigoInventario='" & CStr(p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_catalogo_codigo))).Replace("'", "''") & "'"
                                 p_obj_indefinido = New cat_catalogo_listaPrecio(f_int_usuarioActual)
                                 p_obj_indefinido.a_dbl_PrecioVenta = CDbl(p_dtr_archivo(Me.f_int_valorSeleccionadoDRP(Me.drp_precioVenta)))
                                 p_obj_indefinido.a_int_id_listaPrecio = p_int_listaPrecio
@@ -226,7 +230,7 @@ Partial Class controles_cat_pop_importarPreciosIMP
     ''' is not found.
     ''' </summary>
     Private Function f_int_validarImpuesto(ByVal p_str_codigo As String, ByVal p_str_campo As String, ByVal p_dtv As DataView) As Integer
-        p_dtv.RowFilter = p_str_campo & " = '" & p_str_codigo & "'"
+        p_dtv.RowFilter = p_str_campo & " = '" & p_str_codigo.Replace("'", "''") & "'"
         If p_dtv.ToTable.Rows.Count > 0 Then
             Return CInt(p_dtv.ToTable.Rows(0)("id"))
         Else
