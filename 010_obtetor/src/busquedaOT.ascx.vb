@@ -84,7 +84,7 @@ Partial Class controles_ort_pop_busquedaOT
             grilla.a_bln_mostrarSeleccionador = True
             grilla.a_bol_mostrarConfirm = True
             grilla.s_enlazar(l_dtt, False)
-            lbl_mensaje.Text = ""
+            If CBool(ViewState.Item("a_bol_camposVisibles")) Then lbl_mensaje.Text = ""
         Else
             ' The flag is only set when the filter form is shown. In equipment mode it is unset,
             ' CBool gives False, and the equipment-specific empty message is used.
@@ -137,7 +137,7 @@ Partial Class controles_ort_pop_busquedaOT
         End If
 
         If fec_fecha_fh_bus.Texto <> "" Then
-            l_str_filtro &= " and [doc_documento_ot_fecha_fh] <= convert(smalldatetime, '" & Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            l_str_filtro &= " and [doc_documento_ot_fecha_fh] < dateadd(day, 1, convert(smalldatetime, '" & Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
         End If
 
         ' This clause is always appended, so the returned filter is never empty. It excludes
