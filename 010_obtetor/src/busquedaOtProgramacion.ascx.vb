@@ -124,15 +124,15 @@ Partial Class controles_ort_inc_busquedaOtProgramacion
 
         If fec_fecha_fh.Texto <> "" Then
             ' Style 103 in convert reads the text as dd/mm/yyyy, so this Format pattern and that
-            ' style code must change together. Only the date part is kept, so each bound compares
-            ' against midnight of the chosen day.
+            ' style code must change together. Only the date part is kept, so the lower bound is
+            ' midnight of the chosen day and the upper bound is midnight of the day after it.
             l_filtro = l_filtro & " and [doc_documento_ot_fecha_fh] >= convert(smalldatetime, '" & _
                                     Format(fec_fecha_fh.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
         End If
 
         If fec_fecha_fh_bus.Texto <> "" Then
-            l_filtro = l_filtro & " and [doc_documento_ot_fecha_fh] <= convert(smalldatetime, '" & _
-                                    Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            l_filtro = l_filtro & " and [doc_documento_ot_fecha_fh] < dateadd(day, 1, convert(smalldatetime, '" & _
+                                    Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
         End If
 
         If bus_zona.ValorSeleccionado > 0 Then
