@@ -272,7 +272,7 @@ Partial Class controles_ort_inc_seleccionarTecnico
     End Function
 
     Protected Sub rbl_habilitado_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rbl_habilitado.SelectedIndexChanged
-        Me.busTecnicos.a_str_filtros = "habilitado=" & Me.rbl_habilitado.SelectedValue & " and seg_cargo_esTecnico=1"
+        Me.busTecnicos.a_str_filtros = "habilitado=" & Me.rbl_habilitado.SelectedValue & " and seg_cargo_esTecnico=1" & a_str_filtroOt
         s_ejecutarFiltro()
     End Sub
 
