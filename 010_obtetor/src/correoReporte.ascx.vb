@@ -173,7 +173,7 @@ Partial Class controles_ort_pop_correoReporte
         For Each l_dti_item As DataListItem In dtl_correos.Items
             l_lbl_texto = l_dti_item.FindControl("lbl_correo")
             l_tbl_texto = l_dti_item.FindControl("tbl_correos")
-            l_tbl_texto.Attributes("onclick") = "javascript:cambiarTexto(document.getElementById('" & txt_correosAlternativos.ClientID & "'), '" & l_lbl_texto.Text & "');"
+            l_tbl_texto.Attributes("onclick") = "javascript:cambiarTexto(document.getElementById('" & txt_correosAlternativos.ClientID & "'), '" & HttpUtility.JavaScriptStringEncode(l_lbl_texto.Text) & "');"
         Next
     End Sub
     Public Sub s_cargar()
