@@ -215,7 +215,7 @@ Partial Public Class controles_ort_ort_actividades
                 ' The style attribute doubles as the shown/hidden marker for the trees:
                 ' "display:" means shown and "display:none" means hidden. s_validarEntrada
                 ' reads it to choose the starting option.
-                If Me.trv_items.Attributes("style") <> "display:" Then
+                If Me.trv_items.Nodes(0).ChildNodes.Count = 0 Then
                     s_mostrarDesdeTempario()
                     ' s_crearArbol hides the tempario tree when the equipment has no
                     ' temparios, so the selection falls back to the search.
@@ -306,6 +306,7 @@ Partial Public Class controles_ort_ort_actividades
         Else
             Exit Sub
         End If
+        Me.m_int_idTempario = CInt(p_node.ValuePath.Split(Me.trv_temparios.PathSeparator)(1))
         Dim dtt_nodos As DataTable = Nothing
         Dim nodo As TreeNode
         ' For preventive orders whose equipment has a version, only activities linked to that
@@ -320,7 +321,7 @@ Partial Public Class controles_ort_ort_actividades
             End If
         Else
             'SE ACTUALIZA EL ORDENAMIENTO DE LAS ACTIVIDADES - TEMPARIOS
-            dtt_nodos = cat_detalleTempario.f_dttcat_detalleTemparios("id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & Me.m_int_idTempario, "orden asc,id_catalogo asc ", "id_catalogo as id,cantidadTropicalizada as duracion", f_str_empresaActual("cat_detalleTempario"))
+            dtt_nodos = cat_detalleTempario.f_dttcat_detalleTemparios("id_Sistema=" & CInt(p_node.Value) & " and id_detalleTempario_padre=0 and [id_catalogo.tempario]=" & Me.m_int_idTempario, "orden asc,id_catalogo asc ", "id_catalogo as id,cantidadTropicalizada as duracion", f_str_empresaActual("cat_detalleTempario"))
         End If
         For Each Row As DataRow In dtt_nodos.Rows
             ' The value "id@duration" is what valorSeleccionado reads back. The duration comes
@@ -360,8 +361,8 @@ Partial Public Class controles_ort_ort_actividades
             Me.trv_temparios.Nodes.Add(New TreeNode(f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "actTodas"), "00"))
             For Each Row As DataRow In dtt_temparios.Rows
                 nodoTempario = New TreeNode(CStr(Row("tempario")), CStr(Row("id")))
-                ' After the loop this holds the id of the last tempario row. s_crearNodos uses
-                ' it to select activities.
+                ' After the loop this holds the id of the last tempario row. s_crearNodos takes
+                ' the tempario from the expanded node's own path instead.
                 Me.m_int_idTempario = CInt(Row("id"))
                 If nodoTempario.Text.Length > 53 Then
                     nodoTempario.ToolTip = nodoTempario.Text
@@ -672,7 +673,7 @@ Partial Public Class controles_ort_ort_actividades
             If nodo.Value.Contains("/") Then
                 dvw_dtt.RowFilter = "actividad=" & nodo.Value.Split("/")(1).Replace(",", ".")
             ElseIf nodo.Value.Contains("@") Then
-                dvw_dtt.RowFilter = "actividad=" & nodo.Value.Split("@")(1).Replace(",", ".")
+                dvw_dtt.RowFilter = "actividad=" & nodo.Value.Split("@")(0).Replace(",", ".")
             Else
                 dvw_dtt.RowFilter = "actividad=" & nodo.Value
             End If
