@@ -248,12 +248,23 @@ Partial Class controles_ort_ort_actividadesProgramadas
                 ' The tooltip gets the full text with the lblActRep span removed.
                 If nodo.Text.Length > 79 Then
                     nodo.ToolTip = HttpUtility.HtmlDecode(Replace(Replace(nodo.Text, "<span class='lblActRep'>", ""), "</span>", ""))
-                    nodo.Text = Left(nodo.Text, 79)
+                    nodo.Text = f_str_recortarTexto(nodo.Text, 79)
                 End If
                 p_treenodes.Add(nodo)
             Next
         End If
     End Sub
+
+    Private Function f_str_recortarTexto(ByVal p_str_texto As String, ByVal p_int_largo As Integer) As String
+        Dim var_str_inicio As String = ""
+        Dim var_str_fin As String = ""
+        If p_str_texto.StartsWith("<span") AndAlso p_str_texto.EndsWith("</span>") Then
+            var_str_inicio = p_str_texto.Substring(0, p_str_texto.IndexOf(">") + 1)
+            var_str_fin = "</span>"
+            p_str_texto = p_str_texto.Substring(var_str_inicio.Length, p_str_texto.Length - var_str_inicio.Length - var_str_fin.Length)
+        End If
+        Return var_str_inicio & HttpUtility.HtmlEncode(Left(HttpUtility.HtmlDecode(p_str_texto), p_int_largo)) & var_str_fin
+    End Function
 
     Private Function f_dtt_crearDatatableEstructuraActividadesenItem() As DataTable
         'procedimiento para crear la tabla de actividades del Documento(osea estas son como las 
@@ -408,8 +419,10 @@ Partial Class controles_ort_ort_actividadesProgramadas
     End Sub
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
-        ' Rebuilds the tree on every load, postbacks included.
-        s_enlazar(a_int_idOt)
+        ' Builds the tree on the first load; postbacks keep the posted tree and its check states.
+        If Not IsPostBack Then
+            s_enlazar(a_int_idOt)
+        End If
     End Sub
 
     Protected Sub bti_actualizar_Click(ByVal sender As Object, ByVal e As EventArgs) Handles bti_actualizar.Click
