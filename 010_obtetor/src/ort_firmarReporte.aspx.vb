@@ -131,7 +131,7 @@ Partial Class controles_ort_ort_firmarReporte
 
     Private Sub s_establecerVariablesSesion(ByRef p_obj_reporte As rep_reporte)
         Session.Item("samm_tituloReporte") = p_obj_reporte.a_str_reporte
-        Session.Item("samm_codigoReporte") = p_obj_reporte.a_str_reporte
+        Session.Item("samm_codigoReporte") = p_obj_reporte.a_str_reporte_codigo
     End Sub
 
     Private Sub s_crearVectorFiltro(ByVal p_obj_reporte As samm_datos.rep_reporte)
@@ -228,7 +228,7 @@ Partial Class controles_ort_ort_firmarReporte
                     obj_campoReporte = New rep_campoReporte(0)
                     obj_campoReporte.a_str_campoReporte = "esProveedor"
                     obj_campoReporte.a_str_tabla = "ter_tercero"
-                    obj_campoReporte.setA_str_valor(0)
+                    obj_campoReporte.setA_str_valor(1)
                     obj_campoReporte.a_bol_esParametro = True
                     obj_campoReporte.a_int_id_reporte = CType(p_obj_reporte.a_int_id, Integer)
                     obj_campoReporte.a_int_id_tipoCampoReporte = 5
@@ -366,13 +366,15 @@ Partial Class controles_ort_ort_firmarReporte
 
     Public Sub s_enlazarURLImagenes(ByRef t_dtt As DataTable, ByVal p_str_tabla As String)
         t_dtt.Columns.Add("imgenURL")
+        Dim l_bol_faltaImagen As Boolean = False
         For Each rowImagen As DataRow In t_dtt.Rows
             If t_dtt.Columns.Contains("id_ObjImagen") Then
                 rowImagen.Item("imgenURL") = samm_web.web.f_str_urlImgendObj(rowImagen.Item("id_ObjImagen"), p_str_tabla, False)
                 If rowImagen.Item("imgenURL") = "" Then
+                    l_bol_faltaImagen = True
                     btn_exportarPDF.Visible = False
                 Else
-                    btn_exportarPDF.Visible = True
+                    btn_exportarPDF.Visible = Not l_bol_faltaImagen
                 End If
             End If
         Next
@@ -454,7 +456,7 @@ Partial Class controles_ort_ort_firmarReporte
     Private Function f_str_parametrosURL() As String
         Dim l_str_url As String = ""
         For Each l_str_parametro As String In Request.QueryString.AllKeys
-            l_str_url = l_str_url & "&" & l_str_parametro & "=" & Request.QueryString(l_str_parametro)
+            l_str_url = l_str_url & "&" & l_str_parametro & "=" & Server.UrlEncode(Request.QueryString(l_str_parametro))
         Next
         If l_str_url = "" Then
             Return ""
