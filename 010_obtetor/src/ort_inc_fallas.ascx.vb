@@ -147,7 +147,7 @@ Partial Class controles_ort_inc_fallas
 
     Private Sub s_guardar()
         lbl_mensaje.Text = samm_logica.Reporte.f_str_guardarFallas(f_intV_listaFallas(), New capadatos.samm_datos.ort_programacion(m_int_programacion, samm_web.web.f_int_usuarioActual), m_dtt_eventos)
-        If lbl_mensaje.Text <> "" Then
+        If lbl_mensaje.Text = "" Then
             lbl_mensaje.Text = samm_web.web.f_str_textoDesdeArchivoRecurso("res_mensajes", "actualizacionSatisfactoria")
         Else
             lbl_mensaje.Visible = True
