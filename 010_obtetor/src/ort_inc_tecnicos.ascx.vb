@@ -285,7 +285,7 @@ Partial Class controles_ort_inc_tecnicos
             Next
             ' Drops the leading comma: items 4 and 9 checked give ",4,9", which becomes "4,9".
             ' With nothing checked the result is "".
-            Return IIf(m_str_idTecnicos = "", "", m_str_idTecnicos.Substring(1))
+            Return If(m_str_idTecnicos = "", "", m_str_idTecnicos.Substring(1))
 
         Else
             Return busTecnicos.ValorSeleccionado
@@ -341,7 +341,7 @@ Partial Class controles_ort_inc_tecnicos
 
 
         ' Same leading-comma trim as above. Ids repeat when several schedules share a work order.
-        Return IIf(m_str_retorno = "", "", m_str_retorno.Substring(1))
+        Return If(m_str_retorno = "", "", m_str_retorno.Substring(1))
     End Function
     Private Sub s_cambiarEstadoControlesTecnicos(ByVal p_int_reporte As Integer)
         '-Cambios 2010-01-27
