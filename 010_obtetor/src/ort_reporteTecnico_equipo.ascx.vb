@@ -94,8 +94,8 @@ Partial Class controles_ort_ort_reporteTecnico_equipo
         'Si tenemos un id de observacion procedemos a recuperar el objeto
         If Me.m_int_observacion > 0 Then
             ort = New capadatos.samm_datos.ort_reporteTecnico_ot(Me.m_int_observacion, web.f_int_usuarioActual)
-            s_cambiarestadoControlesObservacion()
         End If
+        s_cambiarestadoControlesObservacion()
     End Sub
 
     Protected Sub imbAceptar_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btiGuardar.Click
