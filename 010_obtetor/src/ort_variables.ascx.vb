@@ -250,7 +250,7 @@ Partial Class controles_ort_ort_variables
                             If v_dis_evento.a_dat_fechaHoraInicio_ff.Hour < CDate(Aplicacion.f_str_parametroGeneral(enu_config.Inicio_proximaOT.ToString(), "ots", f_str_empresaActual("gen_config"))).Hour Then
                                 hyp_evento.NavigateUrl = "../../forms/dis/evento.aspx?e=" + CStr(v_dis_evento.a_int_id_equipo) + "&fec=" + Format(v_dis_evento.a_dat_fechaHoraInicio_ff.AddDays(-1), "dd/MM/yyyy")
                             Else
-                                hyp_evento.NavigateUrl = "../../forms/dis/evento.aspx?e=" + CStr(v_dis_evento.a_int_id_equipo) + "&fec=" + Format(v_dis_evento.a_dat_fechaHoraInicio_ff.AddDays(-1), "dd/MM/yyyy")
+                                hyp_evento.NavigateUrl = "../../forms/dis/evento.aspx?e=" + CStr(v_dis_evento.a_int_id_equipo) + "&fec=" + Format(v_dis_evento.a_dat_fechaHoraInicio_ff, "dd/MM/yyyy")
                             End If
 
                             hyp_reporte.Text = ""
@@ -411,9 +411,11 @@ Partial Class controles_ort_ort_variables
         ' The equipment is loaded with user -1 here, not the current user.
         v_equ_equipo = New equ_equipo(Me.a_int_idEquipo, -1)
         'si maneja horómetro entonces se debe actualizar el horómetro
-        If Equipo.f_bol_manejaHorometro(v_equ_equipo.a_int_id_catalogo_equipo) Then
+        If Equipo.f_bol_manejaHorometro(v_equ_equipo.a_int_id_catalogo_equipo) AndAlso Not IsNumeric(Me.txt_horometro.Text) Then
+            Me.lbl_mensaje.Text = f_str_textoDesdeArchivoRecurso("res_mensajes", "verificarInformacion")
+        ElseIf Equipo.f_bol_manejaHorometro(v_equ_equipo.a_int_id_catalogo_equipo) Then
             ' In this path every reading is saved as a new CambioContador trace with trace id 0.
-            ' CDbl throws if the box is empty or not numeric.
+            ' The reading is numeric here: an empty or non-numeric box is reported above.
             Me.lbl_mensaje.Text = Equipo.f_str_actualizarHorometro(Me.a_int_idEquipo, 0, CDbl(Me.txt_horometro.Text),
                                                                    CType(Me.fec_fecha, fechaAvanzada).FechaSeleccionada, f_int_usuarioActual, enu_tipoTraza.CambioContador,
                                                                    "", Me.a_int_idOT, 0, v_int_idEstado)
@@ -458,7 +460,8 @@ Partial Class controles_ort_ort_variables
                     Me.lbl_mensaje.Text &= v_equ_equipo_Atributo.f_strInsertar(f_str_licencia(True), f_str_empresaActual("equ_equipo"), Nothing)
                 End If
             Next
-        ElseIf Me.lbl_mensaje.Text = "" Then
+        End If
+        If Me.lbl_mensaje.Text = "" Then
             'si no hay error entonces muestra el mensaje
             MyBase.OnAceptar(New CommandEventArgs("parametros", True))
         End If
@@ -560,7 +563,9 @@ Partial Class controles_ort_ort_variables
             Next
         End If
         'Actualizamos los datos.
-        s_inicializar(Me.m_obj_programacion.a_int_id, New doc_documento_ot(Me.a_int_idOT, -1).a_int_id_equipo, Me.a_int_idOT)
+        If Me.lbl_mensaje.Text = "" Then
+            s_inicializar(Me.m_obj_programacion.a_int_id, Me.a_int_idEquipo, Me.a_int_idOT)
+        End If
 
     End Sub
 
@@ -655,7 +660,9 @@ Partial Class controles_ort_ort_variables
             Next
         End If
         'Actualizamos los datos.
-        s_inicializar(Nothing, New doc_documento_ot(Me.a_int_idOT, -1).a_int_id_equipo, Me.a_int_idOT)
+        If Me.lbl_mensaje.Text = "" Then
+            s_inicializar(Me.m_obj_programacion.a_int_id, New doc_documento_ot(Me.a_int_idOT, -1).a_int_id_equipo, Me.a_int_idOT)
+        End If
     End Sub
 
 #End Region
