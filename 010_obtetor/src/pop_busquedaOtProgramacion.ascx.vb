@@ -46,6 +46,7 @@ Partial Class controles_ort_pop_busquedaOtProgramacion
         bus_sucursal.s_enlazar()
         bus_tercero.s_enlazar()
         bus_zona.s_enlazar()
+        bus_equipo.s_enlazar()
         ' The status lookup lists only states of document type 2, and the filter must be set
         ' before binding to take effect.
         bus_estado.a_str_filtros = "id_tipoDocumento=" & 2
