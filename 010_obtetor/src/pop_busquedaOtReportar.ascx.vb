@@ -95,7 +95,7 @@ Partial Class controles_ort_pop_busquedaOtReportar
         End If
 
         If fec_fecha_fh_bus.Texto <> "" Then
-            str_filtro = str_filtro & " and [doc_documento_ot_fecha_fh] <= convert(smalldatetime, '" & Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            str_filtro = str_filtro & " and [doc_documento_ot_fecha_fh] < dateadd(day, 1, convert(smalldatetime, '" & Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
         End If
 
         ' Work orders in the CAN, CER and NUE states are always excluded. Because this clause is
