@@ -75,7 +75,9 @@ Partial Class controles_gas_inc_cargarDetalleGastos
                 Me.s_obtenerIdsDetalle()
                 ' drp_ot is read here only to print the OT value in messages. The lookups use the
                 ' column chosen in s_obtenerIdsDetalle.
-                int_id_ot = CType(Me.drp_ot.SelectedValue, Integer)
+                If IsNumeric(Me.drp_ot.SelectedValue) Then
+                    int_id_ot = CType(Me.drp_ot.SelectedValue, Integer)
+                End If
                 For Each dtr_fila In Me.m_dtt_archivo.Rows
                     str_StrinLog = ""
                     str_respuesta = ""
@@ -99,10 +101,13 @@ Partial Class controles_gas_inc_cargarDetalleGastos
                         str_respuesta = Me.f_str_registrarDetalleGasto(dtr_fila)
                         If str_respuesta = "" Then
                             int_registrosInsertados += 1
+                        Else
+                            str_log &= str_respuesta & vbNewLine
                         End If
                     End If
+                    str_CodigonoEncontrado &= str_StrinLog
                 Next
-                str_StrinLog &= CType(int_registrosInsertados, String) & " registro(s) insertados" & vbNewLine
+                str_StrinLog = CType(int_registrosInsertados, String) & " registro(s) insertados" & vbNewLine
                 str_StrinLog &= CType(int_noEncontrados, String) & " registro(s) no encontrados" & vbNewLine
                 str_StrinLog &= "CODIGOS NO ENCONTRADOS" & vbNewLine
                 str_StrinLog &= str_CodigonoEncontrado
@@ -195,7 +200,10 @@ Partial Class controles_gas_inc_cargarDetalleGastos
         'si exiten ots filtro en la tabla documento_ot en el filtroOTIDS
         If str_filtroOtIds <> "" Then
             str_filtroOtIds = str_filtroOtIds.Remove(0, 1)
-            dtt_ots = Me.f_dtt_consultar("doc_documento_ot", "id in(" & str_filtroOtIds & ")", "")
+            If str_filtroOt <> "" Then
+                str_filtroOt = " or " & str_filtroOt
+            End If
+            dtt_ots = Me.f_dtt_consultar("doc_documento_ot", "id in(" & str_filtroOtIds & ")" & str_filtroOt, "")
         End If
         'si exiten casos con otro otro como iguales al codigo del catalogo
         If str_filtroOtro <> "" Then
@@ -216,7 +224,12 @@ Partial Class controles_gas_inc_cargarDetalleGastos
                 If IsNumeric(dtr_fila(int_idNumeroOT)) Then
                     .RowFilter = "id=" & dtr_fila(int_idNumeroOT)
                 Else
-                    .RowFilter = "doc_documento_ot_prefijo='" & dtr_fila.Item(int_idNumeroOT).ToString.Split("-")(0) & "' and doc_documento_ot_documento_numero=" & dtr_fila.Item(int_idNumeroOT).ToString.Split("-")(1)
+                    Dim str_partesOt() As String = dtr_fila.Item(int_idNumeroOT).ToString.Split("-")
+                    If str_partesOt.Length > 1 AndAlso Me.f_str_numeroFiltro(str_partesOt(1)) <> "" Then
+                        .RowFilter = "doc_documento_ot_prefijo='" & str_partesOt(0).Replace("'", "''") & "' and doc_documento_ot_documento_numero=" & Me.f_str_numeroFiltro(str_partesOt(1))
+                    Else
+                        .RowFilter = "1=0"
+                    End If
                 End If
                 If .ToTable.Rows.Count > 0 Then
                     dtr_fila("id_documento.ot") = .ToTable.Rows(0).Item("id")
@@ -229,15 +242,15 @@ Partial Class controles_gas_inc_cargarDetalleGastos
             ' The first match decides id_catalogo.
             With dtt_OtroOts.DefaultView
                 .RowStateFilter = Data.DataViewRowState.CurrentRows
-                .RowFilter = "cat_catalogo_otro_codigoInventario='" & dtr_fila.Item("catalogo") & "'"
+                .RowFilter = "cat_catalogo_otro_codigoInventario='" & dtr_fila.Item("catalogo").ToString.Replace("'", "''") & "'"
                 If .ToTable.Rows.Count > 0 Then
                     dtr_fila("id_catalogo") = .ToTable.Rows(0).Item("id")
                 Else
-                    .RowFilter = "cat_catalogo_otro_catalogo_codigo='" & dtr_fila.Item("catalogo") & "'"
+                    .RowFilter = "cat_catalogo_otro_catalogo_codigo='" & dtr_fila.Item("catalogo").ToString.Replace("'", "''") & "'"
                     If .ToTable.Rows.Count > 0 Then
                         dtr_fila("id_catalogo") = .ToTable.Rows(0).Item("id")
                     Else
-                        .RowFilter = "catalogo.otro='" & dtr_fila.Item("catalogo") & "'"
+                        .RowFilter = "[catalogo.otro]='" & dtr_fila.Item("catalogo").ToString.Replace("'", "''") & "'"
                         If .ToTable.Rows.Count > 0 Then
                             dtr_fila("id_catalogo") = .ToTable.Rows(0).Item("id")
                         Else
@@ -269,14 +282,19 @@ Partial Class controles_gas_inc_cargarDetalleGastos
             Else
                 With dtt_gastos.DefaultView
                     .RowStateFilter = Data.DataViewRowState.CurrentRows
-                    .RowFilter = "numero=" & dtr_fila("gasto")
+                    Dim str_numeroGasto As String = Me.f_str_numeroFiltro(dtr_fila("gasto").ToString)
+                    If str_numeroGasto = "" Then
+                        .RowFilter = "1=0"
+                    Else
+                        .RowFilter = "numero=" & str_numeroGasto
+                    End If
                     If .ToTable.Rows.Count > 0 Then
-                        .RowFilter = "numero=" & dtr_fila("gasto") & " and [id_documento.ot]=" & dtr_fila("id_documento.ot")
+                        .RowFilter = "numero=" & str_numeroGasto & " and [id_documento.ot]=" & dtr_fila("id_documento.ot")
                         If .ToTable.Rows.Count > 0 Then
                             dtr_fila("id_gasto") = .ToTable.Rows(0).Item("id_gasto")
                         Else
                             'si el gasto existe y no se enceuntra relacionado con la ot del archivo, se buscara el gasto sin importar la relacion con la ot
-                            .RowFilter = "numero=" & dtr_fila("gasto")
+                            .RowFilter = "numero=" & str_numeroGasto
                             If .ToTable.Rows.Count > 0 Then
                                 dtr_fila("id_gasto") = .ToTable.Rows(0).Item("id_gasto")
                             Else
