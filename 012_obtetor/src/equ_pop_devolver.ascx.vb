@@ -171,6 +171,9 @@ Partial Class controles_equ_pop_devolver
             ElseIf r("fecha") > Now Then
                 t_error &= f_str_textoDesdeArchivoRecurso("res_etiquetas_equ", "fechaInvalida_devolucion_futuro")
                 Return t_error
+            ElseIf IsDBNull(r("horometro")) Then
+                t_error &= f_str_textoDesdeArchivoRecurso("res_mensajes", "horometroInvalido")
+                Return t_error
             Else
                 t_error = Equipo.f_str_horometroValido(r("horometro"), r("id"), r("fecha"))
                 If t_error <> "" Then
@@ -201,8 +204,11 @@ Partial Class controles_equ_pop_devolver
                 drw = dtt.NewRow
                 drw("id") = CInt(CType(row.FindControl("lbl_id"), Label).Text)
                 drw("fecha") = CType(fec_fecha, samm_controles.fechaAvanzada).FechaSeleccionada
-                ' An empty or non-numeric reading throws here instead of producing a message.
-                drw("horometro") = CType(CType(row.FindControl("txt_horometro"), TextBox).Text, Double)
+                ' An empty or non-numeric reading is left empty and reported by the validation.
+                Dim dbl_horometro As Double
+                If Double.TryParse(CType(row.FindControl("txt_horometro"), TextBox).Text, dbl_horometro) Then
+                    drw("horometro") = dbl_horometro
+                End If
                 dtt.Rows.Add(drw)
             End If
 
