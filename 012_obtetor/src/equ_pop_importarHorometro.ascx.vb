@@ -27,6 +27,13 @@ Partial Class controles_equ_pop_importarHorometro
 
     Protected Sub bti_actualizar_Click(sender As Object, e As ImageClickEventArgs) Handles bti_actualizar.Click
         Dim str_resultado As String
+        ' Each field must map to a different column; see f_dtt_nombrarColumnas.
+        If drp_serial.SelectedValue = drp_horometro.SelectedValue OrElse _
+           drp_serial.SelectedValue = drp_fechaLectura.SelectedValue OrElse _
+           drp_horometro.SelectedValue = drp_fechaLectura.SelectedValue Then
+            txtLog.Text = Resources.res_mensajes.errorGuardar
+            Return
+        End If
         ' The sheet is read again from the saved upload, using the name locked in txt_hoja.
         str_resultado = f_str_cargarHoja("*", txt_hoja.Text)
         If str_resultado = "" Then
