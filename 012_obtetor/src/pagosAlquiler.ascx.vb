@@ -90,7 +90,7 @@ Partial Class controles_equ_inc_pagosAlquiler
             If equ_pagos.a_dbl_valorFacturado > 0 Then
                 bti_eliminar.Enabled = False
             Else
-                bti_eliminar.Enabled = True
+                bti_eliminar.Enabled = f_bln_validarPermiso("equ_pagoAlquiler", "eliminar", True)
             End If
             bti_detallarPago.Visible = True
             ' Returning false stops the postback, so editing happens only in the client popup for
@@ -140,6 +140,9 @@ Partial Class controles_equ_inc_pagosAlquiler
             If str_mensaje <> "" Then
                 Dim res_mensajes = New ResourceManager("Resources.res_mensajes", System.Reflection.Assembly.Load("App_GlobalResources"))
                 lbl_mensaje.Text = res_mensajes.GetString(str_mensaje)
+            Else
+                s_Enlazar(a_int_idRegistro)
+                s_seleccionarGrilla()
             End If
         End If
     End Sub
