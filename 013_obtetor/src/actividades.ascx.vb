@@ -159,6 +159,7 @@ Partial Class controles_gen_inc_actividades
 
         Dim l_chk_actividad As CheckBox
         Dim l_str_error As String = ""
+        Dim l_str_errores As String = ""
         For Each gvr As GridViewRow In grd_items.Rows
             Dim l_lbl_id_actividad As Label = gvr.FindControl("lbl_id_actividad")
             Dim l_lbl_id_configuracionServicio As Label = gvr.FindControl("lbl_id_configuracionServicio")
@@ -189,7 +190,10 @@ Partial Class controles_gen_inc_actividades
                     End If
 
                 End If
+                If l_str_error <> "" Then l_str_errores &= l_str_error & " "
+                l_str_error = ""
             End If
         Next
+        If l_str_errores <> "" Then ScriptManager.RegisterStartupScript(Me, Me.GetType(), "errores_configuracionServicio", "alert(" & System.Web.HttpUtility.JavaScriptStringEncode(l_str_errores, True) & ");", True)
     End Sub
 End Class
