@@ -199,7 +199,7 @@ Partial Class controles_gen_inc_empresa
 
     Public Sub s_codigoEmpresa()
         Dim l_dtt_codigoEmpresa As DataTable
-        l_dtt_codigoEmpresa = capadatos.samm_datos.gen_empresa.f_dttgen_empresas("empresa = '" & Replace(trv.SelectedNode.Text, "'", "''") & "'", "", "codigo", "")
+        l_dtt_codigoEmpresa = capadatos.samm_datos.gen_empresa.f_dttgen_empresas("id=" & CInt(trv.SelectedNode.Value), "", "codigo", "")
         If l_dtt_codigoEmpresa.Rows.Count > 0 Then
             txt_empresa_codigo.Text = l_dtt_codigoEmpresa.Rows(0)("codigo").ToString
         End If
@@ -264,8 +264,13 @@ Partial Class controles_gen_inc_empresa
         Dim l_gen_empresa As New capadatos.samm_datos.gen_empresa(a_int_idRegistro, samm_web.web.f_int_usuarioActual)
         l_gen_empresa.a_str_empresa = txt_empresa.Text
         l_gen_empresa.a_str_codigo = txt_empresa_codigo.Text
-        l_gen_empresa.f_strActualizar(Nothing)
-        s_actualizarArbol()
+        Dim l_str_resultado As String = l_gen_empresa.f_strActualizar(Nothing)
+        If l_str_resultado = "" Then
+            s_actualizarArbol()
+        Else
+            lbl_mensaje.Visible = True
+            lbl_mensaje.Text = Resources.res_mensajes.errorGuardar
+        End If
     End Sub
 
     Private Sub s_eliminarNodo(p_int_empresaInfo As Integer)
@@ -345,7 +350,7 @@ Partial Class controles_gen_inc_empresa
     Public Sub s_seleccionarHermano()
         Dim l_gen_empresaHermano As capadatos.samm_datos.gen_empresa
         l_gen_empresaHermano = New capadatos.samm_datos.gen_empresa(bus_hermano.ValorSeleccionado, samm_web.web.f_int_usuarioActual)
-        s_eliminarNodo(CInt(l_gen_empresaHermano.a_str_codigo))
+        s_eliminarNodo(l_gen_empresaHermano.a_int_id)
     End Sub
 
     Public Sub s_enlazarBusHermano()
