@@ -51,7 +51,10 @@ Partial Class controles_gen_inc_familia
             ' clicking the current node again does nothing.
             s_hablilitarNodos(trv.Nodes)
             trv.SelectedNode.SelectAction = TreeNodeSelectAction.None
-            If trv.SelectedNode.ChildNodes.Count = 0 Then
+            If m_dtt_familia Is Nothing Then
+                m_dtt_familia = gen_familia.f_dttgen_familias("", "", "id, familia, familia_codigo, id_familia,gen_familia_padre_familia_codigo", CStr(IIf(Aplicacion.f_bol_tablaMultiempresa("gen_familia"), f_str_empresaActual, "")))
+            End If
+            If New DataView(m_dtt_familia, "id_familia=" & a_int_idRegistro, "", DataViewRowState.CurrentRows).Count = 0 Then
                 a_bol_nodoHoja = True
             Else
                 a_bol_nodoHoja = False
@@ -101,7 +104,7 @@ Partial Class controles_gen_inc_familia
         ' At most three conditions are read. Example: "familia like '%bomba%' and familia_codigo
         ' like '%01%'" gives "bomba" and "01". The id_familia and familia_codigo checks come first
         ' because both names also contain "familia".
-        For Each buscar As String In Split(str_filtro, "and", 3)
+        For Each buscar As String In Split(str_filtro, " and ", 3)
             If buscar.Contains("id_familia") Then
                 m_int_idFamiliaFiltro = CInt(buscar.Split("="c)(1))
             ElseIf buscar.Contains("familia_codigo") Then
