@@ -108,7 +108,7 @@ Partial Class controles_gen_inc_localizacion
     Protected Sub gri_localizacion_RowCommand(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewCommandEventArgs) Handles gri_localizacion.RowCommand
         If e.CommandName = "Select" Then
             For Each row As GridViewRow In gri_localizacion.Rows
-                With CType(gri_localizacion.Rows(CInt(e.CommandArgument)).FindControl("txt_localizacion"), TextBox)
+                With CType(row.FindControl("txt_localizacion"), TextBox)
                     If Not (row.RowIndex = e.CommandArgument) Then
                         .CssClass = "lbl"
                     End If
