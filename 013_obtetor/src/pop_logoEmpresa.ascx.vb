@@ -44,10 +44,12 @@ Partial Public Class controles_gen_pop_logoEmpresa : Inherits Componente
             ' The upload goes to a temporary file first, so its size is checked before the live
             ' logo is touched.
             lbl_mensaje.Text = f_str_subirArchivo(str_nombreArchivoTmp, flu_logo.PostedFile, "png")
+            If (lbl_mensaje.Text <> "") Then Exit Sub
             img_logoComponia = Image.FromFile(str_nombreArchivoTmp)
 
             ' Both limits must hold, in pixels: 160x40 passes, 161x40 or 160x41 is rejected.
             If (img_logoComponia.Size.Width <= 160 And img_logoComponia.Size.Height <= 40) Then
+                img_logoComponia.Dispose()
                 infoArchivo = New FileInfo(str_nombreArchivo)
 
                 ' The live file is kept read-only between uploads. The flag is cleared so it can
@@ -61,6 +63,7 @@ Partial Public Class controles_gen_pop_logoEmpresa : Inherits Componente
                     lbl_cache.Text = f_str_textoDesdeArchivoRecurso("res_etiquetas", "limpiarCache")
                 End If
             Else
+                img_logoComponia.Dispose()
                 lbl_cache.Text = ""
                 lbl_mensaje.Text = f_str_textoDesdeArchivoRecurso("res_etiquetas", "imagenGrande")
             End If
@@ -75,10 +78,12 @@ Partial Public Class controles_gen_pop_logoEmpresa : Inherits Componente
             Dim infoArchivo As FileInfo
 
             lbl_mensaje.Text = f_str_subirArchivo(str_nombreArchivoTmp, flu_logoReporte.PostedFile, "jpg")
+            If (lbl_mensaje.Text <> "") Then Exit Sub
             img_logoComponia = Image.FromFile(str_nombreArchivoTmp)
 
             ' Report header limits are 400x200 pixels, and both must hold.
             If (img_logoComponia.Size.Width <= 400 And img_logoComponia.Size.Height <= 200) Then
+                img_logoComponia.Dispose()
                 infoArchivo = New FileInfo(str_nombreArchivo)
 
                 infoArchivo.Attributes = FileAttributes.Normal
@@ -88,6 +93,7 @@ Partial Public Class controles_gen_pop_logoEmpresa : Inherits Componente
                     lbl_cache.Text = f_str_textoDesdeArchivoRecurso("res_etiquetas", "limpiarCache")
                 End If
             Else
+                img_logoComponia.Dispose()
                 lbl_cache.Text = ""
                 lbl_mensaje.Text = f_str_textoDesdeArchivoRecurso("res_etiquetas", "imagenGrande")
             End If
