@@ -23,7 +23,7 @@ Partial Public Class servicios_json_inv_base
             Case Else
                 ' A non-numeric value, or one not exactly 14 characters long, falls back to ten
                 ' years before now.
-                If Request.QueryString("f") = "" OrElse (Not IsNumeric(Request.QueryString("f"))) Or (Not Request.QueryString("f").Length = 14) Then
+                If Request.QueryString("f") = "" OrElse (Not IsNumeric(Request.QueryString("f"))) OrElse (Not Request.QueryString("f").Length = 14) Then
                     fecha = Now.AddYears(-10)
                 Else
                     ' f is read as yyyyMMddHHmmss: digits 0-3 year, 4-5 month, 6-7 day, then hour,
