@@ -159,20 +159,22 @@ Partial Class controles_rep_inc_categorias
             categorias_elegidas &= "," & int_categoria
         Next
 
-        ' With no checked categories the list stays empty and nothing is deactivated, so
-        ' unchecking everything changes no stored rows.
+        ' With no checked categories the list stays empty and every active assignment of this
+        ' report is deactivated.
         If categorias_elegidas.Contains(",") Then
             ' Strips the leading comma, e.g. ",4,9" becomes "4,9" for the not in() filter.
             categorias_elegidas = categorias_elegidas.Remove(0, 1)
             dtv_reporte_categoria.RowFilter = "id_categoria not in(" & categorias_elegidas & ")  and id_reporte=" & a_int_idRegistro
-            For Each drw_fila As DataRow In dtv_reporte_categoria.ToTable.Rows
-                reporte_categoria = New rep_reporte_categoria(CInt(drw_fila("id")), p_int_usuario)
-                With reporte_categoria
-                    .a_bol_active = False
-                    strInsertar = .f_strActivar(Nothing)
-                End With
-            Next
+        Else
+            dtv_reporte_categoria.RowFilter = "id_reporte=" & a_int_idRegistro
         End If
+        For Each drw_fila As DataRow In dtv_reporte_categoria.ToTable.Rows
+            reporte_categoria = New rep_reporte_categoria(CInt(drw_fila("id")), p_int_usuario)
+            With reporte_categoria
+                .a_bol_active = False
+                strInsertar = .f_strActivar(Nothing)
+            End With
+        Next
         ' Returns only the result of the last insert or deactivation, or "" when nothing was done.
         Return strInsertar
     End Function
