@@ -40,7 +40,7 @@ Partial Class controles_rep_pop_categoria
     ''' </summary>
     Private Sub s_inicializarControles()
         lbl_reporteCategoria.Text = web.f_str_textoDesdeArchivoRecurso("res_metadata", "rep_reporte_categoria_reporte_categoria")
-        lbl_categoria.Text = web.f_str_textoDesdeArchivoRecurso("res_metadata", "rep_reporte_categoria_reporte_categoria")
+        lbl_categoria.Text = web.f_str_textoDesdeArchivoRecurso("res_metadata", "rep_categoria_categoria")
         bus_categoria.s_enlazar()
 
     End Sub
