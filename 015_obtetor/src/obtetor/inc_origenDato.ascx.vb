@@ -211,6 +211,9 @@ Partial Class controles_rep_inc_origenDato
     Protected Sub bti_actualizar_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bti_actualizar.Click
         bti_editar.Visible = True
         bti_eliminar.Visible = True
+        bti_editar.Enabled = False
+        bti_eliminar.Enabled = False
+        bti_EditarSP.Enabled = False
         s_enlazarOrigen(a_int_idRegistro.ToString())
     End Sub
 
