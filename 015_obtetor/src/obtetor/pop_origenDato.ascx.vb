@@ -49,6 +49,12 @@ Partial Class controles_rep_pop_origenDato
 
         Dim _objreporteDato As capadatos.samm_datos.rep_origenDato
 
+        Dim _int_duracion As Integer = 0
+        If txt_duracion.Text <> "" AndAlso Not Integer.TryParse(txt_duracion.Text, _int_duracion) Then
+            lbl_mensaje.Text = web.f_str_textoDesdeArchivoRecurso("res_mensajes", "duracionNoValida")
+            Exit Sub
+        End If
+
         ' Record id 0 means insert. Any other id loads the existing record for update.
         If Me.a_int_idRegistro = 0 Then
             _objreporteDato = New capadatos.samm_datos.rep_origenDato(web.f_int_usuarioActual())
@@ -59,8 +65,8 @@ Partial Class controles_rep_pop_origenDato
         With _objreporteDato
             .a_str_origenDato = txt_origenDato.Text
             .a_str_origenDato_codigo = txt_origenCodigo.Text
-            ' An empty duration is saved as 0, and non-numeric text fails the conversion.
-            .a_int_duracion = IIf(txt_duracion.Text <> "", txt_duracion.Text, 0)
+            ' An empty duration is saved as 0, and non-numeric text shows a message instead.
+            .a_int_duracion = _int_duracion
             ' The report id comes from the third field of the popup parameter.
             .a_int_id_reporte = CType(a_obj_pop.a_str_parametro, String).Split("|")(2)
 
