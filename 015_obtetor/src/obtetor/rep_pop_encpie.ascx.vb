@@ -200,6 +200,9 @@ Partial Class controles_rep_pop_encpie
             Next
 
         Next
+        If carpeta.Length = 0 Then
+            Exit Sub
+        End If
         ' The trailing comma is dropped, so "a,b," becomes "a,b".
         Dim sp_archivos = Split(carpeta.Remove(carpeta.Length - (carpeta.Length - carpeta.LastIndexOf(","))), ",")
         comprimir.Comprimir(sp_archivos, HttpContext.Current.Server.MapPath("~/plantillas/reportes.zip"), False, "plantillas\", Nothing)
