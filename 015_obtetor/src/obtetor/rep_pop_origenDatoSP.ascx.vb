@@ -63,6 +63,7 @@ Partial Class controles_rep_pop_origenDatoSP
 
         Catch ex As Exception
             lbl_mensaje.Text = "Error: " & ex.Message
+            cuerpoSP = ""
         End Try
         s_reemplazar(cuerpoSP)
 
@@ -96,7 +97,11 @@ Partial Class controles_rep_pop_origenDatoSP
         origenDato = New capadatos.samm_datos.rep_origenDato(CInt(p_str), -1)
         cuerpoSP = origenDato.a_str_origenDato
 
-        If f_cuerpoSP(cuerpoSP) = web.f_str_textoDesdeArchivoRecurso("res_mensajes", "noSP") Then
+        Dim cuerpoActual As String = f_cuerpoSP(cuerpoSP)
+        If cuerpoActual = "" Then
+            Return False
+        End If
+        If cuerpoActual = web.f_str_textoDesdeArchivoRecurso("res_mensajes", "noSP") Then
             If Not p_str_procedimiento.ToLower.Contains("update") And Not p_str_procedimiento.ToLower.Contains("delete") And Not p_str_procedimiento.ToLower.ToLower.Contains("drop") Then
                 Return True
             End If
