@@ -64,8 +64,8 @@ Partial Class controles_rep_pop_rdlReporte
         End If
         t_obj_reporte.a_str_reporte_codigo = t_obj_reporte.a_str_reporte_codigo.Replace("\", "/")
         If flu_nuevoRdl.HasFile Then
-            t_str_tempSubPath = IIf(t_obj_reporte.a_str_reporte_codigo.Contains("/"), t_obj_reporte.a_str_reporte_codigo.Substring(0, t_obj_reporte.a_str_reporte_codigo.IndexOf("/") + 1), "")
-            Dim p_str_codigoNuevo As String = (flu_nuevoRdl.FileName.Substring(0, flu_nuevoRdl.FileName.Length - 5)).Replace("\", "/")
+            t_str_tempSubPath = IIf(t_obj_reporte.a_str_reporte_codigo.Contains("/"), t_obj_reporte.a_str_reporte_codigo.Substring(0, t_obj_reporte.a_str_reporte_codigo.LastIndexOf("/") + 1), "")
+            Dim p_str_codigoNuevo As String = (System.IO.Path.GetFileNameWithoutExtension(flu_nuevoRdl.FileName)).Replace("\", "/")
             Dim p_archivo_original As String = Server.MapPath("../../reportes/" & t_str_tempSubPath & p_str_codigoNuevo & ".rdlc")
             If Not f_bln_rutaEnReportes(p_archivo_original) Then
                 lbl_mensaje.Text = "Nombre de archivo: " & p_str_codigoNuevo & " no utilizable. Cambiar."
@@ -121,14 +121,13 @@ Partial Class controles_rep_pop_rdlReporte
                                 p_str_mensaje += f_str_subirArchivo(p_archivo_subRdl, p_flu_nuevoSubRdl.PostedFile, "rdlc")
                             End If
                             t_lst_subReporte.Add(p_hdd_nombreRdl.Value.Substring(0, p_hdd_nombreRdl.Value.Length - 5))
-                            lbl_mensaje.Text = p_str_mensaje
-                            s_cargarSubReporte(t_obj_reporte.a_str_reporte_codigo)
                             p_int_actualizados += 1
                         End If
                     End If
                     p_flu_nuevoSubRdl.Enabled = False
                 End If
             Next
+            If p_int_actualizados > 0 Then s_cargarSubReporte(t_obj_reporte.a_str_reporte_codigo)
             lbl_mensaje.Text &= p_str_mensaje
         End If
         t_obj_reporte.a_str_reporte_codigo = IIf(Not t_str_tempSubPath Is Nothing AndAlso t_obj_reporte.a_str_reporte_codigo.Contains(t_str_tempSubPath), t_obj_reporte.a_str_reporte_codigo, t_str_tempSubPath & t_obj_reporte.a_str_reporte_codigo)
