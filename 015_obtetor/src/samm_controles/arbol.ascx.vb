@@ -79,7 +79,7 @@ Partial Class controles_rep_arbol
             While val_path <> ""
                 If val_path.Contains("/") Then
                     For Each nd As TreeNode In nodes
-                        If val_path.Substring(0, val_path.IndexOf("/")) = nd.Value Then
+                        If val_path.Substring(0, val_path.IndexOf("/")) = nd.Value AndAlso nd.ChildNodes.Count > 0 Then
                             nd.Expand()
                             pnode = nd
                             val_path = val_path.Substring(val_path.IndexOf("/") + 1)
@@ -318,7 +318,7 @@ Partial Class controles_rep_arbol
         End If
         For Each key As String In Request.QueryString.AllKeys
             If key <> "r" Then
-                url = url & "&" & key & "=" & Request.QueryString(key)
+                url = url & "&" & key & "=" & HttpUtility.UrlEncode(Request.QueryString(key))
             End If
         Next
 
