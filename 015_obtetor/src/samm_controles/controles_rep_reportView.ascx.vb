@@ -16,6 +16,7 @@ Partial Class controles_rep_reportView
     Inherits System.Web.UI.UserControl
     Private m_dttV_datos As ArrayList
     Private m_bol_ejecutoSubReporte As Boolean = False
+    Private m_str_archivoZip As String = "soportes.zip"
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
         rpvGrafica.LocalReport.ExecuteReportInCurrentAppDomain(Reflection.Assembly.GetExecutingAssembly.Evidence)
         'adicionar ensambaldos aqui
@@ -142,7 +143,7 @@ Partial Class controles_rep_reportView
                     If Directory.Exists(l_str_path) Then
                         Dim l_str_archivosDirectorio() As String = Directory.GetFiles(l_str_path)
                         For Each l_file As String In l_str_archivosDirectorio
-                            For l_int_i As Integer = 0 To l_str_archivosDirectorio.Length - 1
+                            For l_int_i As Integer = Array.IndexOf(l_str_archivosDirectorio, l_file) To Array.IndexOf(l_str_archivosDirectorio, l_file)
                                 Dim l_int_inicio As Integer = l_str_archivosDirectorio(l_int_i).IndexOf(p_str_tabla & "\") + p_str_tabla.Length + 1
                                 Dim l_str_archivoAuxiliar As String = l_str_archivosDirectorio(l_int_i).Substring(l_int_inicio).TrimStart
                                 Dim l_int_fin As Integer = l_str_archivosDirectorio(l_int_i).Substring(l_int_inicio).TrimStart.IndexOf("\")
@@ -168,12 +169,13 @@ Partial Class controles_rep_reportView
             l_archivos = Split(l_str_archivosEnCarpeta.Remove(l_str_archivosEnCarpeta.Length - (l_str_archivosEnCarpeta.Length - l_str_archivosEnCarpeta.LastIndexOf(","))), ",")
             l_archivosrename = Split(l_str_archivosEnCarpetaRename.Remove(l_str_archivosEnCarpetaRename.Length - (l_str_archivosEnCarpetaRename.Length - l_str_archivosEnCarpetaRename.LastIndexOf(","))), ",")
         End If
-        l_zipUtil.Comprimir(l_archivos, HttpContext.Current.Server.MapPath("~/plantillas/temp/soportes.zip"), False, "archivos\", l_archivosrename)
+        m_str_archivoZip = "soportes_" & System.Guid.NewGuid().ToString("N") & ".zip"
+        l_zipUtil.Comprimir(l_archivos, HttpContext.Current.Server.MapPath("~/plantillas/temp/" & m_str_archivoZip), False, "archivos\", l_archivosrename)
     End Sub
     Protected Sub btn_exportarZIP_Click(sender As Object, e As EventArgs) Handles btn_exportarZIP.Click
         s_validarPermisosReportes()
         s_comprimir(CInt(Request.QueryString("r")), "doc_documento_ot")
-        Response.Redirect("../../plantillas/temp/soportes.zip")
+        Response.Redirect("../../plantillas/temp/" & m_str_archivoZip)
     End Sub
 
     Protected Sub btn_exportarEnBlanco_Click(sender As Object, e As EventArgs) Handles btn_exportarEnBlanco.Click
@@ -182,7 +184,7 @@ Partial Class controles_rep_reportView
             If l_str_key = "id" Then
                 l_str_url &= "&" & l_str_key & "=-1"
             Else
-                l_str_url &= "&" & l_str_key & "=" & Request.QueryString(l_str_key)
+                l_str_url &= "&" & l_str_key & "=" & HttpUtility.UrlEncode(Request.QueryString(l_str_key))
             End If
         Next
         Response.Redirect(getIndicadorPage() & "?" & l_str_url.Substring(1))
@@ -340,7 +342,7 @@ Partial Class controles_rep_reportView
             ElseIf l_dr("id_tipo") = enu_tipoCampoReporte.Booleano Then
                 l_dr("tipo") = "bit"
             End If
-            If l_dr("valor") = "" AndAlso l_dr("id_tipo") <> enu_tipoCampoReporte.Fecha Then
+            If l_dr("valor").ToString = "" AndAlso l_dr("id_tipo") <> enu_tipoCampoReporte.Fecha Then
                 l_dr("valor") = Request.QueryString.Item(l_dr("campo"))
             End If
 
@@ -600,7 +602,7 @@ Partial Class controles_rep_reportView
         Dim l_str_filtros As String = ""
 
         For Each l_str_campos_querystring As String In Request.QueryString.AllKeys
-            l_str_filtros &= "&" & l_str_campos_querystring & "=" & Request.QueryString(l_str_campos_querystring)
+            l_str_filtros &= "&" & l_str_campos_querystring & "=" & HttpUtility.UrlEncode(Request.QueryString(l_str_campos_querystring))
         Next
         If l_str_filtros = "" Then
             Return ""
