@@ -122,8 +122,13 @@ Partial Class controles_rep_filtro
                         End If
                         l_rbl_bit = CType(i.FindControl("rbl_bit"), RadioButtonList)
                         If l_rbl_bit.Visible Then
-                            Dim l_str_valor As String = l_arr_campos(1).ToString.Replace("%2c", ",").ToString
-                            l_rbl_bit.SelectedValue = l_arr_campos(1).ToString
+                            l_lbl_campo = CType(i.FindControl("lbl_campo"), Label)
+                            loBolExistePropiedad = l_lbl_campo.Text.Contains(l_str_col)
+                            If loBolExistePropiedad Then
+                                Dim l_str_valor As String = l_arr_campos(1).ToString.Replace("%2c", ",").ToString
+                                l_rbl_bit.SelectedValue = l_arr_campos(1).ToString
+                                Exit For
+                            End If
                         End If
                     End If
                 Next
@@ -341,10 +346,10 @@ Partial Class controles_rep_filtro
             If l_bus_multi.a_bol_postBack And l_bus_multi.Visible Then
                 For Each l_dit_item In Me.grd_filtro.Items
                     l_lbl_campo = CType(l_dit_item.FindControl("lbl_filtro"), Label)
-                    l_bus_multiple = CType(l_dit_item.FindControl("bus_avanzada"), controles_general_busquedaAvanzadaMultiple)
+                    l_bus_multiple = CType(l_dit_item.FindControl("bus_multiple"), controles_general_busquedaAvanzadaMultiple)
                     If l_lbl_campo.Text.Contains("=") And Not l_lbl_campo.Text = "1=1" And l_bus_multiple.Visible Then
-                        If samm_logica.Aplicacion.f_str_nombreTabla(l_lbl_campo.Text.Split("=")(0).Substring(3)) = l_bus_control.a_str_tabla Then
-                            CType(l_bus_multiple, busquedaAvanzada).a_str_filtros = l_lbl_campo.Text & l_bus_control.ValorSeleccionado
+                        If samm_logica.Aplicacion.f_str_nombreTabla(l_lbl_campo.Text.Split("=")(0).Substring(3)) = CType(l_bus_multi, busquedaAvanzada).a_str_tabla Then
+                            CType(l_bus_multiple, busquedaAvanzada).a_str_filtros = l_lbl_campo.Text & l_bus_multi.ValorSeleccionado
                             CType(l_bus_multiple, busquedaAvanzada).a_bln_obligatorio = False
                             l_bus_multiple.s_enlazar()
                         End If
@@ -387,14 +392,14 @@ Partial Class controles_rep_filtro
                         Next
                     Else
                         'Si el valor de la bus_av tercero es -1
-                        loBusMOrigen = CType(sender, controles_general_busquedaAvanzadaMultiple)
+                        loBusMOrigen = TryCast(sender, controles_general_busquedaAvanzadaMultiple)
                         Dim l_int_quitadasUsuario As Integer = 0
                         Dim l_int_quitadosClientes As Integer = 0
 
                         For Each loDIT In Me.grd_filtro.Items
                             loBUS = CType(loDIT.FindControl("bus_avanzada"), busquedaAvanzada)
                             If loBUS.a_str_tabla = "ter_sucursal" Then
-                                loBUS.a_str_filtros = " id_tercero in (" & loBusMOrigen.ValorSeleccionado & ")"
+                                loBUS.a_str_filtros = " id_tercero in (" & If(loBusMOrigen Is Nothing, CStr(l_bus_control.ValorSeleccionado), loBusMOrigen.ValorSeleccionado) & ")"
                                 loBUS.s_enlazar()
                             End If
 
@@ -426,13 +431,13 @@ Partial Class controles_rep_filtro
                             End If
                         Next
                     Else
-                        l_bus_multipleOrigen = CType(sender, controles_general_busquedaAvanzadaMultiple)
+                        l_bus_multipleOrigen = TryCast(sender, controles_general_busquedaAvanzadaMultiple)
                         Dim l_int_quitadasUsuario As Integer = 0
                         Dim l_int_quitadosClientes As Integer = 0
                         For Each l_dit_item4 In Me.grd_filtro.Items
                             l_bus3 = CType(l_dit_item4.FindControl("bus_avanzada"), busquedaAvanzada)
                             If l_bus3.a_str_tabla = "equ_equipo" Then
-                                l_bus3.a_str_filtros = " id_sucursal in (" & l_bus_multipleOrigen.ValorSeleccionado & ")"
+                                l_bus3.a_str_filtros = " id_sucursal in (" & If(l_bus_multipleOrigen Is Nothing, CStr(l_bus_control.ValorSeleccionado), l_bus_multipleOrigen.ValorSeleccionado) & ")"
                                 l_bus3.s_enlazar()
                             End If
 
@@ -591,7 +596,7 @@ Partial Class controles_rep_filtro
             If l_txt_valor.Visible Then
                 If l_txt_valor.Text <> "" Then
                     l_lbl_campo = CType(i.FindControl("lbl_campo"), Label)
-                    l_str_val &= "&" & l_lbl_campo.Text & "=" & l_txt_valor.Text
+                    l_str_val &= "&" & l_lbl_campo.Text & "=" & HttpUtility.UrlEncode(l_txt_valor.Text)
                 End If
             Else
                 l_txt_valor = CType(i.FindControl("txt_numero"), TextBox)
@@ -909,7 +914,7 @@ Partial Class controles_rep_filtro
                 loLbl = CType(loDtiFiltro.FindControl("lbl_valor"), Label)
                 If IsNumeric(loLbl.Text) Then
 
-                    loBus.ValorSeleccionado = loLbl.Text
+                    loControl.ValorSeleccionado = loLbl.Text
                 End If
             End If
 
