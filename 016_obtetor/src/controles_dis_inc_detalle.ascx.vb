@@ -73,12 +73,12 @@ Partial Class controles_dis_inc_detalle
 
 
                         ' A minimum and maximum of 0 both mean no limit is set, so the validator
-                        ' is turned off. Setting only one of them still applies the range with the
-                        ' other end at 0.
+                        ' is turned off. Setting only a maximum applies the range from 0; a positive
+                        ' minimum with no maximum leaves the upper end open.
                         If obraCatalogo.a_dbl_valorMinimo <> 0 Or obraCatalogo.a_dbl_valorMaximo <> 0 Then
                             With CType(e.Row.FindControl("rnv_cantidad"), RangeValidator)
                                 .MinimumValue = obraCatalogo.a_dbl_valorMinimo
-                                .MaximumValue = obraCatalogo.a_dbl_valorMaximo
+                                .MaximumValue = If(obraCatalogo.a_dbl_valorMaximo = 0 AndAlso obraCatalogo.a_dbl_valorMinimo > 0, Long.MaxValue.ToString, obraCatalogo.a_dbl_valorMaximo.ToString)
                                 ' Double makes the validator compare numbers rather than text, so
                                 ' "9" is not treated as greater than "10".
                                 .Type = ValidationDataType.Double
@@ -95,7 +95,7 @@ Partial Class controles_dis_inc_detalle
                         If obraCatalogo.a_dbl_valorMinimo <> 0 Or obraCatalogo.a_dbl_valorMaximo <> 0 Then
                             With CType(e.Row.FindControl("rnv_cantidad"), RangeValidator)
                                 .MinimumValue = obraCatalogo.a_dbl_valorMinimo
-                                .MaximumValue = obraCatalogo.a_dbl_valorMaximo
+                                .MaximumValue = If(obraCatalogo.a_dbl_valorMaximo = 0 AndAlso obraCatalogo.a_dbl_valorMinimo > 0, Long.MaxValue.ToString, obraCatalogo.a_dbl_valorMaximo.ToString)
                                 .Type = ValidationDataType.Double
                             End With
                         Else
@@ -111,7 +111,7 @@ Partial Class controles_dis_inc_detalle
                     If obraCatalogo.a_dbl_valorMinimo <> 0 Or obraCatalogo.a_dbl_valorMaximo <> 0 Then
                         With CType(e.Row.FindControl("rnv_cantidad"), RangeValidator)
                             .MinimumValue = obraCatalogo.a_dbl_valorMinimo
-                            .MaximumValue = obraCatalogo.a_dbl_valorMaximo
+                            .MaximumValue = If(obraCatalogo.a_dbl_valorMaximo = 0 AndAlso obraCatalogo.a_dbl_valorMinimo > 0, Long.MaxValue.ToString, obraCatalogo.a_dbl_valorMaximo.ToString)
                             .Type = ValidationDataType.Double
                         End With
                     Else
@@ -197,7 +197,10 @@ Partial Class controles_dis_inc_detalle
                 End If
             Next
             ' Both queries sort by subtype so that each subtype forms one run and gets one
-            ' heading. Rows added above are placed at the end and form their own runs.
+            ' heading. Rows added above are placed at the end, so the table is sorted by subtype
+            ' again before grouping.
+            dtt.DefaultView.Sort = "subtipo"
+            dtt = dtt.DefaultView.ToTable()
             f_dtt_agruparXsubtipoCatalogo(dtt)
             grd_catalogo.DataSource = dtt
             grd_catalogo.DataBind()
@@ -304,7 +307,7 @@ Partial Class controles_dis_inc_detalle
             ' flag and notes.
             If EsNumero(txt.Text) Then
                 Double.TryParse(CType(row.FindControl("txt_cantidad"), TextBox).Text, cantidad)
-                valorunitario = CType(row.FindControl("txt_valorUnitario"), TextBox).Text
+                Double.TryParse(CType(row.FindControl("txt_valorUnitario"), TextBox).Text, valorunitario)
                 observaciones = CType(row.FindControl("txt_observaciones"), TextBox).Text
                 If idCatalogo > 0 Then
                     objCatalogo = New dis_evento_catalogo(idCatalogo, web.f_int_usuarioActual)
