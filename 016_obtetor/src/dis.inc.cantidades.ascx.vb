@@ -146,11 +146,11 @@ Partial Class controles_dis_inc_cantidades
             lbl = DirectCast(row.FindControl("lbl_id"), Label)
             Dim obraCatalogo As New dis_obra_catalogo(CInt(lbl.Text), f_int_usuarioActual)
             txt = DirectCast(row.FindControl("txt_cantidad"), TextBox)
-            obraCatalogo.a_dbl_cantidad = CDbl(txt.Text)
+            If txt.Text <> String.Empty Then obraCatalogo.a_dbl_cantidad = CDbl(txt.Text)
             txt = DirectCast(row.FindControl("txt_valorUnitario"), TextBox)
-            obraCatalogo.a_dbl_valorUnitario = CDbl(txt.Text)
+            If txt.Text <> String.Empty Then obraCatalogo.a_dbl_valorUnitario = CDbl(txt.Text)
             txt = DirectCast(row.FindControl("txt_promediodia"), TextBox)
-            obraCatalogo.a_dbl_promedioDia = CDbl(txt.Text)
+            If txt.Text <> String.Empty Then obraCatalogo.a_dbl_promedioDia = CDbl(txt.Text)
             txt = DirectCast(row.FindControl("txt_valorMaximo"), TextBox)
             ' An empty box leaves the limit at whatever value the loaded object already holds, so
             ' clearing the field does not reset it to zero.
@@ -183,6 +183,7 @@ Partial Class controles_dis_inc_cantidades
             ' item reactivate it.
             obraCatalogo.a_bol_active = False
             obraCatalogo.f_strActivar(Nothing)
+            a_int_indiceSeleccionado = -1
         End If
     End Sub
 End Class
