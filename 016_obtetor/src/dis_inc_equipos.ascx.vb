@@ -21,7 +21,7 @@ Partial Class controles_dis_inc_equipos
             ' The key filter accepts the current culture's decimal separator, the same culture
             ' CDbl uses when s_actualizar reads these hours.
             txt_horas.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,false,true,'" _
-            & Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator & "');"
+            & Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator & "');"
             ' Clicking the equipment or serial cell posts back "Select$" plus the row index, which
             ' raises SelectedIndexChanging and stores that row for removal.
             e.Row.Cells(2).Attributes("OnClick") = Page.ClientScript.GetPostBackClientHyperlink(Me.grd_equipos, _
@@ -140,6 +140,7 @@ Partial Class controles_dis_inc_equipos
         bti_aceptar.Visible = False
         bti_eliminar.Visible = False
         grd_equipos.Visible = False
+        chb_noObra.Visible = False
 
     End Sub
 
@@ -237,6 +238,7 @@ Partial Class controles_dis_inc_equipos
 
             dis_obra_equipo.a_bol_active = False
             dis_obra_equipo.f_strActivar(Nothing)
+            a_int_indiceSeleccionado = -1
         End If
 
 
