@@ -38,7 +38,7 @@ Public Class controles_gui_pop_cargarAyuda
         Dim nombreArchivo As String = fulNuevoArchivo.FileName
         nombreArchivo = nombreArchivo.Replace(".html", "")
         v_ayuda.a_str_ayuda_codigo = nombreArchivo
-        v_ayuda.f_strActualizar(Nothing)
+        If v_str_respuesta = "" Then v_ayuda.f_strActualizar(Nothing)
         If v_str_respuesta = "" Then
             lbl_mensaje.Text = samm_web.web.f_str_textoDesdeArchivoRecurso("res_etiquetas_gui", "carga_correcta")
         Else
