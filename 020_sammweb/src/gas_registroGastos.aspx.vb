@@ -81,9 +81,9 @@ Public Partial Class forms_gas_gas_registroGastos
             Case Else
                 popup.a_str_titulo = rm.GetString(p_str_comando.Split("|"c)(1))
                 popup.a_str_control = l_str_carpeta & "/" & p_str_comando.Split("|"c)(1) & ".ascx"
-                ' This is the id stored by the last save on this page, or 0 if nothing has been
-                ' saved yet.
-                popup.a_str_parametro = m_int_idGasto
+                ' This is the id of the expense currently selected, which a save on this page
+                ' also sets.
+                popup.a_str_parametro = bus_gasto.ValorSeleccionado
                 popup.a_bol_visible = True
         End Select
     End Sub
@@ -174,7 +174,7 @@ Public Partial Class forms_gas_gas_registroGastos
         bti_aceptar.Visible = False
 
 
-        IIf(IsPostBack = False, bti_imprimirReporteGasto.OnClientClick = "javascript: popup_ventanaNuevo('gas_detalleGasto','imp');return false;", bti_imprimirReporteGasto.OnClientClick = bti_imprimirReporteGasto.OnClientClick)
+        If IsPostBack = False Then bti_imprimirReporteGasto.OnClientClick = "javascript: popup_ventanaNuevo('gas_detalleGasto','imp');return false;"
 
         Dim l_int_idEstado As Integer = 0
         ' If no CER state exists, the id stays 0 and the expense filter excludes only state 0.
@@ -394,7 +394,7 @@ Public Partial Class forms_gas_gas_registroGastos
             s_enlazarGrilla(bus_tipoGasto.ValorSeleccionado, bus_gasto.ValorSeleccionado)
 
             For Each l_grv_fila As GridViewRow In grd_gastos.Rows
-                If Not CType(l_grv_fila.FindControl("txt_cantidad"), TextBox).Text = "" And CType(l_grv_fila.FindControl("txt_valor"), TextBox).Text Then
+                If Not CType(l_grv_fila.FindControl("txt_cantidad"), TextBox).Text = "" And Not CType(l_grv_fila.FindControl("txt_valor"), TextBox).Text = "" Then
                     CType(l_grv_fila.FindControl("lbl_total"), Label).Text = CType(l_grv_fila.FindControl("txt_cantidad"), TextBox).Text * CType(l_grv_fila.FindControl("txt_valor"), TextBox).Text
                     l_dbl_valTotal += CType(l_grv_fila.FindControl("txt_cantidad"), TextBox).Text * CType(l_grv_fila.FindControl("txt_valor"), TextBox).Text
                 End If
