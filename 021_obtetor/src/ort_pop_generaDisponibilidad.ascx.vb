@@ -184,11 +184,10 @@ Partial Class controles_ort_pop_generaDisponibilidad
 
                 If (p_str.Split("_")(3).Contains("/")) Then
                     fecFechaIni.FechaSeleccionada = CDate(p_str.Split("_")(3))
+                    fecFechaIni.FechaSeleccionada = fecFechaIni.FechaSeleccionada.AddDays(p_str.Split("_")(0))
                 Else
                     fecFechaIni.FechaSeleccionada = CDate(p_str.Split("_")(2))
                 End If
-
-                fecFechaIni.FechaSeleccionada = fecFechaIni.FechaSeleccionada.AddDays(p_str.Split("_")(0))
 
                 fecFechaFin.FechaSeleccionada = fecFechaIni.FechaSeleccionada
                 ' An hour and minute of "0" leave the start hour at DateTime.MinValue rather than
@@ -416,7 +415,9 @@ Partial Class controles_ort_pop_generaDisponibilidad
             Me.s_establecerParametro(a_obj_pop.a_str_parametro)
         End If
 
-        s_enlazarDias()
+        If Not IsPostBack Then
+            s_enlazarDias()
+        End If
     End Sub
 
 #Region "OT"
