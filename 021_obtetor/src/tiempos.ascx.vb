@@ -95,11 +95,13 @@ Partial Class controles_ort_inc_tiempos
         End If
 
         ' The column is added empty so the display table built below copies it too.
-        lo_dtt_tiempos.Columns.Add("hasta_h", GetType(Date))
+        If Not lo_dtt_tiempos Is Nothing Then
+            lo_dtt_tiempos.Columns.Add("hasta_h", GetType(Date))
 
-        For Each lo_col As DataColumn In lo_dtt_tiempos.Columns
-            ll_dtt_otro.Columns.Add(lo_col.ColumnName, lo_col.DataType)
-        Next
+            For Each lo_col As DataColumn In lo_dtt_tiempos.Columns
+                ll_dtt_otro.Columns.Add(lo_col.ColumnName, lo_col.DataType)
+            Next
+        End If
 
         'Ciclo que permite obtener las actividades y cargarlas en el datatable a mostrar
         If Not lo_dtt_tiempos Is Nothing AndAlso lo_dtt_tiempos.Rows.Count > 0 Then
@@ -121,7 +123,7 @@ Partial Class controles_ort_inc_tiempos
                 If Not lb_bol_activada Then
                     ' Only rows of the current activity survive the filter. The query sorts by
                     ' desde_fh, so the first match is that activity's earliest programming.
-                    ll_dtv_busqueda.RowFilter = "id_catalogo.actividad='" & lo_dtt_tiempos.Rows(li_int_filas)("id_catalogo.actividad").ToString() & "'"
+                    ll_dtv_busqueda.RowFilter = "[id_catalogo.actividad]='" & lo_dtt_tiempos.Rows(li_int_filas)("id_catalogo.actividad").ToString() & "'"
                     'Variable que identifica a cada fila del datatable para hacer un recorrido
                     'Se recorre encontrando todas las filas que cumplen la condición 
                     For i = 0 To ll_dtv_busqueda.ToTable().Rows.Count - 1
@@ -171,11 +173,13 @@ Partial Class controles_ort_inc_tiempos
             End If
         End If
         'Se cargan las actividades a las que se le asignará tiempo
-        Ort_actividades2.a_int_idReporte = lo_obj_programacion.a_int_id_reporteTecnico
-        Ort_actividades2.a_int_idOt = lo_obj_programacion.a_int_id_documento_ot
-        Ort_actividades2.a_bol_ocultarBoton = True
-        Ort_actividades2.a_bol_tab = True
-        Ort_actividades2.s_enlazar(lo_obj_programacion.a_int_id_reporteTecnico)
+        If Not lo_obj_programacion Is Nothing Then
+            Ort_actividades2.a_int_idReporte = lo_obj_programacion.a_int_id_reporteTecnico
+            Ort_actividades2.a_int_idOt = lo_obj_programacion.a_int_id_documento_ot
+            Ort_actividades2.a_bol_ocultarBoton = True
+            Ort_actividades2.a_bol_tab = True
+            Ort_actividades2.s_enlazar(lo_obj_programacion.a_int_id_reporteTecnico)
+        End If
 
         s_asociarTempario()
 
