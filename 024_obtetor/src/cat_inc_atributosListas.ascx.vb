@@ -418,6 +418,9 @@ Public Class controles_cat_inc_atributosListas
         Next
 
         s_cargargrilla()
+        If l_str_error <> "" Then
+            ScriptManager.RegisterStartupScript(Me, Me.GetType(), "errorEliminarAtributo", "alert('" & System.Web.HttpUtility.JavaScriptStringEncode(l_str_error) & "');", True)
+        End If
     End Sub
 
 
