@@ -161,9 +161,9 @@ Partial Class controles_cat_pop_importarSaldosIni
         Dim t_int_codigo As Integer = 0
 
         Dim t_obj_bodega As New gen_bodega(f_int_usuarioActual)
-        ' The sheet is read again here. Rows are processed only if no message has been appended to
-        ' the log so far.
-        txtLog.Text &= Me.f_str_cargarHoja("*", txt_hoja.Text)
+        ' The sheet is read again here and the log starts over with its result. Rows are processed
+        ' only if reading the sheet gave no message.
+        txtLog.Text = Me.f_str_cargarHoja("*", txt_hoja.Text)
 
         If Not Me.m_dtt_archivo Is Nothing Then
             If txtLog.Text = "" Then
@@ -177,18 +177,19 @@ Partial Class controles_cat_pop_importarSaldosIni
                 Dim t_obj_catalogo_bodega As cat_catalogo_bodega
                 Dim t_dttBodegaSaldo As DataTable = gen_bodega.f_dttgen_bodegas("active=1", "", "id, bodega", f_str_empresaActual("cat_catalogo_bodega"))
                 For Each t_dtr_CatBod As DataRow In m_dtt_archivo.Rows
-                    ' Per-row state is reset here; the warehouse id and object are not.
+                    ' Per-row state is reset here, including the warehouse id and object.
+                    t_int_codigo = 0
+                    t_obj_bodega = New gen_bodega(f_int_usuarioActual)
                     t_str_modificar = ""
                     t_int_existe_Loc = -1
                     t_str_mensajeLog = ""
                     If f_bol_validarFila(t_dtr_CatBod) Then
                         'id de la bodega
                         For Each t_dtr_bodegaSaldo As DataRow In t_dttBodegaSaldo.Rows
-                            ' Case-insensitive match on the warehouse name. If nothing matches,
-                            ' t_int_codigo and t_obj_bodega keep the previous row's values (0 and
-                            ' an empty warehouse for the first row). The warehouse column must be
-                            ' mapped, since its index is used here without the -1 check.
-                            If String.Compare(CStr(t_dtr_bodegaSaldo("bodega")), CStr(t_dtr_CatBod(f_int_valorSeleccionadoDRP(drp_bodega))), True) = 0 Then
+                            ' Case-insensitive match on the warehouse name, only when its column
+                            ' is mapped. If nothing matches, t_int_codigo and t_obj_bodega keep
+                            ' the values set at the start of the row (0 and an empty warehouse).
+                            If f_int_valorSeleccionadoDRP(drp_bodega) > -1 AndAlso String.Compare(CStr(t_dtr_bodegaSaldo("bodega")), CStr(t_dtr_CatBod(f_int_valorSeleccionadoDRP(drp_bodega))), True) = 0 Then
                                 t_int_codigo = t_dtr_bodegaSaldo("id")
                                 t_obj_bodega = New gen_bodega(t_int_codigo, f_int_usuarioActual)
                             End If
@@ -199,13 +200,13 @@ Partial Class controles_cat_pop_importarSaldosIni
                         ' same file is found here and takes the update path.
                         t_dtv_catals = New DataView(cat_catalogo_bodega.f_dttcat_catalogo_bodegas("", "", "id,id_catalogo,cat_catalogo_codigoInventario as codigoInventario,id_bodega", f_str_empresaActual("cat_catalogo_bodega")))
                         ' Row values are concatenated into the filter text.
-                        t_dtv_catals.RowFilter = "codigoInventario='" & t_dtr_CatBod(f_int_valorSeleccionadoDRP(drp_catalogo_codigo)) & "' and  id_bodega=" & t_int_codigo
+                        t_dtv_catals.RowFilter = "codigoInventario='" & CStr(t_dtr_CatBod(f_int_valorSeleccionadoDRP(drp_catalogo_codigo))).Replace("'", "''") & "' and  id_bodega=" & t_int_codigo
 
                         If t_dtv_catals.ToTable.Rows.Count > 0 Then
                             t_obj_catalogo_bodega = New cat_catalogo_bodega(t_dtv_catals.ToTable.Rows(0)("id"), f_int_usuarioActual)
                             s_modificarDatos(t_obj_catalogo_bodega, t_dtr_CatBod, t_int_codigo)
                             ' Locations are kept only for warehouses that use them.
-                            If t_obj_bodega.a_bol_usaLocalizacion Then
+                            If t_obj_bodega.a_bol_usaLocalizacion AndAlso f_int_valorSeleccionadoDRP(drp_localizacion) > -1 Then
                                 t_dtv_localizaciones.RowFilter = "localizacion='" & t_dtr_CatBod(f_int_valorSeleccionadoDRP(drp_localizacion)) & "' and id_catalogo_bodega=" & t_obj_catalogo_bodega.a_int_id
                                 If t_dtv_localizaciones.ToTable.Rows.Count > 0 Then
                                     t_obj_LOC = New gen_localizacion(t_dtv_localizaciones.ToTable.Rows(0)("id"), f_int_usuarioActual)
@@ -222,7 +223,7 @@ Partial Class controles_cat_pop_importarSaldosIni
                             t_int_actualizados += 1
                         Else
 
-                            t_dtv_catalogos.RowFilter = "codigoInventario='" & t_dtr_CatBod(f_int_valorSeleccionadoDRP(drp_catalogo_codigo)) & "'"
+                            t_dtv_catalogos.RowFilter = "codigoInventario='" & CStr(t_dtr_CatBod(f_int_valorSeleccionadoDRP(drp_catalogo_codigo))).Replace("'", "''") & "'"
 
                             t_obj_catalogo_bodega = New cat_catalogo_bodega(f_int_usuarioActual)
                             s_modificarDatos(t_obj_catalogo_bodega, t_dtr_CatBod, t_int_codigo)
@@ -233,7 +234,7 @@ Partial Class controles_cat_pop_importarSaldosIni
 
                                 ' Runs after the insert because the location lookup and link use
                                 ' a_int_id of the catalog-warehouse record.
-                                If t_obj_bodega.a_bol_usaLocalizacion Then
+                                If t_obj_bodega.a_bol_usaLocalizacion AndAlso f_int_valorSeleccionadoDRP(drp_localizacion) > -1 Then
                                     t_dtv_localizaciones.RowFilter = "localizacion='" & t_dtr_CatBod(f_int_valorSeleccionadoDRP(drp_localizacion)) & "' and id_catalogo_bodega=" & t_obj_catalogo_bodega.a_int_id
                                     If t_dtv_localizaciones.ToTable.Rows.Count > 0 Then
                                         t_obj_LOC = New gen_localizacion(t_dtv_localizaciones.ToTable.Rows(0)("id"), f_int_usuarioActual)
