@@ -133,7 +133,9 @@ Partial Class controles_cat_pop_valoresDefectoAtributos
             drpOrden.DataValueField = "id"
             drpOrden.DataBind()
 
-            drpOrden.SelectedValue = Convert.ToInt64(lbl_orden.Text)
+            If drpOrden.Items.FindByValue(lbl_orden.Text.Trim()) IsNot Nothing Then
+                drpOrden.SelectedValue = Convert.ToInt64(lbl_orden.Text)
+            End If
             drpOrden.Items.Insert(0, New ListItem(Resources.res_controles.seleccioneLista, 0))
         Next
 
@@ -197,7 +199,7 @@ Partial Class controles_cat_pop_valoresDefectoAtributos
             If (CType(fila.FindControl("lbl_id_tipo"), Label).Text = 3) Then
                 Dim txt As samm_controles.controles_general_fechaAvanzada = CType(fila.FindControl("fecvalor"), samm_controles.controles_general_fechaAvanzada)
                 Dim fec As Date = txt.FechaSeleccionada
-                If (Not fec.ToString = "") Then
+                If (fec <> Date.MinValue) Then
                     c_c.a_str_catalogo_equipo_atributo = txt.FechaSeleccionada.ToString
                 Else
                     c_c.a_str_catalogo_equipo_atributo = 0
