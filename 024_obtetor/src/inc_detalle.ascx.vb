@@ -79,9 +79,16 @@ Partial Class controles_cat_inc_detalle
         Dim gvr_row As GridViewRow
         Dim dtt_detalle As cat_detalleRepuesto
         For Each gvr_row In gri_repuestos.Rows
+            Dim dbl_cantidad As Double
+            If Not Double.TryParse(CType(gvr_row.FindControl("txt_cantidad"), TextBox).Text, dbl_cantidad) Then
+                lbl_mensaje.Text = Resources.res_mensajes.errorGuardar
+                Exit Sub
+            End If
+        Next
+        For Each gvr_row In gri_repuestos.Rows
             dtt_detalle = New cat_detalleRepuesto(CType(gvr_row.FindControl("lbl_id"), Label).Text, web.f_int_usuarioActual)
-            ' The text is converted implicitly to Double, so an empty or non-numeric quantity
-            ' throws before that row is saved.
+            ' The text is converted implicitly to Double. Every quantity was checked above, so an
+            ' empty or non-numeric one stops the save before any row is written.
             dtt_detalle.a_dbl_cantidad = CType(gvr_row.FindControl("txt_cantidad"), TextBox).Text
             dtt_detalle.f_strActualizar()
             s_enlazar(a_int_idRegistro)
@@ -151,7 +158,7 @@ Partial Class controles_cat_inc_detalle
         Dim dtt_detalle As New cat_detalleRepuesto(CType(gri_repuestos.SelectedRow.FindControl("lbl_id"), Label).Text, web.f_int_usuarioActual)
         dtt_detalle.a_bol_active = False
         dtt_detalle.f_strActivar(Nothing)
-        s_enlazarGrilla()
+        s_enlazar(a_int_idRegistro)
     End Sub
 
 #End Region
