@@ -23,6 +23,10 @@ Partial Class controles_cat_inc_modelosReemplazo
         'Formar hojas (aquellos equipos que no tienen profundidad
 
         s_crearHojas(e.Node.ChildNodes, e.Node.Value)
+
+        If m_dtt_equipos IsNot Nothing Then
+            s_enlazarVersiones(CInt(e.Node.Value.Split("_")(0)), e.Node.ChildNodes)
+        End If
     End Sub
 
     Protected Sub bti_aceptar_Click(sender As Object, e As ImageClickEventArgs) Handles bti_aceptar.Click
