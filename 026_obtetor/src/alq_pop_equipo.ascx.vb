@@ -50,6 +50,7 @@ Partial Class controles_alq_pop_equipo
         Dim arr_seleccionada As String
         Dim dlleAlquiler As equ_detalleAlquiler
         arr_seleccionada = CType(bus_equipo.ValorSeleccionado, String)
+        If String.IsNullOrEmpty(arr_seleccionada) Then Exit Sub
         For Each str_id As String In arr_seleccionada.Split(",")
             dlleAlquiler = New equ_detalleAlquiler(samm_web.web.f_int_usuarioActual)
             dlleAlquiler.a_int_id_equipo = str_id
