@@ -60,6 +60,8 @@ Partial Class controles_alq_pop_sucursal
         Next
         If str_accionEjecutada = "" Then
             OnAceptar(Me, New CommandEventArgs("consultar", ""))
+        Else
+            Throw New Exception(str_accionEjecutada)
         End If
     End Sub
 End Class
