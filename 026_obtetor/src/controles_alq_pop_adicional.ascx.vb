@@ -72,10 +72,13 @@ Partial Class controles_alq_pop_adicional
         Dim l_fab As samcore.IConfiguracion = samcore.FabricaConfiguracion.f_obj_obtenerconfiguracion()
         ' Values are passed as raw text, not parsed or checked here, together with the current
         ' user's id.
-        l_fab.f_str_editarAdicional(btn_editar.CommandArgument, txt_item.Text, txt_detalle.Text, _
+        Dim l_str_error As String = l_fab.f_str_editarAdicional(btn_editar.CommandArgument, txt_item.Text, txt_detalle.Text, _
                                     txt_valor.Text, txt_cantidad.Text, txt_descuento.Text, _
                                     txt_iva.Text, samm_web.web.f_int_usuarioActual())
-        ' Raised only after the save, so the host reloads the line list with the new values.
+        If Not String.IsNullOrEmpty(l_str_error) Then
+            Throw New System.ApplicationException(l_str_error)
+        End If
+        ' Raised only after a successful save, so the host reloads the line list with the new values.
         MyBase.OnAceptar(Me, New System.Web.UI.WebControls.CommandEventArgs("cargarAdicional", ""))
     End Sub
 
