@@ -35,7 +35,7 @@ Partial Class controles_alq_pop_repuestos
         Dim componente_detallealquiler As capadatos.samm_datos.equ_detalleAlquiler
         ' The selection is a comma-separated list of catalog ids. One rental detail is inserted
         ' per id, and every detail gets the same dispatch and return dates.
-        For Each id As String In bus_repuesto.ValorSeleccionado.Split(",")
+        For Each id As String In bus_repuesto.ValorSeleccionado.Split(New Char() {","c}, StringSplitOptions.RemoveEmptyEntries)
             componente_detallealquiler = New capadatos.samm_datos.equ_detalleAlquiler(samm_web.web.f_int_usuarioActual)
             componente_detallealquiler.a_int_id_catalogo = id
             componente_detallealquiler.a_dat_fechaDespacho_ff = fechadespacho.FechaSeleccionada
