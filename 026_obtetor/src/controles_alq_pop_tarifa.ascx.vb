@@ -51,8 +51,9 @@ Partial Class controles_alq_pop_tarifa
         a_int_idalquiler = v_obj_det.a_int_id_documento_alquiler()
         a_bol_esequipo = v_obj_det.a_int_id_equipo > 0
         Dim v_str_filtro As String = " id>0 and  id in (select id from [cat_catalogo.otro] where active=1 and periodoalquiler>1)"
-        If samm_datos.cat_tarifaCatalogo.f_dttcat_tarifaCatalogos("id_catalogo_elemento=" & IIf(Me.a_bol_esequipo, New samm_datos.equ_equipo(v_obj_det.a_int_id_equipo, -1).a_int_id_catalogo_equipo, a_int_catalogo), "", "", "").Rows.Count > 0 Then
-            v_str_filtro = " id in(select id_catalogo_tarifa from cat_tarifacatalogo where active=1 and  id_catalogo_elemento=" & Me.a_int_catalogo & ")"
+        Dim v_int_catalogoElemento As Integer = IIf(Me.a_bol_esequipo, New samm_datos.equ_equipo(v_obj_det.a_int_id_equipo, -1).a_int_id_catalogo_equipo, a_int_catalogo)
+        If samm_datos.cat_tarifaCatalogo.f_dttcat_tarifaCatalogos("id_catalogo_elemento=" & v_int_catalogoElemento, "", "", "").Rows.Count > 0 Then
+            v_str_filtro = " id in(select id_catalogo_tarifa from cat_tarifacatalogo where active=1 and  id_catalogo_elemento=" & v_int_catalogoElemento & ")"
         End If
         Me.lbl_tarifa.Text = samcore.Aplicacion.f_str_textoRecurso("res_etiquetas_alq", "tarifa")
         Me.lbl_item.Text = samcore.Aplicacion.f_str_textoRecurso("res_etiquetas_alq", "itemnoasociado")
@@ -127,7 +128,7 @@ Partial Class controles_alq_pop_tarifa
                         v_drw_fila("iva") = v_dbl_iva
                         v_drw_fila("id_catalogo") = v_obj_catotro.a_int_id
                         v_drw_fila("catalogo") = v_obj_catotro.a_str_catalogo
-                        v_drw_fila("periodoalq") = [Enum].ToObject(GetType(enu_periodoAlquiler), CInt(v_obj_catotro.a_int_periodoAlquiler)).ToString
+                        v_drw_fila("periodoalq") = samm_web.web.f_str_textoDesdeArchivoRecurso("res_etiquetas_cat", [Enum].ToObject(GetType(enu_periodoAlquiler), CInt(v_obj_catotro.a_int_periodoAlquiler)).ToString)
                         v_drw_fila("horasincluidas") = "0"
                         v_drw_fila("cantidadincluida") = "0"
 
@@ -160,6 +161,9 @@ Partial Class controles_alq_pop_tarifa
             Dim v_str_res As String = t_obj_tarifa.f_str_eliminarTarifa(CInt(e.CommandArgument), samm_web.web.f_int_usuarioActual)
             If v_str_res = "" Then
                 s_obtenertarifas()
+            Else
+                lbl_mensaje.Text = v_str_res
+                lbl_mensaje.Visible = True
             End If
         End If
     End Sub
@@ -206,6 +210,7 @@ Partial Class controles_alq_pop_tarifa
         v_dtt_tarifas.Columns.Add("hincluida")
         v_dtt_tarifas.Columns.Add("id_itemdocumento")
 
+        Try
         For Each v_grv_fila As GridViewRow In grv_tarifa.Rows
             v_dtt_tarifas.Rows.Add(v_dtt_tarifas.NewRow)
             Dim v_hdd As HiddenField = v_grv_fila.FindControl("hdd_id")
@@ -246,6 +251,11 @@ Partial Class controles_alq_pop_tarifa
             v_dtt_tarifas.Rows(v_dtt_tarifas.Rows.Count - 1)("cincluida") = CDbl(v_txt.Text)
 
         Next
+        Catch v_ex As InvalidCastException
+            lbl_mensaje.Text = v_ex.Message
+            lbl_mensaje.Visible = True
+            Exit Sub
+        End Try
         v_str_mensaje = t_obj_tarifa.f_str_crearTarifas(v_dtt_tarifas, Me.a_int_idalquiler, samm_web.web.f_int_usuarioActual, samm_web.web.f_str_empresaActual)
         If v_str_mensaje.Contains(respuesta.exito.ToString) Then
             Me.bus_tarifa.s_limpiar()
@@ -278,7 +288,7 @@ Partial Class controles_alq_pop_tarifa
                         v_drw_fila("iva") = v_obj_itemdoc.a_dbl_porciva
                         v_drw_fila("id_catalogo") = v_obj_itemdoc.a_int_id_catalogo
                         v_drw_fila("catalogo") = v_obj_itemdoc.a_str_itemDocumento
-                        v_drw_fila("periodoalq") = [Enum].ToObject(GetType(enu_periodoAlquiler), CInt(v_obj_catotro.a_int_periodoAlquiler)).ToString
+                        v_drw_fila("periodoalq") = samm_web.web.f_str_textoDesdeArchivoRecurso("res_etiquetas_cat", [Enum].ToObject(GetType(enu_periodoAlquiler), CInt(v_obj_catotro.a_int_periodoAlquiler)).ToString)
                         v_drw_fila("horasincluidas") = "0"
                         v_drw_fila("cantidadincluida") = "0"
 
