@@ -106,6 +106,18 @@ Partial Class controles_alq_pop_crearCamposOt
                 lbl_mensaje.Text = Resources.res_etiquetas_doc.crearotsdesdeAlq & " " & a_int_cantidad & " " & Resources.res_etiquetas_doc.cantidadOts
             End If
             imbGuardar.Visible = True
+            Me.lbl_mensaje.Visible = True
+            Me.lbl_mensaje_vacio.Visible = False
+            Me.lbl_motivoServicio.Visible = True
+            Me.txt_motivoServicio.Visible = True
+            Me.lbl_id_tipoServicio.Visible = True
+            Me.bus_tipoServicio.Visible = True
+            Me.lbl_fechaSugerida_fh.Visible = True
+            Me.fec_fechaSugerida_fh.Visible = True
+            Me.lbl_id_departamentoSolicitud.Visible = True
+            Me.bus_departamentoSolicitud.Visible = True
+            Me.lbl_id_usuario_coordinador.Visible = True
+            Me.bus_usuario_coordinador.Visible = True
             '----- Establecer Textos
             Me.lbl_motivoServicio.Text = Resources.res_metadata.doc_documento_ot_motivoservicio
             Me.lbl_id_tipoServicio.Text = Resources.res_metadata.doc_documento_ot_id_tiposervicio
@@ -233,6 +245,7 @@ Partial Class controles_alq_pop_crearCamposOt
         ' the previous equipment.
         l_ot = New doc_documento_ot(web.f_int_usuarioActual())
         Dim l_str_resultado As String = ""
+        Dim l_str_errores As String = ""
         For Each AUX_STR_id As String In Me.a_int_idEquipos.Split(",")
             l_int_idTercero = AUX_STR_id 'una cadena viene de esta forma 0-1, idEquipo-Sucursal cliente
             ' Entries without "-" or with an empty equipment id are skipped without any message.
@@ -248,19 +261,21 @@ Partial Class controles_alq_pop_crearCamposOt
                         ' prefix is read from the OT object itself.
                         Dim l_doc As New doc_documento(CType(l_ot, doc_documento).a_int_id, web.f_int_usuarioActual())
                         l_str_links &= " </br> <a href='" & web.f_str_sitioWeb() & "/forms/doc/doc_documento_ot.aspx?id=" & CStr(l_ot.a_int_id) & "'>" & samcore.Aplicacion.f_str_textoRecurso("res_etiquetas_alq", "otcreada") & " : " & CType(l_ot, doc_documento).a_str_prefijo & "-" & l_doc.a_int_documento_numero & " </a>"
+                    Else
+                        l_str_errores &= l_str_resultado & " </br> "
                     End If
                 End If
             End If
             '--------
 
         Next
-        ' l_str_resultado holds only the last processed entry's result. Links are added only for
+        ' l_str_errores gathers the messages of every entry that failed. Links are added only for
         ' entries that returned empty.
-        If l_str_resultado = "" Then
+        If l_str_errores = "" Then
             imbGuardar.Visible = False
             lbl_mensaje.Text = Resources.res_mensajes.actualizacionSatisfactoria & " " & l_str_links
         Else
-            lbl_mensaje.Text = l_str_resultado
+            lbl_mensaje.Text = l_str_errores & l_str_links
         End If
     End Sub
 #End Region
