@@ -28,10 +28,10 @@ Partial Class controles_equ_pop_afiliarEquipos
         Dim str_filtro As String = ""
         Dim dtt_equipos As DataTable
         If chb_equiposTercero.Checked Then
-            str_filtro = " id_tercero_comprado in(select id from ter_tercero where active=1 and esproveedor=1) "
+            str_filtro = " and id_tercero_comprado in(select id from ter_tercero where active=1 and esproveedor=1) "
         End If
         If chk_tarifastempario.Checked Then
-            str_filtro = " id in (select id_equipo from [cat_catalogo.equipo_catalogo.tempario] equtem inner join cat_detalletempario detalle on detalle.[id_catalogo.tempario]= equtem.[id_catalogo.tempario] inner join [cat_catalogo.otro] otro on otro.id=detalle.id_catalogo and otro.periodoalquiler>0 inner join doc_itemdocumento item on item.id_catalogo =otro.id and otro.active=1 and item.active=1 and equtem.active=1 and detalle.ative=1 and item.id_documento=" & a_int_idRegistro & " )"
+            str_filtro &= " and id in (select id_equipo from [cat_catalogo.equipo_catalogo.tempario] equtem inner join cat_detalletempario detalle on detalle.[id_catalogo.tempario]= equtem.[id_catalogo.tempario] inner join [cat_catalogo.otro] otro on otro.id=detalle.id_catalogo and otro.periodoalquiler>0 inner join doc_itemdocumento item on item.id_catalogo =otro.id and otro.active=1 and item.active=1 and equtem.active=1 and detalle.active=1 and item.id_documento=" & a_int_idRegistro & " )"
         End If
 
         For Each col As DataControlField In Me.grv_equipos.Columns
@@ -43,7 +43,7 @@ Partial Class controles_equ_pop_afiliarEquipos
         Next
 
         dtt_equipos = capadatos.samm_datos.equ_equipo.f_dttequ_equipos("(id_sucursal in (select ter_sucursal.id from ter_sucursal inner join ter_tercero on ter_tercero.id =ter_sucursal.id_tercero and ter_tercero . esempresapropia=1))" & str_filtro, "", " view_equ_equipo.id as 'id_equipo',equipo,equipo_serial,ter_sucursal_sucursal as sucursal,(select top 1 [doc_documento.ot].fechacreacion from [doc_documento.ot] where [doc_documento.ot].id_equipo=view_equ_equipo.id  and view_equ_equipo.id>0 order by [doc_documento.ot].id desc ) as 'fechacreacion' ,(select top 1 doc_estadotipodocumento.estadotipodocumento from [doc_documento.ot]  inner join doc_documento on doc_documento.id=[doc_documento.ot].id inner join doc_estadotipodocumento on doc_estadotipodocumento.id =doc_documento.id_estadotipodocumento and doc_estadotipodocumento.id_tipodocumento=2 where [doc_documento.ot].id_equipo=view_equ_equipo.id order by [doc_documento.ot].id desc ) as 'estadodocumento' ,(select top 1 doc_subtipodocumento.subtipodocumento  from [doc_documento.ot] inner join doc_documento on doc_documento.id=[doc_documento.ot].id inner join doc_subtipodocumento on doc_subtipodocumento.id=doc_documento.id_subtipodocumento and doc_documento.id_subtipodocumento>0 and doc_subtipodocumento.id_tipodocumento=2 where [doc_documento.ot].id_equipo=view_equ_equipo.id order by [doc_documento.ot].id desc)as 'tipodocumento'", samm_web.web.f_str_empresaActual)
-        If dtt_equipos.Rows.Count > 0 Then
+        If dtt_equipos IsNot Nothing Then
             grv_equipos.DataSource = dtt_equipos
             grv_equipos.DataBind()
         End If
