@@ -80,7 +80,7 @@ Partial Class controles_alq_inc_afiliarEquipos
         Dim ftb_valorUnitarioTarifas As AjaxControlToolkit.FilteredTextBoxExtender
         Dim txt_valorUnitarioTarifas As TextBox
 
-        Dim alquiler As New doc_documento_alquiler(a_int_idRegistro, CInt(web.f_str_empresaActual))
+        Dim alquiler As New doc_documento_alquiler(a_int_idRegistro, web.f_int_usuarioActual)
 
         Dim dtt_sucursal As DataTable
         ' The rows below read Rows(0) from this result, so the rental's client must have at least
@@ -172,7 +172,7 @@ Partial Class controles_alq_inc_afiliarEquipos
                 CType(e.Row.FindControl("lbl_idpadre"), Label).Visible = True
                 controlBusAvanz.a_str_filtros = " id not in(" + CType(e.Row.FindControl("lbl_idequipo"), Label).Text + ") and  (id in (select id_equipo from equ_detallealquiler where [id_documento.alquiler]=" & alquiler.a_int_id & ") )"
                 controlBusAvanz.a_bln_obligatorio = True
-                controlBusAvanz.ValorSeleccionado = CInt(dtt_sucursal.Rows(0)("id"))
+                controlBusAvanz.ValorSeleccionado = 0
                 controlBusAvanz.Visible = True
 
             Else
@@ -1045,7 +1045,7 @@ Partial Class controles_alq_inc_afiliarEquipos
 
                     txt_horometro = CType(gdr_equipo.FindControl("txt_horometro"), TextBox)
                     dtr_new.Item("id_itemdocumento") = ""
-                    For Each dtr_equipos In a_dtt_tarifasEquipos.Select("id_equipo=" & dtr_new.Item("id_equipo"))
+                    For Each dtr_equipos In a_dtt_tarifasEquipos.Select("id_equipo='" & dtr_new.Item("id_equipo") & "'")
                         ' Packs every rate chosen for the unit as "-item|rateType|hours". For
                         ' example, rates (15, 2, 0) and (18, 1, 200) give "-15|2|0-18|1|200". The
                         ' leading dash is stripped below.
@@ -1267,6 +1267,8 @@ Partial Class controles_alq_inc_afiliarEquipos
             ' after the user switches to opcion1.
             If drp_opcionafiliacion.SelectedValue = enu_opcionafiliacionALQ.opcion1 And CBool(str_mensaje) = True Then
                 CType(bti_guardar, WebControl).Attributes("onclick") = "javascript:if(!confirm('" & web.f_str_textoDesdeArchivoRecurso("res_mensajes", "confirmarreservaalquiler") & "')){return false};"
+            Else
+                CType(bti_guardar, WebControl).Attributes.Remove("onclick")
             End If
         End If
     End Sub
