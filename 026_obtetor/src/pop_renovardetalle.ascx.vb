@@ -57,7 +57,7 @@ Partial Public Class controles_alq_pop_renovardetalle
                     ' Only the first dispatched row per entry is linked. Entries with no
                     ' dispatched row add nothing.
                     If ldtt_suspensiones.Rows.Count > 0 Then
-                        lbl_mensaje.Text &= " <a href='" & f_str_sitioWeb() & "/forms/doc/doc_documento_alquiler.aspx?id=" & ldtt_suspensiones.Rows(0)("id") & "'>" & l_str_fueronoprioridad & " " & enu_estadosAlquiler.Alquilado.ToString & "(" & ldtt_suspensiones.Rows(0)("devolucion") & ") </a></br>"
+                        lbl_mensaje.Text &= " <a href='" & f_str_sitioWeb() & "/forms/doc/doc_documento_alquiler.aspx?id=" & ldtt_suspensiones.Rows(0)("id") & "'>" & l_documentoNOPrioridad & " " & enu_estadosAlquiler.Alquilado.ToString & "(" & ldtt_suspensiones.Rows(0)("devolucion") & ") </a></br>"
                     End If
 
                 Next
