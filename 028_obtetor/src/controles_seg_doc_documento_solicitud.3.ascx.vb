@@ -403,7 +403,7 @@ Partial Public Class controles_seg_doc_documento_solicitud
                     Else
                         path = "/" & dtt.Rows(0)("sucursal") & path
                     End If
-                    lbl_patch.Text = "/" & path
+                    lbl_patch.Text = path
                     int_id = dtt.Rows(0)("id_sucursal")
                 End If
             End If
