@@ -291,7 +291,9 @@ Partial Public Class controles_seg_doc_documento_solicitud
 
             bus_tercero_proveedor.a_str_filtros = "esProveedor=1"
 
-            bus_subtipoDocumento.a_str_clientIDTxtPrefijo = txt_prefijo.ClientID
+            If a_enu_estadoFormulario <> samm_logica.enu_estadoFormulario.actualizar Then
+                bus_subtipoDocumento.a_str_clientIDTxtPrefijo = txt_prefijo.ClientID
+            End If
             bus_subtipoDocumento.a_str_cargarDatosSolicitante = txt_prefijo.ClientID
 
             lbl_taxonomia.Text = web.f_str_textoDesdeArchivoRecurso("res_metadata", "taxonomia")
@@ -303,7 +305,11 @@ Partial Public Class controles_seg_doc_documento_solicitud
                 imbGuardar.Enabled = False
                 lbl_mensajeNoCrear.Text = web.f_str_textoDesdeArchivoRecurso("res_mensajes", "noPuedeCrearConAtObligatorios")
                 lbl_mensajeNoCrear.Visible = True
-
+            Else
+                ' Only the disabling done above is undone, so a save that disabled the button
+                ' keeps it disabled.
+                If lbl_mensajeNoCrear.Visible Then imbGuardar.Enabled = True
+                lbl_mensajeNoCrear.Visible = False
             End If
             Dim l_int_centroServicios As String = Aplicacion.f_str_parametroGeneral(enu_config.centro_servicios.ToString, "ots", web.f_str_empresaActual)
             ' The taxonomy row is shown only when the company sets centro_servicios to something
@@ -331,7 +337,10 @@ Partial Public Class controles_seg_doc_documento_solicitud
 
             End If
 
-            bus_equipo.a_str_filtros = "equ_estadoEquipo_activo=1"
+            If bus_equipo.a_str_filtros <> "" Then
+                bus_equipo.a_str_filtros &= " and "
+            End If
+            bus_equipo.a_str_filtros &= "equ_estadoEquipo_activo=1"
         bus_sucursal.a_bol_recursivoTodoelArbol = False
         s_ocultarSeleccionados()
         ' A user linked to a third party sees only that party's branches and equipment, and the
