@@ -494,9 +494,9 @@ Partial Class controles_seg_doc_estadoTipoDocumento
             ' Either way, every active link into this state gets the form's values, so an empty
             ' procedure box stores an empty procedure on all of them.
             If Me.txt_sp.Text <> "" Then
-                f_str_ajustarSpsIntermedia(Me.a_int_idRegistroSeleccionado, Me.txt_sp.Text, Me.txt_sp_ejecucionfinal.Text, l_int_tiempoEjecucion)
+                resp += f_str_ajustarSpsIntermedia(Me.a_int_idRegistroSeleccionado, Me.txt_sp.Text, Me.txt_sp_ejecucionfinal.Text, l_int_tiempoEjecucion)
             Else
-                f_str_ajustarSpsIntermedia(Me.a_int_idRegistroSeleccionado, Me.txt_sp.Text, Me.txt_sp_ejecucionfinal.Text, l_int_tiempoEjecucion)
+                resp += f_str_ajustarSpsIntermedia(Me.a_int_idRegistroSeleccionado, Me.txt_sp.Text, Me.txt_sp_ejecucionfinal.Text, l_int_tiempoEjecucion)
             End If
         End If
 
