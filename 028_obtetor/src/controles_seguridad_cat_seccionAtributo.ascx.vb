@@ -258,7 +258,7 @@ Partial Class controles_seg_cat_seccionAtributo
         txt_orden.Attributes("onblur") = "javascript: ocultar('tbl_bocadillo');"
         txt_orden.Attributes("onkeypress") = "javascript: ocultar('tbl_bocadillo');"
 
-        bus_idUsoSeccionAtributo.textoBocadillo = samm_web.web.f_str_textoDesdeArchivoRecurso("res_campoAyuda", "cat_seccionatributo_seccionatributo")
+        bus_idUsoSeccionAtributo.textoBocadillo = samm_web.web.f_str_textoDesdeArchivoRecurso("res_campoAyuda", "cat_seccionatributo_id_usoseccionatributo")
 
     End Sub
 
