@@ -49,9 +49,9 @@ Partial Public Class controles_seg_doc_documento_solicitud
         End If
         '' Campo: [doc_documento_solicitud_fecha_fh] </li> -> fec_fecha_fh_bus
         If fec_fecha_fh_bus.Texto <> "" Then
-            ' The upper bound is also midnight of the chosen day, because the time part is
-            ' dropped.
-            str_retorno &= " and [doc_documento_solicitud_fecha_fh] <= convert(smalldatetime, '" & Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            ' The upper bound is midnight of the day after the chosen day, exclusive, so the whole
+            ' chosen day is included.
+            str_retorno &= " and [doc_documento_solicitud_fecha_fh] < convert(smalldatetime, '" & Format(DateAdd(DateInterval.Day, 1, fec_fecha_fh_bus.FechaSeleccionada), "dd/MM/yyyy") & "',103)"
         End If
         '' Campo: [doc_documento_solicitud_fechasugerida_fh]  -> fec_fechasugerida_ff
         If fec_fechasugerida_ff.Texto <> "" Then
@@ -59,7 +59,7 @@ Partial Public Class controles_seg_doc_documento_solicitud
         End If
         '' Campo: [doc_documento_solicitud_fechasugerida_fh] </li> -> fec_fechasugerida_ff_bus
         If fec_fechasugerida_ff_bus.Texto <> "" Then
-            str_retorno &= " and [doc_documento_solicitud_fechasugerida_fh] <= convert(smalldatetime, '" & Format(fec_fechasugerida_ff_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            str_retorno &= " and [doc_documento_solicitud_fechasugerida_fh] < convert(smalldatetime, '" & Format(DateAdd(DateInterval.Day, 1, fec_fechasugerida_ff_bus.FechaSeleccionada), "dd/MM/yyyy") & "',103)"
         End If
         '' Campo: [doc_documento_solicitud_fechaLimite_fh]  -> fec_fechaLimite_fh
         If fec_fechaLimite_fh.Texto <> "" Then
@@ -67,7 +67,7 @@ Partial Public Class controles_seg_doc_documento_solicitud
         End If
         '' Campo: [doc_documento_solicitud_fechaLimite_fh] </li> -> fec_fechaLimite_fh_bus
         If fec_fechaLimite_fh_bus.Texto <> "" Then
-            str_retorno &= " and [doc_documento_solicitud_fechaLimite_fh] <= convert(smalldatetime, '" & Format(fec_fechaLimite_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            str_retorno &= " and [doc_documento_solicitud_fechaLimite_fh] < convert(smalldatetime, '" & Format(DateAdd(DateInterval.Day, 1, fec_fechaLimite_fh_bus.FechaSeleccionada), "dd/MM/yyyy") & "',103)"
         End If
         '' Campo: [doc_documento_email]  -> txt_email
         If txt_email.Text <> "" Then
