@@ -219,7 +219,8 @@ Partial Class controles_seg_doc_prioridadDocumento
         If bus_estrategiaPrioridad.ValorSeleccionado <> -1 Then
             lb_doc_prioridadDocumento.a_int_id_estrategiaPrioridad = bus_estrategiaPrioridad.ValorSeleccionado
         End If
-        If txt_orden.Text > 0 Then
+        Dim dbl_orden As Double
+        If Double.TryParse(txt_orden.Text, dbl_orden) AndAlso dbl_orden > 0 Then
             lb_doc_prioridadDocumento.a_int_orden = txt_orden.Text
         End If
         ' An id of 0 means a new record, which is inserted with the current license and company.
