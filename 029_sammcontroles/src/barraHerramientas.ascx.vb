@@ -177,7 +177,8 @@ Partial Public Class controles_barraHerramientas
         Dim xdtt_permisos As DataTable
         Dim xstr_nombrePagina As String
 
-        xstr_nombrePagina = Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1) 'Seleccionar pagina
+        xstr_nombrePagina = Request.RawUrl.Split("?")(0)
+        xstr_nombrePagina = xstr_nombrePagina.Split("/")(xstr_nombrePagina.Split("/").Length - 1) 'Seleccionar pagina
 
         'Caso especial para uso de perfil de correo
         If xstr_nombrePagina = "empresa.aspx" Then
@@ -224,8 +225,10 @@ Partial Public Class controles_barraHerramientas
                 'Función
                 For Each xdtr_itemFuncionalidad As DataRow In xdtt_funcionalidad.Rows
                     'Tipo 4 -S (separador)
-                    If xdtr_itemFuncionalidad("id_tipofuncionalidad") = samm_logica.enu_tipoFuncionalidad.Separador And Not xbol_seCreoSeparador Then
-                        s_crearSeparador(xdtr_itemFuncionalidad("funcionalidad"))
+                    If xdtr_itemFuncionalidad("id_tipofuncionalidad") = samm_logica.enu_tipoFuncionalidad.Separador Then
+                        If Not xbol_seCreoSeparador Then
+                            s_crearSeparador(xdtr_itemFuncionalidad("funcionalidad"))
+                        End If
                         xbol_seCreoSeparador = True
                     Else
                         xbol_seCreoSeparador = False
@@ -314,7 +317,7 @@ Partial Public Class controles_barraHerramientas
         Dim xstr_RepReportCatA As String
         Dim xstr_tooltip As String
 
-        xstr_nombrePagina = Split(Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1), ".aspx")(0)
+        xstr_nombrePagina = Split(Request.Path.Split("/")(Request.Path.Split("/").Length - 1), ".aspx")(0)
 
         'se obtiene configuracion para mostrar o no los botones
         xbol_esFirma = f_bol_mostrarControl(p_bol_enable, p_str_commando)
@@ -322,7 +325,7 @@ Partial Public Class controles_barraHerramientas
         'Adicion de firma para celular
         xtbl_columna = New HtmlTableCell
         'boton para agregar firma en plataformas tipo Android
-        If p_str_commando = "firmar" And Request.ServerVariables("HTTP_USER_AGENT").Contains("Android") Then
+        If p_str_commando = "firmar" AndAlso ("" & Request.ServerVariables("HTTP_USER_AGENT")).Contains("Android") Then
 
             xstr_htmlconA = ""
             xstr_htmlconAB = ""
@@ -338,15 +341,15 @@ Partial Public Class controles_barraHerramientas
                     ximb_botonImagenA.ID = "imb_" & p_str_commando & "A"
                     xstr_htmlconAB = "<a href='intent://signing.example/firmar#Intent;scheme=http;package=com.example.sammfirma;S.par=" & xstr_reporteId & "|" _
                                     & xstr_nombrePagina.ToLower() & "|" & samm_web.web.f_str_sitioWeb() & "|" & samm_web.web.f_int_usuarioActual() _
-                                    & ";S.reg=" & HttpContext.Current.Request.Url.AbsoluteUri _
+                                    & ";S.reg=" & HttpUtility.HtmlEncode(HttpContext.Current.Request.Url.AbsoluteUri) _
                                     & ";S.det=" & f_str_detalleReporteTecnico(CInt(xstr_reporteId)) & ";end;' ><img src='" & samm_web.web.f_str_sitioWeb() & "/images/botones/ort_firmar.jpg'></img></a>"
                     xstr_htmlconA = "<a  class='lnk_barraHerramientas' href='intent://signing.example/firmar#Intent;scheme=http;package=com.example.sammfirma;S.par=" & xstr_reporteId & "|" _
                                     & xstr_nombrePagina.ToLower() & "|" & samm_web.web.f_str_sitioWeb() & "|" & samm_web.web.f_int_usuarioActual() _
-                                    & ";S.reg=" & HttpContext.Current.Request.Url.AbsoluteUri _
+                                    & ";S.reg=" & HttpUtility.HtmlEncode(HttpContext.Current.Request.Url.AbsoluteUri) _
                                     & ";S.det=" & f_str_detalleReporteTecnico(CInt(xstr_reporteId)) & ";end;' >" & p_str_texto & "</a>"
                     ximb_botonImagenA.Text = xstr_htmlconAB
-                    ximb_botonImagenA.Enabled = p_bol_enable And Not xbol_esFirma
-                    ximb_botonImagenA.Visible = p_bol_enable And Not xbol_esFirma
+                    ximb_botonImagenA.Enabled = p_bol_enable And xbol_esFirma
+                    ximb_botonImagenA.Visible = p_bol_enable And xbol_esFirma
                     xtbl_columnaImg.Controls.Add(ximb_botonImagenA)
                     xtrw_fila.Cells.Add(xtbl_columnaImg)
                     xtbl_tablaAux.Rows.Add(xtrw_fila)
@@ -356,8 +359,8 @@ Partial Public Class controles_barraHerramientas
                     ximb_botonImagenA.ID = "lnk_" & p_str_commando & "A"
 
                     ximb_botonImagenA.Text = xstr_htmlconA
-                    ximb_botonImagenA.Enabled = p_bol_enable And Not xbol_esFirma
-                    ximb_botonImagenA.Visible = p_bol_enable And Not xbol_esFirma
+                    ximb_botonImagenA.Enabled = p_bol_enable And xbol_esFirma
+                    ximb_botonImagenA.Visible = p_bol_enable And xbol_esFirma
                     xtbl_columnaLink.Controls.Add(ximb_botonImagenA)
                     xtrw_filaLink.Cells.Add(xtbl_columnaLink)
                     xtbl_tablaAux.Rows.Add(xtrw_filaLink)
@@ -370,11 +373,11 @@ Partial Public Class controles_barraHerramientas
                 ximb_botonImagenA.ID = "imb_" & p_str_commando & "A"
                 xstr_htmlconAB = "<a href='intent://signing.example/firmar#Intent;scheme=http;package=com.example.sammfirma;S.par=" & a_int_idDocumento & "|" _
                                 & xstr_nombrePagina.ToLower() & "|" & samm_web.web.f_str_sitioWeb() & "|" & samm_web.web.f_int_usuarioActual() _
-                                & ";S.reg=" & HttpContext.Current.Request.Url.AbsoluteUri _
+                                & ";S.reg=" & HttpUtility.HtmlEncode(HttpContext.Current.Request.Url.AbsoluteUri) _
                                 & ";S.det=" & f_str_detalleDocumento(a_int_idDocumento) & ";end;' ><img src='" & samm_web.web.f_str_sitioWeb() & "/images/botones/ort_firmar.jpg'></img></a>"
                 xstr_htmlconA = "<a  class='lnk_barraHerramientas' href='intent://signing.example/firmar#Intent;scheme=http;package=com.example.sammfirma;S.par=" & a_int_idDocumento & "|" _
                                 & xstr_nombrePagina.ToLower() & "|" & samm_web.web.f_str_sitioWeb() & "|" & samm_web.web.f_int_usuarioActual() _
-                                & ";S.reg=" & HttpContext.Current.Request.Url.AbsoluteUri _
+                                & ";S.reg=" & HttpUtility.HtmlEncode(HttpContext.Current.Request.Url.AbsoluteUri) _
                                 & ";S.det=" & f_str_detalleDocumento(a_int_idDocumento) & ";end;' >" & p_str_texto & "</a>"
                 ximb_botonImagenA.Text = xstr_htmlconAB
                 ximb_botonImagenA.Enabled = p_bol_enable And xbol_esFirma
@@ -441,7 +444,7 @@ Partial Public Class controles_barraHerramientas
 
                     'para mostrar el reporte RFI poder firmar
                     If p_str_commando = "firmar" And xint_idReporteReporte > 0 Then
-                        ximb_botonImagen.OnClientClick = "javascript: popup_ventanaNuevo('" & xstr_nombrePagina & "','firma',null,null,'&qry=r=" & xint_idReporteReporte & "|id=" & a_int_idDocumento & "|acep=1');return false;"
+                        ximb_botonImagen.OnClientClick = "javascript: popup_ventanaNuevo('" & HttpUtility.JavaScriptStringEncode(xstr_nombrePagina) & "','firma',null,null,'&qry=r=" & xint_idReporteReporte & "|id=" & a_int_idDocumento & "|acep=1');return false;"
                     End If
                     'para exportar el reporte pdf, siempre que exista 
                     If p_str_commando = "descargar_pdf" Then
@@ -487,7 +490,7 @@ Partial Public Class controles_barraHerramientas
                     End If
                     'para mostrar el reporte RFI poder firmar
                     If p_str_commando = "firmar" And xint_idReporteReporte > 0 Then
-                        .OnClientClick = "javascript: popup_ventanaNuevo('" & xstr_nombrePagina & "','firma',null,null,'&qry=r=" & xint_idReporteReporte & "|id=" & a_int_idDocumento & "|acep=1');return false;"
+                        .OnClientClick = "javascript: popup_ventanaNuevo('" & HttpUtility.JavaScriptStringEncode(xstr_nombrePagina) & "','firma',null,null,'&qry=r=" & xint_idReporteReporte & "|id=" & a_int_idDocumento & "|acep=1');return false;"
                     End If
                     'para exportar el reporte pdf, siempre que exista 
                     If p_str_commando = "descargar_pdf" Then
@@ -786,7 +789,7 @@ Partial Public Class controles_barraHerramientas
         Dim xint_id As Integer = 0
         Dim xstr_nombrePagina, xstr_param As String
 
-        xstr_nombrePagina = Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1) 'Seleccionar pagina
+        xstr_nombrePagina = Request.Path.Split("/")(Request.Path.Split("/").Length - 1) 'Seleccionar pagina
         xstr_param = f_str_parametro(str_commando, False)
 
         If IO.Directory.Exists(Server.MapPath("../../archivos/" & xstr_nombrePagina.Split(".")(0) & "/" & xstr_param.Split("=")(xstr_param.Split("=").Length - 1))) Then
@@ -802,7 +805,7 @@ Partial Public Class controles_barraHerramientas
         Dim xstr_nombrePagina, xstr_param As String
 
         xstr_param = f_str_parametro(str_commando, False)
-        xstr_nombrePagina = Request.RawUrl.Split("/")(Request.RawUrl.Split("/").Length - 1)
+        xstr_nombrePagina = Request.Path.Split("/")(Request.Path.Split("/").Length - 1)
         xdtt_archivos = capadatos.samm_datos.gen_archivo.f_dttgen_archivos("tabla='" & xstr_nombrePagina.Split(".")(0).Replace("'", "''") & "' AND idObjeto= '" & xstr_param.Split("=")(xstr_param.Split("=").Length - 1).Replace("'", "''") & "'", "1", "count(id)", "01")
         xint_id = xdtt_archivos.Rows(0)(0)
         Return xint_id
@@ -868,7 +871,11 @@ Partial Public Class controles_barraHerramientas
         xdtt_reporte = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("active=1 and id_reportetecnico=" & p_int_id, "desde_fh asc ", "ort_reportetecnico_trabajos as trabajos,doc_documento_ot_prefijo+'-'+cast(doc_documento_ot_documento_numero as varchar(50)) as documento , desde_fh as inicio,  duracion", "")
 
         xstr_retorno = samm_logica.Miscelanea.f_str_campoToComas(xdtt_reporte, "documento", ",")
-        xstr_retorno &= "|" & xdtt_reporte.Rows(0)("trabajos")
+        If xdtt_reporte.Rows.Count > 0 Then
+            xstr_retorno &= "|" & xdtt_reporte.Rows(0)("trabajos")
+        Else
+            xstr_retorno &= "|"
+        End If
         xstr_retorno &= "|" & xdtt_reporte.Compute("min(inicio)", "1=1")
         xstr_retorno &= "|" & xdtt_reporte.Compute("sum(duracion)", "1=1")
 
