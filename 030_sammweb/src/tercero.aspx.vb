@@ -34,7 +34,7 @@ Partial Class frm_ter_tercero
         End Set
     End Property
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
-        m_str_tabla = Split(Me.Request.RawUrl.Split("/")(Me.Request.RawUrl.Split("/").Length - 1), ".aspx")(0)
+        m_str_tabla = Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0)
         s_inicializarControles()
         Me.popup = Me.popupInterno
     End Sub
