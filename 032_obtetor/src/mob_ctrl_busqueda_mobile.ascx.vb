@@ -54,10 +54,8 @@ Public Class mob_ctrl_busqueda_mobile
         dt = Aplicacion.f_dtt_datosXtabla(Me.a_str_tabla, str_condicional, "id,[" & Me.a_str_tabla.Substring(4) & "] as [" & Me.a_str_tabla.Substring(4).Replace(".", "_") & "]", web.f_str_empresaActual(Me.a_str_tabla))
 
         If dt.Rows.Count() > web.f_int_maximosRegistrosEnBusquedaAvanzada() Then
-            If str_condicional = "" And Me.a_str_filtro = "" Then
-                drp.Items.Clear()
-                drp.Items.Add(New ListItem(Resources.res_controles.seleccione, ""))
-            End If
+            drp.Items.Clear()
+            drp.Items.Add(New ListItem(Resources.res_controles.seleccione, ""))
         Else
             With drp
                 .DataSource = dt
