@@ -22,7 +22,7 @@ Public Class mob_ctrl_fecha_mobile
     Private Function f_dat_fechaSeleccionada() As Date
         Dim dat_fecha As Date
 
-        dat_fecha = New DateTime(Me.drpAno.SelectedValue, Me.drpMes.SelectedValue, Me.drpDia.SelectedValue, Me.drpHora.SelectedValue, Me.drpMinuto.SelectedValue, 0)
+        dat_fecha = New DateTime(Me.drpAno.SelectedValue, Me.drpMes.SelectedValue, Math.Min(CInt(Me.drpDia.SelectedValue), Date.DaysInMonth(Me.drpAno.SelectedValue, Me.drpMes.SelectedValue)), Me.drpHora.SelectedValue, Me.drpMinuto.SelectedValue, 0)
 
         Return dat_fecha
     End Function
