@@ -34,7 +34,7 @@ Partial Public Class controles_pop_segundaClave
             ' The host is only notified on a match, so the command argument is always True here.
             OnAceptar(New CommandEventArgs("segundaClave", bol_esUsuarioValido))
         Else
-            Me.lbl_mensaje.Text &= Resources.res_mensajes.contraseñaIncorrecta
+            Me.lbl_mensaje.Text = Resources.res_mensajes.contraseñaIncorrecta
         End If
 
     End Sub
