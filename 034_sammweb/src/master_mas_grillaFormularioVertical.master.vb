@@ -58,6 +58,7 @@ Public Class master_mas_grillaFormularioVertical
             ' The resource text sits unescaped inside a single-quoted script string, so it must
             ' hold no apostrophe or backslash.
             img_menuAnterior.Attributes("onfocus") = "javascript:s_mostrarBocadillo(event,'" & web.f_str_textoDesdeArchivoRecurso("res_etiquetas", "cambioMenu") & "')"
+            img_menuAnterior.Attributes("onclick") = "javascript:s_mostrarBocadillo(event,'" & web.f_str_textoDesdeArchivoRecurso("res_etiquetas", "cambioMenu") & "')"
             ' While the pointer is over the image, document mousedown runs no handler, so clicking
             ' it skips ocultar_bocadillo. Onmouseout puts that handler back.
             img_menuAnterior.Attributes("onmouseover") = "document.onmousedown = null;"
