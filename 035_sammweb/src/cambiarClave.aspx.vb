@@ -257,6 +257,11 @@ Partial Class forms_general_cambiarClave
             ' With an encryption file present, the text boxes are not read. The passwords are
             ' taken from the posted "posx" field.
             v_str_retorno = t_obj_criptografia.f_str_desencriptarLogin(v_str_clave, v_str_clave2, Request.Form("posx"))
+            If v_str_retorno <> "" Then
+                lbl_claveIncorrecta.Text = v_str_retorno
+                s_limpiarControles()
+                Exit Sub
+            End If
         Else
             v_str_clave = txt_claveAnterior.Text
             v_str_clave2 = txt_nuevaClave.Text
@@ -443,9 +448,9 @@ Partial Class forms_general_cambiarClave
                 Dim buffer As Byte() = CType(System.Web.HttpContext.Current.Cache(challenge), Byte())
 
                 If buffer IsNot Nothing Then
-                    Return CreateChallengeString()
-                Else
                     Return challenge
+                Else
+                    Return CreateChallengeString()
                 End If
             End If
         Else
