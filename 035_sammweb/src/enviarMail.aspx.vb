@@ -78,10 +78,15 @@ Partial Public Class forms_general_enviarMail
     Protected Sub btiAceptar_Click(sender As Object, e As ImageClickEventArgs) Handles btiAceptar.Click
         Dim correo As New samm_logica.samm_notificacion.Correo(samm_logica.Aplicacion.f_str_sitioWeb, web.f_str_empresaActual)
         Dim correoEnviamiento As New System.Net.Mail.MailMessage
-        correoEnviamiento.To.Add(txtPara.Text)
-        If txtCC.Text <> "" Then
-            correoEnviamiento.CC.Add(txtCC.Text)
-        End If
+        Try
+            correoEnviamiento.To.Add(txtPara.Text)
+            If txtCC.Text <> "" Then
+                correoEnviamiento.CC.Add(txtCC.Text)
+            End If
+        Catch ex As FormatException
+            lbl_mensaje.Text = ex.Message
+            Exit Sub
+        End Try
         correoEnviamiento.Subject = txtAsunto.Text
         correoEnviamiento.Body = texMensaje.Texto
         lbl_mensaje.Text = correo.f_str_enviarEMail(correoEnviamiento)
