@@ -112,7 +112,7 @@ Partial Class forms_general_frm_nuevo
     End Sub
     Sub s_cargarNuevo()
 
-        If System.IO.File.Exists(Server.MapPath("../../controles/formsN/" & Request.QueryString("nc") & ".ascx")) Then
+        If f_bln_nombreControlValido(Request.QueryString("nc")) AndAlso System.IO.File.Exists(Server.MapPath("../../controles/formsN/" & Request.QueryString("nc") & ".ascx")) Then
             Dim ctrlASCX As formularioASCX
             Dim ctrl As System.Web.UI.Control = Me.LoadControl("../../controles/formsN/" & Request.QueryString("nc") & ".ascx")
             Dim l_controlSeg As New Seguridad
@@ -341,17 +341,20 @@ Partial Class forms_general_frm_nuevo
     End Sub
 
     Private Sub s_cargarExistencias()
+        If Not f_bln_nombreControlValido(Request.QueryString("nc")) Then Exit Sub
         Dim l_ctr As System.Web.UI.Control = Me.LoadControl("../../controles/cat/" & Request.QueryString("nc") & ".ascx")
         pnl_formulario.Controls.Add(l_ctr)
         CType(l_ctr, Componente).s_enlazar(Request.QueryString("id"))
     End Sub
 
     Private Sub s_cargarBodegas()
+        If Not f_bln_nombreControlValido(Request.QueryString("nc")) Then Exit Sub
         Dim l_ctr As System.Web.UI.Control = Me.LoadControl("../../controles/doc/" & Request.QueryString("nc") & ".ascx")
         pnl_formulario.Controls.Add(l_ctr)
         CType(l_ctr, Componente).s_enlazar(Request.QueryString("idd"))
     End Sub
     Private Sub s_opcionesRespuesta()
+        If Not f_bln_nombreControlValido(Request.QueryString("nc")) Then Exit Sub
         Dim l_ctr As System.Web.UI.Control = Me.LoadControl("../../controles/doc/" & Request.QueryString("nc") & ".ascx")
         pnl_formulario.Controls.Add(l_ctr)
         CType(l_ctr, Componente).s_enlazar(Request.QueryString("p"))
@@ -417,6 +420,9 @@ Partial Class forms_general_frm_nuevo
         Dim l_ctr As System.Web.UI.Control = Me.LoadControl("../../controles/doc/inc_cargarItemDocumento.ascx")
         pnl_formNoAjax.Controls.Add(l_ctr)
     End Sub
+    Private Function f_bln_nombreControlValido(ByVal p_str_nombre As String) As Boolean
+        Return Not String.IsNullOrEmpty(p_str_nombre) AndAlso p_str_nombre.IndexOfAny(System.IO.Path.GetInvalidFileNameChars()) < 0 AndAlso Not p_str_nombre.Contains("..")
+    End Function
     Private Function getIndicadorPage() As String
         Dim reporteUrl As String = System.Configuration.ConfigurationManager.AppSettings("reportePredeterminado")
 
