@@ -11,7 +11,7 @@ Partial Public Class forms_general_inicio
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' Expired sessions go to the logout page, with the current raw URL passed as url.
         If web.f_bln_sesionVencida(Session.SessionID) Then
-            Response.Redirect("~/forms/publica/logout.aspx?m=1&url=" & Request.RawUrl)
+            Response.Redirect("~/forms/publica/logout.aspx?m=1&url=" & HttpUtility.UrlEncode(Request.RawUrl))
         Else
             ' Blocks and scripts are set up only on the first request. The version string changes
             ' each script URL on a new version, so browsers fetch the new file.
