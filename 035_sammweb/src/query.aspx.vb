@@ -91,11 +91,12 @@ Partial Class forms_general_query
     ''' </summary>
     Public Sub s_archivo()
         Dim str_servariablesphysicalPath As String
-        str_servariablesphysicalPath = Server.MapPath("~/archivos/temp/qry.sql")
+        str_servariablesphysicalPath = Server.MapPath("~/archivos/temp/" & Guid.NewGuid().ToString("N") & ".sql")
         lblMensaje.Text = web.f_str_subirArchivo(str_servariablesphysicalPath, ful_archivo.PostedFile, "sql")
         If lblMensaje.Text = "" Then
             lblMensaje.Text = f_str_ejecutarArchivoSQL(str_servariablesphysicalPath, System.Configuration.ConfigurationManager.ConnectionStrings(New capadatos.samm_datos.conexion().f_str_cadenaConexion).ConnectionString)
         End If
+        If File.Exists(str_servariablesphysicalPath) Then File.Delete(str_servariablesphysicalPath)
     End Sub
 
     ''' <summary>
@@ -111,6 +112,8 @@ Partial Class forms_general_query
 
         'Lee todo el archivo
         sql &= StreamReader.ReadToEnd
+        StreamReader.Close()
+        If sql <> "" AndAlso Not sql.EndsWith(vbCrLf) Then sql &= vbCrLf
 
         Dim str_go As String
         Dim str_instrucciones As String() = sql.Split _
@@ -119,7 +122,7 @@ Partial Class forms_general_query
         For Each str_go In str_instrucciones
 
             If str_go.IndexOf("use ", StringComparison.CurrentCultureIgnoreCase) >= 0 AndAlso _
-                   str_go.IndexOf("SAMM_Web", StringComparison.CurrentCultureIgnoreCase) >= 0 Then
+                   str_go.IndexOf("SAMM_Web", StringComparison.CurrentCultureIgnoreCase) > str_go.IndexOf("use ", StringComparison.CurrentCultureIgnoreCase) Then
                 'Si hay 2 comandos use en una misma línea no sé cómo se cuantos espacios hay (5 posibles) sin complicarlo mucho.
 
                 'Si el "Use [SAMM_Web]" está entre corchetes los remueve junto con a palabra use. 
@@ -162,8 +165,11 @@ Partial Class forms_general_query
         conectar.ConnectionString = System.Configuration.ConfigurationManager.ConnectionStrings(New capadatos.samm_datos.conexion().f_str_cadenaConexion).ConnectionString
         Dim command As New SqlCommand(txtComando.Text, conectar)
         conectar.Open()
-        lblMensaje.Text = command.ExecuteNonQuery()
-        conectar.Close()
+        Try
+            lblMensaje.Text = command.ExecuteNonQuery()
+        Finally
+            conectar.Close()
+        End Try
     End Sub
 
     ''' <summary>
