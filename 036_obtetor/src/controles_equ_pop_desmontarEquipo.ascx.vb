@@ -43,12 +43,13 @@ Public Class controles_equ_pop_desmontarEquipo
         Dim equipoDesmontar As capadatos.samm_datos.equ_equipo
         Dim equipoPadre As capadatos.samm_datos.equ_equipo = Nothing
 
-        ' A parameter without "|" leaves m_int_idOT as it was, which is 0 on a fresh ViewState.
+        ' A parameter without "|" sets m_int_idOT to 0, meaning no work order.
         If p_str.Contains("|") Then     'Viene con OT
             a_int_idRegistro = p_str.Split("|")(0)
             m_int_idOT = p_str.Split("|")(1)
         Else
             a_int_idRegistro = p_str
+            m_int_idOT = 0
         End If
 
         If a_int_idRegistro > 0 Then
@@ -192,7 +193,7 @@ Public Class controles_equ_pop_desmontarEquipo
                 End If
             Else
                 'No maneja horometro se hace igual pero con el horometro en cero
-                lbl_mensaje.Text &= samm_logica.Equipo.f_str_registrarMovimientoHaciaSucursal(m_equipoDesmontar, bus_tercero.ValorSeleccionado, bus_sucursal.ValorSeleccionado, m_int_idOT, fec_ultimaLectura_fh.FechaSeleccionada, txt_notas.Text, web.f_int_usuarioActual, 0, 0, 0)
+                lbl_mensaje.Text = samm_logica.Equipo.f_str_registrarMovimientoHaciaSucursal(m_equipoDesmontar, bus_tercero.ValorSeleccionado, bus_sucursal.ValorSeleccionado, m_int_idOT, fec_ultimaLectura_fh.FechaSeleccionada, txt_notas.Text, web.f_int_usuarioActual, 0, 0, 0)
                 If lbl_mensaje.Text = "" Then
                     lbl_mensaje.Text = Resources.res_mensajes.actualizacionSatisfactoria
                     bti_aceptar.Enabled = False
@@ -270,7 +271,8 @@ Public Class controles_equ_pop_desmontarEquipo
         bus_sucursal.s_enlazar()
     End Sub
     Protected Sub bus_ot_seleccionar(ByVal sender As Object, ByVal e As System.EventArgs) Handles bus_ot.seleccionar
-        s_seleccionarOT(bus_ot.ValorSeleccionado, f_int_idPadreAnterior(m_int_idOT, Me.a_int_idRegistro))
+        m_int_idOT = bus_ot.ValorSeleccionado
+        s_seleccionarOT(m_int_idOT, f_int_idPadreAnterior(m_int_idOT, Me.a_int_idRegistro))
     End Sub
 #End Region
     ''' <summary>
