@@ -221,7 +221,7 @@ Partial Public Class controles_seg_doc_documento_ot
                     Else
                         l_str_nombre = "/" & objT.Rows(0).Item("sucursal") & l_str_nombre
                     End If
-                    l_str_nombrePatch = "/" & l_str_nombre
+                    l_str_nombrePatch = l_str_nombre
                     lbl_patch.Text = l_str_nombrePatch
                     ' A root's id_sucursal is 0, so this assignment also ends the loop.
                     l_int_idPadre = objT.Rows(0).Item("id_sucursal")
