@@ -310,7 +310,7 @@ Partial Public Class controles_seg_doc_documento_ot
             Else
                 ' If the current role has active subtype links, only those subtypes of document
                 ' type 2 are offered. With no links, every subtype of that type is offered.
-                Dim dt_subtipos As DataTable = capadatos.samm_datos.seg_perfil_subtipoDocumento.f_dttseg_perfil_subtipoDocumentos("active = 1 and id_perfil = " & web.f_str_rolActual() & " and  id_subtipoDocumento in (select id from doc_subtipoDocumento where id_tipoDocumento = " & 1 & ")", "", "", samm_web.web.f_str_empresaActual())
+                Dim dt_subtipos As DataTable = capadatos.samm_datos.seg_perfil_subtipoDocumento.f_dttseg_perfil_subtipoDocumentos("active = 1 and id_perfil = " & web.f_str_rolActual() & " and  id_subtipoDocumento in (select id from doc_subtipoDocumento where id_tipoDocumento = " & 2 & ")", "", "", samm_web.web.f_str_empresaActual())
                 If dt_subtipos.Rows.Count > 0 Then
                     CType(bus_subtipoDocumento, samm_controles.busquedaAvanzada).a_str_filtros = "id_tipoDocumento=" & 2 & " and id in (select id_subtipoDocumento from seg_perfil_subtipodocumento where id_perfil = " & web.f_str_rolActual() & " and active = 1) "
                 Else
