@@ -53,10 +53,10 @@ Partial Public Class controles_seg_doc_documento_ot
         ' [duracionEstimada] <= 5". Text that is not numeric drops that bound silently. A
         ' lower bound greater than the upper one yields no rows.
         If txt_duracionEstimada.Text <> "" AndAlso IsNumeric(txt_duracionEstimada.Text) Then
-            str_filtro = str_filtro & " and [duracionEstimada] >= " & txt_duracionEstimada.Text
+            str_filtro = str_filtro & " and [duracionEstimada] >= " & f_str_numeroSQL(txt_duracionEstimada.Text)
         End If
         If txt_duracionEstimada_bus.Text <> "" AndAlso IsNumeric(txt_duracionEstimada_bus.Text) Then
-            str_filtro = str_filtro & " and [duracionEstimada] <= " & txt_duracionEstimada_bus.Text
+            str_filtro = str_filtro & " and [duracionEstimada] <= " & f_str_numeroSQL(txt_duracionEstimada_bus.Text)
         End If
 
         ' For bus_ lookups, -1 means nothing is selected and no clause is added. Any other
@@ -101,25 +101,25 @@ Partial Public Class controles_seg_doc_documento_ot
         If txt_reclamacionFabrica.Text <> "" Then
             str_filtro = str_filtro & " and [reclamacionFabrica] like '%" & f_str_textoSQL(txt_reclamacionFabrica.Text) & "%'"
         End If
-        ' Percentages follow the same inclusive range rule, and the typed text is inserted as
-        ' it stands. 10 and 50 keep rows whose value is from 10 through 50.
+        ' Percentages follow the same inclusive range rule, and the typed number is written
+        ' with a period as decimal separator. 10 and 50 keep rows whose value is from 10 through 50.
         If txt_porcentajeCliente.Text <> "" AndAlso IsNumeric(txt_porcentajeCliente.Text) Then
-            str_filtro = str_filtro & " and [porcentajeCliente] >= " & txt_porcentajeCliente.Text
+            str_filtro = str_filtro & " and [porcentajeCliente] >= " & f_str_numeroSQL(txt_porcentajeCliente.Text)
         End If
         If txt_porcentajeCliente_bus.Text <> "" AndAlso IsNumeric(txt_porcentajeCliente_bus.Text) Then
-            str_filtro = str_filtro & " and [porcentajeCliente] <= " & txt_porcentajeCliente_bus.Text
+            str_filtro = str_filtro & " and [porcentajeCliente] <= " & f_str_numeroSQL(txt_porcentajeCliente_bus.Text)
         End If
         If txt_porcentajeDistribuidor.Text <> "" AndAlso IsNumeric(txt_porcentajeDistribuidor.Text) Then
-            str_filtro = str_filtro & " and [porcentajeDistribuidor] >= " & txt_porcentajeDistribuidor.Text
+            str_filtro = str_filtro & " and [porcentajeDistribuidor] >= " & f_str_numeroSQL(txt_porcentajeDistribuidor.Text)
         End If
         If txt_porcentajeDistribuidor_bus.Text <> "" AndAlso IsNumeric(txt_porcentajeDistribuidor_bus.Text) Then
-            str_filtro = str_filtro & " and [porcentajeDistribuidor] <= " & txt_porcentajeDistribuidor_bus.Text
+            str_filtro = str_filtro & " and [porcentajeDistribuidor] <= " & f_str_numeroSQL(txt_porcentajeDistribuidor_bus.Text)
         End If
         If txt_porcentajeFabricante.Text <> "" AndAlso IsNumeric(txt_porcentajeFabricante.Text) Then
-            str_filtro = str_filtro & " and [porcentajeFabricante] >= " & txt_porcentajeFabricante.Text
+            str_filtro = str_filtro & " and [porcentajeFabricante] >= " & f_str_numeroSQL(txt_porcentajeFabricante.Text)
         End If
         If txt_porcentajeFabricante_bus.Text <> "" AndAlso IsNumeric(txt_porcentajeFabricante_bus.Text) Then
-            str_filtro = str_filtro & " and [porcentajeFabricante] <= " & txt_porcentajeFabricante_bus.Text
+            str_filtro = str_filtro & " and [porcentajeFabricante] <= " & f_str_numeroSQL(txt_porcentajeFabricante_bus.Text)
         End If
         If rbl_segunTempario.SelectedValue <> "" Then
             str_filtro = str_filtro & " and [segunTempario] = " & rbl_segunTempario.SelectedValue
@@ -164,10 +164,10 @@ Partial Public Class controles_seg_doc_documento_ot
         End If
         ' The document number uses the same inclusive range rule as the other numeric pairs.
         If txt_documento_numero.Text <> "" AndAlso IsNumeric(txt_documento_numero.Text) Then
-            str_filtro = str_filtro & " and [doc_documento_ot_documento_numero] >= " & txt_documento_numero.Text
+            str_filtro = str_filtro & " and [doc_documento_ot_documento_numero] >= " & f_str_numeroSQL(txt_documento_numero.Text)
         End If
         If txt_documento_numero_bus.Text <> "" AndAlso IsNumeric(txt_documento_numero_bus.Text) Then
-            str_filtro = str_filtro & " and [doc_documento_ot_documento_numero] <= " & txt_documento_numero_bus.Text
+            str_filtro = str_filtro & " and [doc_documento_ot_documento_numero] <= " & f_str_numeroSQL(txt_documento_numero_bus.Text)
         End If
         If txt_prefijo.Text <> "" Then
             str_filtro = str_filtro & " and [doc_documento_ot_prefijo] like '%" & f_str_textoSQL(txt_prefijo.Text) & "%'"
@@ -221,6 +221,14 @@ Partial Public Class controles_seg_doc_documento_ot
             Return ""
         End If
         Return str_texto.Replace("'", "''")
+    End Function
+
+    ''' <summary>
+    ''' Reads a number typed in the user's culture and writes it with a period as decimal
+    ''' separator and no grouping, as the database expects.
+    ''' </summary>
+    Private Function f_str_numeroSQL(ByVal str_numero As String) As String
+        Return CDbl(str_numero).ToString("R", System.Globalization.CultureInfo.InvariantCulture)
     End Function
 #End Region
 
