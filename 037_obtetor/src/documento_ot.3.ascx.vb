@@ -47,7 +47,7 @@ Partial Public Class controles_seg_doc_documento_ot
                 End If
 
             Else
-                lbl_contacto.Visible = True
+                Label1.Visible = True
                 busContactos.Visible = True
 
             End If
@@ -198,7 +198,7 @@ Partial Public Class controles_seg_doc_documento_ot
                 lbl_reclamacionFabrica.Visible = False
                 txt_reclamacionFabrica.Visible = False
 
-                If txt_reclamacionFabrica.Text = "" And txt_reclamacionFabrica.CssClass = "lblobligatorio" Then
+                If txt_reclamacionFabrica.Text = "" And lbl_reclamacionFabrica.CssClass = "lblobligatorio" Then
                     txt_reclamacionFabrica.Text = " "
                 End If
             Else
@@ -250,8 +250,7 @@ Partial Public Class controles_seg_doc_documento_ot
                 bus_sistema.Visible = True
             End If
 
-            ' This block runs after the contacto block, so its setting of lbl_contacto is the one
-            ' that stands.
+            ' This block is the one that sets lbl_contacto.
             If (f_bln_ocultarCampo(ldt_camposOCultos.Rows(0).Item("valor"), provEnumeradosEstaticos.provCampos.nombreContacto)) Then
                 lbl_contacto.Visible = False
                 txt_contacto.Visible = False
@@ -338,7 +337,7 @@ Partial Public Class controles_seg_doc_documento_ot
         ' "id" is the priority row's own id, not id_estrategiaPrioridad, so the script pairs the
         ' priority id with the strategy name.
         For Each lrow_estrategiaDocumento In ldt_estrategiaDocumento.Rows
-            lstr_estrategiaDocumento = lstr_estrategiaDocumento & ",'" & lrow_estrategiaDocumento("id") & "|" & lrow_estrategiaDocumento("estrategiaPrioridad") & "'"
+            lstr_estrategiaDocumento = lstr_estrategiaDocumento & ",'" & lrow_estrategiaDocumento("id") & "|" & System.Web.HttpUtility.JavaScriptStringEncode(Convert.ToString(lrow_estrategiaDocumento("estrategiaPrioridad"))) & "'"
         Next
 
         ' With no rows, no script is sent and "estrategia" is not assigned on the page.
