@@ -398,12 +398,14 @@ Partial Public Class controles_seg_doc_documento_ot
             If Request.QueryString("vst") <> "" Then
                 resultado = objDocumento_ot.f_strInsertar(web.f_str_licencia(True), web.f_str_empresaActual(), Nothing)
                 If resultado = "" Then resultado = FormularioDocumento.f_str_accionesAlCrearDocumento(0, objDocumento_ot.a_int_id, 0)
-                ' The order is reloaded to read the number assigned during the insert.
-                objDocumento_ot = New doc_documento_ot(objDocumento_ot.a_int_id, web.f_int_usuarioActual)
-                txt_documento_numero.Text = objDocumento_ot.a_int_documento_numero
-                Dim objVisita As New cnt_visitaFija(Request.QueryString("vst"), web.f_int_usuarioActual)
-                objVisita.a_int_id_documento_ot = objDocumento_ot.a_int_id
-                objVisita.f_strActualizar(Nothing)
+                If resultado = "" Then
+                    ' The order is reloaded to read the number assigned during the insert.
+                    objDocumento_ot = New doc_documento_ot(objDocumento_ot.a_int_id, web.f_int_usuarioActual)
+                    txt_documento_numero.Text = objDocumento_ot.a_int_documento_numero
+                    Dim objVisita As New cnt_visitaFija(Request.QueryString("vst"), web.f_int_usuarioActual)
+                    objVisita.a_int_id_documento_ot = objDocumento_ot.a_int_id
+                    resultado = objVisita.f_strActualizar(Nothing)
+                End If
             Else 'inserta un nuevo registro y así mismo inserta los items conforme al documento anterior
                 Dim validaReplicarItemsEnFlujoDocumento As enu_replicarItems
                 validaReplicarItemsEnFlujoDocumento = Documento.f_int_validaReplicarItemsEnFlujoDocumento(objDocumentoAnterior.a_int_id_subtipoDocumento, objDocumentoAnterior.a_int_id_estadoTipoDocumento, objDocumento_ot.a_int_id_subtipoDocumento, web.f_str_empresaActual("doc_flujoDocumento"))
