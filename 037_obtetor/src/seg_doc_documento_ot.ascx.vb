@@ -321,7 +321,7 @@ Partial Public Class controles_seg_doc_documento_ot
 
         ' The branch lookup does not search the whole tree recursively.
         bus_sucursal.a_bol_recursivoTodoelArbol = False
-        bus_equipo.a_str_filtros = "equ_estadoEquipo_activo=1"
+        bus_equipo.a_str_filtros = If(bus_equipo.a_str_filtros = "", "", bus_equipo.a_str_filtros & " and ") & "equ_estadoEquipo_activo=1"
 
         'Parametros generales e instancia principal
         Dim str_PermitirServicioProspecto As String = capadatos.samm_datos.gen_config.f_dttgen_configes("modulo = 'documentos' and config = 'PermitirServicioProspecto'", "eid", "id, config,valor", web.f_str_empresaActual).Rows(0)("valor").ToString()
@@ -335,7 +335,7 @@ Partial Public Class controles_seg_doc_documento_ot
             bus_tercero_cliente.a_str_filtros = "(esProspecto=1 or esCliente=1)"
         End If
         s_ocultarSeleccionados()
-        bus_equipo.a_str_filtros = "equ_estadoEquipo_activo='True'"
+        bus_equipo.a_str_filtros = If(bus_equipo.a_str_filtros = "", "", bus_equipo.a_str_filtros & " and ") & "equ_estadoEquipo_activo='True'"
 
         ' The equipment list is bound last, after every filter assignment above.
         bus_equipo.s_enlazar()
