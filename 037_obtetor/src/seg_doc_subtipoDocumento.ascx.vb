@@ -113,7 +113,7 @@ Partial Class controles_seg_doc_subtipoDocumento
             End If
             ' Dispatch blocking and returns are shown only when the object loaded with tid as its
             ' id has a_int_id 9.
-            Dim tipoDocumento As New samm_datos.doc_subtipoDocumento(CInt(Request.QueryString("tid")), web.f_int_usuarioActual)
+            Dim tipoDocumento As New samm_datos.doc_tipoDocumento(CInt(Request.QueryString("tid")), web.f_int_usuarioActual)
 
             If tipoDocumento.a_int_id = 9 Then
                 rbl_bloqueaDes.Visible = True
@@ -133,9 +133,11 @@ Partial Class controles_seg_doc_subtipoDocumento
         Dim documento_Temp As New samm_datos.doc_subtipoDocumento(CInt(Request.QueryString("id")), web.f_int_usuarioActual)
         Dim documento As New samm_datos.doc_subtipoDocumento(CInt(Request.QueryString("id")), web.f_int_usuarioActual)
 
-        ' This replaces the value set from tid above with the type stored on the record loaded
-        ' from the id query string.
-        bus_tipoDocumento.ValorSeleccionado = documento.a_int_id_tipoDocumento
+        ' When an id is given, or no tid is given, this sets the lookup to the type stored on the
+        ' record loaded from the id query string.
+        If Request.QueryString("id") <> "" OrElse Request.QueryString("tid") = "" Then
+            bus_tipoDocumento.ValorSeleccionado = documento.a_int_id_tipoDocumento
+        End If
         ' The urgency option is shown only when the selected type is active and flagged esUrgente.
         ' An empty result hides it, but the saved urgency value is still taken from the list.
         Dim tableURG As DataTable = samm_datos.doc_tipoDocumento.f_dttdoc_tipoDocumentos("active = 1 and esUrgente = 1 and id = " & bus_tipoDocumento.ValorSeleccionado & " ", "", "", web.f_str_empresaActual)
@@ -187,7 +189,7 @@ Partial Class controles_seg_doc_subtipoDocumento
             rbl_ejecDevolucion.SelectedValue = 0
         End If
 
-        If documento.a_int_id_tipoDocumento = 1 Then
+        If CInt(bus_tipoDocumento.ValorSeleccionado) = 1 Then
             lbl_cerrarSol.Visible = True
             rbl_cerrarSol.Visible = True
             If documento.a_bol_cerrarSol = True Then
