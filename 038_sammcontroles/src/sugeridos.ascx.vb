@@ -347,11 +347,11 @@ Partial Class controles_general_sugeridos
                 dtTecnicos = ort_programacion.f_dttort_programaciones("active = 1 and id_tipoProgramacion = 6 and id_reporteTecnico = " & dtDocPendientes.Rows(i).Item("id_reporteTecnico"), "", "", web.f_str_empresaActual)
                 Dim datFechaAnterior As Integer = 0
                 Dim strTextoBocadillo As String = ""
-                strTextoBocadillo &= "<strong>" & dtDocPendientes.Rows(i).Item("ort_reporteTecnico_reporteTecnico") & "</strong><br />"
+                strTextoBocadillo &= "<strong>" & f_str_textoBocadillo(dtDocPendientes.Rows(i).Item("ort_reporteTecnico_reporteTecnico")) & "</strong><br />"
                 strTextoBocadillo += "<strong>" + web.f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "ort_reporteTecnicoCodigo") + ": </strong>"
-                strTextoBocadillo &= dtDocPendientes.Rows(i).Item("ort_reporteTecnico_reporteTecnico_codigo") & "<br />"
+                strTextoBocadillo &= f_str_textoBocadillo(dtDocPendientes.Rows(i).Item("ort_reporteTecnico_reporteTecnico_codigo")) & "<br />"
                 strTextoBocadillo += "<strong>" + web.f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "ort_reporteTecnicoNumero") + ": </strong>"
-                strTextoBocadillo &= dtDocPendientes.Rows(i).Item("ort_reporteTecnico_numero") & "<br />"
+                strTextoBocadillo &= f_str_textoBocadillo(dtDocPendientes.Rows(i).Item("ort_reporteTecnico_numero")) & "<br />"
                 strTextoBocadillo += "<strong>" + web.f_str_textoDesdeArchivoRecurso("res_campoGrilla", "seg_cargo_estecnico") + ": </strong><br />"
 
 
@@ -359,7 +359,7 @@ Partial Class controles_general_sugeridos
                     ' Only consecutive rows with the same id_usuario are merged. A technician
                     ' appears once only when their rows are adjacent.
                     If Not datFechaAnterior = drfecha.Item("id_usuario") Then
-                        strTextoBocadillo &= "•  " & drfecha.Item("seg_usuario_nombre") & "<br />"
+                        strTextoBocadillo &= "•  " & f_str_textoBocadillo(drfecha.Item("seg_usuario_nombre")) & "<br />"
                     End If
                     datFechaAnterior = drfecha.Item("id_usuario")
                 Next drfecha
@@ -608,6 +608,9 @@ Partial Class controles_general_sugeridos
             End If
         Next grv
     End Sub ' Los que se van a descartar
+    Private Function f_str_textoBocadillo(ByVal p_obj As Object) As String
+        Return System.Web.HttpUtility.HtmlEncode(Convert.ToString(p_obj)).Replace("'", "&#39;").Replace("\", "&#92;").Replace(vbCr, "&#13;").Replace(vbLf, "&#10;")
+    End Function ' texto almacenado apto para el bocadillo
     Private Sub s_abrirPop(ByVal p_str_respuesta As String)
         ' With an existing target nothing is reopened and the response is not shown.
         If Not CType(a_int_idDocumento, Double) > 0 Then
