@@ -85,6 +85,7 @@ Partial Class controles_general_unificar
 
 #Region "Eventos"
     Protected Sub bti_aceptar_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bti_aceptar.Click
+        lbl_respuesta.Text = ""
         If f_bln_unificarRegistros() Then
             lbl_respuesta.Text = samm_web.web.f_str_textoDesdeArchivoRecurso("res_mensajes", "actualizacionSatisfactoria")
         Else
@@ -108,16 +109,20 @@ Partial Class controles_general_unificar
             Dim bln_resultado As Boolean = Aplicacion.f_bol_unificarRegistros(a_str_tabla, bus_Origen.ValorSeleccionado, bus_Destino.ValorSeleccionado, a_bol_eliminarOrigen)
             ' A non-empty string from the copy means failure. The merge has already run at this
             ' point, so this early return skips only the stock merge and the origin deletion.
-            If chb_copiarArchivos.Checked AndAlso f_str_copiarArchivos() <> "" Then
+            Dim str_copia As String = If(chb_copiarArchivos.Checked, f_str_copiarArchivos(), "")
+            If str_copia <> "" Then
+                lbl_respuesta.Text = str_copia & " "
                 Return False
             Else
                 ' This is a substring test, so any table name containing "catalogo" takes this
-                ' path. The merge is then repeated against the fixed table "cat_catalogo", and its
-                ' result replaces the earlier one.
+                ' path. The merge is then repeated against the fixed table "cat_catalogo" only
+                ' when the earlier one succeeded.
+                Dim bln_afectaInventario As Boolean = False
                 If a_str_tabla.Contains("catalogo") Then
-                    bln_resultado = Aplicacion.f_bol_unificarRegistros("cat_catalogo", bus_Origen.ValorSeleccionado, bus_Destino.ValorSeleccionado, a_bol_eliminarOrigen)
+                    bln_resultado = bln_resultado AndAlso Aplicacion.f_bol_unificarRegistros("cat_catalogo", bus_Origen.ValorSeleccionado, bus_Destino.ValorSeleccionado, a_bol_eliminarOrigen)
                     Dim t_int_tipoCatalogo As Integer = New cat_catalogo(bus_Origen.ValorSeleccionado, -1).a_int_id_tipoCatalogo
-                    If (New cat_tipoCatalogo(t_int_tipoCatalogo).a_bol_afectaInventario) Then
+                    bln_afectaInventario = New cat_tipoCatalogo(t_int_tipoCatalogo).a_bol_afectaInventario
+                    If bln_afectaInventario Then
                         ' The stock of both items is loaded into ViewState here, before
                         ' s_eliminarOrigen runs at 239.
                         s_cargarDatosCatalogos(bus_Origen.ValorSeleccionado, bus_Destino.ValorSeleccionado)
@@ -127,8 +132,9 @@ Partial Class controles_general_unificar
                     s_eliminarOrigen()
                 End If
                 If a_str_tabla.Contains("catalogo") Then
-                    If (New cat_tipoCatalogo(New cat_catalogo(bus_Origen.ValorSeleccionado, -1).a_int_id_tipoCatalogo).a_bol_afectaInventario) Then
+                    If bln_afectaInventario Then
                         s_unificarCatalogo()
+                        bln_resultado = bln_resultado AndAlso lbl_respuesta.Text = ""
                     End If
                 End If
                 Return bln_resultado
