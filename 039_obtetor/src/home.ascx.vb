@@ -405,7 +405,9 @@ Partial Public Class controles_home
     End Function
     Private Sub s_modificarTextosUsuario(ByRef p_dtt_tabla As DataTable)
         Dim t_str_columna As String = p_dtt_tabla.Columns(0).ColumnName
-        Dim t_dtv_usuarios As New DataView(samm_datos.seg_usuario.f_dttseg_usuarios("id in(" & samm_logica.Miscelanea.f_str_campoToComas(p_dtt_tabla, t_str_columna, ",") & ")", "", "id,usuario", web.f_str_empresaActual("seg_usuario")))
+        Dim t_str_idsUsuarios As String = samm_logica.Miscelanea.f_str_campoToComas(p_dtt_tabla, t_str_columna, ",")
+        If t_str_idsUsuarios = "" Then t_str_idsUsuarios = "-1"
+        Dim t_dtv_usuarios As New DataView(samm_datos.seg_usuario.f_dttseg_usuarios("id in(" & t_str_idsUsuarios & ")", "", "id,usuario", web.f_str_empresaActual("seg_usuario")))
         p_dtt_tabla.Columns.Add(COL_IDUSUARIO, GetType(String))
         For Each t_drw As DataRow In p_dtt_tabla.Rows
             t_dtv_usuarios.RowFilter = "id=" & t_drw(t_str_columna)
@@ -513,7 +515,7 @@ Partial Public Class controles_home
                         If t_detalle.a_int_estrategiaFecha = samm_logica.enu_estrategiaFecha.semanas Then
                             t_dtv_datosOrden = New DataView(t_dtt_datos, "", " ano asc, ss asc  ", DataViewRowState.CurrentRows)
                         End If
-                        t_dtt_datos = t_dtv_datosOrden.ToTable
+                        If t_dtv_datosOrden IsNot Nothing Then t_dtt_datos = t_dtv_datosOrden.ToTable
                     End If
                 Case samm_logica.enu_tipoCampo.Logica
                     t_dtt_datos = samm_logica.Aplicacion.f_dtt_datosXtablaAgrupados(a_str_tabla, t_str_filtro & ") group by (" & t_str_nombreDetalleBloqueHome, t_str_nombreDetalleBloqueHome & ",count(" & t_str_nombreDetalleBloqueHome & ") as cantidad", web.f_str_empresaActual(a_str_tabla))
@@ -551,7 +553,9 @@ Partial Public Class controles_home
         t_dtt_encontrados.Columns.Add("thomeAutomatico")
         Dim t_drw_encontrado As DataRow
         Dim t_str_detalleRegistro As String = String.Empty
-        t_str_detalleRegistro = samm_logica.Miscelanea.f_str_campoToComas(t_dtt_datos.DefaultView.ToTable(True, t_str_nombreDetalleBloqueHome), t_str_nombreDetalleBloqueHome, ",")
+        If Not t_dtt_datos Is Nothing AndAlso t_dtt_datos.Columns.Contains(t_str_nombreDetalleBloqueHome) Then
+            t_str_detalleRegistro = samm_logica.Miscelanea.f_str_campoToComas(t_dtt_datos.DefaultView.ToTable(True, t_str_nombreDetalleBloqueHome), t_str_nombreDetalleBloqueHome, ",")
+        End If
         Dim t_str_filtroFecha As String = ""
         Dim p_drw_dato As DataRow
         Dim t_str_fechaDesde As String
@@ -691,7 +695,7 @@ Partial Public Class controles_home
         If t_dtt_encontrados.Rows.Count = 1 And a_bol_aplicaFiltro AndAlso t_dtt_encontrados.Rows(0)("cantidad") = 1 Then
             Dim t_dtt_idRegistro As DataTable = samm_logica.Aplicacion.f_dtt_datosXtabla(a_str_tabla, t_str_filtroFecha, "id", web.f_str_empresaActual(a_str_tabla))
             If t_dtt_idRegistro.Rows.Count = 1 And a_bol_redireccionarRegistro Then
-                Dim t_str_direc As String = "../../forms/" & a_str_tabla.Split("_")(0) & "/" & a_str_tabla.Replace(".", "_") & ".aspx?id=" & t_dtt_idRegistro.Rows(0)("id")
+                Dim t_str_direc As String = "../../forms/" & a_str_tabla.Replace(".", "_").Split("_")(0) & "/" & a_str_tabla.Replace(".", "_") & ".aspx?id=" & t_dtt_idRegistro.Rows(0)("id")
                 Response.Redirect(t_str_direc)
             End If
         End If
@@ -783,6 +787,7 @@ Partial Public Class controles_home
             End If
             t_dtt_atributo.Columns.Add(t_colum)
             Dim t_dtv As New DataView(t_dtt_atributo, "", "valor desc", DataViewRowState.CurrentRows)
+            If t_dtv.Count = 0 Then Return t_dtt_atributo
             Dim t_dat_menor As Date = t_dtv.ToTable.Rows(0)("valor")
             Dim t_dat_mayor As Date = t_dtv.ToTable.Rows(t_dtv.ToTable.Rows.Count - 1)("valor")
             Dim t_lng_dias As Long = DateDiff(f_int_intervalo(t_detalle.a_int_estrategiaFecha), t_dat_mayor, t_dat_menor)
@@ -973,17 +978,17 @@ Partial Public Class controles_home
         Select Case p_int_estrategia
             Case samm_logica.enu_estrategiaFecha.hora_
 
-                Return Format(p_dat_fecha.AddHours(p_int_tamaño), "MM/dd/yyyy hh:mm")
+                Return Format(p_dat_fecha.AddHours(p_int_tamaño), "MM/dd/yyyy HH:mm")
             Case samm_logica.enu_estrategiaFecha.Dia
-                Return Format(p_dat_fecha.AddDays(p_int_tamaño), "MM/dd/yyyy hh:mm")
+                Return Format(p_dat_fecha.AddDays(p_int_tamaño), "MM/dd/yyyy HH:mm")
             Case samm_logica.enu_estrategiaFecha.semanas
-                Return Format(p_dat_fecha.AddDays(p_int_tamaño * 7), "MM/dd/yyyy hh:mm")
+                Return Format(p_dat_fecha.AddDays(p_int_tamaño * 7), "MM/dd/yyyy HH:mm")
             Case samm_logica.enu_estrategiaFecha.Meses
-                Return Format(p_dat_fecha.AddMonths(p_int_tamaño), "MM/dd/yyyy hh:mm")
+                Return Format(p_dat_fecha.AddMonths(p_int_tamaño), "MM/dd/yyyy HH:mm")
             Case samm_logica.enu_estrategiaFecha.Años
-                Return Format(p_dat_fecha.AddYears(p_int_tamaño), "MM/dd/yyyy hh:mm")
+                Return Format(p_dat_fecha.AddYears(p_int_tamaño), "MM/dd/yyyy HH:mm")
             Case Else
-                Return Format(p_dat_fecha.AddYears(p_int_tamaño), "MM/dd/yyyy hh:mm")
+                Return Format(p_dat_fecha.AddYears(p_int_tamaño), "MM/dd/yyyy HH:mm")
         End Select
     End Function
     Public Function f_int_intervalo(p_int_estrategia As Integer) As DateInterval
