@@ -34,20 +34,27 @@ Partial Public Class mob_app_programacion
     End Sub
 
     ''' <summary>
-    ''' Coordinators get the filter lists rebound and see every matching active technician. Other
+    ''' Coordinators get the filter lists bound on the first request and see every matching active technician. Other
     ''' users see only their own schedules. The window runs from day 1 to midnight after the last
     ''' day, e.g. 1 Feb to 1 Mar for February 2024, so the whole last day is included.
     ''' </summary>
     Private Sub s_cargarInfo()
         Dim m_dtm_fechaBase As DateTime = Now
 
+        If cld.VisibleDate.Year > 1900 Then
+            m_dtm_fechaBase = cld.VisibleDate
+        End If
+
         If Seguridad.f_bol_esCoordinador(f_int_usuarioActual) Then
             'Llena los dropdownlists.
-            Call Me.s_bindCargo()
-            Call Me.s_bindGrupo(New seg_usuario(f_int_usuarioActual, -1).a_int_id_grupo)
+            If Not IsPostBack Then
+                Call Me.s_bindCargo()
+                Call Me.s_bindGrupo(New seg_usuario(f_int_usuarioActual, -1).a_int_id_grupo)
+            End If
             'Llena la tabla con las programaciones.
             Dim m_str_fecha2 As Date = New Date(m_dtm_fechaBase.Year, m_dtm_fechaBase.Month, Date.DaysInMonth(m_dtm_fechaBase.Year, m_dtm_fechaBase.Month))
-            ' The dropdowns are bound just above, so f_str_filtroTec reads the preselected group.
+            ' The dropdowns are bound just above on the first request and keep their selection on
+            ' postbacks, so f_str_filtroTec reads the current filters.
             ' Rows without a work order (ot=0) are always kept. Rows with one are kept only when
             ' its state is not CER or CAN.
             m_dtt_programaciones = ort_programacion.f_dttort_programaciones(f_str_filtroTec() & " and ([id_documento.ot]=0 or doc_documento_ot_id_estadoTipodocumento in " & f_str_filtro() & ")" & _
@@ -147,7 +154,7 @@ Partial Public Class mob_app_programacion
             m_str_filtro &= "&ca=" & drp_cargo.SelectedValue
         End If
         If txt_nombre.Text <> "" Then
-            m_str_filtro &= "&no=" & txt_nombre.Text
+            m_str_filtro &= "&no=" & Server.UrlEncode(txt_nombre.Text)
         End If
 
         Return m_str_filtro
@@ -192,7 +199,7 @@ Partial Public Class mob_app_programacion
                         If lbl_row.Item("id_tipoProgramacion") = samm_logica.enu_tipoProgramacion.ot AndAlso Not m_arl_ot.Contains(lbl_row.Item("ot")) Then
                             m_arl_ot.Add(lbl_row.Item("ot"))
                         End If
-                        If lbl_row.Item("id_tipoProgramacion") = samm_logica.enu_tipoProgramacion.planificacion AndAlso Not m_arl_ot.Contains(lbl_row.Item("ot")) Then
+                        If lbl_row.Item("id_tipoProgramacion") = samm_logica.enu_tipoProgramacion.planificacion AndAlso Not m_arl_pd.Contains(lbl_row.Item("ot")) Then
                             m_arl_pd.Add(lbl_row.Item("ot"))
                         End If
                         If lbl_row.Item("id_tipoProgramacion") = samm_logica.enu_tipoProgramacion.inspeccion AndAlso Not m_arl_in.Contains(lbl_row.Item("id")) Then
