@@ -293,7 +293,8 @@ Partial Class mob_app_OT
 
             If drpEstado.SelectedValue = l_int_CancelarOT Then
                 If Not samm_logica.Documento.f_bln_puedeCancelar(l_doc_documento) Then
-                    lbl_mensaje.Text = f_str_textoDesdeArchivoRecurso("res_etiquetas_doc", "cancelarDocumentoHijos")
+                    l_str_motivo = f_str_textoDesdeArchivoRecurso("res_etiquetas_doc", "cancelarDocumentoHijos")
+                    lbl_mensaje.Text = l_str_motivo
                 End If
             End If
             ' A non-empty closing reason stops the state change. The diagnosis updated above has
@@ -386,6 +387,7 @@ Partial Class mob_app_OT
                 ' id. This differs from the confirm page used when editing.
                 hyp_rq.NavigateUrl = "../inv/item.aspx?ot=" + l_doc_documentoOT.a_int_id.ToString
             Else
+                btnCrear.Enabled = False
                 lbl_mensaje.Text = l_str_error
             End If
         Else
