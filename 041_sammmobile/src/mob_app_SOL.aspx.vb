@@ -131,7 +131,7 @@ Partial Class mob_app_SOL
             ' Each row calls f_str_urlLink, which loads one more document, so there is one extra
             ' lookup per child. Prefix and number are encoded one by one because the label's text
             ' is emitted as markup.
-            str_salida = str_salida & "<a pathname=" & f_str_urlLink(str_doc) & """ href=" & f_str_urlLink(str_doc) & " target=""_self"">[" & Server.HtmlEncode(dr.Item("prefijo").ToString) & "-" & Server.HtmlEncode(dr.Item("documento_numero").ToString) & "]</a> <br />"
+            str_salida = str_salida & "<a pathname=""" & f_str_urlLink(str_doc) & """ href=""" & f_str_urlLink(str_doc) & """ target=""_self"">[" & Server.HtmlEncode(dr.Item("prefijo").ToString) & "-" & Server.HtmlEncode(dr.Item("documento_numero").ToString) & "]</a> <br />"
         Next
         ' With no child documents the label is left empty.
         lbl_hijos.Text = str_salida
