@@ -108,9 +108,9 @@ Partial Class mob_app_estado
         ' An empty string from the state change means success. The Accept button is then disabled
         ' so the same change cannot be posted again from this page.
         If lstr_error = "" Then
-            hyp_rq.NavigateUrl = "rq_confirm.aspx?ot=" & lo_ot.a_int_id
+            hyp_rq.NavigateUrl = "../inv/rq_confirm.aspx?ot=" & lo_ot.a_int_id
             hyp_otes.Visible = True
-            hyp_rq.Visible = False
+            hyp_rq.Visible = True
             hyp_imprimir.Visible = True
             hyp_imprimir.NavigateUrl = "../../forms/rep/exportarReporte.aspx?r=1&acep=1&t=doc_documento_ot&key=rfi&id=" & lo_ot.a_int_id & "&exportPDF=1"
             btnAceptar.Enabled = False
