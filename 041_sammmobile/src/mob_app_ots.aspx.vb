@@ -121,10 +121,10 @@ Partial Public Class mob_app_ots
     Protected Sub grvOtes_PageIndexChanging(sender As Object, e As System.Web.UI.WebControls.GridViewPageEventArgs) Handles grvOtes.PageIndexChanging
         grvOtes.PageIndex = e.NewPageIndex
 
-        If a_bol_aplicaFiltro Then
+        If a_bol_aplicaFiltro OrElse samm_logica.Seguridad.f_bol_esCoordinador(f_int_usuarioActual) Then
             If samm_logica.Seguridad.f_bol_esCoordinador(f_int_usuarioActual) Then
                 s_bindOts(f_str_filtroOT_COO())
-            ElseIf samm_logica.Seguridad.f_bol_esTecnico(f_int_usuarioActual) Then
+            Else
                 s_bindOts(f_str_filtroOT_TEC(txt_prefijo.Text, txt_numero.Text, drp_estado.SelectedValue))
             End If
         Else
