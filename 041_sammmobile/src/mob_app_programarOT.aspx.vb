@@ -119,7 +119,7 @@ Partial Class mob_app_programarOT
         If Not Request.QueryString("fin") = "" Then
             drpHora2.Items(Request.QueryString("fin").Split(":")(0)).Selected = True
         Else
-            drpHora2.Items(dat_fechaini.AddHours(1).Hour).Selected = True
+            drpHora2.Items(Math.Min(dat_fechaini.Hour + 1, 23)).Selected = True
         End If
 
         'Minutos
@@ -137,6 +137,8 @@ Partial Class mob_app_programarOT
         If Not Request.QueryString("fin") = "" Then
             Dim l_dbl_minutoFin As Double = CDbl(Request.QueryString("fin").Split(":")(1))
             drpMinuto2.Items.FindByValue(l_dbl_minutoFin - l_dbl_minutoFin Mod 5).Selected = True
+        ElseIf dat_fechaini.Hour = 23 Then
+            drpMinuto2.Items.FindByValue("55").Selected = True
         Else
             drpMinuto2.Items.FindByValue(dat_fechaini.Minute - dat_fechaini.Minute Mod 5).Selected = True
         End If
@@ -243,6 +245,11 @@ Partial Class mob_app_programarOT
         Dim l_dat_Ini As Date
         Dim l_dat_fin As Date
 
+        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
+            lbl_mensaje.Text = res_mensajes.fechaInvalida
+            Return Nothing
+        End If
+
         l_dat_Ini = New Date(drpAno.SelectedValue, drpMes.SelectedValue, drpDia.SelectedValue)
         l_dat_Ini = l_dat_Ini.AddHours(drpHora.SelectedValue)
         l_dat_Ini = l_dat_Ini.AddMinutes(drpMinuto.SelectedValue)
@@ -261,6 +268,11 @@ Partial Class mob_app_programarOT
     Private Function f_dbl_duracion() As Double
         Dim l_dat_Ini As Date
         Dim l_dat_fin As Date
+
+        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
+            lbl_mensaje.Text = res_mensajes.fechaInvalida
+            Return 0
+        End If
 
         l_dat_Ini = New Date(drpAno.SelectedValue, drpMes.SelectedValue, drpDia.SelectedValue)
         l_dat_Ini = l_dat_Ini.AddHours(drpHora.SelectedValue)
@@ -290,25 +302,25 @@ Partial Class mob_app_programarOT
 
         l_str_msj = l_str_msj & res_mensajes.cruzaHorarioTecnico & "<br/>"
 
-        l_str_msj = l_str_msj & res_metadata.seg_usuario_nombre & ": " & l_obj_usuarioProgramado.a_str_nombre & "<br/>"
+        l_str_msj = l_str_msj & res_metadata.seg_usuario_nombre & ": " & HttpUtility.HtmlEncode(l_obj_usuarioProgramado.a_str_nombre) & "<br/>"
 
         l_str_msj = l_str_msj & res_metadata.ort_programacion_desde_fh & ": " & l_obj_programacionCruzada.a_dat_desde_fh & " - " & l_obj_programacionCruzada.a_dat_desde_fh.AddHours(l_obj_programacionCruzada.a_dbl_duracion) & "<br/>"
 
         If l_obj_programacionCruzada.a_int_id_programacion > 0 Then
 
             Dim l_obj_progProx As New ort_programacion(l_obj_programacionCruzada.a_int_id_programacion, 0)
-            l_str_msj = l_str_msj & f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "motivoDisponibilidad") & l_obj_progProx.a_str_programacion & "<br/>"
+            l_str_msj = l_str_msj & f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "motivoDisponibilidad") & HttpUtility.HtmlEncode(l_obj_progProx.a_str_programacion) & "<br/>"
         End If
 
         If l_obj_programacionCruzada.a_int_id_tipoProgramacion = 6 Then 'Es un soporte
-            l_str_msj = l_str_msj & res_metadata.ort_reportetecnico_trabajos & ": " & l_obj_REPTEC.a_str_trabajos & "<br/>"
+            l_str_msj = l_str_msj & res_metadata.ort_reportetecnico_trabajos & ": " & HttpUtility.HtmlEncode(l_obj_REPTEC.a_str_trabajos) & "<br/>"
         Else
-            l_str_msj = l_str_msj & res_metadata.ort_reportetecnico_trabajos & ": " & l_obj_programacionCruzada.a_str_programacion & "<br/>"
+            l_str_msj = l_str_msj & res_metadata.ort_reportetecnico_trabajos & ": " & HttpUtility.HtmlEncode(l_obj_programacionCruzada.a_str_programacion) & "<br/>"
         End If
 
         If l_obj_programacionCruzada.a_int_id_documento_ot > 0 Then 'No es soporte o administrador
 
-            l_str_msj &= res_metadata.doc_documento_documento & ": " & l_obj_documentoProg.a_str_prefijo & " - " & l_obj_documentoProg.a_int_documento_numero & "<br/>"
+            l_str_msj &= res_metadata.doc_documento_documento & ": " & HttpUtility.HtmlEncode(l_obj_documentoProg.a_str_prefijo) & " - " & l_obj_documentoProg.a_int_documento_numero & "<br/>"
         End If
 
         Return l_str_msj
