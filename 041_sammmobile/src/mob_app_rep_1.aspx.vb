@@ -129,7 +129,7 @@ Partial Public Class mob_app_rep_1
             Dim t_dtt_prog As DataTable
             t_dtt_prog = ort_programacion.f_dttort_programaciones("id_reporteTecnico=" & CInt(Request.QueryString("r")), "desde_fh", "id,desde_fh", f_str_empresaActual("ort_programacion"))
             If t_dtt_prog.Rows.Count > 0 Then
-                s_cargarDrops()
+                If drpDia.Items.Count = 0 Then s_cargarDrops()
                 s_cargarMotivos()
                 s_cargarActividades(0)
                 s_editarHoraFinalDrops(Programacion.f_dbl_duracionRealDelReporte(t_dtt_prog.Rows(0)("id"), f_str_empresaActual("ort_reporteTecnico"), f_int_usuarioActual), t_dtt_prog.Rows(0)("desde_fh"))
@@ -166,10 +166,10 @@ Partial Public Class mob_app_rep_1
             drpHora.Items(p_dat_desde.Hour).Selected = True
         End If
         If drpMinuto.Items.Count > 0 Then
-            drpMinuto.Items.FindByValue(p_dat_desde.Minute - (p_dat_desde.Minute Mod 5)).Selected = True
+            drpMinuto.Items.FindByValue(p_dat_desde.Minute - (p_dat_desde.Minute Mod 1)).Selected = True
         End If
         If drpMinuto2.Items.Count > 0 Then
-            drpMinuto2.Items.FindByValue(p_dat_desde.AddHours(p_dbl_duracion).Minute - (p_dat_desde.AddHours(p_dbl_duracion).Minute Mod 5)).Selected = True
+            drpMinuto2.Items.FindByValue(p_dat_desde.AddHours(p_dbl_duracion).Minute - (p_dat_desde.AddHours(p_dbl_duracion).Minute Mod 1)).Selected = True
         End If
         If drpHora2.Items.Count > 0 Then
             drpHora2.Items(p_dat_desde.AddHours(p_dbl_duracion).Hour).Selected = True
@@ -201,7 +201,7 @@ Partial Public Class mob_app_rep_1
             s_mostrarPlaneadas()
             If cblActividades.Items.Count = 0 Then
                 s_mostrarTemparios()
-                If drp_temparios.Items.Count = 0 Then
+                If cblActividades.Items.Count = 0 Then
                     s_mostrarTodasActividades()
                 End If
             Else
@@ -411,6 +411,8 @@ Partial Public Class mob_app_rep_1
                 End If
             Else
                 If lbl_mensaje.Text = "" Then
+                    Dim t_str_recordatorio As String = ""
+                    s_crearRecordatorio(p_int_idOT, t_str_recordatorio)
                     Me.Response.Redirect("rep_2.aspx?r=" & t_str_resultado.Split("|")(1))
                 End If
             End If
