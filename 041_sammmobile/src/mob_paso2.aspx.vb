@@ -35,7 +35,7 @@ Partial Class mob_app_rep_2
         seguridad.s_setPermisos(CInt(web.f_str_rolActual()))
         If Request.ServerVariables("HTTP_USER_AGENT").Contains("Android") Then
 
-            If seguridad.f_bol_tienePermisoEnBarraHerramientas(CInt(web.f_str_rolActual()), "ort_reporteTecnico", "firmar") Then
+            If Request.QueryString("r") <> "" AndAlso IsNumeric(Request.QueryString("r")) AndAlso seguridad.f_bol_tienePermisoEnBarraHerramientas(CInt(web.f_str_rolActual()), "ort_reporteTecnico", "firmar") Then
 
 
                 ' S.par packs the report id, table name, site and user with "|" separators.
@@ -43,7 +43,7 @@ Partial Class mob_app_rep_2
                 lbl_firmar.Text = "<a  class='lnk_barraHerramientas' href='" & System.Web.HttpUtility.HtmlAttributeEncode(enlace) & "' >" & samm_logica.Aplicacion.f_str_textoRecurso("res_etiquetas", "firmar") & "</a>"
                 lbl_firmar.Enabled = True
             Else
-                ' Without permission the link stays visible but disabled. On other devices it is
+                ' Without permission or a numeric report id the link stays visible but disabled. On other devices it is
                 ' hidden.
                 lbl_firmar.Enabled = False
             End If
