@@ -216,6 +216,7 @@ Partial Class mob_srv_rep_5
         Dim _dtt_programacion As DataTable
         Dim _obj_reporte As New capadatos.samm_datos.ort_reporteTecnico(Me.Request.QueryString("r"), -1)
         _dtt_programacion = samm_datos.ort_programacion.f_dttort_programaciones("id_reporteTecnico=" & _obj_reporte.a_int_id, "", "", f_str_empresaActual())
+        If _dtt_programacion.Rows.Count = 0 Then Exit Sub
         Dim _obj_documentoOt As New samm_datos.doc_documento_ot(_dtt_programacion.Rows(0)("id_documento.ot"), -1)
         _int_id_programacion = _dtt_programacion.Rows(0)("id")
         _obj_programacion = New samm_datos.ort_programacion(_int_id_programacion, -1)
@@ -250,6 +251,10 @@ Partial Class mob_srv_rep_5
         _obj_programacion = New samm_datos.ort_programacion(_int_id_programacion, -1)
         _obj_documento = New samm_datos.doc_documento_ot(_obj_programacion.a_int_id_documento_ot, -1)
         _obj_equipo = New samm_datos.equ_equipo(_obj_documento.a_int_id_equipo, -1)
+        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
+            lbl_mensaje.Text = f_str_textoDesdeArchivoRecurso("res_mensajes", "verificarInformacion")
+            Exit Sub
+        End If
         Dim _Fecha As New Date(drpAno.SelectedValue, drpMes.SelectedValue, drpDia.SelectedValue)
         _Fecha = _Fecha.AddHours(drpHora.SelectedValue)
         _Fecha = _Fecha.AddMinutes(drpMinuto.SelectedValue)
