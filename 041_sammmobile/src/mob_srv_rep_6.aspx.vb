@@ -101,7 +101,7 @@ Partial Class mob_srv_rep_6
         Dim l_equi As New capadatos.samm_datos.equ_equipo(l_propietario.a_int_id_equipo, -1)
         If CDbl(drp_checkList.SelectedValue) > 0 Then
             Dim l_int_checkList As Integer = CInt(drp_checkList.SelectedValue)
-            Dim l_dtt As DataTable = capadatos.samm_datos.doc_documento_ot_pruebaCheckList.f_dttdoc_documento_ot_pruebaCheckListes("[id_documento.ot]=" & l_propietario.a_int_id & " and id=" & l_int_checkList, "", "id,id_pruebaCheckList", web.f_str_empresaActual("doc_documento.ot"))
+            Dim l_dtt As DataTable = capadatos.samm_datos.doc_documento_ot_pruebaCheckList.f_dttdoc_documento_ot_pruebaCheckListes("[id_documento.ot]=" & l_propietario.a_int_id & " and id_pruebaCheckList=" & l_int_checkList, "", "id,id_pruebaCheckList", web.f_str_empresaActual("doc_documento.ot"))
             If l_dtt.Rows.Count > 0 Then
                 capadatos.samm_datos.doc_documento_ot_pruebaCheckList.f_strActivarXID(CStr(l_dtt.Rows(0)("id")), CStr(True), web.f_int_usuarioActual(), Nothing)
             Else
@@ -366,6 +366,9 @@ Partial Class mob_srv_rep_6
     End Sub
 
     Protected Sub s_permiteEditar()
+        If Not IsNumeric(Request.QueryString("r")) Then
+            Return
+        End If
         Dim l_rep As New capadatos.samm_datos.ort_reporteTecnico(CInt(Request.QueryString("r")), -1)
 
         Dim l_dtt_programaciones As DataTable = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id_reporteTecnico=" & l_rep.a_int_id, "", "", web.f_str_empresaActual())
@@ -377,6 +380,7 @@ Partial Class mob_srv_rep_6
 
         Dim l_bln_puedeEditar As Boolean = samm_logica.Documento.f_bln_puedeEditar(l_propietario.a_int_id)
         btnAceptar.Enabled = l_bln_puedeEditar
+        bti_eliminar.Enabled = l_bln_puedeEditar
         chb_mostrarSugeridos.Enabled = l_bln_puedeEditar
         drp_checkList.Enabled = l_bln_puedeEditar
     End Sub
@@ -504,8 +508,8 @@ Partial Class mob_srv_rep_6
             chb_fechas.Visible = False
             FechaCopia.Visible = False
         End If
-        chb_fechas.Visible = True
-        FechaCopia.Visible = True
+        chb_fechas.Visible = l_int_idPruebaCheckList > 0
+        FechaCopia.Visible = l_int_idPruebaCheckList > 0
     End Sub
 
     Protected Sub dtlDatos_RowDataBound(sender As Object, e As GridViewRowEventArgs) Handles dtlDatos.RowDataBound
@@ -644,7 +648,7 @@ Partial Class mob_srv_rep_6
         Dim l_propietario As New capadatos.samm_datos.doc_documento_ot(l_ort_prog.a_int_id_documento_ot, -1)
         Dim l_equi As New capadatos.samm_datos.equ_equipo(l_propietario.a_int_id_equipo, -1)
 
-        If CDbl(a_str_registroSeleccionado) > 0 Then
+        If CDbl(a_str_registroSeleccionado) > 0 AndAlso samm_logica.Documento.f_bln_puedeEditar(l_propietario.a_int_id) Then
             Dim l_int_usu As Integer = web.f_int_usuarioActual()
             Dim l_prueba As New capadatos.samm_datos.doc_documento_ot_pruebaCheckList(CInt(a_str_registroSeleccionado), l_int_usu)
             capadatos.samm_datos.doc_documento_ot_pruebaCheckList.f_strActivarXID(a_str_registroSeleccionado, "0", l_int_usu, Nothing)
@@ -667,6 +671,7 @@ Partial Class mob_srv_rep_6
 
     Protected Sub btnAceptar_Click(sender As Object, e As EventArgs) Handles btnAceptar.Click
         Dim l_str_mensaje As String = ""
+        lbl_mensaje.Text = ""
 
         Dim l_int_idPruebaCheckList As Integer = CInt(a_str_registroSeleccionado)
         Dim l_id_pruebaCheckList As New capadatos.samm_datos.doc_documento_ot_pruebaCheckList(l_int_idPruebaCheckList, 0)
@@ -674,6 +679,7 @@ Partial Class mob_srv_rep_6
         For Each l_row As GridViewRow In dtlDatos.Rows
             l_str_mensaje &= f_str_guardarDato(l_row, l_id_pruebaCheckList.a_int_id_pruebaCheckList)
         Next
+        lbl_mensaje.Text &= l_str_mensaje
         s_seleccionarListdeGrilla()
         If lbl_mensaje.Text = "" Then
             Response.Redirect("estado.aspx?r=" & Request.QueryString("r"))
