@@ -130,7 +130,7 @@ Partial Class mob_app_edProgramacion
         If lbl_mensaje.Text = "" Then
             Dim v_int_res As Integer
             'verificar si se debe borrar el reporte tecnico o si es una prog de soporte            
-            If v_obj_prog.a_dat_desde_fh.Day >= v_dat_desde_fh.Day Then
+            If v_obj_prog.a_dat_desde_fh.Date >= v_dat_desde_fh.Date Then
                 v_int_res = programacion.f_str_editarProgramacion(Request.QueryString("id"), v_obj_prog.a_int_id_usuario, v_dat_desde_fh, v_dbl_duracion, txt_comentario.Text, _
                             web.f_int_usuarioActual, web.f_str_licencia(True), web.f_str_empresaActual("ort_programacion"), System.Web.HttpContext.Current.Server.MapPath("../../archivos/temp/"), "")
                 If v_int_res = 0 Then
@@ -158,6 +158,7 @@ Partial Class mob_app_edProgramacion
                     'si hay cruce se debe reversar el cambio 
                     v_obj_prog.a_int_id_tipoProgramacion = v_int_idTipoProg
                     Me.lbl_mensaje.Text += v_obj_prog.f_strActualizar(Nothing)
+                    Me.lbl_mensaje.Text += f_str_MensajeCruceProgramacion(v_int_res)
                 End If
             End If
         End If
@@ -169,6 +170,10 @@ Partial Class mob_app_edProgramacion
 
     Private Function f_dat_fechaIni() As Date
         Dim v_dat_fechaIni As Date
+        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
+            Me.lbl_mensaje.Text = Resources.res_mensajes.fechaInvalida
+            Return v_dat_fechaIni
+        End If
         Dim v_dat_inicio As New DateTime(drpAno.SelectedValue, drpMes.SelectedValue, drpDia.SelectedValue)
         v_dat_inicio = v_dat_inicio.AddHours(drpHora.SelectedValue)
         v_dat_inicio = v_dat_inicio.AddMinutes(drpMinuto.SelectedValue)
@@ -187,6 +192,10 @@ Partial Class mob_app_edProgramacion
 
     Private Function f_dbl_duracion() As Double
         Dim v_dbl_duracion As Double = 0
+        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
+            Me.lbl_mensaje.Text = Resources.res_mensajes.fechaInvalida
+            Return v_dbl_duracion
+        End If
         Dim v_dat_inicio As New DateTime(drpAno.SelectedValue, drpMes.SelectedValue, drpDia.SelectedValue)
         v_dat_inicio = v_dat_inicio.AddHours(drpHora.SelectedValue)
         v_dat_inicio = v_dat_inicio.AddMinutes(drpMinuto.SelectedValue)
