@@ -13,6 +13,13 @@ Partial Public Class forms_publica_crossLogin
     Private Shared t_obj_licencia As ILicencia
     Private Shared t_obj_criptografia As ICriptografia
 
+    Private Function f_bln_callbackValido(ByVal p_str_url As String) As Boolean
+        Dim l_uri As Uri = Nothing
+        If String.IsNullOrEmpty(p_str_url) Then Return False
+        If Not Uri.TryCreate(Request.Url, p_str_url, l_uri) Then Return False
+        Return l_uri.Scheme = Uri.UriSchemeHttp OrElse l_uri.Scheme = Uri.UriSchemeHttps
+    End Function
+
     Private Sub s_authenticateUser(ByVal login As String, ByVal pass As String, ByVal url As String)
         Dim l_obj_usuario As IUsuario
         Dim l_obj_vba As est_VariablesAutenticacion
@@ -21,7 +28,9 @@ Partial Public Class forms_publica_crossLogin
 
         If l_obj_vba.bln_autenticado Then
             samm_web.web.s_crearTicket(l_obj_vba, "01")
-            System.Web.UI.ScriptManager.RegisterStartupScript(Me, GetType(String), "script", "<script type=text/javascript>if(parent==top){window.parent.location.href = '" & System.Web.HttpUtility.JavaScriptStringEncode(txt_urlCallback.Text) & "' + '?s=" & System.Web.HttpUtility.JavaScriptStringEncode(Session.SessionID) & "&l=" & l_obj_vba.int_id_usuario & "&auth=" & System.Web.HttpUtility.JavaScriptStringEncode(Request.Cookies(".ASPXAUTH").Value) & "';}</script>", False)
+            If f_bln_callbackValido(txt_urlCallback.Text) Then
+                System.Web.UI.ScriptManager.RegisterStartupScript(Me, GetType(String), "script", "<script type=text/javascript>if(parent==top){window.parent.location.href = '" & System.Web.HttpUtility.JavaScriptStringEncode(txt_urlCallback.Text) & "' + '?s=" & System.Web.HttpUtility.JavaScriptStringEncode(Session.SessionID) & "&l=" & l_obj_vba.int_id_usuario & "&auth=" & System.Web.HttpUtility.JavaScriptStringEncode(Request.Cookies(".ASPXAUTH").Value) & "';}</script>", False)
+            End If
         Else
             lbl_mensaje.Text = l_obj_vba.str_mensaje
         End If
@@ -30,8 +39,10 @@ Partial Public Class forms_publica_crossLogin
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         If Not Page.IsPostBack Then
             If Request.QueryString("s") = "undefined" Then
-                txt_urlCallback.Text = Request.QueryString("callback")
-            Else
+                If f_bln_callbackValido(Request.QueryString("callback")) Then
+                    txt_urlCallback.Text = Request.QueryString("callback")
+                End If
+            ElseIf f_bln_callbackValido(Request.QueryString("callback")) Then
                 System.Web.UI.ScriptManager.RegisterStartupScript(Me, GetType(String), "script", "<script type=text/javascript>if(parent==top) {window.parent.location.href = '" + System.Web.HttpUtility.JavaScriptStringEncode(Request.QueryString("callback")) + "';}</script>", False)
             End If
 
@@ -69,6 +80,9 @@ Partial Public Class forms_publica_crossLogin
             l_correo.Subject = samcore.Aplicacion.f_str_textoRecurso("res_controles", "recordarContraseña")
             l_correo.IsBodyHtml = True
             Dim clave As String = Seguridad.f_str_GenerarClave(7)
+            If t_obj_criptografia Is Nothing Then
+                t_obj_criptografia = FabricaCriptografia.f_obj_obtenerCriptografia
+            End If
             Dim hash As String = t_obj_criptografia.f_str_crearHASH(clave)
 
             l_objCorreo.m_msg_mail = l_correo
