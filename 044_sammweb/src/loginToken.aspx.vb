@@ -25,6 +25,10 @@ Partial Public Class forms_publica_LoginToken
         Dim l_str_clave, l_str_usuario, l_str_token As String
         Dim l_est_validacion As est_VariablesAutenticacion
 
+        If Request.QueryString("aut") Is Nothing OrElse Not Request.QueryString("aut").Contains("tkn=") Then
+            Exit Sub
+        End If
+
         l_str_token = Request.QueryString("aut").Replace("tkn=", "#").Split("#")(1)
         l_str_clave = t_obj_criptografia.f_str_decriptar(Request.QueryString("aut").Replace("tkn=", "#").Split("#")(0), t_obj_licencia.f_str_obtenerLicencia(False)).Replace("clv=", "#").Split("#")(1)
         l_str_usuario = t_obj_criptografia.f_str_decriptar(Request.QueryString("aut").Replace("tkn=", "#").Split("#")(0), t_obj_licencia.f_str_obtenerLicencia(False)).Replace("clv=", "#").Split("#")(0).Replace("usr=", "")
