@@ -79,9 +79,11 @@ Partial Public Class mob_ini_login
         'AGREGAR EMPRESA
         Me.Session("samm_idPerfil") = p_est_datosAutenticacion.int_id_perfil
         If Me.drpEmpresa.Visible Then
-            Me.Session("samm_eidUsuario") = Me.drpEmpresa.Selection.Value
-            Me.Session("samm_eid") = Me.drpEmpresa.Selection.Value
-            Me.Session("samm_nodoHoja") = samm_logica.Aplicacion.f_bol_esEmpresaHoja(Me.drpEmpresa.Selection.Value)
+            Dim t_str_empresa As String = CStr(IIf(Me.drpEmpresa.Selection.Value Is Nothing, _
+                                            samm_logica.Aplicacion.f_str_EmpresaPorDefecto, Me.drpEmpresa.Selection.Value))
+            Me.Session("samm_eidUsuario") = t_str_empresa
+            Me.Session("samm_eid") = t_str_empresa
+            Me.Session("samm_nodoHoja") = samm_logica.Aplicacion.f_bol_esEmpresaHoja(t_str_empresa)
 
         Else
             Me.Session("samm_eidUsuario") = samm_logica.Aplicacion.f_str_EmpresaPorDefecto
