@@ -96,7 +96,7 @@ Partial Public Class publica_login
                 End If
                 Dim l_dtt_listadoFuncionalidades As DataTable = samm_datos.seg_perfil_funcionalidad.f_dttseg_perfil_funcionalidades("gui_funcionalidad_id_tipoFuncionalidad=3 and gui_funcionalidad_nombreControl='rep_indicador' and id_perfil = " & t_est_datosAutenticacion.int_id_perfil & " and (perfil_funcionalidad <> '' and perfil_funcionalidad is not null) and active = 1", "", "id,perfil_funcionalidad as URLreporte,id_perfil, seg_perfil_perfil, active", "")
                 If l_dtt_listadoFuncionalidades.Rows.Count > 0 Then
-                    Session.Add("authREP", "consumirWSRest('" & l_dtt_listadoFuncionalidades.Rows(0)("URLreporte") & "/forms/publica//mirezo.aspx?u=" & l_str_usuario & "&p=" & l_str_contraseniaDEC & "', 'GET', '', false);")
+                    Session.Add("authREP", "consumirWSRest('" & l_dtt_listadoFuncionalidades.Rows(0)("URLreporte") & "/forms/publica//mirezo.aspx?u=" & Uri.EscapeDataString(l_str_usuario) & "&p=" & Uri.EscapeDataString(l_str_contraseniaDEC) & "', 'GET', '', false);")
                     Session.Add("urlREP", l_dtt_listadoFuncionalidades.Rows(0)("URLreporte"))
                 ElseIf Session.Item("urlREP") IsNot Nothing AndAlso Not String.IsNullOrEmpty(Session.Item("urlREP")) Then
                     Session.Item("urlREP") = Nothing
@@ -291,7 +291,7 @@ Partial Public Class publica_login
             Else
                 ' Comprobar en la caché si no ha caducado
                 Dim l_byte_randomBlock() As Byte = System.Web.HttpContext.Current.Cache(l_str_challenge)
-                If Not l_byte_randomBlock Is Nothing Then
+                If l_byte_randomBlock Is Nothing Then
                     Return CreateChallengeString()
                 Else
                     Return l_str_challenge
