@@ -104,6 +104,7 @@ Partial Public Class mob_app_misCots
             ' example a'b becomes a''b.
             l_str_cliente = Me.txt_cliente.Text.Replace("'", "''")
         End If
+        Me.lbl_mensaje.Text = ""
         If Me.txt_desde.Text <> "" Then
             If IsDate(Me.txt_desde.Text) Then
                 l_str_desde = " and doc_documento_cotizacion_fecha_fh >= " & samm_datos.Idae.f_str_fechaBD(Me.txt_desde.Text)
