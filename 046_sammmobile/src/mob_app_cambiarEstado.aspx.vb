@@ -123,6 +123,7 @@ Partial Public Class mob_app_cambiarEstado
         If drp_estados.SelectedValue <> Nothing Then
 
             Dim l_str_msgs As String = ""
+            lbl_mensaje.Text = ""
             Dim l_int_idEstado As Integer = CInt(drp_estados.SelectedValue)
 
             ' The document id is read again from the query string on postback. If it is missing,
@@ -135,7 +136,7 @@ Partial Public Class mob_app_cambiarEstado
             ' passed as "not" only when they are not empty.
             If l_obj_doc.a_int_id_tipodocumento = 4 And l_obj_estado.a_str_estadoTipoDocumento_codigo = "APR" Then
                 If txtNotas.Text <> "" Then
-                    Response.Redirect("aprobarCot.aspx?doc=" & l_obj_doc.a_int_id & "&not=" & txtNotas.Text)
+                    Response.Redirect("aprobarCot.aspx?doc=" & l_obj_doc.a_int_id & "&not=" & Server.UrlEncode(txtNotas.Text))
                 Else
                     Response.Redirect("aprobarCot.aspx?doc=" & l_obj_doc.a_int_id)
                 End If
