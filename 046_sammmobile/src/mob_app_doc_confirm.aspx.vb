@@ -36,12 +36,15 @@ Public Class mob_app_doc_confirm
     End Sub
 
     Protected Sub btn_aceptar_Click(sender As Object, e As EventArgs) Handles btn_aceptar.Click
+        lbl_mensaje_.Text = ""
         s_crearDoc(drp_subtipo.SelectedValue)
 
 
-        s_crearItems()
+        If m_int_idDocumento <> 0 Then
+            s_crearItems()
+        End If
 
-        If lbl_mensaje_.Text = "" Then
+        If lbl_mensaje_.Text = "" AndAlso m_int_idDocumento <> 0 Then
             Me.Response.Redirect("../inv/item.aspx?doc=" & m_int_idDocumento)
         End If
 
@@ -70,7 +73,7 @@ Public Class mob_app_doc_confirm
 
     Private Sub s_crearItems()
         Dim msg As String = samm_logica.Documento.f_str_cambiarEstadoDocumentoyReplicarItems(New capadatos.samm_datos.doc_documento(m_int_idDocumento, samm_web.web.f_int_usuarioActual), samm_web.web.f_str_empresaActual("doc_itemDocumento"), samm_web.web.f_str_empresaActual("doc_flujoDocumento"), samm_web.web.f_str_empresaActual("gen_config"), samm_web.web.f_str_licencia(True), samm_web.web.f_int_usuarioActual)
-        lbl_mensaje_.Text = msg
+        lbl_mensaje_.Text &= msg
     End Sub
 
     Private Sub s_crearEntrada(p_int_idSubtipo As Integer)
@@ -89,7 +92,7 @@ Public Class mob_app_doc_confirm
         doc_entrada.a_dat_fechaSugerida_fh = doc_solicitud.a_dat_fechaSugerida_fh
         doc_entrada.a_dat_fechaLimite_fh = doc_solicitud.a_dat_fechaLimite_fh
         doc_entrada.a_int_id_documento = doc_solicitud.a_int_id
-        dt = capadatos.samm_datos.doc_prioridadDocumento.f_dttdoc_prioridadDocumentos("prioridadDocumento_codigo='" & Replace(New capadatos.samm_datos.doc_prioridadDocumento(doc_solicitud.a_int_id_prioridadDocumento, -1).a_str_prioridadDocumento_codigo, "'", "''") & "' and id_tipoDocumento=" & samm_logica.enu_tipoDocumento.REQUISICION, "", "id", samm_web.web.f_str_empresaActual("doc_prioridadDocumento"))
+        dt = capadatos.samm_datos.doc_prioridadDocumento.f_dttdoc_prioridadDocumentos("prioridadDocumento_codigo='" & Replace(New capadatos.samm_datos.doc_prioridadDocumento(doc_solicitud.a_int_id_prioridadDocumento, -1).a_str_prioridadDocumento_codigo, "'", "''") & "' and id_tipoDocumento=" & samm_logica.enu_tipoDocumento.ENTRADA_SALIDA, "", "id", samm_web.web.f_str_empresaActual("doc_prioridadDocumento"))
         If dt.Rows.Count > 0 Then
             doc_entrada.a_int_id_prioridadDocumento = dt.Rows(0)("id")
         End If
@@ -109,13 +112,10 @@ Public Class mob_app_doc_confirm
 
         If msg = "" Then
             msg = f_str_enviarcorreoCambioEstado(doc_entrada.a_int_id, samm_web.web.f_int_usuarioActual, samm_web.web.f_str_empresaActual)
-            If msg = "" Then
-                doc_entrada = New capadatos.samm_datos.doc_documento_entrada(doc_entrada.a_int_id, -1)
-                m_int_idDocumento = doc_entrada.a_int_id
-            End If
-        Else
-            lbl_mensaje_.Text = msg
+            doc_entrada = New capadatos.samm_datos.doc_documento_entrada(doc_entrada.a_int_id, -1)
+            m_int_idDocumento = doc_entrada.a_int_id
         End If
+        lbl_mensaje_.Text = msg
 
     End Sub
 
