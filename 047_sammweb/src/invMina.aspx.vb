@@ -112,7 +112,7 @@ Partial Class interfaces_telrezo_invMina
         'para cada existencia cargada
         For Each l_drw_existencia As DataRow In l_dtt_data.Rows
             'buscar referencia en la bodega
-            l_dtw_inventario.RowFilter = "cat_catalogo_codigoInventario='" & l_drw_existencia("Referencia") & "'"
+            l_dtw_inventario.RowFilter = "cat_catalogo_codigoInventario='" & Replace(CStr(l_drw_existencia("Referencia")), "'", "''") & "'"
             'si existe
             If l_dtw_inventario.Count > 0 Then
                 'si tiene existencia
