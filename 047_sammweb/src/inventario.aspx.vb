@@ -37,7 +37,7 @@ Partial Class interfaces_telrezo_inventario
     Protected Sub gri_datos_SelectedIndexChanging(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.GridViewSelectEventArgs) Handles gri_datos.SelectedIndexChanging
         ' The reference is read from the first cell's rendered text, so the first column must hold
         ' it.
-        Dim l_str_referencia As String = gri_datos.Rows(e.NewSelectedIndex).Cells(0).Text
+        Dim l_str_referencia As String = System.Web.HttpUtility.HtmlDecode(gri_datos.Rows(e.NewSelectedIndex).Cells(0).Text)
         'cargar detalle
         Me.s_cargarDetalle(l_str_referencia)
         gri_datos.SelectedIndex = e.NewSelectedIndex
