@@ -20,16 +20,17 @@ Partial Class controles_seg_pop_cambiarEmpresa
         ' The parameter is the id of the user being edited. CInt throws if it is not numeric.
         a_int_idRegistro = CInt(p_str)
 
-        Dim lobj_usuario As New seg_usuario(web.f_int_usuarioActual(), web.f_int_usuarioActual())
+        Dim lobj_usuario As New seg_usuario(a_int_idRegistro, web.f_int_usuarioActual())
+        Dim lobj_usuarioActual As New seg_usuario(web.f_int_usuarioActual(), web.f_int_usuarioActual())
 
         Me.lbl_mensaje.Text = ""
-        ' The prefix match lists the current user's company and every company whose code starts
+        ' The prefix match lists the edited user's company and every company whose code starts
         ' with it. For example, "01" matches "01" and "0103".
         Me.bus_empresa.a_str_filtros = "codigo like '" & lobj_usuario.f_str_getEid() & "%'"
         Me.bus_empresa.s_enlazar()
 
         'Si es el tecnico de licencias, no puede actualizarse
-        If lobj_usuario.f_str_getUid() <> web.f_str_licencia(True) Then
+        If lobj_usuarioActual.f_str_getUid() <> web.f_str_licencia(True) Then
             Dim ldtt_empresaActual As DataTable = gen_empresa.f_dttgen_empresas("codigo=" & lobj_usuario.f_str_getEid(), "", "id", web.f_str_empresaActual("gen_empresa"))
             ' This assumes the code matches at least one company. Rows(0) throws on an empty
             ' table.
