@@ -62,8 +62,8 @@ Partial Class controles_seguridad_inc_usuariosGrupo
 
     Private Sub f_selecionarPertenecientesGrupo(ByVal p_dtt_usuarios As DataTable)
         For Each t_row_fila As DataRow In p_dtt_usuarios.Rows
-            ' Members whose user is inactive are not pre-checked.
-            If t_row_fila("id_grupo") = a_int_idRegistro AndAlso CBool(t_row_fila("active")) Then
+            ' Members are pre-checked whether or not their user is active.
+            If t_row_fila("id_grupo") = a_int_idRegistro Then
                 cbl_usuarios.Items.FindByValue(t_row_fila("id")).Selected = True
             End If
         Next
