@@ -33,7 +33,7 @@ Partial Class controles_seg_inc_usuarioGenerarClave
     Private Sub s_inicializarControles()
         Dim dttUsuario As DataTable = seg_usuario.f_dttseg_usuarios("id=" & a_int_idRegistro, "", "", web.f_str_empresaActual)
 
-        If CInt(dttUsuario.Rows(0).Item("id_perfil")) = 1 And web.f_int_usuarioActual <> a_int_idRegistro Then
+        If dttUsuario.Rows.Count = 0 OrElse (CInt(dttUsuario.Rows(0).Item("id_perfil")) = 1 And web.f_int_usuarioActual <> a_int_idRegistro) Then
             txt_contraseña.Enabled = False
             txt_confirmarContraseña.Enabled = False
             txt_correo.Enabled = False
