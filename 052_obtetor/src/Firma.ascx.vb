@@ -136,7 +136,7 @@ Partial Public Class servicios_reporte_Firma
         If a_dic_keyParametros("t") = "doc_documento_cotizacion" Then
             Dim p_obj_doc As New doc_documento(CInt(a_dic_keyParametros("id")), a_int_idUsuarioActual)
             p_str_mensaje = (New samm_logica.Documento).f_str_cambiarEstadoDocumento(p_obj_doc, a_int_idEstadoACambiar, a_str_empresaActual, samm_web.web.f_str_licencia, a_int_idUsuarioActual, a_str_empresaActual, a_str_empresaActual)
-        ElseIf a_dic_keyParametros("t") = "doc_documento_requisicion" Then
+        ElseIf a_dic_keyParametros("t") = "doc_documento_requisicion" OrElse a_dic_keyParametros("t") = "doc_documento_ordenCompra" Then
             Dim p_obj_doc As New doc_documento(CInt(a_dic_keyParametros("id")), a_int_idUsuarioActual)
             p_str_mensaje = (New samm_logica.Documento).f_str_cambiarEstadoDocumento(p_obj_doc, a_int_idEstadoACambiar, a_str_empresaActual, samm_web.web.f_str_licencia, a_int_idUsuarioActual, a_str_empresaActual, a_str_empresaActual)
         End If
