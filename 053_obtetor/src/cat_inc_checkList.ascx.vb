@@ -48,9 +48,10 @@ Partial Class controles_cat_inc_checkList
         Dim tnd_raiz As System.Web.UI.WebControls.TreeNode
         tnd_raiz = New TreeNode("CheckList", "0")
         tnd_raiz.SelectAction = System.Web.UI.WebControls.TreeNodeSelectAction.Expand
-        tnd_raiz.PopulateOnDemand = True
-        ' Expanding an on-demand root makes the TreeView raise TreeNodePopulate, which fills in
-        ' the checklist nodes.
+        tnd_raiz.PopulateOnDemand = False
+        ' The checklist nodes are filled in now, so the saved links can be checked on the first
+        ' bind.
+        s_crearNodosListas(tnd_raiz.ChildNodes, 0)
         tnd_raiz.Expand()
         trv_listas.Nodes.Add(tnd_raiz)
     End Sub
