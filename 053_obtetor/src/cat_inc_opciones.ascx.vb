@@ -17,7 +17,10 @@ Partial Class controles_cat_inc_opciones
         If (gri_opcionAtributo.a_int_valorSeleccionado > -1) Then
             m_objTempOpcion = New capadatos.samm_datos.equ_opcionAtributo(gri_opcionAtributo.a_int_valorSeleccionado, samm_web.web.f_int_usuarioActual)
             m_objTempOpcion.a_bol_active = False
-            m_objTempOpcion.f_strActivar()
+            Dim m_strMensaje As String = m_objTempOpcion.f_strActivar()
+            If Not String.IsNullOrEmpty(m_strMensaje) Then
+                System.Web.UI.ScriptManager.RegisterStartupScript(Me.Page, Me.GetType(), "msgEliminarOpcion", "alert(" & System.Web.HttpUtility.JavaScriptStringEncode(m_strMensaje, True) & ");", True)
+            End If
             s_enlazar(Me.a_int_idRegistro)
         End If
     End Sub
