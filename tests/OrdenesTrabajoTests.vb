@@ -217,7 +217,7 @@ Public Class OrdenesTrabajoTests
         f_int_ejecutar("update cat_atributo set active = 0 where id = @a", "@a", l_int_atr)
     End Sub
 
-    ' Fallas: marcada una falla y guardada, queda como evento del equipo en el reporte.
+    ' Fallas: marcada una falla y guardada, queda como evento del equipo en el reporte y se avisa que se guardó.
     <Fact>
     Public Sub fallas_GuardaLaFallaMarcada()
         Dim l_intV = f_intV_reporte()
@@ -230,6 +230,7 @@ Public Class OrdenesTrabajoTests
             Dim l_str_nodo = Regex.Match(l_obj.a_str_html, "name=""([^""]*trv_fallas_cs_\d+)"" type=""checkbox"" /><a [^>]*>" & l_str).Groups(1).Value
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_aceptar", l_str_nodo, "on")
             Assert.Equal(l_intV(2), CInt(f_obj_escalar("select e.id_equipo from dis_evento e join equ_trazabilidad t on t.id_evento = e.id where e.id_falla = @f and t.id_reporteTecnico = @r and e.active = 1", "@f", l_int_falla, "@r", l_intV(0))))
+            Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "ort_fallas1_lbl_mensaje"))
         End Using
     End Sub
 
