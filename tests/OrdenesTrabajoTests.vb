@@ -373,7 +373,7 @@ Public Class OrdenesTrabajoTests
     End Sub
 
     ' Selección de OT del tablero de programación y su búsqueda de OT a reportar: el filtro por cliente deja en la lista la
-    ' OT abierta de ese cliente; con fechas sin OT la lista queda vacía.
+    ' OT abierta de ese cliente; con fechas sin OT la lista queda vacía, y con el día de la OT como fecha final la OT está.
     <Fact>
     Public Sub seleccionOT_BuscaPorClienteYSinResultado()
         Dim l_intV = f_intV_reporte()
@@ -387,6 +387,11 @@ Public Class OrdenesTrabajoTests
             Assert.Equal(l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", "-1", "fec_fecha_fh_txt_fecha", "01/01/2001", "fec_fecha_fh_bus_txt_fecha", "02/01/2001")
             Assert.Equal("", Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
+            ' Con el día de la OT como fecha final, la OT de ese día a media mañana sí está.
+            f_int_ejecutar("update doc_documento set fecha_fh = concat(curdate(), ' 10:00') where id = @o", "@o", l_intV(1))
+            Dim l_str_hoy = Today.ToString("dd/MM/yyyy")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", CStr(l_int_cliente), "fec_fecha_fh_txt_fecha", l_str_hoy, "fec_fecha_fh_bus_txt_fecha", l_str_hoy)
+            Assert.Equal(l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
         End Using
     End Sub
 
