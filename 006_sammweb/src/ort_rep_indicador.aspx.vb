@@ -59,9 +59,10 @@ Partial Class forms_ort_rep_indicador
             Dim l_str_rutaArchivo As String = Path.Combine(l_str_carpeta, l_str_nombreCompletoArchivo)
             ' FileMode.Create overwrites an existing file, so a second save within the same minute
             ' replaces the first.
-            Dim fs As New FileStream(l_str_rutaArchivo, FileMode.Create)
-            fs.Write(l_by_PDF, 0, Convert.ToInt32(l_by_PDF.Length))
-            fs.Close()
+            Using fs As New FileStream(l_str_rutaArchivo, FileMode.Create)
+                fs.Write(l_by_PDF, 0, Convert.ToInt32(l_by_PDF.Length))
+                fs.Close()
+            End Using
         End If
         ' Only the database branch sets a result. Folder storage returns an empty string.
         Return l_str_resultado
