@@ -155,13 +155,10 @@ Public Class mob_app_doc_confirm
 
         If msg = "" Then
             msg = f_str_enviarcorreoCambioEstado(doc_requisicion.a_int_id, samm_web.web.f_int_usuarioActual, samm_web.web.f_str_empresaActual)
-            If msg = "" Then
-                doc_requisicion = New capadatos.samm_datos.doc_documento_requisicion(doc_requisicion.a_int_id, -1)
-                m_int_idDocumento = doc_requisicion.a_int_id
-            End If
-        Else
-            lbl_mensaje_.Text = msg
+            doc_requisicion = New capadatos.samm_datos.doc_documento_requisicion(doc_requisicion.a_int_id, -1)
+            m_int_idDocumento = doc_requisicion.a_int_id
         End If
+        lbl_mensaje_.Text = msg
     End Sub
 
     Function f_str_enviarcorreoCambioEstado(p_int_doc As Integer, p_int_usuario As Integer, p_str_eid As String) As String
