@@ -93,6 +93,9 @@ Public Class TercerosTests
             l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbGirar")))
             Assert.Equal("0", l_obj_nav.f_str_cookie("samm_disposicionPantalla"))
             Assert.Contains("tbl_grillaFormulario", l_obj.a_str_html)
+            ' Un valor con barra en la dirección (una fecha) no cambia la página: el tercero se abre igual.
+            l_obj = f_obj_ok(l_obj_nav.f_get(STR_TERCEROS & "?id=" & l_int_id & "&f=01/02/2026"))
+            Assert.Equal("Duplicado " & l_str, Navegador.f_str_valor(l_obj.a_str_html, Navegador.f_str_nombre(l_obj.a_str_html, "fld_tercero")))
         End Using
     End Sub
 
