@@ -266,6 +266,13 @@ Public Class MovilTests
             l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", l_dic)))
             Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where [id_documento.ot] = @o", "@o", l_int_ot2)))
             Assert.Contains("cnico de pruebas", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
+            ' El 31 de febrero no existe: queda el aviso de la fecha y nada se programa.
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/srv/programarOT.aspx?ot=" & l_int_ot2))
+            l_dic = f_dic_campos(l_obj.a_str_html, "drpDia", "31", "drpMes", "2", "drpAno", CStr(l_dat.Year), "drpHora", "8", "drpMinuto", "0", "drpHora2", "10", "drpMinuto2", "0")
+            l_dic(f_str_casilla(l_obj.a_str_html, "cbl_tecnicos", CStr(INT_TECNICO))) = CStr(INT_TECNICO)
+            l_obj = f_obj_ok(l_obj_nav.f_seguir(l_obj_nav.f_clic_boton(l_obj.a_str_html, l_obj.a_str_url, "btnAceptar", l_dic)))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where [id_documento.ot] = @o", "@o", l_int_ot2)))
+            Assert.NotEqual("", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
         End Using
     End Sub
 
