@@ -81,13 +81,13 @@ Partial Public Class controles_seg_doc_documento_ot
             ' Only the date part is formatted, so the upper bound is midnight at the start of
             ' that day. A stored value later on the same day falls outside a "<=" bound. The
             ' same holds for every "_bus" date below.
-            str_filtro = str_filtro & " and [fechaGarantia_ff] <= convert(smalldatetime, '" & Format(fec_fechaGarantia_ff_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            str_filtro = str_filtro & " and [fechaGarantia_ff] < dateadd(day, 1, convert(smalldatetime, '" & Format(fec_fechaGarantia_ff_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
         End If
         If fec_fechaCompromiso_fh.Texto <> "" Then
             str_filtro = str_filtro & " and [fechaCompromiso_fh] >= convert(smalldatetime, '" & Format(fec_fechaCompromiso_fh.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
         End If
         If fec_fechaCompromiso_fh_bus.Texto <> "" Then
-            str_filtro = str_filtro & " and [fechaCompromiso_fh] <= convert(smalldatetime, '" & Format(fec_fechaCompromiso_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            str_filtro = str_filtro & " and [fechaCompromiso_fh] < dateadd(day, 1, convert(smalldatetime, '" & Format(fec_fechaCompromiso_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
         End If
         If txt_trabajos.Texto <> "" Then
             str_filtro = str_filtro & " and [trabajos] like '%" & f_str_textoSQL(txt_trabajos.Texto) & "%'"
@@ -176,25 +176,25 @@ Partial Public Class controles_seg_doc_documento_ot
             str_filtro = str_filtro & " and [doc_documento_ot_fecha_fh] >= convert(smalldatetime, '" & Format(fec_fecha_fh.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
         End If
         If fec_fecha_fh_bus.Texto <> "" Then
-            str_filtro = str_filtro & " and [doc_documento_ot_fecha_fh] <= convert(smalldatetime, '" & Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            str_filtro = str_filtro & " and [doc_documento_ot_fecha_fh] < dateadd(day, 1, convert(smalldatetime, '" & Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
         End If
         If fec_fechaSugerida_fh.Texto <> "" Then
             str_filtro = str_filtro & " and [doc_documento_ot_fechaSugerida_fh] >= convert(smalldatetime, '" & Format(fec_fechaSugerida_fh.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
         End If
         If fec_fechaSugerida_fh_bus.Texto <> "" Then
-            str_filtro = str_filtro & " and [doc_documento_ot_fechaSugerida_fh] <= convert(smalldatetime, '" & Format(fec_fechaSugerida_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            str_filtro = str_filtro & " and [doc_documento_ot_fechaSugerida_fh] < dateadd(day, 1, convert(smalldatetime, '" & Format(fec_fechaSugerida_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
         End If
         If fec_fechaCierre_ff.Texto <> "" Then
             str_filtro = str_filtro & " and [doc_documento_ot_fechaCierre_ff] >= convert(smalldatetime, '" & Format(fec_fechaCierre_ff.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
         End If
         If fec_fechaCierre_ff_bus.Texto <> "" Then
-            str_filtro = str_filtro & " and [doc_documento_ot_fechaCierre_ff] <= convert(smalldatetime, '" & Format(fec_fechaCierre_ff_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            str_filtro = str_filtro & " and [doc_documento_ot_fechaCierre_ff] < dateadd(day, 1, convert(smalldatetime, '" & Format(fec_fechaCierre_ff_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
         End If
         If fec_fechaLimite_fh.Texto <> "" Then
             str_filtro = str_filtro & " and [doc_documento_ot_fechaLimite_fh] >= convert(smalldatetime, '" & Format(fec_fechaLimite_fh.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
         End If
         If fec_fechaLimite_fh_bus.Texto <> "" Then
-            str_filtro = str_filtro & " and [doc_documento_ot_fechaLimite_fh] <= convert(smalldatetime, '" & Format(fec_fechaLimite_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+            str_filtro = str_filtro & " and [doc_documento_ot_fechaLimite_fh] < dateadd(day, 1, convert(smalldatetime, '" & Format(fec_fechaLimite_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
         End If
         If (bus_subtipoDocumento.ValorSeleccionado <> -1) Then
             str_filtro = str_filtro & " and [doc_documento_ot_id_subtipoDocumento] =" & bus_subtipoDocumento.ValorSeleccionado
