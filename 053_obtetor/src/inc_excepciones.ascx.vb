@@ -78,16 +78,15 @@ Partial Public Class controles_cat_inc_excepciones
     End Sub
 
     ''' <summary>
-    ''' Drops the first character of the FormatCurrency result, assuming the culture puts a
-    ''' one-character symbol first. With "$" and 2 digits, "1234.5" becomes "$1,234.50" and then
-    ''' "1,234.50".
+    ''' Formats as a number in the current culture, without the culture's currency symbol. With 2
+    ''' digits, "1234.5" becomes "1,234.50".
     ''' </summary>
     Private Function f_str_AgregarformatoMoneda(ByRef a_str_valor As String, ByVal p_int_numero_digitos As Integer) As String
         Dim lr_removerCaracteres As String
         Dim lr_str_Valor As String
         f_str_AgregarformatoMoneda = ""
-        lr_removerCaracteres = FormatCurrency(a_str_valor, p_int_numero_digitos)
-        lr_str_Valor = (lr_removerCaracteres.Substring(1))
+        lr_removerCaracteres = FormatNumber(a_str_valor, p_int_numero_digitos)
+        lr_str_Valor = lr_removerCaracteres
         f_str_AgregarformatoMoneda = lr_str_Valor
 
         Return lr_str_Valor
