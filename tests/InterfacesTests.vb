@@ -45,7 +45,7 @@ Public Class InterfacesTests
     End Sub
 
     ' El cliente de inventario pide con el token (la sesión abierta) bodegas, repuestos sugeridos de una OT y existencias
-    ' cambiadas; un bd desconocido da las existencias y un token sin sesión no da datos.
+    ' cambiadas (sin f, las de los últimos diez años); un bd desconocido da las existencias y un token sin sesión no da datos.
     <Fact>
     Public Sub jsonInventario_DatosPorToken()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
@@ -62,6 +62,9 @@ Public Class InterfacesTests
             l_obj = f_obj_ok(l_obj_nav.f_get("/servicios/json/inv_base.aspx?t=" & l_str_t & "&bd=sug&idOT=987654"))
             Assert.Contains("""codigoInventario"": ""R" & l_str & """", l_obj.a_str_html)
             l_obj = f_obj_ok(l_obj_nav.f_get("/servicios/json/inv_base.aspx?t=" & l_str_t & "&bd=xyz&k=J" & l_str & "&f=" & Now.AddDays(-1).ToString("yyyyMMddHHmmss")))
+            Assert.Matches("""codigoInventario"": ""R" & l_str & """[\s\S]*""existencia"": 7", l_obj.a_str_html)
+            ' Sin f: las existencias cambiadas en los últimos diez años.
+            l_obj = f_obj_ok(l_obj_nav.f_get("/servicios/json/inv_base.aspx?t=" & l_str_t & "&bd=xyz&k=J" & l_str))
             Assert.Matches("""codigoInventario"": ""R" & l_str & """[\s\S]*""existencia"": 7", l_obj.a_str_html)
             l_obj = f_obj_ok(l_obj_nav.f_get("/servicios/json/inv_base.aspx?t=no-es-un-token&bd=bod"))
             Assert.Equal("[]", l_obj.a_str_html.Trim())
