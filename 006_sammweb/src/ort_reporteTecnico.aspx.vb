@@ -57,7 +57,7 @@ Partial Class frm_ort_reporteTecnico
     ''' </resumen>
     Protected Sub Page_Init(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Init
 
-        Dim m_str_pagina As String() = Request.RawUrl.Split("?")(0).Split("/")
+        Dim m_str_pagina As String() = Request.Path.Split("/")
         m_str_tabla = Split(m_str_pagina(m_str_pagina.Length - 1), ".aspx")(0)
 
         s_inicializarControles()

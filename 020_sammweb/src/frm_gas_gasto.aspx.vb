@@ -201,35 +201,35 @@ Public Class frm_gas_gasto
     Public Sub s_inicializarBotones()
         Dim obj_seg As New Seguridad
         obj_seg.s_setPermisos(web.f_str_rolActual)
-        m_bln_puedeEliminar = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "eliminar")
-        imbImprimir.Enabled = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "imprimir")
-        imbExportar.Enabled = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "exportar")
-        imbBuscar.Enabled = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "buscar")
+        m_bln_puedeEliminar = obj_seg.f_bln_tienePermiso(m_str_tabla, "eliminar")
+        imbImprimir.Enabled = obj_seg.f_bln_tienePermiso(m_str_tabla, "imprimir")
+        imbExportar.Enabled = obj_seg.f_bln_tienePermiso(m_str_tabla, "exportar")
+        imbBuscar.Enabled = obj_seg.f_bln_tienePermiso(m_str_tabla, "buscar")
         m_obj_formulario.a_bln_puedeBuscar = imbBuscar.Enabled
         If Not IsPostBack Then imbImprimir.OnClientClick = "javascript: popup_ventanaNuevo('" & m_str_tabla & "','imp');return false;"
 
 
         If web.f_bln_empresaActualEsHoja() Then
-            imbNuevo.Enabled = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "crear")
-            imbCompartir.Enabled = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "compartir")
+            imbNuevo.Enabled = obj_seg.f_bln_tienePermiso(m_str_tabla, "crear")
+            imbCompartir.Enabled = obj_seg.f_bln_tienePermiso(m_str_tabla, "compartir")
         ElseIf Aplicacion.f_bol_tablaMultiempresa("gas_gasto") Then
             imbNuevo.Enabled = False
         Else
-            imbNuevo.Enabled = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "crear")
-            imbCompartir.Enabled = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "compartir")
+            imbNuevo.Enabled = obj_seg.f_bln_tienePermiso(m_str_tabla, "crear")
+            imbCompartir.Enabled = obj_seg.f_bln_tienePermiso(m_str_tabla, "compartir")
         End If
 
         imbDuplicar.ToolTip = web.f_str_textoDesdeArchivoRecurso("res_controles", "duplicar")
-        imbDuplicar.Enabled = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "duplicar")
+        imbDuplicar.Enabled = obj_seg.f_bln_tienePermiso(m_str_tabla, "duplicar")
         m_obj_formulario.a_bln_puedeCrear = imbNuevo.Enabled
         imbCompartir.OnClientClick = "javascript: popup_ventanaNuevo('gas_detalleGasto','gas');return false;"
-        m_obj_formulario.a_bln_puedeEditar = obj_seg.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "editar")
+        m_obj_formulario.a_bln_puedeEditar = obj_seg.f_bln_tienePermiso(m_str_tabla, "editar")
         If web.f_bol_formularioHorizontal Then
             imbGirar.ImageUrl = "~/images/botones/girarV.gif"
         Else
             imbGirar.ImageUrl = "~/images/botones/girarH.gif"
         End If
-        imbAyuda.OnClientClick = "window.open('" & web.f_str_sitioWeb & "/ayuda/indice/ayuda.aspx?frm=" & Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1).Split("?")(0) & " ','_blank','');return false;"
+        imbAyuda.OnClientClick = "window.open('" & web.f_str_sitioWeb & "/ayuda/indice/ayuda.aspx?frm=" & Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1) & " ','_blank','');return false;"
 
         imbColumnas.OnClientClick = "javascript: popup_ventanaNuevo('" & m_str_tabla & "','col');return false;"
 

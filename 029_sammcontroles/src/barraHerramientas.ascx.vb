@@ -177,8 +177,7 @@ Partial Public Class controles_barraHerramientas
         Dim xdtt_permisos As DataTable
         Dim xstr_nombrePagina As String
 
-        xstr_nombrePagina = Request.RawUrl.Split("?")(0)
-        xstr_nombrePagina = xstr_nombrePagina.Split("/")(xstr_nombrePagina.Split("/").Length - 1) 'Seleccionar pagina
+        xstr_nombrePagina = Request.Path.Split("/")(Request.Path.Split("/").Length - 1) 'Seleccionar pagina
 
         'Caso especial para uso de perfil de correo
         If xstr_nombrePagina = "empresa.aspx" Then

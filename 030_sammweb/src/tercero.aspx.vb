@@ -130,36 +130,36 @@ Partial Class frm_ter_tercero
         'disponibilidad de botones
         Dim l_seg_capaseguridad As New Seguridad
         l_seg_capaseguridad.s_setPermisos(web.f_str_rolActual())
-        m_bln_puedeEliminar = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "eliminar")
-        Me.imbImprimir.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "imprimir")
-        Me.imbExportar.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "exportar")
-        Me.imbBuscar.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "buscar")
+        m_bln_puedeEliminar = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "eliminar")
+        Me.imbImprimir.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "imprimir")
+        Me.imbExportar.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "exportar")
+        Me.imbBuscar.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "buscar")
         m_obj_formulario.a_bln_puedeBuscar = Me.imbBuscar.Enabled
         Me.imbImprimir.OnClientClick = "javascript: popup_ventanaNuevo('" & m_str_tabla & "','imp');return false;"
 
         If web.f_bln_empresaActualEsHoja() Then
-            Me.imbNuevo.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "crear")
-            Me.imbCompartir.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "compartir")
+            Me.imbNuevo.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "crear")
+            Me.imbCompartir.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "compartir")
         Else
             If Aplicacion.f_bol_tablaMultiempresa("ter_tercero") Then
                 Me.imbNuevo.Enabled = False
             Else
-                Me.imbNuevo.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "crear")
-                Me.imbCompartir.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "compartir")
+                Me.imbNuevo.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "crear")
+                Me.imbCompartir.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "compartir")
             End If
         End If
         Me.imbDuplicar.ToolTip = web.f_str_textoDesdeArchivoRecurso("res_controles", "duplicar")
-        Me.imbDuplicar.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "duplicar")
+        Me.imbDuplicar.Enabled = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "duplicar")
         m_obj_formulario.a_bln_puedeCrear = Me.imbNuevo.Enabled
         Me.imbCompartir.OnClientClick = "javascript: popup_ventanaNuevo('" & m_str_tabla & "','com');return false;"
-        m_obj_formulario.a_bln_puedeEditar = l_seg_capaseguridad.f_bln_tienePermiso(Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), ".aspx")(0), "editar")
+        m_obj_formulario.a_bln_puedeEditar = l_seg_capaseguridad.f_bln_tienePermiso(m_str_tabla, "editar")
 
         If web.f_bol_formularioHorizontal = True Then
             Me.imbGirar.ImageUrl = "~/images/botones/girarV.gif"
         Else
             Me.imbGirar.ImageUrl = "~/images/botones/girarH.gif"
         End If
-        Me.imbAyuda.OnClientClick = "window.open('" & web.f_str_sitioWeb & "/ayuda/indice/ayuda.aspx?frm=" & Split(Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1), "?")(0) & " ','_blank','');return false;"
+        Me.imbAyuda.OnClientClick = "window.open('" & web.f_str_sitioWeb & "/ayuda/indice/ayuda.aspx?frm=" & Me.Request.Path.Split("/")(Me.Request.Path.Split("/").Length - 1) & " ','_blank','');return false;"
         Me.imbColumnas.OnClientClick = "javascript: popup_ventanaNuevo('" & m_str_tabla & "','col');return false;"
     End Sub
     Public Sub s_inicializarControles()
