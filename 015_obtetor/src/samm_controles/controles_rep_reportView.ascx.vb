@@ -142,21 +142,17 @@ Partial Class controles_rep_reportView
                     Dim l_str_path As String = HttpContext.Current.Server.MapPath("~") & "\archivos\" & p_str_tabla & "\" & l_dr("idArchivo") & "\"
                     If Directory.Exists(l_str_path) Then
                         Dim l_str_archivosDirectorio() As String = Directory.GetFiles(l_str_path)
-                        For Each l_file As String In l_str_archivosDirectorio
-                            For l_int_i As Integer = Array.IndexOf(l_str_archivosDirectorio, l_file) To Array.IndexOf(l_str_archivosDirectorio, l_file)
-                                Dim l_int_inicio As Integer = l_str_archivosDirectorio(l_int_i).IndexOf(p_str_tabla & "\") + p_str_tabla.Length + 1
-                                Dim l_str_archivoAuxiliar As String = l_str_archivosDirectorio(l_int_i).Substring(l_int_inicio).TrimStart
-                                Dim l_int_fin As Integer = l_str_archivosDirectorio(l_int_i).Substring(l_int_inicio).TrimStart.IndexOf("\")
+                        For l_int_i As Integer = 0 To l_str_archivosDirectorio.Length - 1
+                            Dim l_int_inicio As Integer = l_str_archivosDirectorio(l_int_i).IndexOf(p_str_tabla & "\") + p_str_tabla.Length + 1
+                            Dim l_str_archivoAuxiliar As String = l_str_archivosDirectorio(l_int_i).Substring(l_int_inicio).TrimStart
+                            Dim l_int_fin As Integer = l_str_archivosDirectorio(l_int_i).Substring(l_int_inicio).TrimStart.IndexOf("\")
 
-                                Dim l_str_valor As String = ""
-                                If p_str_tabla.StartsWith("doc_") Then
-                                    l_str_valor = f_dtt_datosXtabla("doc_documento", "id = " & l_dr("idArchivo"), "documento", f_str_empresaActual()).Rows(0)("documento")
-                                End If
-                                l_str_archivosEnCarpeta &= l_str_archivosDirectorio(l_int_i) & ","
-                                l_str_archivosEnCarpetaRename &= l_str_archivosDirectorio(l_int_i).Substring(0, l_int_inicio) & l_str_valor & l_str_archivosDirectorio(l_int_i).Substring(l_int_inicio + l_int_fin, l_str_archivosDirectorio(l_int_i).Length - (l_int_inicio + l_int_fin)) & ","
-                            Next
-
-
+                            Dim l_str_valor As String = ""
+                            If p_str_tabla.StartsWith("doc_") Then
+                                l_str_valor = f_dtt_datosXtabla("doc_documento", "id = " & l_dr("idArchivo"), "documento", f_str_empresaActual()).Rows(0)("documento")
+                            End If
+                            l_str_archivosEnCarpeta &= l_str_archivosDirectorio(l_int_i) & ","
+                            l_str_archivosEnCarpetaRename &= l_str_archivosDirectorio(l_int_i).Substring(0, l_int_inicio) & l_str_valor & l_str_archivosDirectorio(l_int_i).Substring(l_int_inicio + l_int_fin, l_str_archivosDirectorio(l_int_i).Length - (l_int_inicio + l_int_fin)) & ","
                         Next
                     End If
 
