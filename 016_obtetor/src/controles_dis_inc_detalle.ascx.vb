@@ -78,7 +78,7 @@ Partial Class controles_dis_inc_detalle
                         If obraCatalogo.a_dbl_valorMinimo <> 0 Or obraCatalogo.a_dbl_valorMaximo <> 0 Then
                             With CType(e.Row.FindControl("rnv_cantidad"), RangeValidator)
                                 .MinimumValue = obraCatalogo.a_dbl_valorMinimo
-                                .MaximumValue = If(obraCatalogo.a_dbl_valorMaximo = 0 AndAlso obraCatalogo.a_dbl_valorMinimo > 0, Long.MaxValue.ToString, obraCatalogo.a_dbl_valorMaximo.ToString)
+                                .MaximumValue = f_str_valorMaximo(obraCatalogo)
                                 ' Double makes the validator compare numbers rather than text, so
                                 ' "9" is not treated as greater than "10".
                                 .Type = ValidationDataType.Double
@@ -95,7 +95,7 @@ Partial Class controles_dis_inc_detalle
                         If obraCatalogo.a_dbl_valorMinimo <> 0 Or obraCatalogo.a_dbl_valorMaximo <> 0 Then
                             With CType(e.Row.FindControl("rnv_cantidad"), RangeValidator)
                                 .MinimumValue = obraCatalogo.a_dbl_valorMinimo
-                                .MaximumValue = If(obraCatalogo.a_dbl_valorMaximo = 0 AndAlso obraCatalogo.a_dbl_valorMinimo > 0, Long.MaxValue.ToString, obraCatalogo.a_dbl_valorMaximo.ToString)
+                                .MaximumValue = f_str_valorMaximo(obraCatalogo)
                                 .Type = ValidationDataType.Double
                             End With
                         Else
@@ -111,7 +111,7 @@ Partial Class controles_dis_inc_detalle
                     If obraCatalogo.a_dbl_valorMinimo <> 0 Or obraCatalogo.a_dbl_valorMaximo <> 0 Then
                         With CType(e.Row.FindControl("rnv_cantidad"), RangeValidator)
                             .MinimumValue = obraCatalogo.a_dbl_valorMinimo
-                            .MaximumValue = If(obraCatalogo.a_dbl_valorMaximo = 0 AndAlso obraCatalogo.a_dbl_valorMinimo > 0, Long.MaxValue.ToString, obraCatalogo.a_dbl_valorMaximo.ToString)
+                            .MaximumValue = f_str_valorMaximo(obraCatalogo)
                             .Type = ValidationDataType.Double
                         End With
                     Else
@@ -259,6 +259,15 @@ Partial Class controles_dis_inc_detalle
             objCatalogo.f_strActivar(Nothing)
         End If
     End Sub
+
+    ''' <summary>
+    ''' Upper end of the quantity range: the item's maximum, or no limit when only a positive
+    ''' minimum is set.
+    ''' </summary>
+    Private Function f_str_valorMaximo(ByVal p_obj_obraCatalogo As dis_obra_catalogo) As String
+        If p_obj_obraCatalogo.a_dbl_valorMaximo = 0 AndAlso p_obj_obraCatalogo.a_dbl_valorMinimo > 0 Then Return Long.MaxValue.ToString
+        Return p_obj_obraCatalogo.a_dbl_valorMaximo.ToString
+    End Function
 
     ''' <summary>
     ''' A heading row is inserted before each run of equal subtypes and is marked with id and
