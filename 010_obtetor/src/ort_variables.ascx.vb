@@ -411,14 +411,16 @@ Partial Class controles_ort_ort_variables
         ' The equipment is loaded with user -1 here, not the current user.
         v_equ_equipo = New equ_equipo(Me.a_int_idEquipo, -1)
         'si maneja horómetro entonces se debe actualizar el horómetro
-        If Equipo.f_bol_manejaHorometro(v_equ_equipo.a_int_id_catalogo_equipo) AndAlso Not IsNumeric(Me.txt_horometro.Text) Then
-            Me.lbl_mensaje.Text = f_str_textoDesdeArchivoRecurso("res_mensajes", "verificarInformacion")
-        ElseIf Equipo.f_bol_manejaHorometro(v_equ_equipo.a_int_id_catalogo_equipo) Then
-            ' In this path every reading is saved as a new CambioContador trace with trace id 0.
-            ' The reading is numeric here: an empty or non-numeric box is reported above.
-            Me.lbl_mensaje.Text = Equipo.f_str_actualizarHorometro(Me.a_int_idEquipo, 0, CDbl(Me.txt_horometro.Text),
-                                                                   CType(Me.fec_fecha, fechaAvanzada).FechaSeleccionada, f_int_usuarioActual, enu_tipoTraza.CambioContador,
-                                                                   "", Me.a_int_idOT, 0, v_int_idEstado)
+        If Equipo.f_bol_manejaHorometro(v_equ_equipo.a_int_id_catalogo_equipo) Then
+            If Not IsNumeric(Me.txt_horometro.Text) Then
+                Me.lbl_mensaje.Text = f_str_textoDesdeArchivoRecurso("res_mensajes", "verificarInformacion")
+            Else
+                ' In this path every reading is saved as a new CambioContador trace with trace id 0.
+                ' The reading is numeric here: an empty or non-numeric box is reported above.
+                Me.lbl_mensaje.Text = Equipo.f_str_actualizarHorometro(Me.a_int_idEquipo, 0, CDbl(Me.txt_horometro.Text),
+                                                                       CType(Me.fec_fecha, fechaAvanzada).FechaSeleccionada, f_int_usuarioActual, enu_tipoTraza.CambioContador,
+                                                                       "", Me.a_int_idOT, 0, v_int_idEstado)
+            End If
         End If
         Dim v_equ_equipo_Atributo As equ_equipoAtributo
         Dim v_txt_valor As TextBox
