@@ -38,8 +38,8 @@ Public Class controles_gui_pop_cargarAyuda
         Dim nombreArchivo As String = fulNuevoArchivo.FileName
         nombreArchivo = nombreArchivo.Replace(".html", "")
         v_ayuda.a_str_ayuda_codigo = nombreArchivo
-        If v_str_respuesta = "" Then v_ayuda.f_strActualizar(Nothing)
         If v_str_respuesta = "" Then
+            v_ayuda.f_strActualizar(Nothing)
             lbl_mensaje.Text = samm_web.web.f_str_textoDesdeArchivoRecurso("res_etiquetas_gui", "carga_correcta")
         Else
             lbl_mensaje.Text = v_str_respuesta
