@@ -361,9 +361,6 @@ Partial Public Class controles_ort_ort_actividades
             Me.trv_temparios.Nodes.Add(New TreeNode(f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "actTodas"), "00"))
             For Each Row As DataRow In dtt_temparios.Rows
                 nodoTempario = New TreeNode(CStr(Row("tempario")), CStr(Row("id")))
-                ' After the loop this holds the id of the last tempario row. s_crearNodos takes
-                ' the tempario from the expanded node's own path instead.
-                Me.m_int_idTempario = CInt(Row("id"))
                 If nodoTempario.Text.Length > 53 Then
                     nodoTempario.ToolTip = nodoTempario.Text
                     nodoTempario.Text = Left(nodoTempario.Text, 53)
