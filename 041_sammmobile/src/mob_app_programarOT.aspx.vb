@@ -207,6 +207,11 @@ Partial Class mob_app_programarOT
     End Function
 
     Private Sub s_programarTecnicos()
+        ' A day the month does not have (31 February) is refused before any date is built.
+        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
+            lbl_mensaje.Text = res_mensajes.fechaInvalida
+            Exit Sub
+        End If
         Dim l_srt_tecnicos As String = f_str_tecnicosSeleccionados()
         Dim l_dat_fechaIni As Date = f_dat_fechaIni()
         Dim l_dbl_duracionProg As Double = f_dbl_duracion()
@@ -245,11 +250,6 @@ Partial Class mob_app_programarOT
         Dim l_dat_Ini As Date
         Dim l_dat_fin As Date
 
-        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
-            lbl_mensaje.Text = res_mensajes.fechaInvalida
-            Return Nothing
-        End If
-
         l_dat_Ini = New Date(drpAno.SelectedValue, drpMes.SelectedValue, drpDia.SelectedValue)
         l_dat_Ini = l_dat_Ini.AddHours(drpHora.SelectedValue)
         l_dat_Ini = l_dat_Ini.AddMinutes(drpMinuto.SelectedValue)
@@ -268,11 +268,6 @@ Partial Class mob_app_programarOT
     Private Function f_dbl_duracion() As Double
         Dim l_dat_Ini As Date
         Dim l_dat_fin As Date
-
-        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
-            lbl_mensaje.Text = res_mensajes.fechaInvalida
-            Return 0
-        End If
 
         l_dat_Ini = New Date(drpAno.SelectedValue, drpMes.SelectedValue, drpDia.SelectedValue)
         l_dat_Ini = l_dat_Ini.AddHours(drpHora.SelectedValue)

@@ -122,6 +122,11 @@ Partial Class mob_app_edProgramacion
 #Region "Programación"
     Private Sub s_programarTecnicos()
         '3. Obtener campos del formulario
+        ' A day the month does not have (31 February) is refused before any date is built.
+        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
+            Me.lbl_mensaje.Text = Resources.res_mensajes.fechaInvalida
+            Exit Sub
+        End If
         Dim v_obj_prog As New ort_programacion(Request.QueryString("id"), -1)
         Dim v_dat_desde_fh As DateTime = f_dat_fechaIni()
         Dim v_dbl_duracion As Double = f_dbl_duracion()
@@ -170,10 +175,6 @@ Partial Class mob_app_edProgramacion
 
     Private Function f_dat_fechaIni() As Date
         Dim v_dat_fechaIni As Date
-        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
-            Me.lbl_mensaje.Text = Resources.res_mensajes.fechaInvalida
-            Return v_dat_fechaIni
-        End If
         Dim v_dat_inicio As New DateTime(drpAno.SelectedValue, drpMes.SelectedValue, drpDia.SelectedValue)
         v_dat_inicio = v_dat_inicio.AddHours(drpHora.SelectedValue)
         v_dat_inicio = v_dat_inicio.AddMinutes(drpMinuto.SelectedValue)
@@ -192,10 +193,6 @@ Partial Class mob_app_edProgramacion
 
     Private Function f_dbl_duracion() As Double
         Dim v_dbl_duracion As Double = 0
-        If CInt(drpDia.SelectedValue) > Date.DaysInMonth(CInt(drpAno.SelectedValue), CInt(drpMes.SelectedValue)) Then
-            Me.lbl_mensaje.Text = Resources.res_mensajes.fechaInvalida
-            Return v_dbl_duracion
-        End If
         Dim v_dat_inicio As New DateTime(drpAno.SelectedValue, drpMes.SelectedValue, drpDia.SelectedValue)
         v_dat_inicio = v_dat_inicio.AddHours(drpHora.SelectedValue)
         v_dat_inicio = v_dat_inicio.AddMinutes(drpMinuto.SelectedValue)
