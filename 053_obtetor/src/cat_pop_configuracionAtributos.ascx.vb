@@ -46,11 +46,15 @@ Partial Class controles_cat_pop_configuracionAtributos
                 l_obj_atributo.a_bol_bloquearCierreOT = CType(row.FindControl("chb_cierreot"), CheckBox).Checked
                 ' CDbl parses with the current culture, whose separator is the one the keypress
                 ' filter allows.
-                l_obj_atributo.a_dbl_ValorMaximo = CDbl(CType(row.FindControl("txt_valorMaximo"), TextBox).Text)
-                l_obj_atributo.a_dbl_valorMinimo = CDbl(CType(row.FindControl("txt_valorMinimo"), TextBox).Text)
-                ' Rows are written one at a time; a message from any row marks the whole save as
-                ' failed.
-                ls_str_mensajes &= l_obj_atributo.f_strActualizar
+                Try
+                    l_obj_atributo.a_dbl_ValorMaximo = CDbl(CType(row.FindControl("txt_valorMaximo"), TextBox).Text)
+                    l_obj_atributo.a_dbl_valorMinimo = CDbl(CType(row.FindControl("txt_valorMinimo"), TextBox).Text)
+                    ' Rows are written one at a time; a message from any row marks the whole save as
+                    ' failed.
+                    ls_str_mensajes &= l_obj_atributo.f_strActualizar
+                Catch ex As InvalidCastException
+                    ls_str_mensajes &= Resources.res_mensajes.errorGuardar
+                End Try
             End If
         Next
 
@@ -73,10 +77,10 @@ Partial Class controles_cat_pop_configuracionAtributos
             l_tex_valor = CType(e.Row.FindControl("txt_valorminimo"), TextBox)
             ' The separator comes from the server culture so typed input parses with CDbl on
             ' postback.
-            l_tex_valor.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,true,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator & "');"
+            l_tex_valor.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,true,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator & "');"
 
             l_tex_valor = CType(e.Row.FindControl("txt_valormaximo"), TextBox)
-            l_tex_valor.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,true,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator & "');"
+            l_tex_valor.Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,true,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator & "');"
 
         End If
 
