@@ -48,19 +48,24 @@ Partial Class controles_cat_pop_desagruparRepuesto
             gri_repuestos.Visible = True
             dtt_bodega = capadatos.samm_datos.cat_catalogo_bodega.f_dttcat_catalogo_bodegas("active='true' and  id_bodega=" & bus_bodegaDestino.ValorSeleccionado & " and id_catalogo=" & Me.a_int_idRegistro, "", "id_catalogo", samm_web.web.f_str_empresaActual("cat_catalogo.equipo"))
 
-            ' If the part has no active row in this warehouse, the grid keeps whatever it was last
-            ' bound to.
+            ' If the part has no active row in this warehouse, the grid is bound to nothing and
+            ' shows no rows.
             If dtt_bodega.Rows.Count > 0 Then 'si el catalogo existe en esta bodega (el repuesto)
                 dtt_repuestos = capadatos.samm_datos.cat_detalleRepuesto.f_dttcat_detalleRepuestos("[id_catalogo.repuesto]=" & Me.a_int_idRegistro, "", "id,[id_catalogo.repuesto_hijo],[cat_catalogo.repuesto_hijo_catalogo.repuesto],[cat_catalogo_repuesto_hijo_catalogo_codigo],cantidad ", samm_web.web.f_str_empresaActual("cat_catalogo.equipo"))
                 ' Adds a column for each component's stock in the same warehouse.
                 dtt_repuestos.Columns.Add(New System.Data.DataColumn("existencia"))
                 For Each rst_actual In dtt_repuestos.Rows
                     dtt_bodega = capadatos.samm_datos.cat_catalogo_bodega.f_dttcat_catalogo_bodegas("active='true' and  id_bodega=" & bus_bodegaDestino.ValorSeleccionado & " and id_catalogo=" & rst_actual("id_catalogo.repuesto_hijo"), "", "existencia", samm_web.web.f_str_empresaActual("cat_catalogo.equipo"))
-                    ' Requires every component to have an active row in the chosen warehouse;
-                    ' Rows(0) fails otherwise.
-                    rst_actual("existencia") = dtt_bodega.Rows(0).Item("existencia")
+                    ' A component with no active row in the chosen warehouse is left without a
+                    ' stock value.
+                    If dtt_bodega.Rows.Count > 0 Then
+                        rst_actual("existencia") = dtt_bodega.Rows(0).Item("existencia")
+                    End If
                 Next
                 gri_repuestos.DataSource = dtt_repuestos
+                gri_repuestos.DataBind()
+            Else
+                gri_repuestos.DataSource = Nothing
                 gri_repuestos.DataBind()
             End If
         Else 'no seleccionó bodega limpiar y ocultar controles 
