@@ -62,8 +62,8 @@ Public Class controles_cat_inc_atributosModelo
         If p_idModeloEquipo > 0 Then
             s_mostrarControles()
             s_crearArbol()
-            s_enlazarAtributos()
             trv_atributos.ExpandAll()
+            s_enlazarAtributos()
         Else
             s_ocultarControles()
         End If
