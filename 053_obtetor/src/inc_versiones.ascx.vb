@@ -146,6 +146,8 @@ Partial Class controles_cat_inc_versiones
         grd_version.a_int_indiceSeleccionado = -1
         grd_version.a_int_valorSeleccionado = -1
         btn_equipos.Enabled = False
+        btn_editar.Enabled = False
+        btnEliminar.Enabled = False
         If p_bln_establecerPermisos Then
             btnNuevo.Enabled = a_obj_seg.f_bln_tienePermiso("cat_versionEquipo", "crear")
             ' Creating needs the permission and also f_bol_esEmpresaHoja returning True for the
