@@ -233,7 +233,8 @@ Public Class CatalogoTests
         Dim l_str_bodega = f_str_unico("Bodega")
         Dim l_int_bodega = f_int_bodega(l_str_bodega)
         Dim l_int_kit = f_int_elemento("repuesto", f_str_unico("Kit")), l_int_hijo = f_int_elemento("repuesto", f_str_unico("Componente"))
-        f_int_ejecutar("insert into cat_detalleRepuesto ([id_catalogo.repuesto], [id_catalogo.repuesto_hijo], cantidad, eid, uid) values (@k, @h, 2, '01', uuid())", "@k", l_int_kit, "@h", l_int_hijo)
+        Dim l_int_hijoSinFila = f_int_elemento("repuesto", f_str_unico("Componente"))
+        f_int_ejecutar("insert into cat_detalleRepuesto ([id_catalogo.repuesto], [id_catalogo.repuesto_hijo], cantidad, eid, uid) values (@k, @h, 2, '01', uuid()), (@k, @s, 1, '01', uuid())", "@k", l_int_kit, "@h", l_int_hijo, "@s", l_int_hijoSinFila)
         Dim l_int_exiKit = f_int_existencia(l_int_kit, l_int_bodega, 5), l_int_exiHijo = f_int_existencia(l_int_hijo, l_int_bodega, 1)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_barra(l_obj_nav, "cat_catalogo_repuesto", l_int_kit, "desagrupar")
@@ -246,6 +247,7 @@ Public Class CatalogoTests
             l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", "txt_cantidadConformar", "2")
             Assert.Equal(3D, CDec(f_obj_escalar("select existencia from cat_catalogo_bodega where id = @i", "@i", l_int_exiKit)))
             Assert.Equal(5D, CDec(f_obj_escalar("select existencia from cat_catalogo_bodega where id = @i", "@i", l_int_exiHijo)))
+            Assert.Equal(2D, CDec(f_obj_escalar("select existencia from cat_catalogo_bodega where id_catalogo = @c and id_bodega = @b", "@c", l_int_hijoSinFila, "@b", l_int_bodega)))
         End Using
     End Sub
 
@@ -387,9 +389,12 @@ Public Class CatalogoTests
             Assert.Equal(2, l_dic.Count)
             l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bti_configurarAtributos", l_dic))
             Assert.Equal(2, CInt(f_obj_escalar("select count(*) from [cat_catalogo.equipo_atributo] where [id_catalogo.equipo] = @m and active = 1", "@m", l_int_modelo)))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_valorMinimo"), "")
+            Assert.Equal("No se pudieron guardar los datos:", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_valorMinimo"), "1", f_str_campo(l_obj.a_str_html, "txt_valorMaximo"), "9", f_str_campo(l_obj.a_str_html, "chb_cierreot"), "on")
             Assert.Equal("1.0000|9.0000|1", CStr(f_obj_escalar("select concat(valorMinimo, '|', valorMaximo, '|', bloquearCierreOT) from [cat_catalogo.equipo_atributo] where [id_catalogo.equipo] = @m and id_atributo = @a", "@m", l_int_modelo, "@a", l_int_variable)))
             l_obj = f_obj_pestana(l_obj_nav, "cat_catalogo_equipo", l_int_modelo, "inc_atributosModelo")
+            Assert.Equal(2, Regex.Matches(l_obj.a_str_html, "trv_atributos_cs_[\d_]+"" type=""checkbox"" checked").Count)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_valoresDefecto")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_bti_aceptar", f_str_campo(l_obj.a_str_html, "txt_valorDefecto"), "Rojo")
             Assert.Equal("Rojo", CStr(f_obj_escalar("select [catalogo.equipo_atributo] from [cat_catalogo.equipo_atributo] where [id_catalogo.equipo] = @m and id_atributo = @a", "@m", l_int_modelo, "@a", l_int_texto)))
