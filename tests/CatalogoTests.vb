@@ -221,6 +221,8 @@ Public Class CatalogoTests
             Assert.Contains("Existencia mínima", l_str_html)
             Assert.Contains("12,50", l_str_html)
             Assert.Contains("1.500,00", l_str_html)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", f_str_campo(l_str_html, "txt_existenciamin"), "")
+            Assert.Contains("alert(""No se pudieron guardar los datos: "")", l_obj.a_str_html)
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", f_str_campo(l_str_html, "txt_existenciamin"), "3")
             Assert.Equal(3D, CDec(f_obj_escalar("select existenciaMinima from cat_catalogo_bodega where id = @id", "@id", l_int_exi)))
         End Using

@@ -130,8 +130,14 @@ Partial Class controles_cat_inventario
         Dim ldtt_bodega As datos.cat_catalogo_bodega
         For Each l_row As GridViewRow In grd_inventario.Rows
             ldtt_bodega = New datos.cat_catalogo_bodega(CInt(CType(l_row.FindControl("lbl_id"), Label).Text), web.f_int_usuarioActual)
-            ldtt_bodega.a_dbl_existenciaMinima = CDbl(CType(l_row.FindControl("txt_existenciamin"), TextBox).Text)
-            ldtt_bodega.a_dbl_existenciaMaxima = CDbl(CType(l_row.FindControl("txt_existenciamax"), TextBox).Text)
+            Try
+                ldtt_bodega.a_dbl_existenciaMinima = CDbl(CType(l_row.FindControl("txt_existenciamin"), TextBox).Text)
+                ldtt_bodega.a_dbl_existenciaMaxima = CDbl(CType(l_row.FindControl("txt_existenciamax"), TextBox).Text)
+            Catch ex As InvalidCastException
+                ' A row with an empty or unreadable minimum or maximum is not saved, and the user is told.
+                ScriptManager.RegisterStartupScript(Me.Page, Me.GetType(), "errorGuardarInventario", "alert(" & System.Web.HttpUtility.JavaScriptStringEncode(res_mensajes.errorGuardar, True) & ");", True)
+                Continue For
+            End Try
             ldtt_bodega.a_str_localizacion = CType(l_row.FindControl("txt_localizacion"), TextBox).Text
             ldtt_bodega.f_strActualizar()
         Next
