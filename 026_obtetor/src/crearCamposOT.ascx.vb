@@ -105,19 +105,7 @@ Partial Class controles_alq_pop_crearCamposOt
             Else 'crear varias ordenes de trabajo desde alquiler
                 lbl_mensaje.Text = Resources.res_etiquetas_doc.crearotsdesdeAlq & " " & a_int_cantidad & " " & Resources.res_etiquetas_doc.cantidadOts
             End If
-            imbGuardar.Visible = True
-            Me.lbl_mensaje.Visible = True
-            Me.lbl_mensaje_vacio.Visible = False
-            Me.lbl_motivoServicio.Visible = True
-            Me.txt_motivoServicio.Visible = True
-            Me.lbl_id_tipoServicio.Visible = True
-            Me.bus_tipoServicio.Visible = True
-            Me.lbl_fechaSugerida_fh.Visible = True
-            Me.fec_fechaSugerida_fh.Visible = True
-            Me.lbl_id_departamentoSolicitud.Visible = True
-            Me.bus_departamentoSolicitud.Visible = True
-            Me.lbl_id_usuario_coordinador.Visible = True
-            Me.bus_usuario_coordinador.Visible = True
+            s_mostrarFormulario(True)
             '----- Establecer Textos
             Me.lbl_motivoServicio.Text = Resources.res_metadata.doc_documento_ot_motivoservicio
             Me.lbl_id_tipoServicio.Text = Resources.res_metadata.doc_documento_ot_id_tiposervicio
@@ -141,22 +129,29 @@ Partial Class controles_alq_pop_crearCamposOt
         Else
             s_ocultarSeleccionados()
             s_limpiarPop()
-            Me.fec_fechaSugerida_fh.Visible = False
-            Me.lbl_motivoServicio.Visible = False
-            Me.lbl_id_tipoServicio.Visible = False
-            Me.lbl_fechaSugerida_fh.Visible = False
-            Me.lbl_motivoServicio.Visible = False
-            Me.txt_motivoServicio.Visible = False
-            Me.lbl_id_departamentoSolicitud.Visible = False
-            Me.lbl_id_usuario_coordinador.Visible = False
-            Me.bus_tipoServicio.Visible = False
-            Me.bus_departamentoSolicitud.Visible = False
-            Me.bus_usuario_coordinador.Visible = False
-            Me.imbGuardar.Visible = False
-            Me.lbl_mensaje.Visible = False
-            Me.lbl_mensaje_vacio.Visible = True
+            s_mostrarFormulario(False)
             Me.lbl_mensaje_vacio.Text = Resources.res_metadata.alq_seleccionar
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Shows the form fields, the save button and the message, or hides them and shows the
+    ''' select message instead.
+    ''' </summary>
+    Private Sub s_mostrarFormulario(ByVal p_bol_mostrar As Boolean)
+        Me.fec_fechaSugerida_fh.Visible = p_bol_mostrar
+        Me.lbl_motivoServicio.Visible = p_bol_mostrar
+        Me.lbl_id_tipoServicio.Visible = p_bol_mostrar
+        Me.lbl_fechaSugerida_fh.Visible = p_bol_mostrar
+        Me.txt_motivoServicio.Visible = p_bol_mostrar
+        Me.lbl_id_departamentoSolicitud.Visible = p_bol_mostrar
+        Me.lbl_id_usuario_coordinador.Visible = p_bol_mostrar
+        Me.bus_tipoServicio.Visible = p_bol_mostrar
+        Me.bus_departamentoSolicitud.Visible = p_bol_mostrar
+        Me.bus_usuario_coordinador.Visible = p_bol_mostrar
+        Me.imbGuardar.Visible = p_bol_mostrar
+        Me.lbl_mensaje.Visible = p_bol_mostrar
+        Me.lbl_mensaje_vacio.Visible = Not p_bol_mostrar
     End Sub
 
 
