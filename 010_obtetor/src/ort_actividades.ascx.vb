@@ -212,9 +212,9 @@ Partial Public Class controles_ort_ort_actividades
             Else
                 s_mostrarPlaneadas()
 
-                ' The style attribute doubles as the shown/hidden marker for the trees:
-                ' "display:" means shown and "display:none" means hidden. s_validarEntrada
-                ' reads it to choose the starting option.
+                ' s_mostrarPlaneadas always shows the planned tree, so it is its activities that
+                ' decide: with none planned, the selection starts from the tempario. The style
+                ' attribute still marks the tempario tree as shown ("display:") or hidden.
                 If Me.trv_items.Nodes(0).ChildNodes.Count = 0 Then
                     s_mostrarDesdeTempario()
                     ' s_crearArbol hides the tempario tree when the equipment has no
