@@ -1,4 +1,4 @@
--- Documentos (issue de documentos): lo que piden los formularios de documentos y de su configuración.
+-- Documentos: lo que piden los formularios de documentos y de su configuración.
 
 -- El flujo de documentos va de un subtipo (y estado) de origen a un subtipo de destino.
 alter table [doc_flujoDocumento] add [id_subtipoDocumento_destino] int not null default 0;

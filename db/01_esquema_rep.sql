@@ -1,4 +1,4 @@
--- Reportes (issue de reportes): los tipos de campo de un reporte (rep_campoReporte.id_tipoCampoReporte, los que lee
+-- Reportes: los tipos de campo de un reporte (rep_campoReporte.id_tipoCampoReporte, los que lee
 -- el filtro: 1 texto, 2 número, 3 fecha, 4 lista, 5 sí/no, 6 fecha y hora, 7 lista múltiple) y su nombre en la vista
 -- de los campos, en lugar de la columna guardada que nadie llenaba.
 create table [rep_tipoCampoReporte] (
