@@ -246,8 +246,7 @@ Namespace samm_logica
 
         ''' <summary>Registra la lectura del horómetro del equipo desde el reporte (equ_trazabilidad del reporte y el equipo); "" o el error.</summary>
         Public Shared Function f_str_registraHorometro(ByVal p_obj_programacion As samm_datos.ort_programacion, ByVal p_int_idEquipo As Integer, ByVal p_dbl_horometro As Double, ByVal p_dat_fecha As Date, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String, ByVal p_int_idEstado As Integer) As String
-            Dim l_str As String = Equipo.f_str_actualizarHorometro(p_int_idEquipo, 0, p_dbl_horometro, p_dat_fecha, p_int_idUsuario, enu_tipoTraza.Normal, "", p_obj_programacion.a_int_id_documento_ot, p_obj_programacion.a_int_id_reporteTecnico, p_int_idEstado)
-            Return l_str
+            Return Equipo.f_str_actualizarHorometro(p_int_idEquipo, 0, p_dbl_horometro, p_dat_fecha, p_int_idUsuario, enu_tipoTraza.Normal, "", p_obj_programacion.a_int_id_documento_ot, p_obj_programacion.a_int_id_reporteTecnico, p_int_idEstado)
         End Function
 
         ''' <summary>El reporte se puede borrar: no tiene gasto o su gasto no está legalizado ni cerrado.</summary>
