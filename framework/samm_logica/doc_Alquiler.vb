@@ -101,7 +101,7 @@ Namespace samm_logica
                 l_obj_traza.a_str_trazabilidad = enu_estadosAlquiler.Despachado.ToString
                 l_str &= l_obj_traza.f_strInsertar(p_str_licencia, p_str_eid)
                 l_str &= Idae.f_str_ejecutarComandoSQL("update equ_equipo set id_sucursal = @p1, id_usuario_modifico = @p2, fecha_modifico = now() where id = @p0", l_int_idEquipo, CInt(l_drw("id_sucursal")), p_int_idUsuario)
-                If l_drw.Table.Columns.Contains("id_itemdocumento") AndAlso CStr(If(l_drw("id_itemdocumento"), "").ToString) <> "" Then
+                If l_drw.Table.Columns.Contains("id_itemdocumento") AndAlso If(l_drw("id_itemdocumento"), "").ToString <> "" Then
                     Dim l_dtt_tar As New DataTable
                     For Each l_str_c As String In {"id_itemdocumento", "id_detallealquiler", "id_tipotarifa", "horasincluida", "error"}
                         l_dtt_tar.Columns.Add(l_str_c)
