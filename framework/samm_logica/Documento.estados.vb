@@ -67,7 +67,7 @@ Namespace samm_logica
             Try
                 Dim l_lng As Long = Idae.f_lng_ejecutar(Nothing, "insert into doc_documento (documento, documento_numero, fecha_fh, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, id_zona, prefijo, id_equipo, eid, uid, id_usuario_creo, fecha_creo, active) " &
                     "values (@p1, 0, now(), 2, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, uuid(), @p0, now(), 1)",
-                    p_int_idUsuario, p_obj_ot.a_str_documento_ot, p_int_idSubtipo, f_int_estadoDocumento("NUE", 2, p_str_eid), p_obj_ot.a_int_id_tercero_cliente, p_obj_ot.a_int_id_sucursal, p_obj_ot.a_int_id_zona, p_obj_ot.a_str_prefijo, p_int_idEquipo, p_str_eid)
+                    p_int_idUsuario, p_obj_ot.a_str_documento_ot, p_int_idSubtipo, f_int_estadoDocumento("NUE", enu_tipoDocumento.orden_trabajo, p_str_eid), p_obj_ot.a_int_id_tercero_cliente, p_obj_ot.a_int_id_sucursal, p_obj_ot.a_int_id_zona, p_obj_ot.a_str_prefijo, p_int_idEquipo, p_str_eid)
                 p_str_mensaje = Idae.f_str_ejecutarComandoSQL("insert into [doc_documento.ot] (id, id_equipo, id_tipoServicio, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p2, @p3, uuid(), @p4, now(), 1)", l_lng, p_int_idEquipo, p_int_idServicio, p_str_eid, p_int_idUsuario)
                 If p_str_mensaje = "" Then p_str_mensaje = f_str_alCrearDocumento(New samm_datos.doc_documento(CInt(l_lng), p_int_idUsuario), p_int_idUsuario)
                 Return If(p_str_mensaje = "", CInt(l_lng), 0)

@@ -105,7 +105,7 @@ Namespace samm_logica
 
         ''' <summary>Lleva la OT al estado de ese código (tipo de documento 2); "" o el error.</summary>
         Public Shared Function f_str_cambiarEstado(ByVal p_int_idOT As Integer, ByVal p_str_codigo As String, ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String) As String
-            Dim l_int_estado As Integer = samm_logica.Documento.f_int_estadoDocumento(p_str_codigo, 2, p_str_eid)
+            Dim l_int_estado As Integer = samm_logica.Documento.f_int_estadoDocumento(p_str_codigo, enu_tipoDocumento.orden_trabajo, p_str_eid)
             If l_int_estado = 0 Then Return ""
             Return New samm_logica.Documento().f_str_cambiarEstadoDocumento(New samm_datos.doc_documento(p_int_idOT, p_int_idUsuario), l_int_estado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eid, p_str_eid)
         End Function
