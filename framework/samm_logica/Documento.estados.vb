@@ -84,11 +84,11 @@ Namespace samm_logica
         ''' </summary>
         Public Function f_str_cambiarEstadoDocumentoAPI(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String,
                                                         ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String, ByVal p_bol_notificar As Boolean,
-                                                        ByVal p_str_observaciones As String, ByVal p_dat_fecha As Date, ByVal p_bol_validar As Boolean, ByVal p_obj_a As Object, ByVal p_obj_b As Object,
-                                                        ByVal p_obj_c As Object, ByVal p_bol_historia As Boolean, ByVal p_str_motivo As String, ByVal p_str_sesion As String) As String
+                                                        ByVal p_str_observaciones As String, ByVal p_dat_fecha As Date, ByVal p_bol_validar As Boolean, ByVal p_obj_adicional1 As Object, ByVal p_obj_adicional2 As Object,
+                                                        ByVal p_obj_adicional3 As Object, ByVal p_bol_historia As Boolean, ByVal p_str_motivo As String, ByVal p_str_sesion As String) As String
             If Aplicacion.f_str_parametroGeneral("urlAPI", "general", p_str_eidConfig) = "" Then
                 Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado, p_bol_notificar,
-                                                    p_str_observaciones, p_dat_fecha, p_bol_validar, p_obj_a, p_obj_b, p_obj_c, p_bol_historia, p_str_motivo)
+                                                    p_str_observaciones, p_dat_fecha, p_bol_validar, p_obj_adicional1, p_obj_adicional2, p_obj_adicional3, p_bol_historia, p_str_motivo)
             End If
             Dim l_obj_api As New samm_notificacion.WebServices("", "")
             Dim l_obj_json As New System.Web.Script.Serialization.JavaScriptSerializer
