@@ -233,14 +233,14 @@ Namespace samm_logica
             Dim l_dtt As DataTable = cnt_contrato.f_dttcnt_contratos("id=" & p_int_idContrato, "", "contrato,contrato_numero,cnt_tipoContrato_tipoContrato,ter_tercero_tercero,fechaInicio_ff,fechaFin_ff")
             If l_dtt.Rows.Count = 0 Then Return l_tbl
             Dim l_row As DataRow = l_dtt.Rows(0)
-            Dim l_dic As New List(Of String())
-            l_dic.Add({"cnt_contrato_contrato", Convert.ToString(l_row("contrato"))})
-            l_dic.Add({"cnt_contrato_contrato_numero", Convert.ToString(l_row("contrato_numero"))})
-            l_dic.Add({"cnt_contrato_id_tipoContrato", Convert.ToString(l_row("cnt_tipoContrato_tipoContrato"))})
-            l_dic.Add({"cnt_contrato_id_tercero", Convert.ToString(l_row("ter_tercero_tercero"))})
-            l_dic.Add({"cnt_contrato_fechaInicio_ff", If(IsDBNull(l_row("fechaInicio_ff")), "", CDate(l_row("fechaInicio_ff")).ToString("dd/MM/yyyy")) & " - " & If(IsDBNull(l_row("fechaFin_ff")), "", CDate(l_row("fechaFin_ff")).ToString("dd/MM/yyyy"))})
-            If p_bol_equipos Then l_dic.Add({"cnt_contratoEquipo", CStr(cnt_contratoEquipo.f_dttcnt_contratoEquipos("active=1 and id_contrato=" & p_int_idContrato, "", "count(*)").Rows(0)(0))})
-            For Each l_par As String() In l_dic
+            Dim l_lst_filas As New List(Of String())
+            l_lst_filas.Add({"cnt_contrato_contrato", Convert.ToString(l_row("contrato"))})
+            l_lst_filas.Add({"cnt_contrato_contrato_numero", Convert.ToString(l_row("contrato_numero"))})
+            l_lst_filas.Add({"cnt_contrato_id_tipoContrato", Convert.ToString(l_row("cnt_tipoContrato_tipoContrato"))})
+            l_lst_filas.Add({"cnt_contrato_id_tercero", Convert.ToString(l_row("ter_tercero_tercero"))})
+            l_lst_filas.Add({"cnt_contrato_fechaInicio_ff", If(IsDBNull(l_row("fechaInicio_ff")), "", CDate(l_row("fechaInicio_ff")).ToString("dd/MM/yyyy")) & " - " & If(IsDBNull(l_row("fechaFin_ff")), "", CDate(l_row("fechaFin_ff")).ToString("dd/MM/yyyy"))})
+            If p_bol_equipos Then l_lst_filas.Add({"cnt_contratoEquipo", CStr(cnt_contratoEquipo.f_dttcnt_contratoEquipos("active=1 and id_contrato=" & p_int_idContrato, "", "count(*)").Rows(0)(0))})
+            For Each l_par As String() In l_lst_filas
                 Dim l_tbr As New TableRow
                 l_tbr.Cells.Add(New TableCell With {.Text = HttpUtility.HtmlEncode(Aplicacion.f_str_textoRecurso("res_metadata", l_par(0))) & ":", .CssClass = "td_etiqueta"})
                 l_tbr.Cells.Add(New TableCell With {.Text = HttpUtility.HtmlEncode(l_par(1))})
