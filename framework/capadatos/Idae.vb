@@ -84,29 +84,29 @@ Namespace capadatos
         ''' entre textos, el número pegado a and/or, bit = 'True', fecha = 0 (fecha vacía) y los nombres de más de 64 caracteres (ver f_str_nombreCorto).
         ''' </summary>
         Public Shared Function f_str_traducirSQL(ByVal p_str_sql As String) As String
-            Const l_str_i As RegexOptions = RegexOptions.IgnoreCase
-            Dim l_str As String = Regex.Replace(p_str_sql, "\bdbo\.", "", l_str_i)
-            l_str = Regex.Replace(l_str, "^\s*exec\s+([\w.]+)\s*(.*?)\s*$", "call $1($2)", l_str_i Or RegexOptions.Singleline)
-            l_str = Regex.Replace(l_str, "^\s*(?:create|alter)\s+proc(?:edure)?\s+(?:\[dbo\]\.)?\[?(\w+)\]?\s*(\(\s*@.*?\)|@.*?)?\s+as\s+(.*)$", AddressOf f_str_procedimiento, l_str_i Or RegexOptions.Singleline)
+            Const l_enu_ignorarMayusculas As RegexOptions = RegexOptions.IgnoreCase
+            Dim l_str As String = Regex.Replace(p_str_sql, "\bdbo\.", "", l_enu_ignorarMayusculas)
+            l_str = Regex.Replace(l_str, "^\s*exec\s+([\w.]+)\s*(.*?)\s*$", "call $1($2)", l_enu_ignorarMayusculas Or RegexOptions.Singleline)
+            l_str = Regex.Replace(l_str, "^\s*(?:create|alter)\s+proc(?:edure)?\s+(?:\[dbo\]\.)?\[?(\w+)\]?\s*(\(\s*@.*?\)|@.*?)?\s+as\s+(.*)$", AddressOf f_str_procedimiento, l_enu_ignorarMayusculas Or RegexOptions.Singleline)
             l_str = f_str_reemplazarLlamadas(l_str, "convert", AddressOf f_str_convert)
             l_str = f_str_reemplazarLlamadas(l_str, "dateadd", Function(a) "date_add(" & a(2) & ", interval (" & a(1) & ") " & f_str_unidad(a(0)) & ")")
             l_str = f_str_reemplazarLlamadas(l_str, "datediff", Function(a) "timestampdiff(" & f_str_unidad(a(0)) & ", " & a(1) & ", " & a(2) & ")")
             l_str = f_str_reemplazarLlamadas(l_str, "datepart", Function(a) If(f_str_unidad(a(0)) = "week" AndAlso a(0).ToLower.StartsWith("iso"), "week(" & a(1) & ", 3)", f_str_unidad(a(0)) & "(" & a(1) & ")"))
-            l_str = Regex.Replace(l_str, "\bas\s+n?varchar\s*(\(\s*\d+\s*\))?\s*\)", "as char$1)", l_str_i)
-            l_str = Regex.Replace(l_str, "\bisnull\s*\(", "ifnull(", l_str_i)
+            l_str = Regex.Replace(l_str, "\bas\s+n?varchar\s*(\(\s*\d+\s*\))?\s*\)", "as char$1)", l_enu_ignorarMayusculas)
+            l_str = Regex.Replace(l_str, "\bisnull\s*\(", "ifnull(", l_enu_ignorarMayusculas)
             ' SQL Server separa un número pegado a and/or ("eid=01and config=…"); MariaDB lo leería como un nombre.
-            l_str = Regex.Replace(l_str, "([=<>]\s*\d+)(and|or)\b", "$1 $2", l_str_i)
+            l_str = Regex.Replace(l_str, "([=<>]\s*\d+)(and|or)\b", "$1 $2", l_enu_ignorarMayusculas)
             ' Un bit de SQL Server se compara con 'True'/'False'; en MariaDB vale tanto para los sí/no (1/0) como para textos.
-            l_str = Regex.Replace(l_str, "(\[[^\]]+\]|\b[A-Za-z_][\w.]*)\s*=\s*'(true|false)'", Function(m) "cast(" & m.Groups(1).Value & " as char) in ('" & If(m.Groups(2).Value.ToLower = "true", "1", "0") & "', '" & m.Groups(2).Value & "')", l_str_i)
-            l_str = Regex.Replace(l_str, "\bgetdate\s*\(\s*\)", "now()", l_str_i)
+            l_str = Regex.Replace(l_str, "(\[[^\]]+\]|\b[A-Za-z_][\w.]*)\s*=\s*'(true|false)'", Function(m) "cast(" & m.Groups(1).Value & " as char) in ('" & If(m.Groups(2).Value.ToLower = "true", "1", "0") & "', '" & m.Groups(2).Value & "')", l_enu_ignorarMayusculas)
+            l_str = Regex.Replace(l_str, "\bgetdate\s*\(\s*\)", "now()", l_enu_ignorarMayusculas)
             ' Los sí/no de SQL Server escritos como texto ('true', 'false') son 1 y 0 en las columnas tinyint.
-            l_str = Regex.Replace(l_str, "=\s*'(true|false)'", Function(m) If(m.Groups(1).Value.ToLower = "true", "= 1", "= 0"), l_str_i)
-            l_str = Regex.Replace(l_str, "\blen\s*\(", "char_length(", l_str_i)
+            l_str = Regex.Replace(l_str, "=\s*'(true|false)'", Function(m) If(m.Groups(1).Value.ToLower = "true", "= 1", "= 0"), l_enu_ignorarMayusculas)
+            l_str = Regex.Replace(l_str, "\blen\s*\(", "char_length(", l_enu_ignorarMayusculas)
             ' SQL Server separa un número pegado a and/or ("id = 21and ..."); MariaDB no.
-            l_str = Regex.Replace(l_str, "(?<=[\s=(,<>])(\d+)(and|or)\b", "$1 $2", l_str_i)
+            l_str = Regex.Replace(l_str, "(?<=[\s=(,<>])(\d+)(and|or)\b", "$1 $2", l_enu_ignorarMayusculas)
             l_str = f_str_top(l_str)
             l_str = f_str_concatenar(l_str)
-            l_str = Regex.Replace(l_str, "((?:\[[^\]]*|\b[\w.]*)_f[fh]\]?)\s*=\s*0\b", "ifnull($1, 0) = 0", l_str_i)
+            l_str = Regex.Replace(l_str, "((?:\[[^\]]*|\b[\w.]*)_f[fh]\]?)\s*=\s*0\b", "ifnull($1, 0) = 0", l_enu_ignorarMayusculas)
             ' En MariaDB "#" abre un comentario también dentro de corchetes: el alias [#] va entre comillas invertidas.
             l_str = l_str.Replace("[#]", "`#`")
             Return Regex.Replace(l_str, "\[[^\]]{65,}\]|\b[A-Za-z_]\w{64,}", Function(m) If(m.Value.StartsWith("["), "[" & f_str_nombreCorto(m.Value.Trim("["c, "]"c)) & "]", f_str_nombreCorto(m.Value)))
