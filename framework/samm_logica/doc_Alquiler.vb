@@ -313,14 +313,14 @@ Namespace samm_logica
             Dim l_int_fila As Integer = 1
             For Each l_drw As DataRow In p_dtt_archivo.Rows
                 l_int_fila += 1
-                Dim l_str_col = Function(c As String) If(p_dtt_archivo.Columns.Contains(c), l_drw(c).ToString.Trim, "")
+                Dim l_fun_columna = Function(c As String) If(p_dtt_archivo.Columns.Contains(c), l_drw(c).ToString.Trim, "")
                 Dim l_obj As New equ_detalleAlquiler(p_int_idUsuario)
                 Dim l_dtt As DataTable
-                If l_str_col("serial") <> "" Then
-                    l_dtt = Idae.f_dtt_consultar("select id from equ_equipo where active = 1 and equipo_serial = @p0", l_str_col("serial"))
+                If l_fun_columna("serial") <> "" Then
+                    l_dtt = Idae.f_dtt_consultar("select id from equ_equipo where active = 1 and equipo_serial = @p0", l_fun_columna("serial"))
                     If l_dtt.Rows.Count > 0 Then l_obj.a_int_id_equipo = CInt(l_dtt.Rows(0)(0))
                 Else
-                    l_dtt = Idae.f_dtt_consultar("select id from cat_catalogo where active = 1 and codigoInventario = @p0", l_str_col("codigo"))
+                    l_dtt = Idae.f_dtt_consultar("select id from cat_catalogo where active = 1 and codigoInventario = @p0", l_fun_columna("codigo"))
                     If l_dtt.Rows.Count > 0 Then l_obj.a_int_id_catalogo = CInt(l_dtt.Rows(0)(0))
                 End If
                 If l_dtt.Rows.Count = 0 Then
@@ -330,10 +330,10 @@ Namespace samm_logica
                 Dim l_dat As Date
                 l_obj.a_int_id_documento_alquiler = p_int_idAlquiler
                 l_obj.a_int_id_sucursal = l_obj_alq.a_int_id_sucursal
-                l_obj.a_int_cantidadSolicitada = Math.Max(1, CInt(Val(l_str_col("cantidad"))))
+                l_obj.a_int_cantidadSolicitada = Math.Max(1, CInt(Val(l_fun_columna("cantidad"))))
                 l_obj.a_int_estadoalquiler = enu_estadosAlquiler.Reservado
                 l_obj.a_str_detalleAlquiler_codigo = enu_estadosAlquiler.Reservado.ToString
-                l_obj.a_dat_fechaDespacho_ff = If(Date.TryParse(l_str_col("fechaDespacho"), l_dat), l_dat, Today)
+                l_obj.a_dat_fechaDespacho_ff = If(Date.TryParse(l_fun_columna("fechaDespacho"), l_dat), l_dat, Today)
                 If l_obj_alq.a_dat_fechaFin_ff > Date.MinValue Then l_obj.a_dat_fechaDevolucion_ff = l_obj_alq.a_dat_fechaFin_ff
                 Dim l_str_err As String = l_obj.f_strInsertar(p_str_licencia, p_str_eid)
                 If l_str_err <> "" Then l_str &= l_int_fila & ": " & l_str_err & vbNewLine
