@@ -103,12 +103,12 @@ Namespace samm_logica
                 l_str &= Idae.f_str_ejecutarComandoSQL("update equ_equipo set id_sucursal = @p1, id_usuario_modifico = @p2, fecha_modifico = now() where id = @p0", l_int_idEquipo, CInt(l_drw("id_sucursal")), p_int_idUsuario)
                 If l_drw.Table.Columns.Contains("id_itemdocumento") AndAlso If(l_drw("id_itemdocumento"), "").ToString <> "" Then
                     Dim l_dtt_tar As New DataTable
-                    For Each l_str_c As String In {"id_itemdocumento", "id_detallealquiler", "id_tipotarifa", "horasincluida", "error"}
-                        l_dtt_tar.Columns.Add(l_str_c)
+                    For Each l_str_columna As String In {"id_itemdocumento", "id_detallealquiler", "id_tipotarifa", "horasincluida", "error"}
+                        l_dtt_tar.Columns.Add(l_str_columna)
                     Next
                     Dim l_int_det As Integer = f_int_lineaEquipo(p_obj_alquiler.a_int_id, l_int_idEquipo)
-                    For Each l_str_t As String In CStr(l_drw("id_itemdocumento")).Split("-"c)
-                        Dim l_strV As String() = (l_str_t & "||").Split("|"c)
+                    For Each l_str_tarifa As String In CStr(l_drw("id_itemdocumento")).Split("-"c)
+                        Dim l_strV As String() = (l_str_tarifa & "||").Split("|"c)
                         l_dtt_tar.Rows.Add(l_strV(0), l_int_det, l_strV(1), Val(l_strV(2)), "")
                     Next
                     For Each l_drw_err As DataRow In f_dtt_registrartarifas(l_dtt_tar, p_obj_alquiler.a_int_id, p_int_idUsuario, p_str_eid, p_str_licencia).Select("error<>''")
