@@ -270,21 +270,21 @@ Namespace capadatos.samm_datos
         ''' p_strV_claves y luego las p_strV_datos. Reactiva (o inserta) las dadas y desactiva las demás; devuelve "" o el error.
         ''' </summary>
         Protected Function f_str_guardarRelacion(ByVal p_str_padre As String, ByVal p_objV_padre As Object(), ByVal p_strV_claves As String(), ByVal p_lst_valores As IEnumerable(Of Object()), ByVal p_str_eid As String, Optional ByVal p_strV_datos As String() = Nothing, Optional ByVal p_str_filtro As String = "") As String
-            Dim l_int_k As Integer = p_objV_padre.Length
+            Dim l_int_valoresPadre As Integer = p_objV_padre.Length
             Dim l_strV_datos As String() = If(p_strV_datos, New String() {})
             Dim l_strV_todas As String() = If(p_str_padre = "", New String() {}, New String() {p_str_padre}).Concat(p_strV_claves).Concat(l_strV_datos).ToArray
-            Dim l_strV_valores As String() = If(p_str_padre = "", New String() {}, New String() {"@p0"}).Concat(p_strV_claves.Concat(l_strV_datos).Select(Function(c, i) "@p" & (l_int_k + 2 + i))).ToArray
+            Dim l_strV_valores As String() = If(p_str_padre = "", New String() {}, New String() {"@p0"}).Concat(p_strV_claves.Concat(l_strV_datos).Select(Function(c, i) "@p" & (l_int_valoresPadre + 2 + i))).ToArray
             Dim l_str_tabla As String = "[" & a_str_nombreTabla & "]"
             Dim l_str_padre As String = If(p_str_padre = "", "1 = 1", "[" & p_str_padre & "] = @p0") & If(p_str_filtro = "", "", " and " & p_str_filtro)
-            Dim l_str_fila As String = l_str_padre & String.Concat(p_strV_claves.Select(Function(c, i) " and [" & c & "] = @p" & (l_int_k + 2 + i)))
-            Dim l_str_usuario As String = "@p" & l_int_k
+            Dim l_str_fila As String = l_str_padre & String.Concat(p_strV_claves.Select(Function(c, i) " and [" & c & "] = @p" & (l_int_valoresPadre + 2 + i)))
+            Dim l_str_usuario As String = "@p" & l_int_valoresPadre
             Return f_str_enTransaccion(Nothing, Function(tx)
                 Dim l_str As String = Idae.f_str_ejecutar(tx, "update " & l_str_tabla & " set active = 0, id_usuario_modifico = " & l_str_usuario & ", fecha_modifico = now() where " & l_str_padre, p_objV_padre.Concat(New Object() {m_int_idUsuario}).ToArray)
                 For Each l_objV As Object() In p_lst_valores
                     If l_str <> "" Then Exit For
                     Dim l_objV_parametros As Object() = p_objV_padre.Concat(New Object() {m_int_idUsuario, p_str_eid}).Concat(l_objV).ToArray
-                    l_str = Idae.f_str_ejecutar(tx, "update " & l_str_tabla & " set active = 1, id_usuario_modifico = " & l_str_usuario & ", fecha_modifico = now()" & String.Concat(l_strV_datos.Select(Function(c, i) ", [" & c & "] = @p" & (l_int_k + 2 + p_strV_claves.Length + i))) & " where " & l_str_fila, l_objV_parametros)
-                    If l_str = "" Then l_str = Idae.f_str_ejecutar(tx, "insert into " & l_str_tabla & " (" & String.Concat(l_strV_todas.Select(Function(c) "[" & c & "], ")) & "eid, uid, id_usuario_creo, fecha_creo, active) select " & String.Concat(l_strV_valores.Select(Function(v) v & ", ")) & "@p" & (l_int_k + 1) & ", uuid(), " & l_str_usuario & ", now(), 1 from dual where not exists (select 1 from " & l_str_tabla & " where " & l_str_fila & ")", l_objV_parametros)
+                    l_str = Idae.f_str_ejecutar(tx, "update " & l_str_tabla & " set active = 1, id_usuario_modifico = " & l_str_usuario & ", fecha_modifico = now()" & String.Concat(l_strV_datos.Select(Function(c, i) ", [" & c & "] = @p" & (l_int_valoresPadre + 2 + p_strV_claves.Length + i))) & " where " & l_str_fila, l_objV_parametros)
+                    If l_str = "" Then l_str = Idae.f_str_ejecutar(tx, "insert into " & l_str_tabla & " (" & String.Concat(l_strV_todas.Select(Function(c) "[" & c & "], ")) & "eid, uid, id_usuario_creo, fecha_creo, active) select " & String.Concat(l_strV_valores.Select(Function(v) v & ", ")) & "@p" & (l_int_valoresPadre + 1) & ", uuid(), " & l_str_usuario & ", now(), 1 from dual where not exists (select 1 from " & l_str_tabla & " where " & l_str_fila & ")", l_objV_parametros)
                 Next
                 Return l_str
             End Function)
