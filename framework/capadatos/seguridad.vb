@@ -464,8 +464,7 @@ Namespace capadatos.samm_datos
             End Set
         End Property
 
-        ''' <summary>Pasa el usuario a la empresa dada; devuelve "" o el error.</summary>
-        ''' <summary>Pasa el usuario a la empresa; si es el usuario de la sesión, la sesión pasa también a esa empresa.</summary>
+        ''' <summary>Pasa el usuario a la empresa dada; si es el usuario de la sesión, la sesión pasa también a esa empresa. "" o el error.</summary>
         Public Function f_str_actualizarEID(ByVal p_str_eid As String, Optional ByVal p_obj_tx As DbTransaction = Nothing) As String
             Dim l_str As String = Idae.f_str_ejecutar(p_obj_tx, "update seg_usuario set eid = @p0, id_usuario_modifico = @p1, fecha_modifico = now() where id = @p2", p_str_eid, m_int_idUsuario, a_int_id)
             Dim l_obj_ctx As System.Web.HttpContext = System.Web.HttpContext.Current
