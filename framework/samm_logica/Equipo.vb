@@ -116,9 +116,9 @@ Namespace samm_logica
         End Function
 
         ''' <summary>Tipos de trazabilidad (equ_trazabilidad.id_tipoTrazabilidad) que escriben estas reglas.</summary>
-        Private Const m_int_trazaLectura As Integer = 1
-        Private Const m_int_trazaMontaje As Integer = 3
-        Private Const m_int_trazaDesmontaje As Integer = 4
+        Private Const m_int_trazaLectura As Integer = enu_tipoTrazabilidad.lecturaHorometro
+        Private Const m_int_trazaMontaje As Integer = enu_tipoTrazabilidad.montaje
+        Private Const m_int_trazaDesmontaje As Integer = enu_tipoTrazabilidad.desmontaje
 
         ''' <summary>El modelo (cat_catalogo.equipo) maneja horómetro; con p_bol_esEquipo el id es el de un equipo y se mira su modelo.</summary>
         Public Shared Function f_bol_manejaHorometro(ByVal p_int_id As Integer, Optional ByVal p_bol_esEquipo As Boolean = False) As Boolean
