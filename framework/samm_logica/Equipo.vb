@@ -89,7 +89,7 @@ Namespace samm_logica
         ''' horómetro con horas de garantía, por debajo de ellas.
         ''' </summary>
         Public Shared Function f_bln_enGarantiaDistribuidor(ByVal p_dat_vencimiento As Date, ByVal p_bol_manejaHorometro As Boolean, ByVal p_dbl_horometro As Double, ByVal p_int_garantiaHoras As Integer, ByVal p_str_garantiaCancelada As String) As Boolean
-            If {"1", "True"}.Contains(Convert.ToString(p_str_garantiaCancelada)) OrElse p_dat_vencimiento < Today Then Return False
+            If {"1", "True"}.Contains(p_str_garantiaCancelada) OrElse p_dat_vencimiento < Today Then Return False
             Return Not (p_bol_manejaHorometro AndAlso p_int_garantiaHoras > 0 AndAlso p_dbl_horometro > p_int_garantiaHoras)
         End Function
 
