@@ -28,13 +28,13 @@ Namespace samcore
     Public Class Contacto
         Implements IContacto
         Private ReadOnly m_int_id As Integer
-        Private ReadOnly m_bol_codigo As Boolean
+        Private ReadOnly m_bol_tieneCodigoAcceso As Boolean
 
         Public Sub New(ByVal p_int_idUsuario As Integer, ByVal p_str_eid As String)
             Dim l_dtt As DataTable = Idae.f_dtt_consultar("select id, codigoacceso from ter_contacto where id_usuario = @p0 and id_usuario <> 0 and active = 1 and (@p1 = '' or eid = @p1) order by id", p_int_idUsuario, If(p_str_eid, ""))
             If l_dtt.Rows.Count = 0 Then Return
             m_int_id = CInt(l_dtt.Rows(0)("id"))
-            m_bol_codigo = Convert.ToString(l_dtt.Rows(0)("codigoacceso")) <> ""
+            m_bol_tieneCodigoAcceso = Convert.ToString(l_dtt.Rows(0)("codigoacceso")) <> ""
         End Sub
 
         Public ReadOnly Property a_int_id As Integer Implements IContacto.a_int_id
@@ -45,7 +45,7 @@ Namespace samcore
 
         Public ReadOnly Property a_bol_tieneCodigoAcceso As Boolean Implements IContacto.a_bol_tieneCodigoAcceso
             Get
-                Return m_bol_codigo
+                Return m_bol_tieneCodigoAcceso
             End Get
         End Property
     End Class
