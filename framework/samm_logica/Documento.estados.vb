@@ -67,7 +67,7 @@ Namespace samm_logica
             Try
                 Dim l_lng As Long = Idae.f_lng_ejecutar(Nothing, "insert into doc_documento (documento, documento_numero, fecha_fh, id_tipodocumento, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, id_zona, prefijo, id_equipo, eid, uid, id_usuario_creo, fecha_creo, active) " &
                     "values (@p1, 0, now(), 2, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, uuid(), @p0, now(), 1)",
-                    p_int_idUsuario, p_obj_ot.a_str_documento_ot, p_int_idSubtipo, f_int_estadoDocumento("NUE", 2, p_str_eid), p_obj_ot.a_int_id_tercero_cliente, p_obj_ot.a_int_id_sucursal, p_obj_ot.a_int_id_zona, p_obj_ot.a_str_prefijo, p_int_idEquipo, p_str_eid)
+                    p_int_idUsuario, p_obj_ot.a_str_documento_ot, p_int_idSubtipo, f_int_estadoDocumento("NUE", enu_tipoDocumento.orden_trabajo, p_str_eid), p_obj_ot.a_int_id_tercero_cliente, p_obj_ot.a_int_id_sucursal, p_obj_ot.a_int_id_zona, p_obj_ot.a_str_prefijo, p_int_idEquipo, p_str_eid)
                 p_str_mensaje = Idae.f_str_ejecutarComandoSQL("insert into [doc_documento.ot] (id, id_equipo, id_tipoServicio, eid, uid, id_usuario_creo, fecha_creo, active) values (@p0, @p1, @p2, @p3, uuid(), @p4, now(), 1)", l_lng, p_int_idEquipo, p_int_idServicio, p_str_eid, p_int_idUsuario)
                 If p_str_mensaje = "" Then p_str_mensaje = f_str_alCrearDocumento(New samm_datos.doc_documento(CInt(l_lng), p_int_idUsuario), p_int_idUsuario)
                 Return If(p_str_mensaje = "", CInt(l_lng), 0)
@@ -84,11 +84,11 @@ Namespace samm_logica
         ''' </summary>
         Public Function f_str_cambiarEstadoDocumentoAPI(ByVal p_obj_documento As samm_datos.doc_documento, ByVal p_int_idEstado As Integer, ByVal p_str_eid As String, ByVal p_str_licencia As String,
                                                         ByVal p_int_idUsuario As Integer, ByVal p_str_eidConfig As String, ByVal p_str_eidEstado As String, ByVal p_bol_notificar As Boolean,
-                                                        ByVal p_str_observaciones As String, ByVal p_dat_fecha As Date, ByVal p_bol_validar As Boolean, ByVal p_obj_a As Object, ByVal p_obj_b As Object,
-                                                        ByVal p_obj_c As Object, ByVal p_bol_historia As Boolean, ByVal p_str_motivo As String, ByVal p_str_sesion As String) As String
+                                                        ByVal p_str_observaciones As String, ByVal p_dat_fecha As Date, ByVal p_bol_validar As Boolean, ByVal p_obj_adicional1 As Object, ByVal p_obj_adicional2 As Object,
+                                                        ByVal p_obj_adicional3 As Object, ByVal p_bol_historia As Boolean, ByVal p_str_motivo As String, ByVal p_str_sesion As String) As String
             If Aplicacion.f_str_parametroGeneral("urlAPI", "general", p_str_eidConfig) = "" Then
                 Return f_str_cambiarEstadoDocumento(p_obj_documento, p_int_idEstado, p_str_eid, p_str_licencia, p_int_idUsuario, p_str_eidConfig, p_str_eidEstado, p_bol_notificar,
-                                                    p_str_observaciones, p_dat_fecha, p_bol_validar, p_obj_a, p_obj_b, p_obj_c, p_bol_historia, p_str_motivo)
+                                                    p_str_observaciones, p_dat_fecha, p_bol_validar, p_obj_adicional1, p_obj_adicional2, p_obj_adicional3, p_bol_historia, p_str_motivo)
             End If
             Dim l_obj_api As New samm_notificacion.WebServices("", "")
             Dim l_obj_json As New System.Web.Script.Serialization.JavaScriptSerializer

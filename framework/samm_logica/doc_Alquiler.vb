@@ -101,14 +101,14 @@ Namespace samm_logica
                 l_obj_traza.a_str_trazabilidad = enu_estadosAlquiler.Despachado.ToString
                 l_str &= l_obj_traza.f_strInsertar(p_str_licencia, p_str_eid)
                 l_str &= Idae.f_str_ejecutarComandoSQL("update equ_equipo set id_sucursal = @p1, id_usuario_modifico = @p2, fecha_modifico = now() where id = @p0", l_int_idEquipo, CInt(l_drw("id_sucursal")), p_int_idUsuario)
-                If l_drw.Table.Columns.Contains("id_itemdocumento") AndAlso CStr(If(l_drw("id_itemdocumento"), "").ToString) <> "" Then
+                If l_drw.Table.Columns.Contains("id_itemdocumento") AndAlso If(l_drw("id_itemdocumento"), "").ToString <> "" Then
                     Dim l_dtt_tar As New DataTable
-                    For Each l_str_c As String In {"id_itemdocumento", "id_detallealquiler", "id_tipotarifa", "horasincluida", "error"}
-                        l_dtt_tar.Columns.Add(l_str_c)
+                    For Each l_str_columna As String In {"id_itemdocumento", "id_detallealquiler", "id_tipotarifa", "horasincluida", "error"}
+                        l_dtt_tar.Columns.Add(l_str_columna)
                     Next
                     Dim l_int_det As Integer = f_int_lineaEquipo(p_obj_alquiler.a_int_id, l_int_idEquipo)
-                    For Each l_str_t As String In CStr(l_drw("id_itemdocumento")).Split("-"c)
-                        Dim l_strV As String() = (l_str_t & "||").Split("|"c)
+                    For Each l_str_tarifa As String In CStr(l_drw("id_itemdocumento")).Split("-"c)
+                        Dim l_strV As String() = (l_str_tarifa & "||").Split("|"c)
                         l_dtt_tar.Rows.Add(l_strV(0), l_int_det, l_strV(1), Val(l_strV(2)), "")
                     Next
                     For Each l_drw_err As DataRow In f_dtt_registrartarifas(l_dtt_tar, p_obj_alquiler.a_int_id, p_int_idUsuario, p_str_eid, p_str_licencia).Select("error<>''")
@@ -313,14 +313,14 @@ Namespace samm_logica
             Dim l_int_fila As Integer = 1
             For Each l_drw As DataRow In p_dtt_archivo.Rows
                 l_int_fila += 1
-                Dim l_str_col = Function(c As String) If(p_dtt_archivo.Columns.Contains(c), l_drw(c).ToString.Trim, "")
+                Dim l_fun_columna = Function(c As String) If(p_dtt_archivo.Columns.Contains(c), l_drw(c).ToString.Trim, "")
                 Dim l_obj As New equ_detalleAlquiler(p_int_idUsuario)
                 Dim l_dtt As DataTable
-                If l_str_col("serial") <> "" Then
-                    l_dtt = Idae.f_dtt_consultar("select id from equ_equipo where active = 1 and equipo_serial = @p0", l_str_col("serial"))
+                If l_fun_columna("serial") <> "" Then
+                    l_dtt = Idae.f_dtt_consultar("select id from equ_equipo where active = 1 and equipo_serial = @p0", l_fun_columna("serial"))
                     If l_dtt.Rows.Count > 0 Then l_obj.a_int_id_equipo = CInt(l_dtt.Rows(0)(0))
                 Else
-                    l_dtt = Idae.f_dtt_consultar("select id from cat_catalogo where active = 1 and codigoInventario = @p0", l_str_col("codigo"))
+                    l_dtt = Idae.f_dtt_consultar("select id from cat_catalogo where active = 1 and codigoInventario = @p0", l_fun_columna("codigo"))
                     If l_dtt.Rows.Count > 0 Then l_obj.a_int_id_catalogo = CInt(l_dtt.Rows(0)(0))
                 End If
                 If l_dtt.Rows.Count = 0 Then
@@ -330,10 +330,10 @@ Namespace samm_logica
                 Dim l_dat As Date
                 l_obj.a_int_id_documento_alquiler = p_int_idAlquiler
                 l_obj.a_int_id_sucursal = l_obj_alq.a_int_id_sucursal
-                l_obj.a_int_cantidadSolicitada = Math.Max(1, CInt(Val(l_str_col("cantidad"))))
+                l_obj.a_int_cantidadSolicitada = Math.Max(1, CInt(Val(l_fun_columna("cantidad"))))
                 l_obj.a_int_estadoalquiler = enu_estadosAlquiler.Reservado
                 l_obj.a_str_detalleAlquiler_codigo = enu_estadosAlquiler.Reservado.ToString
-                l_obj.a_dat_fechaDespacho_ff = If(Date.TryParse(l_str_col("fechaDespacho"), l_dat), l_dat, Today)
+                l_obj.a_dat_fechaDespacho_ff = If(Date.TryParse(l_fun_columna("fechaDespacho"), l_dat), l_dat, Today)
                 If l_obj_alq.a_dat_fechaFin_ff > Date.MinValue Then l_obj.a_dat_fechaDevolucion_ff = l_obj_alq.a_dat_fechaFin_ff
                 Dim l_str_err As String = l_obj.f_strInsertar(p_str_licencia, p_str_eid)
                 If l_str_err <> "" Then l_str &= l_int_fila & ": " & l_str_err & vbNewLine
