@@ -24,7 +24,7 @@ Namespace samm_logica
         ''' </summary>
         Public Function f_bol_tienePermisoItemDocumento(ByVal p_int_idTipoDocumento As Integer, ByVal p_str_accion As String) As Boolean
             If a_int_idPerfil = 0 Then s_setPermisos(samm_web.web.f_str_rolActual())
-            If a_int_idPerfil = CInt(samm_web.enu_perfilMaster.administrador) Then Return True
+            If a_int_idPerfil = samm_web.enu_perfilMaster.administrador Then Return True
             Dim l_dtt As DataTable = capadatos.Idae.f_dtt_consultar("select tipoDocumento_codigo from doc_tipoDocumento where id = @p0", p_int_idTipoDocumento)
             Return l_dtt.Rows.Count > 0 AndAlso f_bln_tienePermiso(Convert.ToString(l_dtt.Rows(0)(0)), p_str_accion)
         End Function
