@@ -78,12 +78,12 @@ Public Class controles_alq_inc_detalleAlquiler
             l_lst.Add({"alq/pop_sucursal", l_int_alq & "|" & l_int_id})
             l_lst.Add({"devolver", CStr(l_int_id)})
             l_lst.Add({"suspender", CStr(l_int_id)})
-            s_fila(m_tbl_lineas, CStr(l_int_id), {CStr(l_drw("elemento")), CStr(If(l_drw("detalleAlquiler_codigo"), "").ToString), f_str_fecha(l_drw("fechaDespacho_ff")), f_str_fecha(l_drw("fechaDevolucion_ff"))}, l_lst)
+            s_fila(m_tbl_lineas, CStr(l_int_id), {CStr(l_drw("elemento")), If(l_drw("detalleAlquiler_codigo"), "").ToString, f_str_fecha(l_drw("fechaDespacho_ff")), f_str_fecha(l_drw("fechaDevolucion_ff"))}, l_lst)
         Next
         s_fila(m_tbl_adicionales, "id", Array.ConvertAll({"adicional", "cantidad", "valor"}, AddressOf web_texto), Nothing)
         For Each l_drw As DataRow In capadatos.Idae.f_dtt_consultar("select i.id, i.itemDocumento, i.cantidadPlaneado, i.valorUnitarioPlaneado from doc_itemDocumento i where i.active = 1 and i.id_documento = @p0 " &
                                                                   "and not exists (select 1 from alq_tarifa t where t.id_itemdocumento = i.id and t.active = 1) order by i.id", l_int_alq).Rows
-            s_fila(m_tbl_adicionales, CStr(l_drw("id")), {CStr(If(l_drw("itemDocumento"), "").ToString), CStr(l_drw("cantidadPlaneado")), CStr(l_drw("valorUnitarioPlaneado"))}, New List(Of String()) From {New String() {"alq/pop_adicional", CStr(l_drw("id"))}})
+            s_fila(m_tbl_adicionales, CStr(l_drw("id")), {If(l_drw("itemDocumento"), "").ToString, CStr(l_drw("cantidadPlaneado")), CStr(l_drw("valorUnitarioPlaneado"))}, New List(Of String()) From {New String() {"alq/pop_adicional", CStr(l_drw("id"))}})
         Next
     End Sub
 

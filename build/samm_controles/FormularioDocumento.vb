@@ -34,7 +34,7 @@ Namespace Global.samm_web
         ''' </summary>
         Public Sub s_setPrefijo(ByVal p_bus_subtipo As busquedaAvanzada, ByVal p_txt_prefijo As TextBox, ByVal p_bol_conservar As Boolean, ByVal p_bol_bloquear As Boolean)
             If Not (p_bol_conservar AndAlso p_txt_prefijo.Text <> "") Then
-                p_txt_prefijo.Text = If(p_bus_subtipo.ValorSeleccionado > 0, New samm_datos.doc_subtipoDocumento(CInt(p_bus_subtipo.ValorSeleccionado), -1).a_str_prefijo, "")
+                p_txt_prefijo.Text = If(p_bus_subtipo.ValorSeleccionado > 0, New samm_datos.doc_subtipoDocumento(p_bus_subtipo.ValorSeleccionado, -1).a_str_prefijo, "")
             End If
             p_txt_prefijo.Enabled = Not p_bol_bloquear
         End Sub
