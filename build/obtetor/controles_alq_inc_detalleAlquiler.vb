@@ -22,12 +22,12 @@ Public Class controles_alq_inc_detalleAlquiler
         m_pop.ID = "pop_alquiler"
         AddHandler m_pop.aceptar, AddressOf s_popupAceptar
         Controls.Add(m_pop)
-        Controls.Add(New Label With {.Text = web_texto("fechaDevolucion") & " "})
+        Controls.Add(New Label With {.Text = f_str_textoAlquiler("fechaDevolucion") & " "})
         Controls.Add(m_txt_fecha)
         Controls.Add(m_tbl_lineas)
         Controls.Add(m_tbl_adicionales)
         For Each l_str As String In {"liquidar", "cobro", "cobroSerializado", "generarCobro"}
-            Dim l_btn As New LinkButton With {.ID = "lnk_" & l_str, .CommandName = l_str, .Text = web_texto(l_str), .CausesValidation = False}
+            Dim l_btn As New LinkButton With {.ID = "lnk_" & l_str, .CommandName = l_str, .Text = f_str_textoAlquiler(l_str), .CausesValidation = False}
             AddHandler l_btn.Command, AddressOf s_comando
             Controls.Add(l_btn)
             Controls.Add(New LiteralControl(" "))
@@ -36,7 +36,7 @@ Public Class controles_alq_inc_detalleAlquiler
         Controls.Add(m_lbl_mensaje)
     End Sub
 
-    Private Shared Function web_texto(ByVal p_str_clave As String) As String
+    Private Shared Function f_str_textoAlquiler(ByVal p_str_clave As String) As String
         Return samm_web.web.f_str_textoDesdeArchivoRecurso("res_etiquetas_alq", p_str_clave)
     End Function
 
@@ -57,7 +57,7 @@ Public Class controles_alq_inc_detalleAlquiler
         If m_txt_fecha.Text = "" Then m_txt_fecha.Text = Today.ToString("yyyy-MM-dd")
         Dim l_int_alq As Integer = a_int_idRegistro
         Dim l_int_subOT As Integer = CInt(If(capadatos.Idae.f_dtt_consultar("select coalesce(min(id), 0) from doc_subtipoDocumento where active = 1 and id_tipoDocumento = @p0", CInt(enu_tipoDocumento.orden_trabajo)).Rows(0)(0), 0))
-        s_fila(m_tbl_lineas, "id", Array.ConvertAll({"elemento", "codigo", "fechaDespacho", "fechaDevolucion"}, AddressOf web_texto), Nothing)
+        s_fila(m_tbl_lineas, "id", Array.ConvertAll({"elemento", "codigo", "fechaDespacho", "fechaDevolucion"}, AddressOf f_str_textoAlquiler), Nothing)
         For Each l_drw As DataRow In capadatos.Idae.f_dtt_consultar("select d.id, d.id_equipo, d.id_catalogo, d.id_sucursal, d.detalleAlquiler_codigo, d.fechaDespacho_ff, d.fechaDevolucion_ff, coalesce(e.equipo, c.catalogo) as elemento, " &
                                                                   "coalesce(e.[id_catalogo.equipo], d.id_catalogo) as id_modelo from equ_detalleAlquiler d left join equ_equipo e on e.id = d.id_equipo and d.id_equipo > 0 " &
                                                                   "left join cat_catalogo c on c.id = d.id_catalogo where d.active = 1 and d.[id_documento.alquiler] = @p0 order by d.id", l_int_alq).Rows
@@ -80,7 +80,7 @@ Public Class controles_alq_inc_detalleAlquiler
             l_lst.Add({"suspender", CStr(l_int_id)})
             s_fila(m_tbl_lineas, CStr(l_int_id), {CStr(l_drw("elemento")), If(l_drw("detalleAlquiler_codigo"), "").ToString, f_str_fecha(l_drw("fechaDespacho_ff")), f_str_fecha(l_drw("fechaDevolucion_ff"))}, l_lst)
         Next
-        s_fila(m_tbl_adicionales, "id", Array.ConvertAll({"adicional", "cantidad", "valor"}, AddressOf web_texto), Nothing)
+        s_fila(m_tbl_adicionales, "id", Array.ConvertAll({"adicional", "cantidad", "valor"}, AddressOf f_str_textoAlquiler), Nothing)
         For Each l_drw As DataRow In capadatos.Idae.f_dtt_consultar("select i.id, i.itemDocumento, i.cantidadPlaneado, i.valorUnitarioPlaneado from doc_itemDocumento i where i.active = 1 and i.id_documento = @p0 " &
                                                                   "and not exists (select 1 from alq_tarifa t where t.id_itemdocumento = i.id and t.active = 1) order by i.id", l_int_alq).Rows
             s_fila(m_tbl_adicionales, CStr(l_drw("id")), {If(l_drw("itemDocumento"), "").ToString, CStr(l_drw("cantidadPlaneado")), CStr(l_drw("valorUnitarioPlaneado"))}, New List(Of String()) From {New String() {"alq/pop_adicional", CStr(l_drw("id"))}})
@@ -101,7 +101,7 @@ Public Class controles_alq_inc_detalleAlquiler
         If p_lst_acciones IsNot Nothing Then
             For Each l_strV As String() In p_lst_acciones
                 Dim l_str_nombre As String = l_strV(0).Substring(l_strV(0).IndexOf("/"c) + 1)
-                Dim l_lnk As New LinkButton With {.ID = "lnk_" & p_tbl.ID & "_" & p_str_id & "_" & l_str_nombre, .CommandName = l_strV(0), .CommandArgument = l_strV(1), .Text = web_texto(l_str_nombre), .CausesValidation = False}
+                Dim l_lnk As New LinkButton With {.ID = "lnk_" & p_tbl.ID & "_" & p_str_id & "_" & l_str_nombre, .CommandName = l_strV(0), .CommandArgument = l_strV(1), .Text = f_str_textoAlquiler(l_str_nombre), .CausesValidation = False}
                 AddHandler l_lnk.Command, AddressOf s_comando
                 l_cel.Controls.Add(l_lnk)
                 l_cel.Controls.Add(New LiteralControl(" "))
@@ -129,7 +129,7 @@ Public Class controles_alq_inc_detalleAlquiler
             Case "liquidar", "cobro", "cobroSerializado"
                 Dim l_dbl_total As Double, l_str_error As String = ""
                 Dim l_str_xml As String = doc_Alquiler.f_str_liquidar(a_int_idRegistro, l_dbl_total, l_str_error)
-                m_lbl_total.Text = web_texto("total") & ": " & l_dbl_total.ToString("N2")
+                m_lbl_total.Text = f_str_textoAlquiler("total") & ": " & l_dbl_total.ToString("N2")
                 l_str_res = l_str_error
                 s_abrir(If(e.CommandName = "liquidar", "alq/pop_detalleLiquidacion", If(e.CommandName = "cobro", "alq/pop_detallecobro", "pop_detallecobroserializado")), l_str_xml)
             Case Else
@@ -140,7 +140,7 @@ Public Class controles_alq_inc_detalleAlquiler
     End Sub
 
     Private Sub s_abrir(ByVal p_str_control As String, ByVal p_str_parametro As String)
-        m_pop.a_str_titulo = web_texto(p_str_control.Substring(p_str_control.IndexOf("/"c) + 1))
+        m_pop.a_str_titulo = f_str_textoAlquiler(p_str_control.Substring(p_str_control.IndexOf("/"c) + 1))
         m_pop.a_str_control = p_str_control & ".ascx"
         m_pop.a_str_parametro = p_str_parametro
         m_pop.a_bol_visible = True
