@@ -40,7 +40,7 @@ Namespace samm_controles
         End Sub
     End Class
 
-    ''' <summary>Menú: las pantallas (gui_funcionalidad de tipo 1 con url; las pestañas no la tienen) que el perfil del usuario tiene asignadas.</summary>
+    ''' <summary>Menú: las pantallas (gui_funcionalidad de tipo Ventana con url; las pestañas no la tienen) que el perfil del usuario tiene asignadas.</summary>
     Public Class controles_general_menuFinal
         Inherits UserControl
         Protected WithEvents rpt_menu As Repeater
@@ -49,7 +49,7 @@ Namespace samm_controles
             If IsPostBack Then Return
             Dim l_int_perfil As Integer
             Integer.TryParse(web.f_str_rolActual(), l_int_perfil)
-            rpt_menu.DataSource = capadatos.Idae.f_dtt_consultar("select gui_funcionalidad_nombre as nombre, gui_funcionalidad_url as url from view_seg_perfil_funcionalidad where id_perfil = @p0 and gui_funcionalidad_id_tipoFuncionalidad = 1 and gui_funcionalidad_url <> '' and active = 1 order by gui_funcionalidad_orden, gui_funcionalidad_nombre", l_int_perfil)
+            rpt_menu.DataSource = capadatos.Idae.f_dtt_consultar("select gui_funcionalidad_nombre as nombre, gui_funcionalidad_url as url from view_seg_perfil_funcionalidad where id_perfil = @p0 and gui_funcionalidad_id_tipoFuncionalidad = @p1 and gui_funcionalidad_url <> '' and active = 1 order by gui_funcionalidad_orden, gui_funcionalidad_nombre", l_int_perfil, CInt(samm_logica.enu_tipoFuncionalidad.Ventana))
             rpt_menu.DataBind()
         End Sub
     End Class
