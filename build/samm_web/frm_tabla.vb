@@ -401,9 +401,9 @@ Public Class frm_tabla
     ''' código desde su subtipo y estado), con nuevo=1&amp;src=&lt;documento&gt;.
     ''' </summary>
     Private Function f_str_parametrosBarra() As String
-        Return String.Concat(Idae.f_dtt_consultar("select b.nombreComando from gui_funcionalidad b join gui_funcionalidad c on c.id = b.id_padre and c.id_tipoFuncionalidad = 3 and c.nombreControl = @p0 where b.id_tipoFuncionalidad = 2 and b.active = 1 and b.nombreComando <> 'archivos' " &
+        Return String.Concat(Idae.f_dtt_consultar("select b.nombreComando from gui_funcionalidad b join gui_funcionalidad c on c.id = b.id_padre and c.id_tipoFuncionalidad = @p2 and c.nombreControl = @p0 where b.id_tipoFuncionalidad = @p3 and b.active = 1 and b.nombreComando <> 'archivos' " &
             "and (b.nombreComando not like 'gen%' or exists (select 1 from doc_flujoDocumento f join doc_documento d on d.id = @p1 where f.flujoDocumento_codigo = b.nombreComando and f.active = 1 " &
-            "and f.id_subtipoDocumento_origen = d.id_subtipoDocumento and f.id_estadotipoDocumento_origen in (0, d.id_estadoTipoDocumento)))", m_str_tabla, a_int_idRegistroSeleccionado).Rows.Cast(Of DataRow).
+            "and f.id_subtipoDocumento_origen = d.id_subtipoDocumento and f.id_estadotipoDocumento_origen in (0, d.id_estadoTipoDocumento)))", m_str_tabla, a_int_idRegistroSeleccionado, CInt(enu_tipoFuncionalidad.Comando), CInt(enu_tipoFuncionalidad.Boton)).Rows.Cast(Of DataRow).
             Select(Function(r) "|" & CStr(r(0)) & If(CStr(r(0)).StartsWith("gen"), ",nuevo=1&src=", ",t=" & CStr(r(0)) & "&id=") & a_int_idRegistroSeleccionado))
     End Function
 
