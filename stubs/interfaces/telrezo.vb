@@ -37,8 +37,8 @@ Namespace interfaces.QUAVAVAN.interfaces.ASW
             End If
         End Sub
 
-        Private Shared Function f_int_idTercero(ByVal p_str_codigo As Object, ByVal p_str_eid As String) As Integer
-            Dim l_dtt As DataTable = capadatos.samm_datos.Idae.f_dtt_consultar("select id from ter_tercero where tercero_codigo = @p0 and eid = @p1 and active = 1", p_str_codigo, p_str_eid)
+        Private Shared Function f_int_idTercero(ByVal p_obj_codigo As Object, ByVal p_str_eid As String) As Integer
+            Dim l_dtt As DataTable = capadatos.samm_datos.Idae.f_dtt_consultar("select id from ter_tercero where tercero_codigo = @p0 and eid = @p1 and active = 1", p_obj_codigo, p_str_eid)
             Return If(l_dtt.Rows.Count = 0, 0, CInt(l_dtt.Rows(0)(0)))
         End Function
 
