@@ -32,8 +32,8 @@ Namespace samm_web
         End Function
 
         ''' <summary>Deja el texto listo para un parámetro de URL: los saltos pasan a espacio y las comillas, #, &amp; y ; se escriben en %xx (así un filtro con 'texto' llega entero).</summary>
-        Public Shared Function f_str_limpiarUrl(ByVal p_str_texto As Object) As String
-            Dim l_str As String = If(p_str_texto Is Nothing OrElse IsDBNull(p_str_texto), "", CStr(p_str_texto))
+        Public Shared Function f_str_limpiarUrl(ByVal p_obj_texto As Object) As String
+            Dim l_str As String = If(p_obj_texto Is Nothing OrElse IsDBNull(p_obj_texto), "", CStr(p_obj_texto))
             Return Regex.Replace(Regex.Replace(l_str, "[\r\n]+", " "), "['""#&;]", Function(m) Uri.HexEscape(m.Value(0))).Trim
         End Function
 
