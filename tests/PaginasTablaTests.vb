@@ -136,14 +136,14 @@ Public Class PaginasTablaTests
             f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/inicio.aspx"))
             For Each l_str_url In {"/forms/gen/gen_zona.aspx?id=" & CInt(f_obj_escalar("select min(id) from gen_zona where zona = 'General'")), "/forms/equ/equ_equipo.aspx?id=" & l_int_equipo, "/forms/ter/ter_tercero.aspx"}
                 Dim l_str_html = f_obj_ok(l_obj_nav.f_get(l_str_url)).a_str_html
-                Dim l_str_textos = Regex.Matches(l_str_html, "<th[^>]*>(.*?)</th>", RegexOptions.Singleline).Cast(Of Match).
+                Dim l_lst_textos = Regex.Matches(l_str_html, "<th[^>]*>(.*?)</th>", RegexOptions.Singleline).Cast(Of Match).
                     Concat(Regex.Matches(l_str_html, "class=""(?:td_etiqueta|lbl_etiquetaInformacion)""[^>]*>(.*?)</(?:td|span)>", RegexOptions.Singleline).Cast(Of Match)).
                     Select(Function(m) Navegador.f_str_sin_etiquetas(m.Groups(1).Value).TrimEnd(":"c)).Where(Function(t) t <> "").ToList
-                Assert.True(l_str_textos.Count > 20, l_str_url)
-                For Each l_str_texto In l_str_textos
+                Assert.True(l_lst_textos.Count > 20, l_str_url)
+                For Each l_str_texto In l_lst_textos
                     Assert.False(Regex.IsMatch(l_str_texto, "^[a-z]+(_[a-zA-Z_.]+|[A-Z]\w*)$"), l_str_url & ": " & l_str_texto)
                 Next
-                l_lst.AddRange(l_str_textos)
+                l_lst.AddRange(l_lst_textos)
             Next
         End Using
         For Each l_str_texto In {"Tiempo de desplazamiento", "Zona superior", "Horómetro actual", "Garantía cancelada", "Es cliente", "Es proveedor", "Fecha de creación"}

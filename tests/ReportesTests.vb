@@ -117,9 +117,9 @@ Public Class ReportesTests
             Using l_obj_nav As New Navegador()
                 Dim l_int As Integer
                 Dim l_obj = f_obj_reporteNuevo(l_obj_nav, "Barra " & l_str, "enc" & l_str, l_int)
-                Dim l_str_extra = Regex.Match(WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_obj.a_str_html, "imb_rdlReporte")("onclick")), "popup_ventanaNuevo\('([^']*)'.*'&([^']*)'\)").Groups
-                Assert.Equal("t=rdlReporte&id=" & l_int, l_str_extra(2).Value)
-                Dim l_str_html = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=" & l_str_extra(1).Value & "&" & l_str_extra(2).Value)).a_str_html
+                Dim l_grp = Regex.Match(WebUtility.HtmlDecode(Navegador.f_dic_elemento(l_obj.a_str_html, "imb_rdlReporte")("onclick")), "popup_ventanaNuevo\('([^']*)'.*'&([^']*)'\)").Groups
+                Assert.Equal("t=rdlReporte&id=" & l_int, l_grp(2).Value)
+                Dim l_str_html = f_obj_ok(l_obj_nav.f_get("/forms/general/formNuevo.aspx?nc=" & l_grp(1).Value & "&" & l_grp(2).Value)).a_str_html
                 Assert.EndsWith("reportes/enc" & l_str & ".rdlc", Navegador.f_dic_elemento(l_str_html, "hyp_rdl")("href"))
 
                 l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_encpie")
@@ -159,8 +159,8 @@ Public Class ReportesTests
         Dim l_int = f_int_reporte("Categorias " & l_str, "seg_usuario", l_int_cat)
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_CONFIGURACION & "?id=" & l_int)), "inc_categorias")
-            Dim l_str_nodo = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)([^'&]+)(?:'|&#39;)\)""[^>]*>Categoria " & l_str).Groups
-            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_nodo(1).Value, p_str_event_argument:=l_str_nodo(2).Value))
+            Dim l_grp_nodo = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)([^'&]+)(?:'|&#39;)\)""[^>]*>Categoria " & l_str).Groups
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_grp_nodo(1).Value, p_str_event_argument:=l_grp_nodo(2).Value))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_guardar", "txt_reportecategoria", "usuarios_" & l_str, "bus_categoria_drpListado", CStr(l_int_otra))
             Dim l_dtt = f_dtt_consulta("select id_categoria, reporte_categoria from rep_reporte_categoria where id_reporte = @r and active = 1", "@r", l_int)
             Assert.Equal({CStr(l_int_otra), "usuarios_" & l_str}, {CStr(l_dtt.Rows(0)(0)), CStr(l_dtt.Rows(0)(1))})
@@ -265,9 +265,9 @@ Public Class ReportesTests
             Assert.Contains("r=" & l_int_r1, l_obj.a_str_url)
             Assert.Contains("Categoria " & l_str, l_obj.a_str_html)
             Assert.Contains("Usuarios " & l_str, l_obj.a_str_html)
-            Dim l_str_enlace = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)([^'&]+)(?:'|&#39;)\)""[^>]*>Perfiles " & l_str).Groups
-            Assert.True(l_str_enlace(1).Success, "sin enlace al segundo reporte")
-            l_obj = l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_enlace(1).Value, p_str_event_argument:=l_str_enlace(2).Value)
+            Dim l_grp_enlace = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]+)(?:'|&#39;),(?:'|&#39;)([^'&]+)(?:'|&#39;)\)""[^>]*>Perfiles " & l_str).Groups
+            Assert.True(l_grp_enlace(1).Success, "sin enlace al segundo reporte")
+            l_obj = l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_grp_enlace(1).Value, p_str_event_argument:=l_grp_enlace(2).Value)
             Assert.True(l_obj.a_bln_redireccion, l_obj.ToString())
             Assert.Contains("rep_indicador.aspx?r=" & l_int_r2, l_obj.a_str_ubicacion)
         End Using
