@@ -1,5 +1,6 @@
 <%@ Page Language="VB" AutoEventWireup="true" Inherits="samm_web.FormularioASPX" %>
-<%-- Sólo para pruebas: aloja uno de los controles de 008/038 según ?c=: cargue (?nc=tabla) o unificar (?tabla=). --%>
+<%-- Sólo para pruebas: aloja uno de los controles de 008/038 según ?c=: cargue (?nc=tabla) o unificar (?tabla=).
+     Está a dos niveles de la raíz, como las páginas del sitio: el cargue halla sus carpetas con "../../". --%>
 <script runat="server">
     Private m_ctl As Control
 
@@ -19,7 +20,7 @@
     End Sub
 </script>
 <html>
-<head><title>Controles de la sección 3</title></head>
+<head><title>Cargue y unificar</title></head>
 <body>
 <form id="form1" runat="server">
     <asp:Panel ID="pnl" runat="server" />

@@ -1,8 +1,8 @@
-' Los controles de 008 y 038 en la página de solo-prueba pruebas/seccion3/controles.aspx: el cargue y unificar (la barra de
+' Los controles de 008 y 038 en la página de solo-prueba pruebas/general/cargueYUnificar.aspx: el cargue y unificar (la barra de
 ' herramientas se prueba en la página de gastos, EquiposGastosTests; sugeridos, en su ventana del inicio, DocumentosTests).
 ' Las zonas de estas pruebas no se llaman "Zona…": las de DatosTests cuentan ésas.
 
-Public Class ControlesSeccion3Tests
+Public Class CargueYUnificarTests
 
     ' res_mensajes.actualizacionSatisfactoria
     Private Const STR_ACTUALIZADO As String = "Los datos se actualizaron correctamente."
@@ -18,7 +18,7 @@ Public Class ControlesSeccion3Tests
 
     <Fact>
     Public Sub cargueArchivos_ImportaUnCsv()
-        Dim l_str_url = "/pruebas/seccion3/controles.aspx?c=cargue&nc=gen_zona"
+        Dim l_str_url = "/pruebas/general/cargueYUnificar.aspx?c=cargue&nc=gen_zona"
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_entrar(l_obj_nav, l_str_url)
             Assert.Contains("Importar", Navegador.f_str_texto(f_str_html(l_obj), "lbl_titulo"))
@@ -171,7 +171,7 @@ Public Class ControlesSeccion3Tests
         Dim l_int_destino = f_int("select id from gen_zona where zona_codigo = 'ZU2'")
         f_int_ejecutar("insert into ter_tercero (tercero, id_zona, eid, uid, id_usuario_creo, fecha_creo) values ('Tercero de la región U', @z, '01', uuid(), 1, now())", "@z", l_int_origen)
         Using l_obj_nav As New Navegador()
-            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/seccion3/controles.aspx?c=unificar&tabla=gen_zona"))
+            Dim l_str = f_str_html(f_obj_entrar(l_obj_nav, "/pruebas/general/cargueYUnificar.aspx?c=unificar&tabla=gen_zona"))
             Dim l_dic = f_dic_campos(l_str, "bus_Origen_drpListado", CStr(l_int_origen), "bus_Destino_drpListado", CStr(l_int_destino), "chb_eliminarOrigen", "on")
             l_str = f_str_html(l_obj_nav.f_clic_imagen(l_str, l_obj_nav.a_obj_ultima.a_str_url, "bti_aceptar", l_dic))
             Assert.Equal(STR_ACTUALIZADO, Navegador.f_str_texto(l_str, "lbl_respuesta"))
