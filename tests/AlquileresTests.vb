@@ -60,16 +60,16 @@ Public Class AlquileresTests
             Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from equ_trazabilidad where id_equipo = @e and [id_documento.alquiler] = @a", "@e", l_int_libre, "@a", l_intV(0))))
 
             ' El mismo equipo, ya despachado, en otro alquiler.
-            Dim l_intV2 = f_intV_alquiler()
+            Dim l_intV_otroAlquiler = f_intV_alquiler()
             f_int_ejecutar("update equ_equipo set id_sucursal = @s where id = @e", "@s", l_int_bodega, "@e", l_int_libre)
-            l_obj = f_obj_lineas(l_obj_nav, l_intV2(0))
+            l_obj = f_obj_lineas(l_obj_nav, l_intV_otroAlquiler(0))
             l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_inc_afiliarEquipos")
             l_obj = f_obj_elegir(l_obj_nav, l_obj, "bus_sucursal", l_int_bodega)
             l_obj = f_obj_elegir(l_obj_nav, l_obj, "drp_opcionafiliacion", 2, "")
             l_str_chk = Regex.Matches(l_obj.a_str_html, "name=""([^""]*grv_equiposSinAlquiler[^""]*chb_seleccionar)""").Cast(Of Match).Last.Groups(1).Value
             l_obj = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "bti_guardar", New Dictionary(Of String, String) From {{l_str_chk, "on"}}))
             Assert.Contains("El equipo está en otro alquiler", f_str_texto(l_obj))
-            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from equ_detalleAlquiler where [id_documento.alquiler] = @a", "@a", l_intV2(0))))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from equ_detalleAlquiler where [id_documento.alquiler] = @a", "@a", l_intV_otroAlquiler(0))))
         End Using
     End Sub
 
@@ -178,8 +178,8 @@ Public Class AlquileresTests
     Public Sub renovar_LineaSuspendida()
         Dim l_intV = f_intV_alquiler()
         Dim l_intL = f_intV_linea(l_intV(0), l_intV(1), 4)
-        Dim l_intV2 = f_intV_alquiler()
-        Dim l_int_otra = f_int_insertar("insert into equ_detalleAlquiler ([id_documento.alquiler], id_equipo, id_sucursal, estadoalquiler, fechaDespacho_ff, eid, uid, id_usuario_creo, fecha_creo) values (@a, @e, @s, 2, now(), '01', uuid(), 1, now())", "@a", l_intV2(0), "@e", l_intL(0), "@s", l_intV2(1))
+        Dim l_intV_otroAlquiler = f_intV_alquiler()
+        Dim l_int_otra = f_int_insertar("insert into equ_detalleAlquiler ([id_documento.alquiler], id_equipo, id_sucursal, estadoalquiler, fechaDespacho_ff, eid, uid, id_usuario_creo, fecha_creo) values (@a, @e, @s, 2, now(), '01', uuid(), 1, now())", "@a", l_intV_otroAlquiler(0), "@e", l_intL(0), "@s", l_intV_otroAlquiler(1))
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_lineas(l_obj_nav, l_intV(0))
             l_obj = f_obj_enlace(l_obj_nav, l_obj, "lnk_tbl_lineas_" & l_intL(1) & "_pop_renovardetalle")

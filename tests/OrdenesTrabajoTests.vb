@@ -117,21 +117,21 @@ Public Class OrdenesTrabajoTests
     Public Sub equipos_AsignaCreaYQuitaOT()
         Dim l_intV = f_intV_reporte()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim l_intV2 = f_intV_ot(l_str & "b")
-        Dim l_intV3 = f_intV_ot(l_str & "c")
+        Dim l_intV_otAbierta = f_intV_ot(l_str & "b")
+        Dim l_intV_otOtroEquipo = f_intV_ot(l_str & "c")
         Dim l_str_ots = "select count(distinct [id_documento.ot]) from ort_programacion where id_reporteTecnico = @r and active = 1"
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV(0)), "Equipo " & l_str & "b", l_intV2(1))
-            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_crearOT", "drp_ots", CStr(l_intV2(0)))
+            Dim l_obj = f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV(0)), "Equipo " & l_str & "b", l_intV_otAbierta(1))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_crearOT", "drp_ots", CStr(l_intV_otAbierta(0)))
             Assert.Equal(2L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
-            l_obj = f_obj_clic(l_obj_nav, f_obj_elegirEquipo(l_obj_nav, l_obj, "Equipo " & l_str & "c", l_intV3(1)), "bti_crearOT", "drp_ots", "0")
+            l_obj = f_obj_clic(l_obj_nav, f_obj_elegirEquipo(l_obj_nav, l_obj, "Equipo " & l_str & "c", l_intV_otOtroEquipo(1)), "bti_crearOT", "drp_ots", "0")
             Assert.Equal(3L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
-            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ort_programacion p join doc_documento d on d.id = p.[id_documento.ot] where p.id_reporteTecnico = @r and d.id_equipo = @e and d.id <> @o", "@r", l_intV(0), "@e", l_intV3(1), "@o", l_intV3(0))))
-            Dim l_str_numero = "OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV2(0)))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ort_programacion p join doc_documento d on d.id = p.[id_documento.ot] where p.id_reporteTecnico = @r and d.id_equipo = @e and d.id <> @o", "@r", l_intV(0), "@e", l_intV_otOtroEquipo(1), "@o", l_intV_otOtroEquipo(0))))
+            Dim l_str_numero = "OT-" & CStr(f_obj_escalar("select documento_numero from doc_documento where id = @o", "@o", l_intV_otAbierta(0)))
             Assert.Equal(3, f_int_contar(Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos"), "OT-"))
             Dim l_str_destino = Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*lnk_documento)[^>]*>" & l_str_numero & "<").Groups(1).Value
             l_obj = f_obj_clic(l_obj_nav, f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_str_destino)), "bti_eliminar")
-            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where id_reporteTecnico = @r and [id_documento.ot] = @o and active = 1", "@r", l_intV(0), "@o", l_intV2(0))))
+            Assert.Equal(0L, CLng(f_obj_escalar("select count(*) from ort_programacion where id_reporteTecnico = @r and [id_documento.ot] = @o and active = 1", "@r", l_intV(0), "@o", l_intV_otAbierta(0))))
             Assert.Equal(2L, CLng(f_obj_escalar(l_str_ots, "@r", l_intV(0))))
             Assert.DoesNotContain(l_str_numero & "<", Navegador.f_str_texto(l_obj.a_str_html, "grs_otsEquipos") & "<")
             Assert.Equal(2, f_int_contar(Navegador.f_str_texto(f_obj_equipos(l_obj_nav, l_intV(0)).a_str_html, "grs_otsEquipos"), "OT-"))
@@ -142,13 +142,13 @@ Public Class OrdenesTrabajoTests
     <Fact>
     Public Sub equipos_OTCreadaSeOfreceEnOtroReporte()
         Dim l_intV = f_intV_reporte()
-        Dim l_intV2 = f_intV_reporte()
+        Dim l_intV_otroReporte = f_intV_reporte()
         Dim l_str = Guid.NewGuid().ToString("N").Substring(0, 6)
-        Dim l_intV3 = f_intV_ot(l_str)
+        Dim l_intV_ot = f_intV_ot(l_str)
         Using l_obj_nav As New Navegador()
-            f_obj_clic(l_obj_nav, f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV(0)), "Equipo " & l_str, l_intV3(1)), "bti_crearOT", "drp_ots", "0")
-            Dim l_str_numero = CStr(f_obj_escalar("select documento_numero from doc_documento where id_equipo = @e and id <> @o", "@e", l_intV3(1), "@o", l_intV3(0)))
-            Dim l_obj = f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV2(0)), "Equipo " & l_str, l_intV3(1))
+            f_obj_clic(l_obj_nav, f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV(0)), "Equipo " & l_str, l_intV_ot(1)), "bti_crearOT", "drp_ots", "0")
+            Dim l_str_numero = CStr(f_obj_escalar("select documento_numero from doc_documento where id_equipo = @e and id <> @o", "@e", l_intV_ot(1), "@o", l_intV_ot(0)))
+            Dim l_obj = f_obj_elegirEquipo(l_obj_nav, f_obj_equipos(l_obj_nav, l_intV_otroReporte(0)), "Equipo " & l_str, l_intV_ot(1))
             Assert.Contains("OT-" & l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "drp_ots"))
         End Using
     End Sub
@@ -360,7 +360,7 @@ Public Class OrdenesTrabajoTests
     <Fact>
     Public Sub buscar_FiltraLosReportesPorCliente()
         Dim l_intV = f_intV_reporte()
-        Dim l_intV2 = f_intV_reporte()
+        Dim l_intV_otroReporte = f_intV_reporte()
         Dim l_int_cliente = CInt(f_obj_escalar("select id_tercero_cliente from doc_documento where id = @o", "@o", l_intV(1)))
         Using l_obj_nav As New Navegador()
             Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, STR_PAGINA)), "lnk_buscar")
@@ -368,7 +368,7 @@ Public Class OrdenesTrabajoTests
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", CStr(l_int_cliente))
             Dim l_str_grilla = Navegador.f_str_texto(l_obj.a_str_html, "griPrincipal_grvLista")
             Assert.Contains(CStr(f_obj_escalar("select reporteTecnico from ort_reporteTecnico where id = @r", "@r", l_intV(0))), l_str_grilla)
-            Assert.DoesNotContain(CStr(f_obj_escalar("select reporteTecnico from ort_reporteTecnico where id = @r", "@r", l_intV2(0))), l_str_grilla)
+            Assert.DoesNotContain(CStr(f_obj_escalar("select reporteTecnico from ort_reporteTecnico where id = @r", "@r", l_intV_otroReporte(0))), l_str_grilla)
         End Using
     End Sub
 
