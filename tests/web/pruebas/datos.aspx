@@ -49,11 +49,11 @@
                 l_obj.a_str_motivoCancelacion = "Cliente ausente"
                 s_escribir("insertar", l_obj.f_strInsertar("", "01", Nothing))
                 s_escribir("id", l_obj.a_int_id)
-                Dim l_obj2 As New ort_motivoCancelacion(l_obj.a_int_id, 1)
-                l_obj2.a_str_motivoCancelacion_codigo = "AUS"
-                s_escribir("actualizar", l_obj2.f_strActualizar(Nothing))
-                l_obj2.a_bol_active = False
-                s_escribir("activar", l_obj2.f_strActivar(Nothing))
+                Dim l_obj_cargado As New ort_motivoCancelacion(l_obj.a_int_id, 1)
+                l_obj_cargado.a_str_motivoCancelacion_codigo = "AUS"
+                s_escribir("actualizar", l_obj_cargado.f_strActualizar(Nothing))
+                l_obj_cargado.a_bol_active = False
+                s_escribir("activar", l_obj_cargado.f_strActivar(Nothing))
             Case "empresa"
                 For Each l_str_eid As String In {"01", "02"}
                     Dim l_obj As New gen_zona(1)
