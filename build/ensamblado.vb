@@ -1,3 +1,3 @@
-' Atributo de ensamblado común: da al compilador al menos un archivo en los proyectos sin código propio
-' (App mientras sus carpetas estén fuera de la compilación, App_GlobalResources), para que compilen y se puedan referenciar.
+' Atributo de ensamblado común de App y App_GlobalResources: a éste, que no tiene código propio, le da al compilador al
+' menos un archivo, para que compile y se pueda referenciar.
 <Assembly: System.Reflection.AssemblyProduct("Gestión de mantenimiento")>
