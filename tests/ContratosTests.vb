@@ -80,11 +80,13 @@ Public Class ContratosTests
 
     ' Órdenes de las visitas elegidas en el día del cronograma: sin subtipo de orden de trabajo no se crean; con él, la
     ' visita queda con su orden, cuyo estado se cambia por el API de la aplicación (su sustituto, con urlAPI puesto);
-    ' luego un técnico se programa en la orden y se le asigna.
+    ' luego un técnico se programa en la orden y se le asigna. Elegida con ella la visita de otro equipo y contrato, cada
+    ' una recibe su orden con su motivo de servicio (la fecha de la visita).
     <Fact>
     Public Sub cronograma_CreaLaOrdenDeLaVisitaPorElApi()
         Dim l_str = f_str_unico()
         Dim l_int_visita = f_int_visita(l_str, f_int_equipo("Caldera " & l_str), New Date(2027, 5, 4))
+        Dim l_int_otraVisita = f_int_visita(l_str & "b", f_int_equipo("Horno " & l_str), New Date(2027, 5, 4))
         Dim l_str_subtipos = String.Join(",", f_dtt_consulta("select id from doc_subtipoDocumento where id_tipoDocumento = 2 and active = 1").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).Append("0"))
         f_int_ejecutar("update doc_subtipoDocumento set active = 0 where id in (" & l_str_subtipos & ")")
         Dim l_int_subtipo = 0, l_int_estado = 0
@@ -99,8 +101,9 @@ Public Class ContratosTests
 
                 l_int_subtipo = f_int_registro("doc_subtipoDocumento", "subtipoDocumento,prefijo,id_tipoDocumento", "Preventiva " & l_str, "P" & l_str.Substring(0, 4), 2)
                 l_int_estado = f_int_registro("doc_estadoTipoDocumento", "estadoTipoDocumento,estadoTipoDocumento_codigo,id_tipoDocumento,orden", "Abierta", "ABI", 2, 1)
-                l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregarOT", l_str_casilla, "on")
+                l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_agregarOT", l_str_casilla, "on", f_str_enFila(l_obj.a_str_html, "Horno " & l_str, "chb_seleccionar"), "on")
                 Dim l_int_ot = CInt(f_obj_escalar("select [id_documento.ot] from cnt_visitaFija where id = @v", "@v", l_int_visita))
+                Assert.Equal("04/05/2027|04/05/2027", CStr(f_obj_escalar("select group_concat(d.motivoServicio order by v.id separator '|') from cnt_visitaFija v join doc_documento d on d.id = v.[id_documento.ot] where v.id in (@v, @w)", "@v", l_int_visita, "@w", l_int_otraVisita)))
                 Assert.Equal("2|2|1", CStr(f_obj_escalar("select concat(d.id_tipodocumento, '|', e.id_tipoDocumento, '|', count(h.id)) from doc_documento d join doc_estadoTipoDocumento e on e.id = d.id_estadoTipoDocumento join doc_documento_estadoTipoDocumento h on h.id_documento = d.id where d.id = @d", "@d", l_int_ot)))
                 Assert.Equal("PATCH /api/doc/cambiarEstado", l_obj_api.StandardOutput.ReadLine())
                 Assert.Contains("P" & l_str.Substring(0, 4) & "-1", Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"))

@@ -1302,7 +1302,9 @@ Partial Class forms_cnt_cronogramaMantenimiento
 
         v_cnt_contrato = New Contrato
         ' ToTable(True, "id_ot") keeps distinct OT ids, so an OT shared by several visits is
-        ' planned and totalized once.
+        ' planned and totalized once. The filter left by the loop above is cleared first, so every
+        ' OT created in this run is taken.
+        v_dtt_datos.DefaultView.RowFilter = ""
         For Each v_drw_ordenesUnicas In v_dtt_datos.DefaultView.ToTable(True, "id_ot").Rows
 
             v_int_ot = CInt(v_drw_ordenesUnicas("id_ot"))

@@ -1166,6 +1166,8 @@ Partial Class forms_cnt_cronogramaMantenimientoLight
         End If
         Dim t_cnt_n As Contrato, ot_a_planear As Integer
         t_cnt_n = New Contrato()
+        ' The filter left by the loop above is cleared, so every OT created in this run is taken.
+        t_dtt_visita.DefaultView.RowFilter = ""
         For Each dtr_ot As DataRow In t_dtt_visita.DefaultView.ToTable(True, "id_ot").Rows
             ot_a_planear = dtr_ot.Item("id_ot")
             t_doc_itc = New doc_documento_ot(ot_a_planear, f_int_usuarioActual())
