@@ -313,12 +313,12 @@ Public Class ContratosTests
         End Using
     End Sub
 
-    ' Programar técnicos en el día elegido en el calendario (y en el ligero): quedan las horas elegidas (10:00 a 11:00), no
-    ' sumadas a la hora con que abre el día.
+    ' Programar técnicos en el día elegido en el calendario (y en el ligero): quedan las horas elegidas (14:00 a 15:00), no
+    ' sumadas a la hora con que abre el día, y el bocadillo de la orden nombra al técnico (con su apóstrofo).
     <Fact>
     Public Sub cronograma_ProgramaLasHorasElegidas()
         Dim l_str = f_str_unico()
-        Dim l_int_tecnico = f_int_registro("seg_usuario", "usuario,clave,nombre,id_perfil,id_cargo,habilitado", "tec" & l_str, "-", "Técnico " & l_str, 1, f_int_registro("seg_cargo", "cargo,esTecnico", "Técnico", 1), 1)
+        Dim l_int_tecnico = f_int_registro("seg_usuario", "usuario,clave,nombre,id_perfil,id_cargo,habilitado", "tec" & l_str, "-", "Técnico O'Brien " & l_str, 1, f_int_registro("seg_cargo", "cargo,esTecnico", "Técnico", 1), 1)
         Dim l_dat = Today.AddDays(14 + (9 - CInt(Today.DayOfWeek)) Mod 7)
         For Each l_tpl In {(STR_CRONOGRAMA, l_dat), ("/forms/cnt/cnt_cronogramaMantenimientoLight.aspx", l_dat.AddDays(1))}
             Dim l_int_ot = f_int_registro("doc_documento", "documento,prefijo,documento_numero", "OT " & l_str, "OT", l_tpl.Item2.Day)
@@ -330,8 +330,11 @@ Public Class ContratosTests
                 l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*cld_\d)(?:'|&#39;),(?:'|&#39;)" & l_str_dia).Groups(1).Value, Nothing, l_str_dia))
                 Dim l_str_tecnico = Regex.Match(l_obj.a_str_html, "name=""([^""]*busTecnicos\$cbl_listado\$\d+)""[^>]*value=""" & l_int_tecnico & """").Groups(1).Value
                 l_obj = f_obj_clic(l_obj_nav, l_obj, "imb_AceptarPro", f_str_enFila(l_obj.a_str_html, "Chiller " & l_str, "chb_seleccionar"), "on", l_str_tecnico, CStr(l_int_tecnico),
-                                   "fecHoraIni_txt_hora", "10:00", "fecHoraFin_txt_hora", "11:00")
-                Assert.Equal(l_tpl.Item2.ToString("yyyy-MM-dd") & " 10:00-11:00", CStr(f_obj_escalar("select concat(date_format(desde_fh, '%Y-%m-%d %H:%i'), '-', date_format(hasta_fh, '%H:%i')) from ort_programacion where [id_documento.ot] = @o and id_usuario = @u", "@o", l_int_ot, "@u", l_int_tecnico)))
+                                   "fecHoraIni_txt_hora", "14:00", "fecHoraFin_txt_hora", "15:00")
+                Assert.Equal(l_tpl.Item2.ToString("yyyy-MM-dd") & " 14:00-15:00", CStr(f_obj_escalar("select concat(date_format(desde_fh, '%Y-%m-%d %H:%i'), '-', date_format(hasta_fh, '%H:%i')) from ort_programacion where [id_documento.ot] = @o and id_usuario = @u", "@o", l_int_ot, "@u", l_int_tecnico)))
+                Dim l_str_fila = Regex.Matches(l_obj.a_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains("Chiller " & l_str) AndAlso m.Value.Contains("hyp_ot")).Value
+                Dim l_str_bocadillo = Regex.Match(Navegador.f_dic_elemento(l_str_fila, Regex.Match(l_str_fila, "id=""([^""]*hyp_ot[^""]*)""").Groups(1).Value)("onmouseover"), "^javascript:s_mostrarBocadillo\(event, '([^'\\]*)'\) ;$").Groups(1).Value
+                Assert.Contains("Técnico O'Brien " & l_str, WebUtility.HtmlDecode(l_str_bocadillo))
             End Using
         Next
     End Sub

@@ -1433,7 +1433,7 @@ Partial Class forms_cnt_cronogramaMantenimiento
                     .RowFilter = "desde_fh= #" & CDate(v_dtr_fila("desde_fh")).ToString("MM/dd/yyyy HH:mm:ss") & "#"
                     If .ToTable.Rows.Count > 0 Then
                         For Each v_dtr_filtro As DataRow In .ToTable.Rows
-                            v_str_tecnicos &= "<p><span style=white-space:nowrap>" & v_dtr_filtro("seg_usuario_nombre") & " </span>  </p>"
+                            v_str_tecnicos &= "<p><span style=white-space:nowrap>" & HttpUtility.HtmlEncode(Convert.ToString(v_dtr_filtro("seg_usuario_nombre"))) & " </span>  </p>"
                         Next
                     End If
                 End With

@@ -1288,10 +1288,10 @@ Partial Class forms_cnt_cronogramaMantenimientoLight
             ' t_arr_filtro keeps the start times already written so each appears once.
             If Not t_arr_filtro.Contains(t_dtr_programa("desde_fh")) Then
                 Dim t_dtv_programaciones As DataView = t_dtt_programaciones.DefaultView : Dim t_str_temp3 As String : t_str_temp3 = ""
-                t_dtv_programaciones.RowFilter = "desde_fh= #" & CDate(t_dtr_programa("desde_fh")).ToString("MM/dd/yyyy hh:mm:ss") & "#"
+                t_dtv_programaciones.RowFilter = "desde_fh= #" & CDate(t_dtr_programa("desde_fh")).ToString("MM/dd/yyyy HH:mm:ss") & "#"
                 If t_dtv_programaciones.ToTable.Rows.Count > 0 Then
                     For Each tmp_dtr_programa As DataRow In t_dtv_programaciones.ToTable.Rows
-                        t_str_temp3 &= "<p><span style=white-space:nowrap>" & tmp_dtr_programa("seg_usuario_nombre") & " </span>  </p>"
+                        t_str_temp3 &= "<p><span style=white-space:nowrap>" & HttpUtility.HtmlEncode(Convert.ToString(tmp_dtr_programa("seg_usuario_nombre"))) & " </span>  </p>"
                     Next
                 End If
                 t_dtv_programaciones = Nothing
