@@ -191,8 +191,8 @@ Public Class InterfacesTests
             Assert.Equal(1, CInt(f_obj_escalar("select count(*) from ter_tercero where tercero_codigo = 'C001'")))
         End Using
     End Sub
-    ' Hoja de vida del equipo por token (003): el ingreso con la clave termina en el rechazo de la licencia y no abre
-    ' sesión; con el equipo de la OT lleva al PDF del reporte 44, sin equipo escribe "equipo,ot,técnico".
+    ' Hoja de vida del equipo por token (003): el ingreso con la clave en el cuerpo del formulario termina en el rechazo de
+    ' la licencia y no abre sesión; con el equipo de la OT lleva al PDF del reporte 44, sin equipo escribe "equipo,ot,técnico".
     <Fact>
     Public Sub hojaVida_PorToken()
         Dim l_int_equ = f_int_insertar("insert into equ_equipo (equipo, equipo_serial, eid, uid, fecha_creo, active) values ('Equipo HV', 'HV-1', '01', uuid(), now(), 1)")
@@ -200,12 +200,13 @@ Public Class InterfacesTests
         f_int_ejecutar("insert into [doc_documento.ot] (id, id_equipo, eid, active) values (@o, @e, '01', 1)", "@o", l_int_ot, "@e", l_int_equ)
         Using l_obj_tec As New Navegador(), l_obj_nav As New Navegador()
             f_obj_ok(f_obj_entrar(l_obj_tec, "/forms/general/inicio.aspx", 2))
-            Dim l_str_url = "/servicios/equ/informehv.aspx?token=" & l_obj_tec.f_str_cookie("ASP.NET_SessionId") & "&pwd=Mant2026&idot="
+            Dim l_str_url = "/servicios/equ/informehv.aspx?token=" & l_obj_tec.f_str_cookie("ASP.NET_SessionId") & "&idot="
+            Dim l_kvpV = {New KeyValuePair(Of String, String)("pwd", "Mant2026")}
             Dim l_int_sesiones = f_int_sesiones()
-            Dim l_obj = l_obj_nav.f_get(l_str_url & l_int_ot)
+            Dim l_obj = l_obj_nav.f_post(l_str_url & l_int_ot, l_kvpV)
             Assert.Contains("/forms/rep/exportarReporte.aspx?r=44&acep=1&t=equ_equipo&id=" & l_int_equ & "&exportPDF=1", l_obj.a_str_ubicacion)
             s_sin_sesion(l_obj_nav, l_int_sesiones)
-            Assert.StartsWith("0,0,2", f_obj_ok(l_obj_nav.f_get(l_str_url & "0")).a_str_html)
+            Assert.StartsWith("0,0,2", f_obj_ok(l_obj_nav.f_post(l_str_url & "0", l_kvpV)).a_str_html)
         End Using
     End Sub
 End Class

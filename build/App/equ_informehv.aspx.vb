@@ -12,7 +12,7 @@ Public Class servicios_equ_informehv
                 If dtt.Rows.Count = 1 Then
                     Dim Usuario As samcore.IUsuario = samcore.FabricaUsuario.f_obtenerUsuario()
 
-                    Dim Estado As samcore.est_VariablesAutenticacion = Usuario.f_est_validarUsuario(CStr(dtt.Rows(0).Item("usuario")), Request.QueryString("pwd"), "01", Session.SessionID)
+                    Dim Estado As samcore.est_VariablesAutenticacion = Usuario.f_est_validarUsuario(CStr(dtt.Rows(0).Item("usuario")), Request.Form("pwd"), "01", Session.SessionID)
 
                     If Estado.bln_autenticado Then
                         samm_web.web.s_crearTicket(Estado, "01")
