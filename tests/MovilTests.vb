@@ -440,15 +440,19 @@ Public Class MovilTests
             Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from ter_tercero where tercero_nit = @n", "@n", l_str_nit)))
         End Using
     End Sub
-    ' Cambio de estado de una cotización con notas y su aprobación (aprobarCot).
+    ' Cambio de estado de una cotización con notas y su aprobación (aprobarCot); guardarla antes (versión 2) no le cambia la
+    ' versión.
     <Fact>
     Public Sub estado_CambiarYAprobarCotizacion()
         Dim l_intV = f_intV_cliente("Cliente " & Guid.NewGuid.ToString("N").Substring(0, 6))
         Dim l_int_cot = f_int_insertar("insert into doc_documento (prefijo, documento_numero, id_subtipoDocumento, id_estadoTipoDocumento, id_tercero_cliente, id_sucursal, eid, uid, id_usuario_creo, fecha_creo, active) " &
                                        "values ('COT', 7, @s, @e, @c, @u, '01', uuid(), 1, now(), 1)", "@s", f_int_subtipo(4), "@e", f_int_estado(4, "NUE"), "@c", l_intV(0), "@u", l_intV(1))
-        f_int_ejecutar("insert into [doc_documento.cotizacion] (id, version, eid, uid, id_usuario_creo, fecha_creo) values (@i, 1, '01', uuid(), 1, now())", "@i", l_int_cot)
+        f_int_ejecutar("insert into [doc_documento.cotizacion] (id, version, eid, uid, id_usuario_creo, fecha_creo) values (@i, 2, '01', uuid(), 1, now())", "@i", l_int_cot)
         Using l_obj_nav As New Navegador()
-            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/app/cambiarEstado.aspx?doc=" & l_int_cot, INT_TECNICO))
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/mob/com/nuevaCotizacion.aspx?id=" & l_int_cot, INT_TECNICO))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "txt_asunto", "Cambio de filtros", "txt_encabezado", "Según su solicitud")
+            Assert.Equal("2|Según su solicitud", CStr(f_obj_escalar("select concat(version, '|', encabezado) from [doc_documento.cotizacion] where id = @d", "@d", l_int_cot)))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/app/cambiarEstado.aspx?doc=" & l_int_cot))
             l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "drp_estados", CStr(f_int_estado(4, "ENV")), "txtNotas", "Enviada al cliente")
             s_en(l_obj, "nuevaCotizacion.aspx?id=" & l_int_cot)
             Assert.Equal(f_int_estado(4, "ENV"), CInt(f_obj_escalar("select id_estadoTipoDocumento from doc_documento where id = @d", "@d", l_int_cot)))

@@ -223,7 +223,7 @@ Partial Class mob_app_nuevaCotizacion
                     .a_int_id_documento = CInt(Me.Request.QueryString("src"))
                     Dim obj_doc_documento As New doc_documento(CInt(Me.Request.QueryString("src")), -1)
                     .a_int_documento_numero = obj_doc_documento.a_int_documento_numero
-                Else
+                ElseIf Me.Request.QueryString("id") = "" Then
                     .a_int_version = 1
                 End If
                 '
