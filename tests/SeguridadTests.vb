@@ -356,8 +356,8 @@ Public Class SeguridadTests
 
     ' ---------------------------------------------------------------- bodegas, tipos de servicio, festivos y licencias
 
-    ' Bodegas: una localización nueva por el popup (no se repite el nombre) que luego se renombra en la grilla; un usuario se
-    ' asigna a la bodega y se quita.
+    ' Bodegas: una localización nueva por el popup (no se repite el nombre) que luego se renombra en la grilla, y otra sin
+    ' máximo queda con máximo 0; un usuario se asigna a la bodega y se quita.
     <Fact>
     Public Sub bodega_LocalizacionesYUsuarios()
         Dim l_int_bodega = f_int_insertar("insert into gen_bodega (bodega, usaLocalizacion, eid, uid, id_usuario_creo, fecha_creo) values (@b, 1, '01', uuid(), 1, now())", "@b", f_str_unico("Bodega"))
@@ -367,13 +367,16 @@ Public Class SeguridadTests
             Dim l_obj = f_obj_clic(l_obj_nav, f_obj_abrir(l_obj_nav, "gen/gen_bodega", l_int_bodega, "inc_localizacion"), "bti_nuevo")
             Dim l_strV_campos = {"ctl_popup_txt_localizacion", "A-01", "bus_catalgo_drpListado", CStr(l_int_item), "txt_existenciaMax", "7"}
             l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_btnAceptar", l_strV_campos)
-            Dim l_str_sql = "select group_concat(concat(l.localizacion, '|', l.existenciaMaxima)) from gen_localizacion l join cat_catalogo_bodega c on c.id = l.id_catalogo_bodega where c.id_bodega = @b and l.active = 1"
+            Dim l_str_sql = "select group_concat(concat(l.localizacion, '|', l.existenciaMaxima) order by l.id) from gen_localizacion l join cat_catalogo_bodega c on c.id = l.id_catalogo_bodega where c.id_bodega = @b and l.active = 1"
             Assert.Equal("A-01|7", CStr(f_obj_escalar(l_str_sql, "@b", l_int_bodega)))
             l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, f_obj_abrir(l_obj_nav, "gen/gen_bodega", l_int_bodega, "inc_localizacion"), "bti_nuevo"), "ctl_popup_btnAceptar", l_strV_campos)
             Assert.Equal("Ya existe una localización con ese nombre para el ítem en la bodega.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
             l_obj = f_obj_abrir(l_obj_nav, "gen/gen_bodega", l_int_bodega, "inc_localizacion")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "inc_localizacion_btnAceptar", WebUtility.HtmlDecode(Regex.Match(l_obj.a_str_html, "name=""([^""]*txt_localizacion)""").Groups(1).Value), "B-02")
             Assert.Equal("B-02|7", CStr(f_obj_escalar(l_str_sql, "@b", l_int_bodega)))
+            l_strV_campos = {"ctl_popup_txt_localizacion", "C-03", "bus_catalgo_drpListado", CStr(l_int_item), "txt_existenciaMax", ""}
+            f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, f_obj_abrir(l_obj_nav, "gen/gen_bodega", l_int_bodega, "inc_localizacion"), "bti_nuevo"), "ctl_popup_btnAceptar", l_strV_campos)
+            Assert.Equal("B-02|7,C-03|0", CStr(f_obj_escalar(l_str_sql, "@b", l_int_bodega)))
 
             l_obj = f_obj_abrir(l_obj_nav, "gen/gen_bodega", l_int_bodega, "inc_usuariosBodega")
             l_obj = f_obj_postback(l_obj_nav, l_obj, "ctl00$cph_general$inc_usuariosBodega$bus_usuario$drpListado", "", "bus_usuario_drpListado", CStr(l_int_usuario))

@@ -151,10 +151,9 @@ Partial Class controles_gen_pop_localizacion : Inherits Componente
 
             With objLocalizacion
                 .a_str_localizacion = txt_localizacion.Text
-                ' New locations always start with zero stock. The maximum must be numeric or CInt
-                ' throws.
+                ' New locations always start with zero stock. An empty maximum counts as zero.
                 .a_int_existencia = 0
-                .a_int_existenciaMaxima = CInt(txt_existenciaMax.Text)
+                .a_int_existenciaMaxima = CInt(Val(txt_existenciaMax.Text))
 
                 If a_int_idRegistro = 0 Then
                     If dtt_catalogoBodega.Rows.Count = 0 Then
