@@ -150,7 +150,7 @@ Public Class ProgramacionTests
     End Sub
 
     ' El generador crea el grupo no disponible de lunes a miércoles de la semana siguiente; repetirlo lista el cruce y
-    ' una fecha final anterior a la inicial no crea nada.
+    ' una fecha final anterior a la inicial no crea nada. Editar el grupo con la fecha final anterior no lo quita.
     <Fact>
     Public Sub disponibilidad_GeneraElGrupoYRechazaCruceYFinAnterior()
         Dim l_str_nombre As String = ""
@@ -180,6 +180,11 @@ Public Class ProgramacionTests
             Assert.Equal("Hay horarios cruzados:", Navegador.f_str_texto(l_obj_cruce.a_str_html, "lblMensaje"))
             Assert.Contains(l_str_nombre, Navegador.f_str_texto(l_obj_cruce.a_str_html, "grd_cruces"))
             Assert.Equal(3, CInt(f_obj_escalar("select count(*) from ort_programacion where id_usuario = @u", "@u", l_int_tecnico)))
+            Dim l_str_grupo = CStr(f_obj_escalar("select id from ort_programacion where id_usuario = @u and id_programacion = 0", "@u", l_int_tecnico))
+            Dim l_obj_editar = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnkSeleccionarProgramacion", f_dic_campos(l_obj.a_str_html, "hddIdProgramacion", l_str_grupo)))
+            l_obj_fin = f_obj_clic(l_obj_nav, l_obj_editar, "imbAceptar", "fecFechaFin_txt_fecha", l_dat_lunes.AddDays(-1).ToString("dd/MM/yyyy"))
+            Assert.Equal("La fecha inicial es posterior a la final.", Navegador.f_str_texto(l_obj_fin.a_str_html, "lblMensaje"))
+            Assert.Equal(3, CInt(f_obj_escalar("select count(*) from ort_programacion where id_usuario = @u and active = 1", "@u", l_int_tecnico)))
         End Using
     End Sub
 

@@ -233,15 +233,16 @@ Partial Class controles_ort_pop_generaDisponibilidad
     End Sub
 
 #Region "PROGRAMACION"
-    Public Sub s_quitarProgramacionesAsociadas()
+    Public Sub s_quitarProgramacionesAsociadas(Optional ByVal p_bol_activo As Boolean = False)
         ' The group is the head row plus every row whose id_programacion points to it. The rows
-        ' are deactivated, not deleted, and one object is reused for each row.
+        ' are deactivated (or reactivated with p_bol_activo), not deleted, and one object is
+        ' reused for each row.
         Dim dttData As DataTable = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id=" & a_int_idRegistro & " or id_programacion=" & a_int_idRegistro, "", "id", f_str_empresaActual("ort_programacion"))
         Dim objProg As New capadatos.samm_datos.ort_programacion(f_int_usuarioActual)
 
         For Each drw As DataRow In dttData.Rows
             objProg.a_int_id = CInt(drw("id"))
-            objProg.a_bol_active = False
+            objProg.a_bol_active = p_bol_activo
             objProg.f_strActivar(Nothing)
         Next
     End Sub
@@ -323,8 +324,9 @@ Partial Class controles_ort_pop_generaDisponibilidad
         Else
             If Not busTecnicos.ValorSeleccionado = "" Then
 
-                ' The existing group is deactivated before the new one is generated. It stays
-                ' deactivated even if generation then reports conflicts.
+                ' The existing group is deactivated before the new one is generated, so that it
+                ' does not conflict with itself. If generation saves nothing (conflicts or an
+                ' invalid range), it is reactivated.
                 If a_int_idRegistro > 0 Then
                     'Se deben quitar las programaciones y todas las que tienen que ver con el asociadas
                     s_quitarProgramacionesAsociadas()
@@ -337,6 +339,8 @@ Partial Class controles_ort_pop_generaDisponibilidad
                 If lblMensaje.Text = "" Then
                     m_bln_cerrarAlAceptar = True
                     MyBase.OnAceptar(Me, New System.Web.UI.WebControls.CommandEventArgs("disponobilidades", a_int_idRegistro))
+                ElseIf a_int_idRegistro > 0 Then
+                    s_quitarProgramacionesAsociadas(True)
                 End If
             Else
                 lblMensaje.Text = Resources.res_etiquetas_ort.seleccioneTecnico
