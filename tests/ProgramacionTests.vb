@@ -126,8 +126,8 @@ Public Class ProgramacionTests
         End Using
     End Sub
 
-    ' Programación automática de la OT abierta: sin OT elegida avisa; con el técnico la programa a las 8:00 del día
-    ' sugerido y la OT pasa a programada.
+    ' Programación automática de la OT abierta: sin OT elegida avisa, y con una duración que no es número también; con el
+    ' técnico la programa a las 8:00 del día sugerido y la OT pasa a programada.
     <Fact>
     Public Sub programacionAutomatica_ProgramaLaOtYAvisaSinOt()
         Dim l_str_nombre As String = ""
@@ -142,6 +142,8 @@ Public Class ProgramacionTests
             l_dic(l_str_ot) = Nothing
             Dim l_obj_sin = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "ctl_popup_imbAceptar", l_dic))
             Assert.Equal("Seleccione las OT que se van a programar.", Navegador.f_str_texto(l_obj_sin.a_str_html, "ctl_popup_lbl_mensaje"))
+            Dim l_obj_duracion = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_imbAceptar", "busTecnico_drpListado", CStr(l_int_tecnico), "txtDuracion", ",")
+            Assert.Equal("La duración no es válida", Navegador.f_str_texto(l_obj_duracion.a_str_html, "ctl_popup_lbl_mensaje"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_imbAceptar", "busTecnico_drpListado", CStr(l_int_tecnico))
             Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
         End Using

@@ -12,9 +12,9 @@ Partial Class controles_ort_pop_progAuto
     '**************************************************************************************
     Protected Sub imbAceptar_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)
 
-        ' The text is converted to a number for this comparison, so it must hold a numeric value;
-        ' zero or less shows the invalid-duration message instead.
-        If txtDuracion.Text > 0 Then
+        ' Only a positive number goes on; an empty or non-numeric text, zero or less shows the
+        ' invalid-duration message instead.
+        If IsNumeric(txtDuracion.Text) AndAlso CDbl(txtDuracion.Text) > 0 Then
 
             Dim p_int_validar As Integer
             ' The clash check uses only the chosen technician, the start date and the typed
