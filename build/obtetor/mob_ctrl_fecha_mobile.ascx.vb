@@ -32,7 +32,7 @@ Public Class mob_ctrl_fecha_mobile
         drpMes.SelectedValue = p_dat_fecha.Month
         drpDia.SelectedValue = p_dat_fecha.Day
         drpHora.SelectedValue = p_dat_fecha.Hour
-        drpMinuto.SelectedValue = p_dat_fecha.Minute
+        drpMinuto.SelectedValue = p_dat_fecha.Minute - p_dat_fecha.Minute Mod 5
     End Sub
 
     Public Overrides Sub s_enlazar(ByVal p_id As Integer)
