@@ -233,11 +233,15 @@ Partial Class controles_ort_pop_generaDisponibilidad
     End Sub
 
 #Region "PROGRAMACION"
+    ' The rows of the group that s_quitarProgramacionesAsociadas deactivated in this request.
+    Private m_dtt_grupoQuitado As DataTable
+
     Public Sub s_quitarProgramacionesAsociadas(Optional ByVal p_bol_activo As Boolean = False)
-        ' The group is the head row plus every row whose id_programacion points to it. The rows
-        ' are deactivated (or reactivated with p_bol_activo), not deleted, and one object is
-        ' reused for each row.
-        Dim dttData As DataTable = capadatos.samm_datos.ort_programacion.f_dttort_programaciones("id=" & a_int_idRegistro & " or id_programacion=" & a_int_idRegistro, "", "id", f_str_empresaActual("ort_programacion"))
+        ' The group is the head row plus every row whose id_programacion points to it. The active
+        ' rows are deactivated, not deleted, and one object is reused for each row. With
+        ' p_bol_activo only the rows deactivated before in this request are reactivated.
+        Dim dttData As DataTable = If(p_bol_activo, m_dtt_grupoQuitado, capadatos.samm_datos.ort_programacion.f_dttort_programaciones("active=1 and (id=" & a_int_idRegistro & " or id_programacion=" & a_int_idRegistro & ")", "", "id", f_str_empresaActual("ort_programacion")))
+        m_dtt_grupoQuitado = dttData
         Dim objProg As New capadatos.samm_datos.ort_programacion(f_int_usuarioActual)
 
         For Each drw As DataRow In dttData.Rows
