@@ -126,8 +126,8 @@ Public Class ProgramacionTests
         End Using
     End Sub
 
-    ' Programación automática de la OT abierta: sin OT elegida avisa; con el técnico la programa a las 8:00 del día
-    ' sugerido y la OT pasa a programada.
+    ' Programación automática de la OT abierta: sin OT elegida avisa, y con una duración que no es número también; con el
+    ' técnico la programa a las 8:00 del día sugerido y la OT pasa a programada.
     <Fact>
     Public Sub programacionAutomatica_ProgramaLaOtYAvisaSinOt()
         Dim l_str_nombre As String = ""
@@ -142,6 +142,8 @@ Public Class ProgramacionTests
             l_dic(l_str_ot) = Nothing
             Dim l_obj_sin = f_obj_ok(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "ctl_popup_imbAceptar", l_dic))
             Assert.Equal("Seleccione las OT que se van a programar.", Navegador.f_str_texto(l_obj_sin.a_str_html, "ctl_popup_lbl_mensaje"))
+            Dim l_obj_duracion = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_imbAceptar", "busTecnico_drpListado", CStr(l_int_tecnico), "txtDuracion", ",")
+            Assert.Equal("La duración no es válida", Navegador.f_str_texto(l_obj_duracion.a_str_html, "ctl_popup_lbl_mensaje"))
             l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_imbAceptar", "busTecnico_drpListado", CStr(l_int_tecnico))
             Assert.Equal("Los datos se actualizaron correctamente.", Navegador.f_str_texto(l_obj.a_str_html, "ctl_popup_lbl_mensaje"))
         End Using
@@ -150,7 +152,7 @@ Public Class ProgramacionTests
     End Sub
 
     ' El generador crea el grupo no disponible de lunes a miércoles de la semana siguiente; repetirlo lista el cruce y
-    ' una fecha final anterior a la inicial no crea nada.
+    ' una fecha final anterior a la inicial no crea nada. Editar el grupo con la fecha final anterior no lo quita.
     <Fact>
     Public Sub disponibilidad_GeneraElGrupoYRechazaCruceYFinAnterior()
         Dim l_str_nombre As String = ""
@@ -180,6 +182,11 @@ Public Class ProgramacionTests
             Assert.Equal("Hay horarios cruzados:", Navegador.f_str_texto(l_obj_cruce.a_str_html, "lblMensaje"))
             Assert.Contains(l_str_nombre, Navegador.f_str_texto(l_obj_cruce.a_str_html, "grd_cruces"))
             Assert.Equal(3, CInt(f_obj_escalar("select count(*) from ort_programacion where id_usuario = @u", "@u", l_int_tecnico)))
+            Dim l_str_grupo = CStr(f_obj_escalar("select id from ort_programacion where id_usuario = @u and id_programacion = 0", "@u", l_int_tecnico))
+            Dim l_obj_editar = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnkSeleccionarProgramacion", f_dic_campos(l_obj.a_str_html, "hddIdProgramacion", l_str_grupo)))
+            l_obj_fin = f_obj_clic(l_obj_nav, l_obj_editar, "imbAceptar", "fecFechaFin_txt_fecha", l_dat_lunes.AddDays(-1).ToString("dd/MM/yyyy"))
+            Assert.Equal("La fecha inicial es posterior a la final.", Navegador.f_str_texto(l_obj_fin.a_str_html, "lblMensaje"))
+            Assert.Equal(3, CInt(f_obj_escalar("select count(*) from ort_programacion where id_usuario = @u and active = 1", "@u", l_int_tecnico)))
         End Using
     End Sub
 
