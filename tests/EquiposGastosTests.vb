@@ -88,7 +88,7 @@ Public Class EquiposGastosTests
     End Sub
 
     ' La pestaña de detalles: lista las líneas del gasto con el prefijo de su orden; elegida una, eliminarla la desactiva
-    ' con su enlace a la orden.
+    ' con su enlace a la orden. Sin permiso de eliminar detalles, el botón de eliminar sale deshabilitado.
     <Fact>
     Public Sub gasto_PestanaDetallesListaYElimina()
         Dim l_intV = f_intV_gasto(2)
@@ -102,6 +102,14 @@ Public Class EquiposGastosTests
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_eliminar")
             Assert.False(CBool(f_obj_escalar("select active from gas_detalleGasto where id = @d", "@d", l_intV(1))))
             Assert.False(CBool(f_obj_escalar("select active from [gas_documento.ot_detalleGasto] where id_detalleGasto = @d", "@d", l_intV(1))))
+        End Using
+        ' Un perfil con la pestaña y con crear y editar detalles de gasto, pero sin eliminar, ve el botón de eliminar deshabilitado.
+        f_int_ejecutar("insert into seg_perfil_funcionalidad (id_perfil, id_funcionalidad, perfil_funcionalidad, acciones, eid, uid, id_usuario_creo, fecha_creo) " &
+                       "select 2, f.id, '', 'crear,editar', '01', uuid(), 1, now() from gui_funcionalidad f " &
+                       "where f.nombreControl in ('inc_detalleGasto', 'gas_detalleGasto') and not exists (select 1 from seg_perfil_funcionalidad p where p.id_perfil = 2 and p.id_funcionalidad = f.id)")
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_enlace(l_obj_nav, f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/gas/gas_gasto.aspx?id=" & l_intV(0), 2)), "lnk_inc_detalleGasto")
+            Assert.Equal("aspNetDisabled", Navegador.f_dic_elemento(l_obj.a_str_html, "bti_eliminar")("class"))
         End Using
     End Sub
     ' El registro de gastos desde el menú: elegido un tipo de gasto de la instalación salen sus ítems; se guardan sólo las
