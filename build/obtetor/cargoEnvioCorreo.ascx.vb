@@ -62,6 +62,7 @@ Partial Class controles_seg_inc_cargoEnvioCorreo
     Private Sub s_guardar()
         Dim str_mensaje As String
         str_mensaje = New capadatos.samm_datos.seg_cargo_envioCorreo(samm_web.web.f_int_usuarioActual()).f_str_actualizarXcargo(Me.f_intV_crearLista(), Me.a_int_idCargo, samm_web.web.f_str_empresaActual(), samm_web.web.f_str_licencia(True))
+        Me.lbl_mensaje.Text = str_mensaje
     End Sub
 
     Private Function f_intV_crearLista() As Integer()
