@@ -374,6 +374,7 @@ Public Class OrdenesTrabajoTests
 
     ' Selección de OT del tablero de programación y su búsqueda de OT a reportar: el filtro por cliente deja en la lista la
     ' OT abierta de ese cliente; con fechas sin OT la lista queda vacía, y con el día de la OT como fecha final la OT está.
+    ' La búsqueda de OT a programar filtra igual por las fechas.
     <Fact>
     Public Sub seleccionOT_BuscaPorClienteYSinResultado()
         Dim l_intV = f_intV_reporte()
@@ -391,6 +392,12 @@ Public Class OrdenesTrabajoTests
             f_int_ejecutar("update doc_documento set fecha_fh = concat(curdate(), ' 10:00') where id = @o", "@o", l_intV(1))
             Dim l_str_hoy = Today.ToString("dd/MM/yyyy")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "btiAceptar", "bus_tercero_cliente_drpListado", CStr(l_int_cliente), "fec_fecha_fh_txt_fecha", l_str_hoy, "fec_fecha_fh_bus_txt_fecha", l_str_hoy)
+            Assert.Equal(l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
+            ' La búsqueda de OT a programar (por el equipo de la OT) filtra igual por las fechas.
+            l_obj = f_obj_clic(l_obj_nav, f_obj_clic(l_obj_nav, l_obj, "imb_busquedaOT"), "ctl_popup_bus_equipo_bti_busqueda", "ctl_popup_bus_equipo_txt_busqueda", CStr(f_obj_escalar("select equipo from equ_equipo where id = @e", "@e", l_intV(2))))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_btiAceptar", "ctl_popup_bus_equipo_drpListado", CStr(l_intV(2)), "ctl_popup_fec_fecha_fh_txt_fecha", "01/01/2001", "ctl_popup_fec_fecha_fh_bus_txt_fecha", "02/01/2001")
+            Assert.Equal("", Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "ctl_popup_btiAceptar", "ctl_popup_bus_equipo_drpListado", CStr(l_intV(2)), "ctl_popup_fec_fecha_fh_txt_fecha", l_str_hoy, "ctl_popup_fec_fecha_fh_bus_txt_fecha", l_str_hoy)
             Assert.Equal(l_str_numero, Navegador.f_str_texto(l_obj.a_str_html, "bus_ot_drpListado").Trim)
         End Using
     End Sub

@@ -121,6 +121,19 @@ Partial Class controles_ort_pop_busquedaOtProgramacion
             strSubCadena &= " and [doc_documento_ot_id_estadoTipoDocumento] =" & bus_estado.ValorSeleccionado
         End If
 
+        If fec_fecha_fh.Texto <> "" Then
+            ' Style 103 in convert reads the text as dd/mm/yyyy, so this Format pattern and that
+            ' style code must change together. Only the date part is kept, so the lower bound is
+            ' midnight of the chosen day and the upper bound is midnight of the day after it.
+            strSubCadena &= " and [doc_documento_ot_fecha_fh] >= convert(smalldatetime, '" & _
+                                    Format(fec_fecha_fh.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
+        End If
+
+        If fec_fecha_fh_bus.Texto <> "" Then
+            strSubCadena &= " and [doc_documento_ot_fecha_fh] < dateadd(day, 1, convert(smalldatetime, '" & _
+                                    Format(fec_fecha_fh_bus.FechaSeleccionada, "dd/MM/yyyy") & "',103))"
+        End If
+
         Return strSubCadena
     End Function
 #End Region
