@@ -167,7 +167,7 @@ Public Class ContratosTests
 
     ' Evento de disponibilidad: la pestaña Detalle lista los elementos de la obra de su equipo y guarda las cantidades
     ' numéricas (una cantidad que no es número no se guarda); su histórico de estados (barra) guarda la observación
-    ' editada y elimina el estado.
+    ' editada y elimina el estado. Una línea de un elemento que no está en las obras del equipo no tiene límites de cantidad.
     <Fact>
     Public Sub evento_DetalleYHistoricoDeEstados()
         Dim l_str = f_str_unico()
@@ -192,6 +192,14 @@ Public Class ContratosTests
             Assert.Equal("Revisada", CStr(f_obj_escalar("select evento_estadoEvento from dis_evento_estadoEvento where id = @i", "@i", l_int_estado)))
             l_obj = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnk_eliminar_0"))
             Assert.False(CBool(f_obj_escalar("select active from dis_evento_estadoEvento where id = @i", "@i", l_int_estado)))
+
+            ' Una línea del evento cuyo elemento no está en ninguna obra del equipo no lleva límites de cantidad, aunque otra
+            ' obra tenga un elemento con límites y el mismo id que la línea.
+            Dim l_int_linea = CInt(f_obj_escalar("select greatest((select ifnull(max(id), 0) from dis_evento_catalogo), (select ifnull(max(id), 0) from dis_obra_catalogo)) + 1"))
+            f_int_registro("dis_evento_catalogo", "id,id_evento,id_catalogo,cantidad", l_int_linea, l_int_evento, f_int_registro("cat_catalogo", "catalogo,id_subtipocatalogo", "Grasa " & l_str, l_int_subtipo), 1)
+            f_int_registro("dis_obra_catalogo", "id,id_obra,id_catalogo,valorMinimo,valorMaximo", l_int_linea, f_int_registro("dis_obra", "obra", "Otra obra " & l_str), 0, 5, 8)
+            l_obj = f_obj_pestana(l_obj_nav, f_obj_ok(l_obj_nav.f_get("/forms/dis/dis_evento.aspx?id=" & l_int_evento)), "inc_detalle")
+            Assert.Contains("aspNetDisabled", Regex.Matches(l_obj.a_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains("Grasa " & l_str)).Value)
         End Using
     End Sub
 

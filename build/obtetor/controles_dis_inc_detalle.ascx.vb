@@ -56,7 +56,8 @@ Partial Class controles_dis_inc_detalle
                 End If
                 Dim obraCatalogo As dis_obra_catalogo
                 ' When the event already has a line for this catalog, the limits come from the
-                ' first active line for the same catalog among the works of the event's team.
+                ' first active line for the same catalog among the works of the event's team. With
+                ' no such work line there are no limits.
                 If dtt.Rows.Count <> 0 Then
                     Dim idCatalogo As Integer = CInt(dtt.Rows(0)("id_catalogo"))
                     Dim dtt2 As DataTable
@@ -90,7 +91,7 @@ Partial Class controles_dis_inc_detalle
                         End If
 
                     Else
-                        obraCatalogo = New dis_obra_catalogo(CInt(idObra.Text), web.f_int_usuarioActual)
+                        obraCatalogo = New dis_obra_catalogo(0, web.f_int_usuarioActual)
                         CType(e.Row.FindControl("txt_cantidad"), TextBox).Attributes("onkeypress") = "javascript:return pulsaNumero(event,this.id,true,false,'" & System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencyDecimalSeparator & "');"
                         If obraCatalogo.a_dbl_valorMinimo <> 0 Or obraCatalogo.a_dbl_valorMaximo <> 0 Then
                             With CType(e.Row.FindControl("rnv_cantidad"), RangeValidator)
