@@ -122,9 +122,7 @@ Partial Class controles_ort_pop_busquedaOtProgramacion
         End If
 
         If fec_fecha_fh.Texto <> "" Then
-            ' Style 103 in convert reads the text as dd/mm/yyyy, so this Format pattern and that
-            ' style code must change together. Only the date part is kept, so the lower bound is
-            ' midnight of the chosen day and the upper bound is midnight of the day after it.
+            ' The same whole-day bounds as the filter of inc_busquedaOtProgramacion.
             strSubCadena &= " and [doc_documento_ot_fecha_fh] >= convert(smalldatetime, '" & _
                                     Format(fec_fecha_fh.FechaSeleccionada, "dd/MM/yyyy") & "',103)"
         End If
