@@ -349,6 +349,25 @@ Public Class EquiposGastosTests
         End Using
     End Sub
 
+    ' Importar detalles de gastos desde un archivo (formNuevo t=gas): sin columnas elegidas para el detalle y la cantidad
+    ' (opcionales), la línea entra en su gasto, ligada a su OT, con el valor del archivo y cantidad 0.
+    <Fact>
+    Public Sub gasto_ImportarDetallesSinDetalleNiCantidad()
+        Dim l_int_numero = New Random().Next(100000, 999999)
+        Dim l_int_ot = f_int_insertar("insert into doc_documento (documento, prefijo, documento_numero, eid, uid, id_usuario_creo, fecha_creo) values ('OT importada', 'IMP', @n, '01', uuid(), 1, now())", "@n", l_int_numero)
+        f_int_ejecutar("insert into [doc_documento.ot] (id, eid, uid, id_usuario_creo, fecha_creo) values (@o, '01', uuid(), 1, now())", "@o", l_int_ot)
+        Dim l_int_gasto = f_int_insertar("insert into gas_gasto (gasto, concepto, id_tipogasto, numero, fecha_ff, eid, uid, id_usuario_creo, fecha_creo) values ('Viaje', 'Importado', 2, @n, now(), '01', uuid(), 1, now())", "@n", l_int_numero)
+        Dim l_str_otro = "Peaje " & l_int_numero
+        Dim l_int_otro = f_int_insertar("insert into cat_catalogo (catalogo, id_tipoCatalogo, eid, uid, id_usuario_creo, fecha_creo) values (@c, 6, '01', uuid(), 1, now())", "@c", l_str_otro)
+        f_int_ejecutar("insert into [cat_catalogo.otro] (id, eid, uid, id_usuario_creo, fecha_creo) values (@i, '01', uuid(), 1, now())", "@i", l_int_otro)
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=-&t=gas"))
+            l_obj = f_obj_ok(PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "gastos.csv", "fecha;gasto;OT-numero;catalogo;valor" & vbLf & "2026-12-01;" & l_int_numero & ";IMP-" & l_int_numero & ";" & l_str_otro & ";25000", "imbAceptar"))
+            f_obj_clic(l_obj_nav, l_obj, "bti_actualizar", "drp_fecha", "0", "drp_gasto", "1", "drp_ot", "2", "drp_catalogo", "3", "drp_valor", "4")
+            Assert.Equal("25000|0|" & l_int_ot, CStr(f_obj_escalar("select concat(round(d.valor), '|', round(d.cantidad), '|', o.[id_documento.ot]) from gas_detalleGasto d join [gas_documento.ot_detalleGasto] o on o.id_detalleGasto = d.id where d.id_gasto = @g and d.id_catalogo = @c", "@g", l_int_gasto, "@c", l_int_otro)))
+        End Using
+    End Sub
+
     ' Alquileres de equipos: el alquiler es el documento de alquiler; el cobro que se genera en él sale en su pestaña Pagos.
     <Fact>
     Public Sub alquiler_ElCobroDelDocumentoSaleEnPagos()

@@ -138,6 +138,13 @@ Partial Class controles_gas_inc_cargarDetalleGastos
         End If
 
     End Function
+    Private Function f_obj_celdaDRP(ByVal p_dtr_fila As Data.DataRow, ByRef p_drp As WebControls.DropDownList) As Object
+        'devuelve la celda de la columna elegida en el dropList, o Nothing si no se eligio ninguna
+        If Me.f_int_valorSeleccionadoDRP(p_drp) = -1 Then
+            Return Nothing
+        End If
+        Return p_dtr_fila(Me.f_int_valorSeleccionadoDRP(p_drp))
+    End Function
     Private Sub s_obtenerIdsDetalle()
         Dim str_filtroOt As String = ""
         Dim str_filtroOtIds As String = ""
@@ -359,11 +366,11 @@ Partial Class controles_gas_inc_cargarDetalleGastos
         Dim dtst_detalleGastot As New capadatos.samm_datos.gas_documento_ot_detalleGasto(f_int_clienteAutenticado)
         With gdt_detalleGasto
             ' The value of each drop list is a column ordinal, so these read the cells the user
-            ' mapped.
-            .a_dbl_valor = p_dtr_fila(Me.f_int_valorSeleccionadoDRP(Me.drp_valor))
+            ' mapped. Value, quantity and detail are optional: an unmapped one gives no value.
+            .a_dbl_valor = Me.f_obj_celdaDRP(p_dtr_fila, Me.drp_valor)
             .a_dat_fecha_ff = p_dtr_fila(Me.f_int_valorSeleccionadoDRP(Me.drp_fecha))
-            .a_dbl_cantidad = p_dtr_fila(Me.f_int_valorSeleccionadoDRP(Me.drp_cantidad))
-            .a_str_detalleGasto = p_dtr_fila(Me.f_int_valorSeleccionadoDRP(Me.drp_detalle))
+            .a_dbl_cantidad = Me.f_obj_celdaDRP(p_dtr_fila, Me.drp_cantidad)
+            .a_str_detalleGasto = Me.f_obj_celdaDRP(p_dtr_fila, Me.drp_detalle)
             .a_int_id_catalogo = p_dtr_fila("id_catalogo")
             .a_int_id_gasto = p_dtr_fila("id_gasto")
             str_resultado = .f_strInsertar(f_str_licencia(True), f_str_empresaActual(), Nothing)
