@@ -127,6 +127,24 @@ Public Class CargueYUnificarTests
         Assert.Equal(1, f_int("select count(*) from ter_tercero where tercero_codigo = 'BAN1' and esCliente = 1 and esProveedor = 1"))
     End Sub
 
+    ' Equipos → Compartir: un equipo cargado con su sucursal (o, sin sucursal, con su tercero) y sin nombre del contacto toma
+    ' el contacto de la sucursal (o del tercero), no su teléfono.
+    <Fact>
+    Public Sub cargueArchivos_EquipoTomaElContactoDeSuSucursalODeSuTercero()
+        Dim l_str = f_str_unico()
+        Dim l_int_tercero = f_int_insertar("insert into ter_tercero (tercero, tercero_codigo, contacto, telefono, eid, uid, id_usuario_creo, fecha_creo) values (@t, @t, 'Luis Tercero', '3001112233', '01', uuid(), 1, now())", "@t", "Dueño " & l_str)
+        Dim l_int_sucursal = f_int_insertar("insert into ter_sucursal (sucursal, id_tercero, contacto, telefono, eid, uid, id_usuario_creo, fecha_creo) values (@s, @t, 'Ana Sucursal', '6014445566', '01', uuid(), 1, now())", "@s", "Sede " & l_str, "@t", l_int_tercero)
+        For Each l_strV In {({"Sucursal", CStr(l_int_sucursal), "S"}), ({"Tercero", CStr(l_int_tercero), "T"})}
+            Using l_obj_nav As New Navegador()
+                Dim l_obj = f_obj_entrar(l_obj_nav, "/forms/general/formNuevo.aspx?nc=equ_equipo&t=com")
+                l_obj = PaginasGeneralesTests.f_obj_subir(l_obj_nav, l_obj, "ful_archivo", "equ_equipo.csv", "Equipo;Código;" & l_strV(0) & vbLf & "Bomba " & l_str & ";" & l_strV(2) & l_str & ";" & l_strV(1), "imbAceptar")
+                Dim l_dic = Navegador.f_lst_campos_formulario(f_str_html(l_obj)).Where(Function(p) p.Key.EndsWith("drpForanea")).ToDictionary(Function(p) p.Key, Function(p) "id")
+                Assert.Contains(STR_ACTUALIZADO, f_str_html(l_obj_nav.f_clic_imagen(l_obj.a_str_html, l_obj.a_str_url, "imbAceptarIniciar", l_dic)))
+            End Using
+        Next
+        Assert.Equal("Ana Sucursal|Luis Tercero", CStr(f_obj_escalar("select group_concat(nombreContacto order by equipo_codigo separator '|') from equ_equipo where equipo_codigo in (@s, @t)", "@s", "S" & l_str, "@t", "T" & l_str)))
+    End Sub
+
     ' Compartir de la tabla: sube el CSV, pulsa Iniciar y devuelve la página que responde.
     Private Function f_str_cargarCsv(p_str_tabla As String, p_str_csv As String) As String
         Using l_obj_nav As New Navegador()

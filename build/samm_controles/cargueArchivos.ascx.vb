@@ -425,14 +425,14 @@ Inherits cargueArchivos
                                 If (rows_idZona.Length > 0) Then
                                     str_campoArchivo = rows_idZona(0).Item("campoArchivo")
                                     If IsDBNull(ldr_archivoEXC.Item(str_campoArchivo)) Then
-                                        ldr_archivoEXC.Item(str_campoArchivo) = l_ter_sucursal.a_str_telefono
+                                        ldr_archivoEXC.Item(str_campoArchivo) = l_ter_sucursal.a_str_contacto
                                     End If
                                 Else
                                     If ldr_archivoEXC.Table.Columns.Contains("nombreContacto") Then
-                                        ldr_archivoEXC.Item("nombreContacto") = l_ter_sucursal.a_str_telefono
+                                        ldr_archivoEXC.Item("nombreContacto") = l_ter_sucursal.a_str_contacto
                                     Else
                                         m_dtt_archivo.Columns.Add("nombreContacto")
-                                        ldr_archivoEXC.Item("nombreContacto") = l_ter_sucursal.a_str_telefono
+                                        ldr_archivoEXC.Item("nombreContacto") = l_ter_sucursal.a_str_contacto
                                     End If
 
                                     Dim ldr_idZona As DataRow = ldt_correspondencia.NewRow
@@ -527,14 +527,14 @@ Inherits cargueArchivos
                                     If (rows_idZona.Length > 0) Then
                                         str_campoArchivo = rows_idZona(0).Item("campoArchivo")
                                         If IsDBNull(ldr_archivoEXC.Item(str_campoArchivo)) Then
-                                            ldr_archivoEXC.Item(str_campoArchivo) = l_ter_tercero.a_str_telefono
+                                            ldr_archivoEXC.Item(str_campoArchivo) = l_ter_tercero.a_str_contacto
                                         End If
                                     Else
                                         If ldr_archivoEXC.Table.Columns.Contains("nombreContacto") Then
-                                            ldr_archivoEXC.Item("nombreContacto") = l_ter_tercero.a_str_telefono
+                                            ldr_archivoEXC.Item("nombreContacto") = l_ter_tercero.a_str_contacto
                                         Else
                                             m_dtt_archivo.Columns.Add("nombreContacto")
-                                            ldr_archivoEXC.Item("nombreContacto") = l_ter_tercero.a_str_telefono
+                                            ldr_archivoEXC.Item("nombreContacto") = l_ter_tercero.a_str_contacto
                                         End If
 
                                         Dim ldr_idZona As DataRow = ldt_correspondencia.NewRow
