@@ -245,8 +245,8 @@ Partial Class mob_app_nuevaCotizacion
                     resultado = obj_doc_documento_cotizacion.f_strInsertar(f_str_licencia(True), f_str_empresaActual("doc_documento.cotizacion"), Nothing)
 
                     If resultado = "" Then
-                        resultado = obj_notificacion.f_str_enviarCorreoCambioEstado(New doc_documento(obj_doc_documento_cotizacion.a_int_id, f_int_usuarioActual()), f_str_empresaActual(), obj_doc_documento_cotizacion.f_str_getUid(), f_int_usuarioActual(), Nothing, Nothing, Nothing, "")
-                        If resultado = "" Then
+                        lbl_mensaje.Text = obj_notificacion.f_str_enviarCorreoCambioEstado(New doc_documento(obj_doc_documento_cotizacion.a_int_id, f_int_usuarioActual()), f_str_empresaActual(), obj_doc_documento_cotizacion.f_str_getUid(), f_int_usuarioActual(), Nothing, Nothing, Nothing, "")
+                        If lbl_mensaje.Text = "" Then
                             Response.Redirect("itemCot.aspx?doc=" & obj_doc_documento_cotizacion.a_int_id)
                         End If
                     End If
