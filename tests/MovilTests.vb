@@ -384,7 +384,8 @@ Public Class MovilTests
         End Using
     End Sub
     ' La cotización: se crea para el cliente y su sucursal y avisa su estado por correo; se le agrega un elemento del catálogo,
-    ' se guardan cantidad, valor y descuento con sus totales, y una línea sin cantidad no se guarda.
+    ' se guardan cantidad, valor y descuento con sus totales, y una línea sin cantidad no se guarda. Si el correo falla, la
+    ' cotización queda creada una sola vez y el error se muestra.
     <Fact>
     Public Sub cotizacion_CrearConItemsYCorreo()
         Dim l_intV = f_intV_cliente("Cliente " & Guid.NewGuid.ToString("N").Substring(0, 6))
@@ -415,6 +416,15 @@ Public Class MovilTests
             Assert.Equal(2700D, CDec(f_obj_escalar("select subtotalPlaneado from doc_documento where id = @d", "@d", l_int_cot)))
             ' Mis cotizaciones la lista.
             Assert.Contains("itemCot.aspx?doc=" & l_int_cot, f_obj_ok(l_obj_nav.f_get("/mob/com/misCots.aspx")).a_str_html)
+            ' Un cliente con el correo mal escrito: la cotización se crea una vez, el botón queda inhabilitado y el error del correo se ve.
+            Dim l_intV2 = f_intV_cliente("Cliente " & Guid.NewGuid.ToString("N").Substring(0, 6))
+            f_int_ejecutar("update ter_tercero set email = 'ventas sin arroba' where id = @t", "@t", l_intV2(0))
+            l_obj = f_obj_ok(l_obj_nav.f_get("/mob/com/nuevaCotizacion.aspx?ter=" & l_intV2(0)))
+            l_obj = f_obj_boton(l_obj_nav, l_obj, "btnCrear", "drpSucursal", CStr(l_intV2(1)), "txt_asunto", "Cambio de filtros", "txt_contacto", "Ana",
+                                "txt_encabezado", "Según su solicitud", "txt_notas", "Validez 30 días")
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from doc_documento where id_tercero_cliente = @t", "@t", l_intV2(0))))
+            Assert.Contains("disabled", Navegador.f_dic_elemento(l_obj.a_str_html, "btnCrear").Keys)
+            Assert.NotEqual("", Navegador.f_str_texto(l_obj.a_str_html, "lbl_mensaje"))
         End Using
     End Sub
     ' El cliente nuevo queda con su sucursal y con el técnico como contacto, y abre su cotización; su ficha lo muestra. Un NIT
