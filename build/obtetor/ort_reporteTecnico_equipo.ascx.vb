@@ -130,6 +130,7 @@ Partial Class controles_ort_ort_reporteTecnico_equipo
             ort.a_int_id = Me.m_int_observacion
             str = ort.f_strActualizar(Nothing)
         End If
+        Me.Label9.Text = str
     End Sub
 
     Private Sub s_cambiarestadoControlesObservacion()
