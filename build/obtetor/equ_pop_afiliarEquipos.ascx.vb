@@ -6,7 +6,7 @@ Partial Class controles_equ_pop_afiliarEquipos
     Protected Overrides Sub Render(ByVal writer As System.Web.UI.HtmlTextWriter)
         For idx As Int32 = 0 To grv_equipos.Rows.Count - 1
             grv_equipos.Rows(idx).Cells(0).Attributes("onclick") = _
-            Page.ClientScript.GetPostBackClientHyperlink(grv_equipos, "Select$" & idx, True)
+            Page.ClientScript.GetPostBackClientHyperlink(grv_equipos.Rows(idx).FindControl("bti_seleccionar"), "", True)
         Next
         MyBase.Render(writer)
     End Sub
