@@ -256,8 +256,9 @@ Public Class AlquileresTests
         End Using
     End Sub
 
-    ' Las ventanas de la barra del alquiler (agregar equipo, que deja la línea, o repuestos, tarifas por tempario, buscar) y el
-    ' cargue de elementos de formNuevo: un archivo con un serial reserva ese equipo en el alquiler; un serial que no existe se informa.
+    ' Las ventanas de la barra del alquiler (agregar equipo, que deja la línea, o repuestos, tarifas por tempario, que con un clic
+    ' en la fila del equipo agrega la tarifa que falta, buscar) y el cargue de elementos de formNuevo: un archivo con un serial
+    ' reserva ese equipo en el alquiler; un serial que no existe se informa.
     <Fact>
     Public Sub barra_VentanasYCargueDeElementos()
         Dim l_intV = f_intV_alquiler()
@@ -270,6 +271,32 @@ Public Class AlquileresTests
             For Each l_str In {"imb_agregarRepuestoAlquiler", "imb_afiliarEquiposTempario", "imb_buscarEquiposAlquiler", "imb_buscarRepuestosAlquiler"}
                 l_obj = f_obj_clic(l_obj_nav, l_obj_pagina, l_str)
             Next
+            ' Tarifas por tempario: pulsar la celda de la fila del equipo, como lo hace el navegador, hace lo que su botón: agrega al
+            ' alquiler la tarifa del tempario del modelo que aún no tiene.
+            Dim l_str_propio = Guid.NewGuid().ToString("N").Substring(0, 6)
+            Dim l_int_propia = f_int_insertar("insert into ter_tercero (tercero, esempresapropia, eid, uid, id_usuario_creo, fecha_creo) values (@t, '1', '01', uuid(), 1, now())", "@t", "Propia " & l_str_propio)
+            Dim l_int_sucPropia = f_int_insertar("insert into ter_sucursal (sucursal, id_tercero, eid, uid, id_usuario_creo, fecha_creo) values ('Patio', @t, '01', uuid(), 1, now())", "@t", l_int_propia)
+            Dim f_int_catalogo = Function(p_str_nombre As String, p_str_tabla As String, p_str_columnas As String, p_str_valores As String) As Integer
+                                     Dim l_int = f_int_insertar("insert into cat_catalogo (catalogo, precioVenta, eid, uid, id_usuario_creo, fecha_creo) values (@n, 100, '01', uuid(), 1, now())", "@n", p_str_nombre & " " & l_str_propio)
+                                     f_int_ejecutar("insert into [" & p_str_tabla & "] (id" & p_str_columnas & ", eid, uid, id_usuario_creo, fecha_creo) values (@i" & p_str_valores & ", '01', uuid(), 1, now())", "@i", l_int)
+                                     Return l_int
+                                 End Function
+            Dim l_int_modelo = f_int_catalogo("Modelo", "cat_catalogo.equipo", "", "")
+            Dim l_int_tempario = f_int_catalogo("Tempario", "cat_catalogo.tempario", "", "")
+            Dim l_int_tarifaDia = f_int_catalogo("Tarifa día", "cat_catalogo.otro", ", periodoAlquiler", ", 1")
+            Dim l_int_tarifaMes = f_int_catalogo("Tarifa mes", "cat_catalogo.otro", ", periodoAlquiler", ", 30")
+            f_int_ejecutar("insert into [cat_catalogo.equipo_catalogo.tempario] ([id_catalogo.equipo], [id_catalogo.tempario], eid, uid, id_usuario_creo, fecha_creo) values (@m, @t, '01', uuid(), 1, now())", "@m", l_int_modelo, "@t", l_int_tempario)
+            For Each l_int In {l_int_tarifaDia, l_int_tarifaMes}
+                f_int_ejecutar("insert into cat_detalleTempario ([id_catalogo.tempario], id_catalogo, eid, uid, id_usuario_creo, fecha_creo) values (@t, @c, '01', uuid(), 1, now())", "@t", l_int_tempario, "@c", l_int)
+            Next
+            f_int_ejecutar("insert into doc_itemDocumento (id_documento, id_catalogo, itemDocumento, cantidadPlaneado, eid, uid, id_usuario_creo, fecha_creo) values (@a, @c, 'Tarifa día', 1, '01', uuid(), 1, now())", "@a", l_intV(0), "@c", l_int_tarifaDia)
+            f_int_insertar("insert into equ_equipo (equipo, equipo_serial, [id_catalogo.equipo], id_sucursal, eid, uid, id_usuario_creo, fecha_creo) values ('Montacargas', @s, @m, @u, '01', uuid(), 1, now())", "@s", "MON-" & l_str_propio, "@m", l_int_modelo, "@u", l_int_sucPropia)
+            l_obj = f_obj_clic(l_obj_nav, l_obj_pagina, "imb_afiliarEquiposTempario")
+            Dim l_str_clic = WebUtility.HtmlDecode(Regex.Match(l_obj.a_str_html, "<tr[^>]*>\s*<td[^>]*onclick=""([^""]*)""(?:(?!</tr>).)*?MON-" & l_str_propio, RegexOptions.Singleline).Groups(1).Value)
+            Dim l_obj_m = Regex.Match(l_str_clic, "__doPostBack\('([^']*)','([^']*)'\)")
+            Assert.True(l_obj_m.Success, l_str_clic)
+            l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, l_obj_m.Groups(1).Value, Nothing, l_obj_m.Groups(2).Value))
+            Assert.Equal(1L, CLng(f_obj_escalar("select count(*) from doc_itemDocumento where id_documento = @a and id_catalogo = @c and active = 1", "@a", l_intV(0), "@c", l_int_tarifaMes)))
             ' Agregar equipo: el equipo elegido queda como línea del alquiler en la sucursal del cliente.
             l_obj = f_obj_clic(l_obj_nav, l_obj_pagina, "imb_agregarEquipoAlquiler")
             l_obj = f_obj_clic(l_obj_nav, l_obj, "bus_equipo_bti_busqueda", "bus_equipo_txt_busqueda", "Compresor")
