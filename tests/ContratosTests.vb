@@ -322,7 +322,8 @@ Public Class ContratosTests
     End Sub
 
     ' Programar técnicos en el día elegido en el calendario (y en el ligero): quedan las horas elegidas (14:00 a 15:00), no
-    ' sumadas a la hora con que abre el día, y el bocadillo de la orden nombra al técnico (con su apóstrofo).
+    ' sumadas a la hora con que abre el día, y el bocadillo de la orden nombra al técnico (con su apóstrofo). Sin esa hora
+    ' configurada el día abre igual.
     <Fact>
     Public Sub cronograma_ProgramaLasHorasElegidas()
         Dim l_str = f_str_unico()
@@ -343,6 +344,18 @@ Public Class ContratosTests
                 Dim l_str_fila = Regex.Matches(l_obj.a_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains("Chiller " & l_str) AndAlso m.Value.Contains("hyp_ot")).Value
                 Dim l_str_bocadillo = Regex.Match(Navegador.f_dic_elemento(l_str_fila, Regex.Match(l_str_fila, "id=""([^""]*hyp_ot[^""]*)""").Groups(1).Value)("onmouseover"), "^javascript:s_mostrarBocadillo\(event, '([^'\\]*)'\) ;$").Groups(1).Value
                 Assert.Contains("Técnico O'Brien " & l_str, WebUtility.HtmlDecode(l_str_bocadillo))
+
+                ' Sin la hora inicial configurada (vacía), el día abre igual y lista la visita.
+                Dim l_str_config = If(l_tpl.Item1 = STR_CRONOGRAMA, "cnt_hora_programacion_devolucion", "horaInicioJornada")
+                Dim l_str_hora = CStr(f_obj_escalar("select valor from gen_config where config = @c", "@c", l_str_config))
+                f_int_ejecutar("update gen_config set valor = '' where config = @c", "@c", l_str_config)
+                Try
+                    l_obj = f_obj_ok(l_obj_nav.f_get(l_tpl.Item1))
+                    l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*cld_\d)(?:'|&#39;),(?:'|&#39;)" & l_str_dia).Groups(1).Value, Nothing, l_str_dia))
+                    Assert.Contains("Chiller " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"))
+                Finally
+                    f_int_ejecutar("update gen_config set valor = @v where config = @c", "@v", l_str_hora, "@c", l_str_config)
+                End Try
             End Using
         Next
     End Sub

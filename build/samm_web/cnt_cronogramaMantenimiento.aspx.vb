@@ -437,8 +437,8 @@ Partial Class forms_cnt_cronogramaMantenimiento
             t_int_fecha = 0
         Else
             ' Only the text before the first ":" of the parameter is used, as the hour; minutes
-            ' become 0.
-            fecFechaIni.FechaSeleccionada = New DateTime(v_dat_fecha.Year, v_dat_fecha.Month, v_dat_fecha.Day, CInt(Aplicacion.f_str_parametroGeneral(enu_config.cnt_hora_programacion_devolucion.ToString, "ots", web.f_str_empresaActual).Split(CType(":", Char))(0)), 0, 0)
+            ' become 0. An empty parameter gives hour 0.
+            fecFechaIni.FechaSeleccionada = New DateTime(v_dat_fecha.Year, v_dat_fecha.Month, v_dat_fecha.Day, CInt(Val(v_str_fechaini.Split(CType(":", Char))(0))), 0, 0)
             fecFechaFin.FechaSeleccionada = fecFechaIni.FechaSeleccionada
         End If
 

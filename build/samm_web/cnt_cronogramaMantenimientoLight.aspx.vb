@@ -429,9 +429,9 @@ Partial Class forms_cnt_cronogramaMantenimientoLight
             fecFechaFin.FechaSeleccionada = ff_fechaFiltroHasta.FechaSeleccionada
             t_int_fecha = 0
         Else
-            ' horaInicioJornada is read as "H:mm", and its part before ":" becomes the start hour,
-            ' so the parameter must be set for this line.
-            fecFechaIni.FechaSeleccionada = New DateTime(t_fecha.Year, t_fecha.Month, t_fecha.Day, Aplicacion.f_str_parametroGeneral(enu_config.horaInicioJornada.ToString, "ots", f_str_empresaActual).Split(":")(0), 0, 0)
+            ' horaInicioJornada is read as "H:mm", and its part before ":" becomes the start hour.
+            ' An empty parameter gives hour 0.
+            fecFechaIni.FechaSeleccionada = New DateTime(t_fecha.Year, t_fecha.Month, t_fecha.Day, CInt(Val(t_str_horaIngreso.Split(CType(":", Char))(0))), 0, 0)
             fecFechaFin.FechaSeleccionada = fecFechaIni.FechaSeleccionada
         End If
 
