@@ -360,6 +360,20 @@ Public Class ContratosTests
         Next
     End Sub
 
+    ' Correr una visita marcada en el día a otra fecha: queda en la fecha nueva y el día ya no la lista.
+    <Fact>
+    Public Sub cronograma_CorreLaVisitaMarcadaDelDia()
+        Dim l_str = f_str_unico()
+        Dim l_int_visita = f_int_visita(l_str, f_int_equipo("Turbina " & l_str), New Date(2027, 8, 10))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_CRONOGRAMA))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", "10/08/2027", "ff_fechaFiltroHasta_txt_fecha", "10/08/2027")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_corrimiento", f_str_enFila(l_obj.a_str_html, "Turbina " & l_str, "chb_seleccionar"), "on", "fec_fechaOT_txt_fecha", "12/08/2027")
+            Assert.Equal(New Date(2027, 8, 12), CDate(f_obj_escalar("select fecha_ff from cnt_visitaFija where id = @v", "@v", l_int_visita)))
+            Assert.DoesNotContain("Turbina " & l_str, If(Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"), ""))
+        End Using
+    End Sub
+
     ' Obra: en las pestañas Cantidades y Equipos, un clic en la fila la elige y quitar la deja inactiva.
     <Fact>
     Public Sub obra_QuitarElementoYEquipoDeLaFila()

@@ -132,6 +132,7 @@ Partial Class forms_cnt_cronogramaMantenimiento
     End Sub
     Protected Sub bti_corrimiento_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bti_corrimiento.Click
         s_ejecutarCorrimiento()
+        s_cargarVisitas()
     End Sub
 
     Protected Sub bti_agregarOT_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bti_agregarOT.Click

@@ -141,6 +141,7 @@ Partial Class forms_cnt_cronogramaMantenimientoLight
 
     Protected Sub bti_corrimiento_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles bti_corrimiento.Click
         s_ejecutarCorrimiento()
+        s_cargarVisitas()
     End Sub
 #End Region
 
