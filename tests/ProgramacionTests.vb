@@ -152,7 +152,9 @@ Public Class ProgramacionTests
     End Sub
 
     ' El generador crea el grupo no disponible de lunes a miércoles de la semana siguiente; repetirlo lista el cruce y
-    ' una fecha final anterior a la inicial no crea nada. Editar el grupo con la fecha final anterior no lo quita.
+    ' una fecha final anterior a la inicial no crea nada. Editar el grupo con la fecha final anterior no lo quita. Editar
+    ' la programación de una OT con otras horas la deja de la OT, a las horas nuevas; la de un tipo que no genera (reportada)
+    ' no se acepta y queda como estaba.
     <Fact>
     Public Sub disponibilidad_GeneraElGrupoYRechazaCruceYFinAnterior()
         Dim l_str_nombre As String = ""
@@ -187,6 +189,16 @@ Public Class ProgramacionTests
             l_obj_fin = f_obj_clic(l_obj_nav, l_obj_editar, "imbAceptar", "fecFechaFin_txt_fecha", l_dat_lunes.AddDays(-1).ToString("dd/MM/yyyy"))
             Assert.Equal("La fecha inicial es posterior a la final.", Navegador.f_str_texto(l_obj_fin.a_str_html, "lblMensaje"))
             Assert.Equal(3, CInt(f_obj_escalar("select count(*) from ort_programacion where id_usuario = @u and active = 1", "@u", l_int_tecnico)))
+
+            Dim l_int_ot = f_int_ot(6000 + New Random().Next(1000), 2)
+            Dim l_str_ot = CStr(f_int_programacion(l_int_tecnico, 3, l_dat_lunes.AddDays(4).AddHours(9), 2, "Visita", l_int_ot))
+            l_obj_editar = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnkSeleccionarProgramacion", f_dic_campos(l_obj.a_str_html, "hddIdProgramacion", l_str_ot)))
+            f_obj_clic(l_obj_nav, l_obj_editar, "imbAceptar", "fecHoraIni_txt_hora", "10:00", "fecHoraFin_txt_hora", "12:00")
+            Assert.Equal("3|" & l_int_ot & "|10:00", CStr(f_obj_escalar("select group_concat(concat(id_tipoProgramacion, '|', [id_documento.ot], '|', date_format(desde_fh, '%H:%i'))) from ort_programacion where id_usuario = @u and active = 1 and date(desde_fh) = @d", "@u", l_int_tecnico, "@d", l_dat_lunes.AddDays(4))))
+            Dim l_str_reportada = CStr(f_int_programacion(l_int_tecnico, 6, l_dat_lunes.AddDays(3).AddHours(9), 2, "Reportada", l_int_ot))
+            l_obj_editar = f_obj_ok(l_obj_nav.f_clic_enlace(l_obj.a_str_html, l_obj.a_str_url, "lnkSeleccionarProgramacion", f_dic_campos(l_obj.a_str_html, "hddIdProgramacion", l_str_reportada)))
+            f_obj_clic(l_obj_nav, l_obj_editar, "imbAceptar", "fecHoraIni_txt_hora", "10:00", "fecHoraFin_txt_hora", "12:00")
+            Assert.Equal("1|6|09:00", CStr(f_obj_escalar("select concat(active, '|', id_tipoProgramacion, '|', date_format(desde_fh, '%H:%i')) from ort_programacion where id = @i", "@i", l_str_reportada)))
         End Using
     End Sub
 

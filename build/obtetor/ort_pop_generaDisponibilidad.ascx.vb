@@ -85,8 +85,9 @@ Partial Class controles_ort_pop_generaDisponibilidad
 
             ''se deshabilita la opcion de OT si se esta editando una programacion
             rblTipo.Items(2).Enabled = False
-            ' Item 2 is the work order option, which cannot be changed while editing.
-            rblTipo.Items(2).Selected = False
+            ' Item 2 is the work order option, which cannot be changed while editing. It stays
+            ' selected for a programming of a work order (type 3).
+            rblTipo.Items(2).Selected = (objProgramacion.a_int_id_tipoProgramacion = 3)
 
             'se marcan los tipos de la programacion: a la disposición o la OT
             rblTipo.Items(0).Selected = (objProgramacion.a_int_id_tipoProgramacion = 1)
@@ -95,7 +96,8 @@ Partial Class controles_ort_pop_generaDisponibilidad
             s_cargarActividades(objProgramacion.a_int_id_documento_ot)
 
             ' Accepting while editing requires the "editar" permission. Creating requires "crear".
-            imbAceptar.Enabled = f_programacionEditable("editar")
+            ' A programming of another type (none selected) cannot be regenerated here.
+            imbAceptar.Enabled = f_programacionEditable("editar") AndAlso rblTipo.SelectedValue <> ""
 
         Else
             btiQuitar.Visible = False
@@ -267,8 +269,8 @@ Partial Class controles_ort_pop_generaDisponibilidad
             End If
 
             ' Selected activities are passed only when the activity list is shown and the type is
-            ' 3. Otherwise an empty string is sent.
-            grd_cruces.DataSource = Programacion.f_dtt_generarGrupoProgramacion(fecFechaIni.FechaSeleccionada, fecFechaFin.FechaSeleccionada, fecHoraIni.FechaSeleccionada, fecHoraFin.FechaSeleccionada, CInt(txtPeriodo.Text), busTecnicos.ValorSeleccionado, f_intV_diasSeleccionados, CType(rblTipo.SelectedValue, samm_logica.enu_tipoProgramacion), txt_comentario.Text, txt_motivo.Text, CInt(Request.QueryString("ot")), HttpContext.Current.Server.MapPath("../../archivos/temp/"), f_int_usuarioActual, f_str_licencia(True), f_str_empresaActual("ort_programacion"), CStr(IIf(ort_activida.Visible And CDbl(rblTipo.SelectedValue) = 3, ort_activida.valorSeleccionado, "")), dblHoraAct)
+            ' 3. Otherwise an empty string is sent. An edited group keeps its own work order.
+            grd_cruces.DataSource = Programacion.f_dtt_generarGrupoProgramacion(fecFechaIni.FechaSeleccionada, fecFechaFin.FechaSeleccionada, fecHoraIni.FechaSeleccionada, fecHoraFin.FechaSeleccionada, CInt(txtPeriodo.Text), busTecnicos.ValorSeleccionado, f_intV_diasSeleccionados, CType(rblTipo.SelectedValue, samm_logica.enu_tipoProgramacion), txt_comentario.Text, txt_motivo.Text, If(a_int_idRegistro > 0, New capadatos.samm_datos.ort_programacion(a_int_idRegistro, f_int_usuarioActual).a_int_id_documento_ot, CInt(Request.QueryString("ot"))), HttpContext.Current.Server.MapPath("../../archivos/temp/"), f_int_usuarioActual, f_str_licencia(True), f_str_empresaActual("ort_programacion"), CStr(IIf(ort_activida.Visible And CDbl(rblTipo.SelectedValue) = 3, ort_activida.valorSeleccionado, "")), dblHoraAct)
             grd_cruces.Columns(0).HeaderText = f_str_textoDesdeArchivoRecurso("res_etiquetas_ort", "tecnico")
             grd_cruces.DataBind()
 
