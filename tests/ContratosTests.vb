@@ -322,7 +322,8 @@ Public Class ContratosTests
     End Sub
 
     ' Programar técnicos en el día elegido en el calendario (y en el ligero): quedan las horas elegidas (14:00 a 15:00), no
-    ' sumadas a la hora con que abre el día, y el bocadillo de la orden nombra al técnico (con su apóstrofo).
+    ' sumadas a la hora con que abre el día, y el bocadillo de la orden nombra al técnico (con su apóstrofo). Sin esa hora
+    ' configurada el día abre igual.
     <Fact>
     Public Sub cronograma_ProgramaLasHorasElegidas()
         Dim l_str = f_str_unico()
@@ -343,8 +344,34 @@ Public Class ContratosTests
                 Dim l_str_fila = Regex.Matches(l_obj.a_str_html, "<tr\b.*?</tr>", RegexOptions.Singleline).Cast(Of Match).First(Function(m) m.Value.Contains("Chiller " & l_str) AndAlso m.Value.Contains("hyp_ot")).Value
                 Dim l_str_bocadillo = Regex.Match(Navegador.f_dic_elemento(l_str_fila, Regex.Match(l_str_fila, "id=""([^""]*hyp_ot[^""]*)""").Groups(1).Value)("onmouseover"), "^javascript:s_mostrarBocadillo\(event, '([^'\\]*)'\) ;$").Groups(1).Value
                 Assert.Contains("Técnico O'Brien " & l_str, WebUtility.HtmlDecode(l_str_bocadillo))
+
+                ' Sin la hora inicial configurada (vacía), el día abre igual y lista la visita.
+                Dim l_str_config = If(l_tpl.Item1 = STR_CRONOGRAMA, "cnt_hora_programacion_devolucion", "horaInicioJornada")
+                Dim l_str_hora = CStr(f_obj_escalar("select valor from gen_config where config = @c", "@c", l_str_config))
+                f_int_ejecutar("update gen_config set valor = '' where config = @c", "@c", l_str_config)
+                Try
+                    l_obj = f_obj_ok(l_obj_nav.f_get(l_tpl.Item1))
+                    l_obj = f_obj_ok(l_obj_nav.f_postback(l_obj.a_str_html, l_obj.a_str_url, Regex.Match(l_obj.a_str_html, "__doPostBack\((?:'|&#39;)([^'&]*cld_\d)(?:'|&#39;),(?:'|&#39;)" & l_str_dia).Groups(1).Value, Nothing, l_str_dia))
+                    Assert.Contains("Chiller " & l_str, Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"))
+                Finally
+                    f_int_ejecutar("update gen_config set valor = @v where config = @c", "@v", l_str_hora, "@c", l_str_config)
+                End Try
             End Using
         Next
+    End Sub
+
+    ' Correr una visita marcada en el día a otra fecha: queda en la fecha nueva y el día ya no la lista.
+    <Fact>
+    Public Sub cronograma_CorreLaVisitaMarcadaDelDia()
+        Dim l_str = f_str_unico()
+        Dim l_int_visita = f_int_visita(l_str, f_int_equipo("Turbina " & l_str), New Date(2027, 8, 10))
+        Using l_obj_nav As New Navegador()
+            Dim l_obj = f_obj_ok(f_obj_entrar(l_obj_nav, STR_CRONOGRAMA))
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "imbGuardarFiltro", "ff_fechaFiltroDesde_txt_fecha", "10/08/2027", "ff_fechaFiltroHasta_txt_fecha", "10/08/2027")
+            l_obj = f_obj_clic(l_obj_nav, l_obj, "bti_corrimiento", f_str_enFila(l_obj.a_str_html, "Turbina " & l_str, "chb_seleccionar"), "on", "fec_fechaOT_txt_fecha", "12/08/2027")
+            Assert.Equal(New Date(2027, 8, 12), CDate(f_obj_escalar("select fecha_ff from cnt_visitaFija where id = @v", "@v", l_int_visita)))
+            Assert.DoesNotContain("Turbina " & l_str, If(Navegador.f_str_texto(l_obj.a_str_html, "grd_visitas_dia"), ""))
+        End Using
     End Sub
 
     ' Obra: en las pestañas Cantidades y Equipos, un clic en la fila la elige y quitar la deja inactiva.
